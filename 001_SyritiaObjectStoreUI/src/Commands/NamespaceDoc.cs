@@ -1,0 +1,9 @@
+namespace Syritia.ObjectStoreUI.Commands;
+
+/// <summary>
+/// Holds documentation for the namespace; the private constructor prevents instances.
+/// </summary>
+class NamespaceDoc
+{
+    private NamespaceDoc() { }
+}

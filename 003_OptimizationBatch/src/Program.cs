@@ -1,0 +1,53 @@
+using System;
+using System.IO;
+using System.Threading;
+using JRO;
+
+
+namespace OptimizationBatch
+{
+	class Program
+	{
+		static void Main( string[] args )
+		{
+			int COUNT = 10;
+			int INTERVAL = 1000;
+
+			JetEngine jetEngine = new JetEngineClass();
+
+			string head = "Provider=Microsoft.Jet.OLEDB.4.0;";
+			string path0 = "";
+
+			string path1 = Path.GetTempFileName();
+			// CompactDatabase needs a target that does not exist yet, so the empty file
+			// GetTempFileName creates is removed.
+			File.Delete( path1 );
+
+			// Up to 10 attempts 1000 ms apart, so about ten seconds of waiting for a lock to
+			// clear.
+			for( int i = 0 ; i < COUNT ; i++ ) {
+				try {
+					if( 1 <= args.Length ) {
+						path0 = args[0];
+					}
+					jetEngine.CompactDatabase(
+						head + "Data Source=" + path0,
+						head + "Data Source=" + path1
+						);
+					File.Copy( path1, path0, true );
+				}
+				catch( Exception ) {
+					// A partial copy left by a failed attempt would make the next CompactDatabase
+					// call fail, so it is deleted first.
+					if( File.Exists( path1 ) ) {
+						File.Delete( path1 );
+					}
+					Thread.Sleep( INTERVAL );
+					continue;
+				}
+
+				break;
+			}
+		}
+	}
+}

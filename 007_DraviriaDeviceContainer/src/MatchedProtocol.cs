@@ -1,0 +1,8 @@
+namespace Draviria.DeviceContainer
+{
+    class MatchedProtocol
+    {
+        public string id;
+        public ChannelProxy channel;
+    }
+}

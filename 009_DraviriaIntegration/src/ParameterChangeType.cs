@@ -1,0 +1,23 @@
+namespace Draviria.Integration
+{
+    /// <summary>
+    /// パラメータ変更種類
+    /// </summary>
+    public enum ParameterChangeType
+    {
+        /// <summary>
+        /// ユーザ操作による変更
+        /// </summary>
+        UserChanged,
+
+        /// <summary>
+        /// 再実行による変更
+        /// </summary>
+        Redo,
+
+        /// <summary>
+        /// 取消による変更
+        /// </summary>
+        Undo
+    }
+}

@@ -1,0 +1,21 @@
+namespace Draviria.Integration
+{
+    /// <summary>
+    /// プログレスバーの終了状態
+    /// </summary>
+    public enum ProgressResultTypes
+    {
+        /// <summary>
+        /// エラー
+        /// </summary>
+        Error,
+        /// <summary>
+        /// 正常終了
+        /// </summary>
+        Success,
+        /// <summary>
+        /// キャンセルが押下された
+        /// </summary>
+        Canceled
+    }
+}

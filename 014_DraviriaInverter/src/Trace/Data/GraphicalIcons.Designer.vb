@@ -1,0 +1,6 @@
+Namespace Trace.Data
+    Partial Class GraphicalIcons
+
+    End Class
+
+End Namespace

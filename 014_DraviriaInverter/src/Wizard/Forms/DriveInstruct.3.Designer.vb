@@ -1,0 +1,70 @@
+Namespace Wizard.Forms
+Partial Public Class DriveInstruct
+    Inherits BaseEditControl
+
+    Friend WithEvents trmSigViewN As Draviria.Inverter.Wizard.Controls.Terminal
+    Friend WithEvents trmSigViewEA As Draviria.Inverter.Wizard.Controls.Terminal
+    Friend WithEvents trmSigViewEO As Draviria.Inverter.Wizard.Controls.Terminal
+    Friend WithEvents trmSigView11 As Draviria.Inverter.Wizard.Controls.Terminal
+    Friend WithEvents trmSigViewP24 As Draviria.Inverter.Wizard.Controls.Terminal
+    Friend WithEvents trmSigView12 As Draviria.Inverter.Wizard.Controls.Terminal
+    Friend WithEvents trmSigViewPLC As Draviria.Inverter.Wizard.Controls.Terminal
+    Friend WithEvents trmSigViewCM2 As Draviria.Inverter.Wizard.Controls.Terminal
+    Friend WithEvents trmSigViewL1 As Draviria.Inverter.Wizard.Controls.Terminal
+    Friend WithEvents trmSigViewSP As Draviria.Inverter.Wizard.Controls.Terminal
+    Friend WithEvents tcmbSigFW As Draviria.Inverter.Wizard.Controls.TerminalDropDownList
+    Friend WithEvents lineFreqVoltage As Draviria.Inverter.Wizard.Controls.Line
+    Friend WithEvents lblFreqViewTitle As System.Windows.Forms.Label
+    Friend WithEvents lblexFreqViewCalc As Draviria.Inverter.Wizard.Controls.LabelEx
+    Friend WithEvents lineFreqCalc As Draviria.Inverter.Wizard.Controls.Line
+    Friend WithEvents lblexFreqViewOutput As Draviria.Inverter.Wizard.Controls.LabelEx
+    Friend WithEvents lineFreqExSQ As Draviria.Inverter.Wizard.Controls.Line
+    Friend WithEvents lblexFreqViewExSQ As Draviria.Inverter.Wizard.Controls.LabelEx
+    Friend WithEvents lineFreqPulse As Draviria.Inverter.Wizard.Controls.Line
+    Friend WithEvents lblFreqView2 As System.Windows.Forms.Label
+    Friend WithEvents lineFreqOption As Draviria.Inverter.Wizard.Controls.Line
+    Friend WithEvents lblexFreqViewPulse As Draviria.Inverter.Wizard.Controls.LabelEx
+    Friend WithEvents lineFreqOut As Draviria.Inverter.Wizard.Controls.Line
+    Friend WithEvents lblexFreqViewOption As Draviria.Inverter.Wizard.Controls.LabelEx
+    Friend WithEvents lineFreqModbus As Draviria.Inverter.Wizard.Controls.Line
+    Friend WithEvents lblexFreqViewModbus As Draviria.Inverter.Wizard.Controls.LabelEx
+    Friend WithEvents lineFreqOperator As Draviria.Inverter.Wizard.Controls.Line
+    Friend WithEvents lblFreqView1 As System.Windows.Forms.Label
+    Friend WithEvents lineFreqVolumeToAna1 As Draviria.Inverter.Wizard.Controls.Line
+    Friend WithEvents lblexFreqViewOperator As Draviria.Inverter.Wizard.Controls.LabelEx
+    Friend WithEvents lineFreqVolumeToAna2 As Draviria.Inverter.Wizard.Controls.Line
+    Friend WithEvents lblFreqViewOut As System.Windows.Forms.Label
+    Friend WithEvents lineFreqVolume2 As Draviria.Inverter.Wizard.Controls.Line
+    Friend WithEvents lblexFreqViewVolume As Draviria.Inverter.Wizard.Controls.LabelEx
+    Friend WithEvents lineFreqControl As Draviria.Inverter.Wizard.Controls.Line
+    Friend WithEvents lblFreqViewNumControl As System.Windows.Forms.Label
+    Friend WithEvents lineFreqCurrent As Draviria.Inverter.Wizard.Controls.Line
+    Friend WithEvents lblexFreqViewAnalogDirective As Draviria.Inverter.Wizard.Controls.LabelEx
+    Friend WithEvents lblFreqViewNumVolume As System.Windows.Forms.Label
+    Friend WithEvents lblFreqViewNumOperator As System.Windows.Forms.Label
+    Friend WithEvents lblFreqViewNumCalc As System.Windows.Forms.Label
+    Friend WithEvents lblexFreqViewCurrent As Draviria.Inverter.Wizard.Controls.LabelEx
+    Friend WithEvents lblFreqViewNumExSQ As System.Windows.Forms.Label
+    Friend WithEvents lblFreqViewNumModbus As System.Windows.Forms.Label
+    Friend WithEvents lblFreqViewNumPulse As System.Windows.Forms.Label
+    Friend WithEvents lblexFreqViewVoltage As Draviria.Inverter.Wizard.Controls.LabelEx
+    Friend WithEvents lblFreqViewNumOption As System.Windows.Forms.Label
+    Friend WithEvents lineOpeA142b As Draviria.Inverter.Wizard.Controls.Line
+    Friend WithEvents lineOpeOut As Draviria.Inverter.Wizard.Controls.Line
+    Friend WithEvents lineOpeA142a As Draviria.Inverter.Wizard.Controls.Line
+    Friend WithEvents lineOpeA141b As Draviria.Inverter.Wizard.Controls.Line
+    Friend WithEvents lineOpeA141a As Draviria.Inverter.Wizard.Controls.Line
+    Friend WithEvents circleOpeCalc As Draviria.Inverter.Wizard.Controls.Circle
+    Friend WithEvents lblOpeViewOut As System.Windows.Forms.Label
+    Friend WithEvents lblOpeView2 As System.Windows.Forms.Label
+    Friend WithEvents lblOpeView1 As System.Windows.Forms.Label
+    Friend WithEvents lblexOpeViewA142 As Draviria.Inverter.Wizard.Controls.LabelEx
+    Friend WithEvents lblexOpeViewA141 As Draviria.Inverter.Wizard.Controls.LabelEx
+    Friend WithEvents circleFrec As Draviria.Inverter.Wizard.Controls.Circle
+    Friend WithEvents picFrecArrowBottom As System.Windows.Forms.PictureBox
+    Friend WithEvents lineFreqVolume1 As Draviria.Inverter.Wizard.Controls.Line
+    Friend WithEvents pcmbOpeA143 As Draviria.Inverter.Wizard.Controls.ParamDropDownList
+    Friend WithEvents pcmbOpeA142 As Draviria.Inverter.Wizard.Controls.ParamDropDownList
+    Friend WithEvents pcmbOpeA141 As Draviria.Inverter.Wizard.Controls.ParamDropDownList
+End Class
+End Namespace
