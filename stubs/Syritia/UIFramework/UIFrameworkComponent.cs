@@ -1,0 +1,278 @@
+// Stand-in for the host framework "Syritia" (not in the repo): the UI shell. It builds the main window's menus and
+// tool bars from command names, keeps the commands of all components, the control bars, editors and contexts.
+using System;
+using System.Collections;
+using System.Collections.Generic;
+using System.ComponentModel;
+using System.Reflection;
+using System.Resources;
+using System.Windows.Forms;
+using Syritia.Components;
+
+namespace Syritia.UIFramework
+{
+	public class UIFrameworkComponent : SyritiaComponent, IUIFramework, ISyritiaCommandManager
+	{
+		public const string ExitCommand = "Application.Exit";
+		public const string OptionsCommand = "Extras.Options";
+
+		private readonly Form mainForm = new Form();
+		private readonly TabControl editorTabs = new TabControl();
+		private readonly Dictionary<string, Command> commands = new Dictionary<string, Command>();
+		private readonly Dictionary<string, IContext> contexts = new Dictionary<string, IContext>();
+		private readonly Dictionary<string, IControlBarFrame> controlBars = new Dictionary<string, IControlBarFrame>();
+		private readonly EditorFrameCollection editors = new EditorFrameCollection();
+		private UIFrameworkConfiguration configuration;
+		private ResourceManager captions;
+		private object selectedObject;
+		private IFrameworkWindow focusedWindow;
+
+		public event EventHandler SelectedObjectChanged;
+		public event EventHandler CurrentEditorChanged;
+		public event EventHandler FocusedFrameworkWindowChanged;
+
+		public override void Initialize()
+		{
+			configuration = (UIFrameworkConfiguration)ConfigurationService.ReadConfiguration("Syritia.UIFramework") ?? new UIFrameworkConfiguration();
+			if (!string.IsNullOrEmpty(configuration.Captions))
+			{
+				string[] parts = configuration.Captions.Split(',');
+				captions = new ResourceManager(parts[0].Trim(), Assembly.Load(parts[1].Trim()));
+			}
+			mainForm.Text = configuration.Title;
+			mainForm.Size = new System.Drawing.Size(1024, 720);
+			editorTabs.Dock = DockStyle.Fill;
+			editorTabs.SelectedIndexChanged += delegate { OnEvent(CurrentEditorChanged); SetFocusedWindow(CurrentEditor); };
+			mainForm.Controls.Add(editorTabs);
+			mainForm.FormClosing += delegate(object s, FormClosingEventArgs e) { e.Cancel = !((SyritiaComponentFramework)ComponentFramework).Terminate(); };
+			AddCommand(new GlobalSyritiaCommand(ExitCommand, () => mainForm.Close(), () => CommandStates.Enabled));
+			AddCommand(new GlobalSyritiaCommand(OptionsCommand, ShowOptions,
+				() => configuration.OptionsPages == null ? CommandStates.Disabled : CommandStates.Enabled));
+			ComponentFramework.StartupCompleted += delegate { BuildWindow(); };
+		}
+
+		public Form MainForm { get { return mainForm; } }
+
+		public object SelectedObject
+		{
+			get { return selectedObject; }
+			set { selectedObject = value; GetContext("Syritia.UIFramework.SelectedObject").Value = value; OnEvent(SelectedObjectChanged); }
+		}
+
+		public IContext GetContext(string name)
+		{
+			IContext context;
+			if (!contexts.TryGetValue(name, out context)) contexts[name] = context = new Context();
+			return context;
+		}
+
+		public EditorFrameCollection Editors { get { return editors; } }
+
+		public Dictionary<string, IControlBarFrame> ControlBarFrames { get { return controlBars; } }
+
+		public IEditorFrame CurrentEditor
+		{
+			get { return editorTabs.SelectedTab == null ? null : (IEditorFrame)editorTabs.SelectedTab.Tag; }
+		}
+
+		public IFrameworkWindow FocusedFrameworkWindow { get { return focusedWindow; } }
+
+		public IEditorFrame OpenEditorWindow(string documentType, Control control)
+		{
+			var frame = new EditorFrame(this, documentType, control);
+			editors.Add(frame);
+			editorTabs.TabPages.Add(frame.Page);
+			frame.Activate();
+			return frame;
+		}
+
+		internal void RemoveEditor(EditorFrame frame)
+		{
+			editors.Remove(frame);
+			editorTabs.TabPages.Remove(frame.Page);
+			OnEvent(CurrentEditorChanged);
+		}
+
+		internal void ActivateEditor(EditorFrame frame)
+		{
+			editorTabs.SelectedTab = frame.Page;
+			SetFocusedWindow(frame);
+		}
+
+		internal void SetFocusedWindow(IFrameworkWindow window)
+		{
+			if (window == focusedWindow) return;
+			focusedWindow = window;
+			OnEvent(FocusedFrameworkWindowChanged);
+		}
+
+		public CommandInfo GetCommandInfo(string name)
+		{
+			Command command;
+			return commands.TryGetValue(name, out command) ? new CommandInfo(command, Caption(name)) : null;
+		}
+
+		/// <summary>The caption of a menu or command name, else the name itself.</summary>
+		public string Caption(string name)
+		{
+			return (captions == null ? null : captions.GetString(name)) ?? name;
+		}
+
+		private void AddCommand(Command command)
+		{
+			commands[command.OriginalName] = command;
+		}
+
+		private void OnEvent(EventHandler handler)
+		{
+			if (handler != null) handler(this, EventArgs.Empty);
+		}
+
+		/// <summary>After every component has started: gathers their commands, creates the control bars, menus and tool bars.</summary>
+		private void BuildWindow()
+		{
+			foreach (SyritiaComponent component in ((SyritiaComponentFramework)ComponentFramework).Components)
+				if (component != this)
+					foreach (Command command in component.Commands)
+						AddCommand(command);
+			foreach (ControlBarConfiguration bar in configuration.ControlBars ?? new ControlBarConfiguration[0])
+			{
+				var control = (Control)Activator.CreateInstance(Type.GetType(bar.Type, true));
+				var frame = new ControlBarFrame(this, control, Caption(bar.Name), bar.Dock);
+				controlBars[bar.Name] = frame;
+				mainForm.Controls.Add(frame.Splitter);
+				mainForm.Controls.Add(frame.Panel);
+				if (control is IControlBarControl) ((IControlBarControl)control).Initialize();
+			}
+			foreach (MenuConfiguration tools in configuration.ToolBars ?? new MenuConfiguration[0])
+			{
+				var strip = new ToolStrip();
+				foreach (string name in tools.Items) strip.Items.Add(CreateItem(name, true));
+				mainForm.Controls.Add(strip);
+				Application.Idle += delegate { UpdateItems(strip.Items); };
+			}
+			var menu = new MenuStrip();
+			foreach (MenuConfiguration m in configuration.Menus ?? new MenuConfiguration[0]) menu.Items.Add(CreateMenu(m));
+			mainForm.MainMenuStrip = menu;
+			mainForm.Controls.Add(menu);
+		}
+
+		private ToolStripMenuItem CreateMenu(MenuConfiguration m)
+		{
+			var top = new ToolStripMenuItem(Caption(m.Name)) { Name = m.Name, Tag = m };
+			foreach (object item in m.Items ?? new object[0])
+				top.DropDownItems.Add(item is string ? CreateItem((string)item, false) : CreateMenu((MenuConfiguration)item));
+			if (m.Name == "View") top.DropDownOpening += delegate { FillViewMenu(top); };
+			else if (m.Name == "Window") top.DropDownOpening += delegate { FillWindowMenu(top); };
+			top.DropDownOpening += delegate { UpdateItems(top.DropDownItems); };
+			return top;
+		}
+
+		private ToolStripItem CreateItem(string name, bool button)
+		{
+			if (name == "-") return new ToolStripSeparator();
+			ToolStripItem item = button ? (ToolStripItem)new ToolStripButton(Caption(name)) : new ToolStripMenuItem(Caption(name));
+			item.Name = name;
+			item.Click += delegate { Run(name); };
+			return item;
+		}
+
+		private void Run(string name)
+		{
+			Command command;
+			if (commands.TryGetValue(name, out command)) command.Execute(mainForm);
+		}
+
+		/// <summary>Enables, checks or hides each item by its command's state; a collection command shows its sub-commands in its place.</summary>
+		private void UpdateItems(ToolStripItemCollection items)
+		{
+			for (int i = items.Count - 1; i >= 0; i--)
+			{
+				ToolStripItem item = items[i];
+				if (item.Tag is CommandInfo) { items.RemoveAt(i); continue; }
+				Command command;
+				if (item is ToolStripSeparator || !commands.TryGetValue(item.Name, out command)) { item.Enabled = item is ToolStripSeparator || item.Tag != null; continue; }
+				CommandStates state = command.GetCommandState(mainForm);
+				item.Enabled = state == CommandStates.Enabled || state == CommandStates.Checked;
+				item.Visible = state != CommandStates.Invisible;
+				if (item is ToolStripMenuItem) ((ToolStripMenuItem)item).Checked = state == CommandStates.Checked;
+				else if (item is ToolStripButton) ((ToolStripButton)item).Checked = state == CommandStates.Checked;
+				var collection = command as CollectionCommand;
+				if (collection == null) continue;
+				item.Visible = false;
+				IList subs = collection.SubCommandInfos;
+				for (int j = subs.Count - 1; j >= 0; j--)
+				{
+					var info = (CommandInfo)subs[j];
+					ToolStripItem sub = info.DisplayName == "-" ? (ToolStripItem)new ToolStripSeparator() : new ToolStripMenuItem(info.DisplayName ?? info.SystemName);
+					sub.Tag = info;
+					sub.Click += delegate { info.Execute(string.Empty, mainForm); };
+					if (info.Command != null && !(sub is ToolStripSeparator))
+						sub.Enabled = info.Command.GetCommandState(mainForm) != CommandStates.Disabled;
+					items.Insert(i + 1, sub);
+				}
+			}
+		}
+
+		private static void RemoveWindowItems(ToolStripMenuItem menu)
+		{
+			for (int i = menu.DropDownItems.Count - 1; i >= 0; i--)
+				if (menu.DropDownItems[i].Tag is IFrameworkWindow) menu.DropDownItems.RemoveAt(i);
+		}
+
+		private void FillViewMenu(ToolStripMenuItem view)
+		{
+			RemoveWindowItems(view);
+			foreach (KeyValuePair<string, IControlBarFrame> bar in controlBars)
+			{
+				IControlBarFrame frame = bar.Value;
+				var item = new ToolStripMenuItem(frame.Caption) { Checked = frame.Visible, Tag = frame };
+				item.Click += delegate { frame.Visible = !frame.Visible; };
+				view.DropDownItems.Add(item);
+			}
+		}
+
+		private void FillWindowMenu(ToolStripMenuItem window)
+		{
+			RemoveWindowItems(window);
+			foreach (IEditorFrame editor in editors)
+			{
+				IEditorFrame frame = editor;
+				var item = new ToolStripMenuItem(frame.Caption) { Checked = frame == CurrentEditor, Tag = frame };
+				item.Click += delegate { frame.Activate(); };
+				window.DropDownItems.Add(item);
+			}
+		}
+
+		private void ShowOptions()
+		{
+			using (var dialog = new OptionsDialog(configuration.OptionsPages, this)) dialog.ShowDialog(mainForm);
+		}
+	}
+
+	public class EditorFrameCollection : System.Collections.ObjectModel.Collection<IEditorFrame>
+	{
+		/// <summary>Closes every editor whose Closing is not cancelled.</summary>
+		public void CloseAll()
+		{
+			foreach (IEditorFrame editor in new List<IEditorFrame>(this)) editor.Close();
+		}
+	}
+
+	internal class Context : IContext
+	{
+		private object value;
+		public event ContextValueChangedEventHandler ValueChanged;
+
+		public object Value
+		{
+			get { return value; }
+			set
+			{
+				object old = this.value;
+				this.value = value;
+				if (!Equals(old, value) && ValueChanged != null) ValueChanged(this, new ContextValueChangedEventArgs(old, value));
+			}
+		}
+	}
+}
