@@ -536,6 +536,7 @@ namespace Draviria.DeviceSchema
 				DTMItemListSchemaDtmItem item = new DTMItemListSchemaDtmItem();
 				item.id = key;
 
+				item.GroupInDtmItem = new Fdt_Variant();
 				items[key].CopyTo((Fdt_Variant) item.GroupInDtmItem);
 
 				DTMItemListSchemaTimeStamp tempTime = new DTMItemListSchemaTimeStamp();

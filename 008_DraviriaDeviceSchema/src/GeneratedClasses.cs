@@ -2,6 +2,10 @@ using System.Xml.Serialization;
 
 namespace Draviria.DeviceSchema
 {
+    // The channel functions document reuses the Status and Icon elements of DTMFunctionsSchema.
+    using DTMChannelFunctionsSchemaStatus = DTMFunctionsSchemaStatus;
+    using DTMChannelFunctionsSchemaIcon = DTMFunctionsSchemaIcon;
+
     /// <remarks/>
     [System.CodeDom.Compiler.GeneratedCodeAttribute("xsd", "2.0.50727.42")]
     [System.SerializableAttribute()]
