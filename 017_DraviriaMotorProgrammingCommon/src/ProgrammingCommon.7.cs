@@ -891,7 +891,7 @@ namespace Draviria.MotorProgrammingCommon
                             break;
                         }
 
-                        Int16 n_Size = ud.size;
+                        Int16 n_Size = (Int16)ud.size;
                         // バイナリデータを数値に変換
                         if (
                             (n_Size != 2) &&
