@@ -14,7 +14,7 @@ using Draviria.DeviceContainer;
 using Draviria.IntegrationViews.Util;
 using Draviria.IntegrationUI.Properties;
 using Draviria.DeviceSchema;
-using Jigfdt.FDT100;
+using Jigfdt.Fdt100;
 using Z = Draviria.IntegrationViews.Common.CommonResources;
 using Microsoft.VisualBasic.Devices;
 

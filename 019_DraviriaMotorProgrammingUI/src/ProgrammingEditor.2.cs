@@ -15,7 +15,7 @@ using Draviria.IntegrationViews.Commands;
 using Draviria.IntegrationUI;
 using Draviria.IntegrationDomain;
 using Draviria.IntegrationDomain.Domain;
-using Jigfdt.fdt100;
+using Jigfdt.Fdt100;
 using Draviria.DeviceContainer;
 using Draviria.MotorProgrammingCommon;
 using Draviria.MotorProgrammingInfo;

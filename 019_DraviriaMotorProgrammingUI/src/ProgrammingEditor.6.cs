@@ -6,7 +6,7 @@ using System.Drawing.Imaging;
 using System.IO;
 using System.Text;
 using System.Windows.Forms;
-using Jigfdt.fdt100;
+using Jigfdt.Fdt100;
 using Draviria.DeviceContainer;
 using Syritia.Components;
 using Syritia.UIFramework;

@@ -11,7 +11,7 @@ using Draviria.IntegrationViews;
 using Draviria.IntegrationViews.Commands;
 using Draviria.MotorProgrammingCommon;
 using Draviria.MotorProgrammingInfo;
-using Jigfdt.fdt100;
+using Jigfdt.Fdt100;
 using Draviria.MotorProgrammingUI.Properties;
 using System.Reflection;
 using Draviria.MotorProgrammingData;

@@ -5,7 +5,12 @@ using Xunit;
 
 public class ChannelCollectionTests
 {
-	class Channel : IFdtChannel { }
+	class Channel : IFdtChannel
+	{
+		public string GetChannelParameters(string parameterPath, string protocolId) { return null; }
+		public string GetChannelPath() { return null; }
+		public bool SetChannelParameters(string parameterPath, string protocolId, string xmlDocument) { return false; }
+	}
 
 	static readonly Channel first = new Channel(), second = new Channel();
 

@@ -1,0 +1,8 @@
+// Stands in for the FDT 1.2 COM interop interface UCOMIErrorLog (Jigfdt.COMInterop).
+// Own code written from its callers; it holds only the members they call or implement.
+namespace Jigfdt.COMInterop
+{
+	public interface UCOMIErrorLog
+	{
+	}
+}

@@ -1,0 +1,10 @@
+// Stands in for the FDT 1.2 COM interop interface IDtmActiveXInformation (Jigfdt.Fdt100).
+// Own code written from its callers; it holds only the members they call or implement.
+namespace Jigfdt.Fdt100
+{
+	public interface IDtmActiveXInformation
+	{
+		string GetActiveXGuid(string functionCall);
+		string GetActiveXProgId(string functionCall);
+	}
+}

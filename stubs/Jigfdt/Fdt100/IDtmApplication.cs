@@ -1,0 +1,10 @@
+// Stands in for the FDT 1.2 COM interop interface IDtmApplication (Jigfdt.Fdt100).
+// Own code written from its callers; it holds only the members they call or implement.
+namespace Jigfdt.Fdt100
+{
+	public interface IDtmApplication
+	{
+		bool ExitApplication(string invokeId);
+		bool StartApplication(string invokeId, string functionCall, string windowTitle);
+	}
+}

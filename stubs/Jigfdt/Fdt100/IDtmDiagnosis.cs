@@ -1,0 +1,12 @@
+// Stands in for the FDT 1.2 COM interop interface IDtmDiagnosis (Jigfdt.Fdt100).
+// Own code written from its callers; it holds only the members they call or implement.
+namespace Jigfdt.Fdt100
+{
+	public interface IDtmDiagnosis
+	{
+		bool Compare();
+		bool InitCompare(string systemTag);
+		bool ReleaseCompare();
+		bool Verify();
+	}
+}

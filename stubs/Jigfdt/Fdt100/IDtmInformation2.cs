@@ -1,0 +1,8 @@
+// Stands in for the FDT 1.2 COM interop interface IDtmInformation2 (Jigfdt.Fdt100).
+// Own code written from its callers; it holds only the members they call or implement.
+namespace Jigfdt.Fdt100
+{
+	public interface IDtmInformation2
+	{
+	}
+}

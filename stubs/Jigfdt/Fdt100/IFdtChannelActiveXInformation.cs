@@ -1,0 +1,10 @@
+// Stands in for the FDT 1.2 COM interop interface IFdtChannelActiveXInformation (Jigfdt.Fdt100).
+// Own code written from its callers; it holds only the members they call or implement.
+namespace Jigfdt.Fdt100
+{
+	public interface IFdtChannelActiveXInformation
+	{
+		string GetChannelActiveXGuid(string functionCall);
+		string GetChannelFunctions(string operationState);
+	}
+}
