@@ -435,8 +435,8 @@ Public Class CommMainImpl
         Me.mFunction = New DtmFunction(Me)
         Me.mFunction.Init()
 
-        AddHandler ConnectSettingControl.ActiveXControlClosingHandler, CSCtrlClosingHandler
-        AddHandler ConnectSettingControl.ApplicationClosedHandler, CSCtrlClosedHandler
+        ConnectSettingControl.ActiveXControlClosingHandler = CType([Delegate].Combine(ConnectSettingControl.ActiveXControlClosingHandler, CSCtrlClosingHandler), ConnectSettingControl.ActiveXControlClosingDelegate)
+        ConnectSettingControl.ApplicationClosedHandler = CType([Delegate].Combine(ConnectSettingControl.ApplicationClosedHandler, CSCtrlClosedHandler), ConnectSettingControl.ApplicationClosedDelegate)
 
         Return True
     End Function

@@ -2,9 +2,8 @@ Option Strict On
 Imports Jigfdt.Fdt100
 Imports System.Runtime.InteropServices
 
-<ClassInterface(ClassInterfaceType.None), _
-    Guid(ConnectSettingControl.ClassId), _
-    ComClass(ConnectSettingControl.ClassId, ConnectSettingControl.InterfaceId, ConnectSettingControl.EventsId)> _
+<ComClass(ConnectSettingControl.ClassId, ConnectSettingControl.InterfaceId, ConnectSettingControl.EventsId), _
+    ProgId("ConnectSettingControl")> _
 Public Class ConnectSettingControl
     Implements IDtmActiveXControl
 
@@ -71,7 +70,7 @@ Public Class ConnectSettingControl
         End If
         ' Any other entry leaves ComNo unchanged and shows the message. The closing notification
         ' below still goes out.
-        If comPort >= Integer.Zero Then
+        If comPort >= 0 Then
             mFdtInterfaceImpl.ComNo = comPort
         Else
             MsgBox(My.Resources.Strings.COMNoError)
@@ -123,14 +122,14 @@ Public Class ConnectSettingControl
                     Me.PictureBoxMark.Image = Nothing
                     Me.LabelAttention.Text = String.Empty
                 End If
-                If mFdtInterfaceImpl.ComNo.Equals(Integer.Zero) Then
+                If mFdtInterfaceImpl.ComNo.Equals(0) Then
                     .SelectedItem = "AUTO"
                 Else
                     ' A stored 3 selects "COM3". If that port is no longer present, nothing is
                     ' selected and the next line falls back to "AUTO".
                     .SelectedItem = "COM" & mFdtInterfaceImpl.ComNo
                 End If
-                If .SelectedIndex < Integer.Zero And .Items.Count > Integer.Zero Then .SelectedIndex = Integer.Zero
+                If .SelectedIndex < 0 And .Items.Count > 0 Then .SelectedIndex = 0
                 ' The port cannot be changed while the connection is online.
                 If mFdtInterfaceImpl.Online Then
                     .Enabled = False
@@ -142,26 +141,26 @@ Public Class ConnectSettingControl
             With SpeedCmb
                 .Items.Clear()
                 .Items.Add("4800")
-                .SelectedIndex = Integer.Zero
+                .SelectedIndex = 0
                 .Enabled = False
             End With
             With ParityCmb
                 .Items.Clear()
                 .Items.Add("2")
-                .SelectedIndex = Integer.Zero
+                .SelectedIndex = 0
                 .Enabled = False
             End With
             With StopCmb
                 .Items.Clear()
                 .Items.Add("1")
-                .SelectedIndex = Integer.Zero
+                .SelectedIndex = 0
                 .Enabled = False
             End With
             With FlowControlCmb
                 .Items.Clear()
                 .Items.Add("")
                 .Enabled = False
-                .SelectedIndex = Integer.Zero
+                .SelectedIndex = 0
                 .Visible = False
             End With
         Catch ex As System.Exception

@@ -248,11 +248,11 @@ Public Class DtmFunction
                 ' Only the first status element is read.
                 If ((fparam.Status Is Nothing = False) AndAlso (fparam.Status.Length <> 0)) Then
                     prop.StatusSpecified = True
-                    prop.Toggle = fparam.Status.Item(0).toggle
-                    prop.Checked = fparam.Status.Item(0).checked
-                    prop.Enabled = fparam.Status.Item(0).enabled
-                    prop.Hidden = fparam.Status.Item(0).hidden
-                    prop.Separator = fparam.Status.Item(0).separator
+                    prop.Toggle = fparam.Status(0).toggle
+                    prop.Checked = fparam.Status(0).checked
+                    prop.Enabled = fparam.Status(0).enabled
+                    prop.Hidden = fparam.Status(0).hidden
+                    prop.Separator = fparam.Status(0).separator
                 End If
 
                 r = True
@@ -265,11 +265,11 @@ Public Class DtmFunction
                 prop.Name = sfParam.name
                 prop.Label = ""
                 If ((sfParam.Status Is Nothing = False) AndAlso (sfParam.Status.Length <> 0)) Then
-                    prop.Toggle = sfParam.Status.Item(0).toggle
-                    prop.Checked = sfParam.Status.Item(0).checked
-                    prop.Enabled = sfParam.Status.Item(0).enabled
-                    prop.Hidden = sfParam.Status.Item(0).hidden
-                    prop.Separator = sfParam.Status.Item(0).separator
+                    prop.Toggle = sfParam.Status(0).toggle
+                    prop.Checked = sfParam.Status(0).checked
+                    prop.Enabled = sfParam.Status(0).enabled
+                    prop.Hidden = sfParam.Status(0).hidden
+                    prop.Separator = sfParam.Status(0).separator
                 End If
                 r = True
             End If
@@ -305,18 +305,18 @@ Public Class DtmFunction
                         fparam.Status(0) = New DeviceSchema.DTMFunctionsSchemaStatus
                     End If
 
-                    fparam.Status.Item(0).toggle = prop.Toggle
-                    fparam.Status.Item(0).checked = prop.Checked
-                    fparam.Status.Item(0).enabled = prop.Enabled
-                    fparam.Status.Item(0).hidden = prop.Hidden
-                    fparam.Status.Item(0).separator = prop.Separator
+                    fparam.Status(0).toggle = prop.Toggle
+                    fparam.Status(0).checked = prop.Checked
+                    fparam.Status(0).enabled = prop.Enabled
+                    fparam.Status(0).hidden = prop.Hidden
+                    fparam.Status(0).separator = prop.Separator
 
                     ' The Specified flags make the serializer write these values out.
-                    fparam.Status.Item(0).toggleSpecified = True
-                    fparam.Status.Item(0).checkedSpecified = True
-                    fparam.Status.Item(0).enabledSpecified = True
-                    fparam.Status.Item(0).hiddenSpecified = True
-                    fparam.Status.Item(0).separatorSpecified = True
+                    fparam.Status(0).toggleSpecified = True
+                    fparam.Status(0).checkedSpecified = True
+                    fparam.Status(0).enabledSpecified = True
+                    fparam.Status(0).hiddenSpecified = True
+                    fparam.Status(0).separatorSpecified = True
 
 
                 End If
@@ -333,17 +333,17 @@ Public Class DtmFunction
                         sfParam.Status(0) = New DeviceSchema.DTMFunctionsSchemaStatus
                     End If
 
-                    sfParam.Status.Item(0).toggle = prop.Toggle
-                    sfParam.Status.Item(0).checked = prop.Checked
-                    sfParam.Status.Item(0).enabled = prop.Enabled
-                    sfParam.Status.Item(0).hidden = prop.Hidden
-                    sfParam.Status.Item(0).separator = prop.Separator
+                    sfParam.Status(0).toggle = prop.Toggle
+                    sfParam.Status(0).checked = prop.Checked
+                    sfParam.Status(0).enabled = prop.Enabled
+                    sfParam.Status(0).hidden = prop.Hidden
+                    sfParam.Status(0).separator = prop.Separator
 
-                    sfParam.Status.Item(0).toggleSpecified = True
-                    sfParam.Status.Item(0).checkedSpecified = True
-                    sfParam.Status.Item(0).enabledSpecified = True
-                    sfParam.Status.Item(0).hiddenSpecified = True
-                    sfParam.Status.Item(0).separatorSpecified = True
+                    sfParam.Status(0).toggleSpecified = True
+                    sfParam.Status(0).checkedSpecified = True
+                    sfParam.Status(0).enabledSpecified = True
+                    sfParam.Status(0).hiddenSpecified = True
+                    sfParam.Status(0).separatorSpecified = True
                 End If
 
             End If

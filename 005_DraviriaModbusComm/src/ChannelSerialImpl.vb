@@ -556,7 +556,7 @@ Public Class ChannelSerialImpl
         End Get
     End Property
 
-    Friend ReadOnly Property LinkedDtmList As IDictionary(Of String, DeviceConnection)
+    Friend ReadOnly Property LinkedDtmList As IDictionary(Of String, DeviceConnection) Implements IChannel.LinkedDtmList
         Get
             Return mLinkedDtmList
         End Get
@@ -568,7 +568,7 @@ Public Class ChannelSerialImpl
         End Get
     End Property
 
-    Friend ReadOnly Property ProtocolId As String
+    Friend ReadOnly Property ProtocolId As String Implements IChannel.ProtocolId
         Get
             Return CommMainImpl.ModbusSLUuid
         End Get
@@ -1574,37 +1574,37 @@ Public Class ChannelSerialImpl
     Private mIHITInvTraceChannel_DispMode As Byte = 0
     Private mIHITInvTraceChannel_RetryCountMax As Integer = 5
 
-    Friend ReadOnly Property UnitSize As Integer
+    Friend ReadOnly Property UnitSize As Integer Implements IHITInvTraceChannel.UnitSize
         Get
             Return mIHITInvTraceChannel_UnitSize
         End Get
     End Property
 
-    Friend ReadOnly Property BuffSize As Integer
+    Friend ReadOnly Property BuffSize As Integer Implements IHITInvTraceChannel.BuffSize
         Get
             Return mIHITInvTraceChannel_BuffSize
         End Get
     End Property
 
-    Friend ReadOnly Property PackSize As Integer
+    Friend ReadOnly Property PackSize As Integer Implements IHITInvTraceChannel.PackSize
         Get
             Return mIHITInvTraceChannel_PackSize
         End Get
     End Property
 
-    Friend ReadOnly Property TraceMode As Byte
+    Friend ReadOnly Property TraceMode As Byte Implements IHITInvTraceChannel.TraceMode
         Get
             Return mIHITInvTraceChannel_TraceMode
         End Get
     End Property
 
-    Friend ReadOnly Property DispMpde As Byte
+    Friend ReadOnly Property DispMpde As Byte Implements IHITInvTraceChannel.DispMpde
         Get
             Return mIHITInvTraceChannel_DispMode
         End Get
     End Property
 
-    Friend ReadOnly Property RetryCountMax As Integer
+    Friend ReadOnly Property RetryCountMax As Integer Implements IHITInvTraceChannel.RetryCountMax
         Get
             Return mIHITInvTraceChannel_RetryCountMax
         End Get

@@ -16,8 +16,7 @@ Imports System.Net.Sockets
 ''' Fdt100 IFdtCommunnication and Fdt100 IHITFdtFbInstanceData.
 ''' This class is contained in the CommMainImpl class, and the lifecycle is completely independent.
 ''' </remarks>
-<System.Runtime.InteropServices.ClassInterface(System.Runtime.InteropServices.ClassInterfaceType.None), _
-    ComClass()> _
+<ComClass()> _
 Public Class ChannelTcpImpl
     Implements Jigfdt.Fdt100.IFdtChannel
     Implements Jigfdt.Fdt100.IFdtChannelSubTopology
@@ -1397,7 +1396,7 @@ LB_UNSPECIFIED_IP:
     ''' Online DtmParameter used.
     ''' </summary>
     ''' <remarks></remarks>
-    Friend ReadOnly Property LinkedDtmList() As System.Collections.Generic.IDictionary(Of String, DeviceConnection)
+    Friend ReadOnly Property LinkedDtmList() As System.Collections.Generic.IDictionary(Of String, DeviceConnection) Implements IChannel.LinkedDtmList
         Get
             Return mLinkedDtmList
         End Get
@@ -1417,7 +1416,7 @@ LB_UNSPECIFIED_IP:
     ''' See ChannelTcp Identification section.
     ''' </summary>
     ''' <remarks></remarks>
-    Friend ReadOnly Property ProtocolId() As String
+    Friend ReadOnly Property ProtocolId() As String Implements IChannel.ProtocolId
         Get
             Return CommMainImpl.ModbusTCPUuid
         End Get

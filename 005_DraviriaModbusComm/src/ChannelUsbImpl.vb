@@ -1370,7 +1370,7 @@ Public Class ChannelUsbImpl
     End Property
 
     Friend ReadOnly Property LinkedDtmList() As _
-    IDictionary(Of String, DeviceConnection)
+    IDictionary(Of String, DeviceConnection) Implements IChannel.LinkedDtmList
         Get
             Return mLinkedDtmList
         End Get
@@ -1383,7 +1383,7 @@ Public Class ChannelUsbImpl
         End Get
     End Property
 
-    Friend ReadOnly Property ProtocolId() As String
+    Friend ReadOnly Property ProtocolId() As String Implements IChannel.ProtocolId
         Get
             Return CommMainImpl.ModbusUSBUuid
         End Get
@@ -2873,37 +2873,37 @@ Public Class ChannelUsbImpl
 
 #Region "  IHITInvTraceChannel  "
 
-    Friend ReadOnly Property UnitSize() As Integer
+    Friend ReadOnly Property UnitSize() As Integer Implements IHITInvTraceChannel.UnitSize
         Get
             Return mIHITInvTraceChannel_UnitSize
         End Get
     End Property
 
-    Friend ReadOnly Property BuffSize() As Integer
+    Friend ReadOnly Property BuffSize() As Integer Implements IHITInvTraceChannel.BuffSize
         Get
             Return mIHITInvTraceChannel_BuffSize
         End Get
     End Property
 
-    Friend ReadOnly Property PackSize() As Integer
+    Friend ReadOnly Property PackSize() As Integer Implements IHITInvTraceChannel.PackSize
         Get
             Return mIHITInvTraceChannel_PackSize
         End Get
     End Property
 
-    Friend ReadOnly Property TraceMode() As Byte
+    Friend ReadOnly Property TraceMode() As Byte Implements IHITInvTraceChannel.TraceMode
         Get
             Return mIHITInvTraceChannel_TraceMode
         End Get
     End Property
 
-    Friend ReadOnly Property DispMpde() As Byte
+    Friend ReadOnly Property DispMpde() As Byte Implements IHITInvTraceChannel.DispMpde
         Get
             Return mIHITInvTraceChannel_DispMode
         End Get
     End Property
 
-    Friend ReadOnly Property RetryCountMax() As Integer
+    Friend ReadOnly Property RetryCountMax() As Integer Implements IHITInvTraceChannel.RetryCountMax
         Get
             Return mIHITInvTraceChannel_RetryCountMax
         End Get

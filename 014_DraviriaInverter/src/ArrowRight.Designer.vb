@@ -1,4 +1,3 @@
-<System.Runtime.InteropServices.ComVisible(False)> _
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class ArrowRight
     Inherits System.Windows.Forms.UserControl

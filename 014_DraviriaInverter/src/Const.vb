@@ -38,6 +38,15 @@ Public Interface IUserTemplateFile
     ''' Gets User Template File parameters informations
     ''' </summary>
     ReadOnly Property Parameters() As IDictionary(Of String, IUserTemplateFileData)
+    ' The file header that UserTemplate reads from either file format.
+    ReadOnly Property DeviceUid() As String
+    ReadOnly Property Version() As String
+    ReadOnly Property Name() As String
+    ReadOnly Property Description() As String
+    ReadOnly Property Model() As String
+    ReadOnly Property ModelCode() As String
+    ReadOnly Property AppliedTime1() As String
+    ReadOnly Property Region() As String
 End Interface
 
 Public Interface IUserTemplateFileData
@@ -53,42 +62,12 @@ Public Interface IUserTemplateFileData
     ''' Gets or Sets the parameter ranges
     ''' </summary>
     Property RangePermission() As Double()
+    ' The value and the range text of the parameter.
+    Property Value() As Double
+    ReadOnly Property RangeDescription() As String
 End Interface
 
-''' <summary>
-''' Flags enum with one bit per model, so models combine with Or, e.g. WJ200 Or SJ700 = &amp;H3.
-''' Bits &amp;H1 to &amp;H800 are used, so the next model would take &amp;H1000. Unspecified is
-''' 0, so test it by equality, because And with 0 is always 0.
-''' </summary>
-<System.FlagsAttribute()> _
-Public Enum InvType
-    '  WJ200
-    WJ200 = &H1
-    '  SJ700
-    SJ700 = &H2
-    'L700
-    L700 = &H4
-    'SJ700B
-    SJ700B = &H8
-    'X200
-    X200 = &H10
-    ' NES1
-    NES1 = &H20
-    'SJ700D
-    SJ700D = &H40
-    '  SJH700
-    SJH700 = &H80
-    'WL200
-    WL200 = &H100
-    '  SJP1
-    SJP1 = &H200
-    '  NES1V2
-    NES1V2 = &H400
-    ' WJC1
-    WJC1 = &H800
-    'Not specified
-    Unspecified = 0
-End Enum
+' InvType (the drive models, one bit each) is declared in Draviria.InvSafetyTransaction (part 025), whose interface names it.
 
 
 ''' <summary>

@@ -149,14 +149,14 @@ Partial Public Class DtmFunction
                         ' plain file is Data\P_Converter_T.csv. If that is absent,
                         ' Data\P_Converter_T_<LanguageCode>.csv is tried. If neither exists, the
                         ' DataConverter element is removed.
-                        strCsvFileName1 = installPath & "Data\" & mFdtInterfaceImpl.FilePrefixName _
+                        strCsvFileName1 = SharedResource.installPath & "Data\" & mFdtInterfaceImpl.FilePrefixName _
                             & "_Converter_" & convTypeName & ".csv"
                         If File.Exists(strCsvFileName1) Then
                             ' DataConverter Functionを持つ
                             tagReplace = My.Resources.Strings.FuncMenuDataConverter & "(" + convTypeName + "->" + mFdtInterfaceImpl.DeviceName + ")"
                             strDocument = strDocument.Replace("@dataconverter@", tagReplace)
                         Else
-                            strCsvFileName2 = installPath & "Data\" & mFdtInterfaceImpl.FilePrefixName _
+                            strCsvFileName2 = SharedResource.installPath & "Data\" & mFdtInterfaceImpl.FilePrefixName _
                                 & "_Converter_" & convTypeName & "_" & mFdtInterfaceImpl.LanguageCode & ".csv"
                             If File.Exists(strCsvFileName2) Then
                                 ' DataConverter Functionを持つ
@@ -207,7 +207,7 @@ Partial Public Class DtmFunction
             ' mStartingFunction is created last, so after a failed Init it is still Nothing.
             mStartingFunction = New Dictionary(Of String, IItgApplication)
         Catch e As Exception
-            trace.TraceEvent(TraceEventType.Error, 0, e.Message + e.StackTrace)
+            SharedResource.trace.TraceEvent(TraceEventType.Error, 0, e.Message + e.StackTrace)
             ' Every failure in Init surfaces as this one ArgumentException. The real cause is only
             ' in the trace output.
             Throw New ArgumentException("It failed in making InverterDTMFunctions.xml file.")
@@ -476,7 +476,7 @@ Partial Public Class DtmFunction
         ' XML. An invokeId already in mStartingFunction is refused, so each invokeId can have at
         ' most one running function at a time.
         If Not mFunctionIdList.ContainsKey(functionId) Or mStartingFunction.ContainsKey(invokeId) Then
-            trace.TraceEvent(TraceEventType.Warning, 0, "Specified fuction id is not found, otherwise excuting")
+            SharedResource.trace.TraceEvent(TraceEventType.Warning, 0, "Specified fuction id is not found, otherwise excuting")
             Return False
         End If
 
@@ -510,11 +510,11 @@ Partial Public Class DtmFunction
             ' not 1.
             If funcStat.hiddenSpecified And funcStat.hidden = 1 Then
                 ' 隠し属性
-                trace.TraceEvent(TraceEventType.Warning, 0, "the function is hidden")
+                SharedResource.trace.TraceEvent(TraceEventType.Warning, 0, "the function is hidden")
                 Return False
             ElseIf funcStat.enabledSpecified And Not funcStat.enabled = 1 Then
                 ' 使用不可属性
-                trace.TraceEvent(TraceEventType.Warning, 0, "the function is disable")
+                SharedResource.trace.TraceEvent(TraceEventType.Warning, 0, "the function is disable")
                 Return False
             End If
         End If

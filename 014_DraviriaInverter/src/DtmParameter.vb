@@ -450,7 +450,7 @@ Partial Public Class DtmParameter
             MakeList((mParameter.Variables.GroupInDtmVariables), mVariableList, mVariantList)
 
         Catch ex As Exception
-            trace.TraceEvent(TraceEventType.Error, 0, ex.Message & ex.StackTrace)
+            SharedResource.trace.TraceEvent(TraceEventType.Error, 0, ex.Message & ex.StackTrace)
 
             Throw New ArgumentException("It failed in making parameter data at VariableReNew().")
         End Try
@@ -601,9 +601,9 @@ Partial Public Class DtmParameter
 
             Return result
         Catch ex As Exception
-            trace.TraceEvent(TraceEventType.Warning, 0, "Warning: GetParameterAttribute error. name:" & name)
+            SharedResource.trace.TraceEvent(TraceEventType.Warning, 0, "Warning: GetParameterAttribute error. name:" & name)
 
-            trace.TraceEvent(TraceEventType.Error, 0, ex.Message & ex.StackTrace)
+            SharedResource.trace.TraceEvent(TraceEventType.Error, 0, ex.Message & ex.StackTrace)
             DirectCast(Me.mFdtInterfaceImpl.FdtContainer, Fdt100.IDtmEvents).OnErrorMessage(Me.mFdtInterfaceImpl.SystemTag, "GetParameterAttribute error. name:" & name)
             Return Nothing
         End Try
@@ -1088,8 +1088,8 @@ nextobj:
                 strInfo = strInfo + key + " : " + messageList.Item(key) + vbCr
                 dtmEvents.OnErrorMessage(Me.mFdtInterfaceImpl.SystemTag, key + " : " + messageList.Item(key))
             Next
-            trace.TraceEvent(TraceEventType.Warning, 0, strInfo)
-            trace.TraceEvent(TraceEventType.Verbose, 0, xmlText)
+            SharedResource.trace.TraceEvent(TraceEventType.Warning, 0, strInfo)
+            SharedResource.trace.TraceEvent(TraceEventType.Verbose, 0, xmlText)
         End If
 
         ' fileVersionChanged is also set by any changed value, so the dialogs and NotifyChanged
@@ -1226,7 +1226,7 @@ nextobj:
                     ' A failed read is collected as a warning and shown in one message box after
                     ' the loop, not returned as a difference.
                     If Not dataExchangeSuccess Then
-                        trace.TraceEvent(TraceEventType.Warning, 0, "Warning: Parameter Upload failed. " & pn)
+                        SharedResource.trace.TraceEvent(TraceEventType.Warning, 0, "Warning: Parameter Upload failed. " & pn)
                         warningMessage += "Warning: Parameter Upload failed. " + pn + vbCr + vbLf
                         dataExchangeSuccess = True
                     Else
@@ -1403,7 +1403,7 @@ nextobj:
                                 DtmParameter.MsgType.messageExclamation, DtmParameter.ButtonsType.buttonsOk, DtmParameter.ButtonDefault.buttonOk)
                                 isUploadFailed = True
                                 dataExchangeSuccess = False
-                                trace.TraceEvent(TraceEventType.Warning, 0, "Warning: Parameter Upload failed. (Non-volatile memory read failed.)")
+                                SharedResource.trace.TraceEvent(TraceEventType.Warning, 0, "Warning: Parameter Upload failed. (Non-volatile memory read failed.)")
                                 localEvent.OnErrorMessage(mFdtInterfaceImpl.SystemTag, "Error : Non-volatile memory Read failed.")
                             End If
                         End If
@@ -1416,7 +1416,7 @@ nextobj:
                     Else
                         isUploadFailed = True
                         dataExchangeSuccess = False
-                        trace.TraceEvent(TraceEventType.Warning, 0, "Warning: Parameter Upload failed. (Non-volatile memory read failed.)")
+                        SharedResource.trace.TraceEvent(TraceEventType.Warning, 0, "Warning: Parameter Upload failed. (Non-volatile memory read failed.)")
                         localEvent.OnErrorMessage(mFdtInterfaceImpl.SystemTag, "Error : Non-volatile memory Read failed.")
                         Throw ex
                     End If
@@ -1424,7 +1424,7 @@ nextobj:
                 End Try
 
             Catch ex As Exception
-                trace.TraceEvent(TraceEventType.Error, 0, ex.Message & ex.StackTrace)
+                SharedResource.trace.TraceEvent(TraceEventType.Error, 0, ex.Message & ex.StackTrace)
                 localEvent.OnErrorMessage(mFdtInterfaceImpl.SystemTag, "Upload Error.")
 
             End Try
@@ -1512,12 +1512,12 @@ nextobj:
                         ' skips this parameter. Any other failure stops the rest of the upload and
                         ' marks it failed.
                         If (Not resMessage Is Nothing) AndAlso (resMessage.Descriptor = "ModbusException") AndAlso (resMessage.ErrorCode = 2) Then
-                            trace.TraceEvent(TraceEventType.Warning, 0, "Warning: Parameter Upload failed. " & FdtId)
+                            SharedResource.trace.TraceEvent(TraceEventType.Warning, 0, "Warning: Parameter Upload failed. " & FdtId)
                             Dim body As String = String.Format(My.Resources.Strings.UploadFailed, FdtId)
                             localEvent.OnErrorMessage(mFdtInterfaceImpl.SystemTag, body)
                             Continue For
                         ElseIf (resMessage Is Nothing) OrElse (Not resMessage.Success) Then
-                            trace.TraceEvent(TraceEventType.Warning, 0, "Warning: Parameter Upload failed. " & FdtId)
+                            SharedResource.trace.TraceEvent(TraceEventType.Warning, 0, "Warning: Parameter Upload failed. " & FdtId)
                             Dim body As String = String.Format(My.Resources.Strings.UploadFailed, FdtId)
                             localEvent.OnErrorMessage(mFdtInterfaceImpl.SystemTag, body)
                             dataExchangeSuccess = False
@@ -1598,7 +1598,7 @@ nextobj:
                         Dim res As Boolean = xpathVariables.Item(FdtId).SetValue(ttVal)
                         If Not res Then
                             dataExchangeSuccess = False
-                            trace.TraceEvent(TraceEventType.Warning, 0, "Warning: Parameter read value is incorrect. " & FdtId)
+                            SharedResource.trace.TraceEvent(TraceEventType.Warning, 0, "Warning: Parameter read value is incorrect. " & FdtId)
                             localEvent.OnErrorMessage(mFdtInterfaceImpl.SystemTag, "Warning: Parameter read value is incorrect. " & FdtId)
                         End If
                     End If
@@ -1614,7 +1614,7 @@ nextobj:
                 Next
 
             Catch ex As Exception
-                trace.TraceEvent(TraceEventType.Error, 0, ex.Message & ex.StackTrace)
+                SharedResource.trace.TraceEvent(TraceEventType.Error, 0, ex.Message & ex.StackTrace)
                 localEvent.OnErrorMessage(mFdtInterfaceImpl.SystemTag, "Upload Error.")
             End Try
         End SyncLock
@@ -1693,7 +1693,7 @@ nextobj:
                                 DtmParameter.MsgType.messageExclamation, DtmParameter.ButtonsType.buttonsOk, DtmParameter.ButtonDefault.buttonOk)
                                 dataExchangeBoolean = True
                                 dataExchangeSuccess = False
-                                trace.TraceEvent(TraceEventType.Warning, 0, "Warning: Parameter Download failed. (Non-volatile memory read failed.)")
+                                SharedResource.trace.TraceEvent(TraceEventType.Warning, 0, "Warning: Parameter Download failed. (Non-volatile memory read failed.)")
                                 localEvent.OnErrorMessage(mFdtInterfaceImpl.SystemTag, "Error : Non-volatile memory Read failed.")
 
                             End If
@@ -1757,7 +1757,7 @@ nextobj:
                     If sorted(tIndex).InverterProperty Then Continue For
 
                     If Not (sorted(tIndex).Write) Then
-                        trace.TraceEvent(TraceEventType.Warning, 0, "Warning: Parameter read only. " & pn)
+                        SharedResource.trace.TraceEvent(TraceEventType.Warning, 0, "Warning: Parameter read only. " & pn)
                         Thread.Sleep(1)
                         Continue For
                     End If
@@ -1767,7 +1767,7 @@ nextobj:
                         Dim seccessFlag As Boolean = Me.ErrorCheck(user, sorted(tIndex).MinValue, sorted(tIndex).MaxValue, sorted(tIndex).PermissionValue)
                         If Not seccessFlag Then
 
-                            trace.TraceEvent(TraceEventType.Warning, 0, "Warning: Parameter range error. " & pn)
+                            SharedResource.trace.TraceEvent(TraceEventType.Warning, 0, "Warning: Parameter range error. " & pn)
 
                             Dim body As String = String.Format(My.Resources.Strings.DownloadFailed, pn)
 
@@ -1783,7 +1783,7 @@ nextobj:
                         ' non-zero reason produces a message.
                         If Not softlock Or softlockReason <> 0 Then
                             If softlockReason <> 0 Then
-                                trace.TraceEvent(TraceEventType.Warning, 0, "Warning: Parameter soft lock. " & pn)
+                                SharedResource.trace.TraceEvent(TraceEventType.Warning, 0, "Warning: Parameter soft lock. " & pn)
                                 Dim body As String = String.Format(My.Resources.Strings.DownloadFailed, pn)
                                 localEvent.OnErrorMessage(mFdtInterfaceImpl.SystemTag, body)
                                 softLockWarning = True
@@ -1871,7 +1871,7 @@ nextobj:
                                     pa.Status = "error"
                                     str1 = "Warning: Out of range. "
                             End Select
-                            trace.TraceEvent(TraceEventType.Warning, 0, str1 + pn + " error=" & result.ErrorCode.ToString())
+                            SharedResource.trace.TraceEvent(TraceEventType.Warning, 0, str1 + pn + " error=" & result.ErrorCode.ToString())
                             If Me.mFdtInterfaceImpl.InvInfoCls.IsRelationLoop(pn) Then
                                 If reTryChk.Keys.Contains(pn) Then
                                     Dim body As String = String.Format(My.Resources.Strings.DownloadFailed, pn)
@@ -1893,14 +1893,14 @@ nextobj:
                         SetParameterAttribute(pn, pa)
 
                     Catch ex As Exception
-                        trace.TraceEvent(TraceEventType.Error, 0, ex.Message & ex.StackTrace)
+                        SharedResource.trace.TraceEvent(TraceEventType.Error, 0, ex.Message & ex.StackTrace)
                         dataReaded = False
                     End Try
 
 
                     If Not dataReaded Then
                         dataExchangeSuccess = False
-                        trace.TraceEvent(TraceEventType.Warning, 0, "Warning: Parameter Download failed. " & pn)
+                        SharedResource.trace.TraceEvent(TraceEventType.Warning, 0, "Warning: Parameter Download failed. " & pn)
                         Dim body As String = String.Format(My.Resources.Strings.DownloadFailed, pn)
 
                         localEvent.OnErrorMessage(mFdtInterfaceImpl.SystemTag, body)
@@ -1987,7 +1987,7 @@ nextobj:
 
                         If warningList.Keys.Contains(pnsecond) Then
                             If Me.mFdtInterfaceImpl.SoftLock = 1 Then
-                                trace.TraceEvent(TraceEventType.Warning, 0, "Warning: Parameter soft lock. " & pnsecond)
+                                SharedResource.trace.TraceEvent(TraceEventType.Warning, 0, "Warning: Parameter soft lock. " & pnsecond)
                                 Dim body As String = String.Format(My.Resources.Strings.DownloadFailed, pnsecond)
 
                                 localEvent.OnErrorMessage(mFdtInterfaceImpl.SystemTag, body)
@@ -1998,7 +1998,7 @@ nextobj:
                                         mIsParamDirty = True
                                         xpathVariables.Remove(pnsecond)
                                     Else
-                                        trace.TraceEvent(TraceEventType.Warning, 0, "Warning: Parameter Download failed. " & pnsecond)
+                                        SharedResource.trace.TraceEvent(TraceEventType.Warning, 0, "Warning: Parameter Download failed. " & pnsecond)
                                         Dim body As String = String.Format(My.Resources.Strings.DownloadFailed, pnsecond)
 
                                         localEvent.OnErrorMessage(mFdtInterfaceImpl.SystemTag, body)
@@ -2015,7 +2015,7 @@ nextobj:
                                     mIsParamDirty = True
                                     xpathVariables.Remove(pnfirst)
                                 Else
-                                    trace.TraceEvent(TraceEventType.Warning, 0, "Warning: Parameter Download failed. " & pnfirst)
+                                    SharedResource.trace.TraceEvent(TraceEventType.Warning, 0, "Warning: Parameter Download failed. " & pnfirst)
                                     Dim body As String = String.Format(My.Resources.Strings.DownloadFailed, pnfirst)
 
                                     localEvent.OnErrorMessage(mFdtInterfaceImpl.SystemTag, body)
@@ -2050,7 +2050,7 @@ nextobj:
                                                 Dim bool = xpathVariablesOrigin(unitParam).SetValue(oldvalue)
                                                 If Not bool Then
                                                     dataExchangeSuccess = False
-                                                    trace.TraceEvent(TraceEventType.Warning, 0, "Warning: Parameter read value is incorrect. " & unitParam)
+                                                    SharedResource.trace.TraceEvent(TraceEventType.Warning, 0, "Warning: Parameter read value is incorrect. " & unitParam)
                                                     localEvent.OnErrorMessage(mFdtInterfaceImpl.SystemTag, "Warning: Parameter read value is incorrect. " & unitParam)
                                                 End If
                                                 Exit For
@@ -2106,7 +2106,7 @@ nextobj:
                             DtmParameter.MsgType.messageExclamation, DtmParameter.ButtonsType.buttonsOk, DtmParameter.ButtonDefault.buttonOk)
                             dataExchangeBoolean = True
                             dataExchangeSuccess = False
-                            trace.TraceEvent(TraceEventType.Warning, 0, "Warning: Parameter Download failed. (Non-volatile memory write failed.)")
+                            SharedResource.trace.TraceEvent(TraceEventType.Warning, 0, "Warning: Parameter Download failed. (Non-volatile memory write failed.)")
                             localEvent.OnErrorMessage(mFdtInterfaceImpl.SystemTag, "Error : Non-volatile memory Write failed.")
                             xpathVariables = New Dictionary(Of String, DeviceSchema.Fdt_Variant)(xpathVariablesOrigin)
 
@@ -2122,7 +2122,7 @@ nextobj:
             NotifyChanged()
             Return
         Catch ex As Exception
-            trace.TraceEvent(TraceEventType.Error, 0, ex.Message + vbCrLf + ex.StackTrace)
+            SharedResource.trace.TraceEvent(TraceEventType.Error, 0, ex.Message + vbCrLf + ex.StackTrace)
             dataExchangeSuccess = False
         Finally
             ' Logs the names left in xpathVariables in messages of up to 100 names each, so 250
@@ -2316,7 +2316,7 @@ nextobj:
 
                 End If
             Catch ex As Exception
-                trace.TraceEvent(TraceEventType.Error, 0, "ChangeValueList error pn:" & pn & vbCrLf & ex.Message & ex.StackTrace)
+                SharedResource.trace.TraceEvent(TraceEventType.Error, 0, "ChangeValueList error pn:" & pn & vbCrLf & ex.Message & ex.StackTrace)
                 DirectCast(mFdtInterfaceImpl.FdtContainer, Fdt100.IDtmEvents).OnErrorMessage(mFdtInterfaceImpl.SystemTag, "unknown error, the selectable value of parameter " & pn)
             End Try
         Next
@@ -2389,8 +2389,8 @@ nextobj:
 
             End If
         Catch ex As Exception
-            trace.TraceEvent(TraceEventType.Warning, 0, "ChangeValueListPn error pn:" & pn)
-            trace.TraceEvent(TraceEventType.Error, 0, ex.Message & ex.StackTrace)
+            SharedResource.trace.TraceEvent(TraceEventType.Warning, 0, "ChangeValueListPn error pn:" & pn)
+            SharedResource.trace.TraceEvent(TraceEventType.Error, 0, ex.Message & ex.StackTrace)
             DirectCast(mFdtInterfaceImpl.FdtContainer, Fdt100.IDtmEvents).OnErrorMessage(mFdtInterfaceImpl.SystemTag, "ChangeValueListPn error pn:" & pn)
         End Try
     End Sub
@@ -2576,7 +2576,7 @@ nextobj:
 
         Catch ex As Exception
 
-            trace.TraceEvent(TraceEventType.Error, 0, ex.Message & ex.StackTrace)
+            SharedResource.trace.TraceEvent(TraceEventType.Error, 0, ex.Message & ex.StackTrace)
             Throw New ArgumentException("unknown data type in the inverter parameter property.")
         End Try
 

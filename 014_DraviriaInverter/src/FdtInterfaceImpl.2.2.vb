@@ -23,15 +23,13 @@ Partial Public Class FdtInterfaceImpl
     ''' <summary>
     ''' StartForm adds entries, and each entry is removed when its form's message loop exits.
     ''' </summary>
-    Friend mFormManager As New List(Of FormManager)
 
-    Private mParamInfoList As New List(Of ParamInfoTbl)
 
     Friend Structure ParamInfoTbl
         Dim name As String
     End Structure
 
-    Private mInvClass As String = ""
+    Friend mInvClass As String = ""
 
     ''' <summary>
     ''' INV情報の保持変数　編集、計算用　ReadInvInfoを使用すること！
@@ -72,12 +70,9 @@ Partial Public Class FdtInterfaceImpl
     ''' <summary>
     ''' "INV" is used as the file prefix unless it is changed.
     ''' </summary>
-    Private mFilePrefixName As String = "INV"
     ''' <summary>
     ''' Stays empty until a protocol is fixed.
     ''' </summary>
-    Private mProtocolId As String = ""
-    Private mProtocolList As New List(Of String)
 
 #End Region
 
@@ -86,22 +81,18 @@ Partial Public Class FdtInterfaceImpl
     ''' Connection List
     ''' </summary>
     ''' <remarks></remarks>
-    Friend mConnectingList As New Dictionary(Of String, DtmCommunication)
 
-    Friend mDisconnectingList As New Dictionary(Of String, DtmCommunication)
 
 
     ''' <summary>
     ''' Online Channel List
     ''' </summary>
     ''' <remarks></remarks>
-    Friend mOnlineList As New Dictionary(Of String, DtmCommunication)
 
 #End Region
 
 #Region "Parameter Manager"
     Private mParameter As DtmParameter
-    Private mParameterGateway As DtmParameterGateway
     Private mOnlineParameter As DtmOnlineParameter
 
     Private mFunction As DtmFunction

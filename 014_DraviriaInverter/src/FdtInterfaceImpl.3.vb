@@ -7,9 +7,8 @@ Imports Draviria.InvSafetyTransaction
 Imports Draviria.DeviceSchema
 Imports Draviria.Inverter.Trace
 Imports Draviria.Inverter.Trans
-<ComClass("2BCF4FD5-FB7A-4fda-8552-724D1E958ECA", "1170E5B7-0504-46d2-A4F1-EA7503D61F8C", "ECE09D99-A6E9-43a6-B2D6-F3D818EA946D")>
 Partial Public Class FdtInterfaceImpl
-    Inherits UCOMIPersistStreamInit
+    Implements UCOMIPersistStreamInit
     Implements Jigfdt.Fdt100.IDtm, Jigfdt.Fdt100.IDtmApplication, Jigfdt.Fdt100.IDtmActiveXInformation, Jigfdt.Fdt100.IDtmInformation, Jigfdt.Fdt100.IDtmOnlineDiagnosis
     Implements Jigfdt.Fdt100.IDtmParameter, Jigfdt.Fdt100.IFdtCommunicationEvents, Jigfdt.Fdt100.IDtmSingleDeviceDataAccess, Jigfdt.Fdt100.IFdtEvents
     Implements Jigfdt.Fdt100.IDtmOnlineParameter, Jigfdt.Fdt100.IDtmSingleInstanceDataAccess, Draviria.MotorProgrammingInfo.IMotorProgrammingInfo, Draviria.DtmCustomInterface.IUserTemplate, Draviria.InvSafetyTransaction.IInvSafetyTransaction
@@ -269,16 +268,16 @@ Partial Public Class FdtInterfaceImpl
         mFunction = New DtmFunction(Me)
         mFunction.Init()
         'ClosingとClosedイベントの登録
-        AddHandler RunStatus.ActiveXControlClosingHandler, AddressOf CSCtrlClosingHandler
-        AddHandler RunStatus.ApplicationClosedHandler, AddressOf CSCtrlClosedHandler
-        AddHandler DataConverter.ActiveXControlClosingHandler, AddressOf DataConverterCtrlClosingHandler
-        AddHandler DataConverter.ApplicationClosedHandler, AddressOf DataConverterCtrlClosedHandler
+        RunStatus.ActiveXControlClosingHandler = [Delegate].Combine(RunStatus.ActiveXControlClosingHandler, CSCtrlClosingHandler)
+        RunStatus.ApplicationClosedHandler = [Delegate].Combine(RunStatus.ApplicationClosedHandler, CSCtrlClosedHandler)
+        DataConverter.ActiveXControlClosingHandler = [Delegate].Combine(DataConverter.ActiveXControlClosingHandler, DataConverterCtrlClosingHandler)
+        DataConverter.ApplicationClosedHandler = [Delegate].Combine(DataConverter.ApplicationClosedHandler, DataConverterCtrlClosedHandler)
 
-        AddHandler Trace.Forms.MainForm.ActiveXControlClosingHandler, AddressOf TraceScreenClosingHandler
-        AddHandler Trace.Forms.MainForm.ApplicationClosedHandler, AddressOf TraceScreenClosedHandler
+        Trace.Forms.MainForm.ActiveXControlClosingHandler = [Delegate].Combine(Trace.Forms.MainForm.ActiveXControlClosingHandler, TraceScreenClosingHandler)
+        Trace.Forms.MainForm.ApplicationClosedHandler = [Delegate].Combine(Trace.Forms.MainForm.ApplicationClosedHandler, TraceScreenClosedHandler)
 
-        AddHandler ParameterTranslatorCsvForm.ActiveXControlClosingHandler, AddressOf ParameterTranslatorClosingHandler
-        AddHandler ParameterTranslatorCsvForm.ApplicationClosedHandler, AddressOf ParameterTranslatorClosedHandler
+        ParameterTranslatorCsvForm.ActiveXControlClosingHandler = [Delegate].Combine(ParameterTranslatorCsvForm.ActiveXControlClosingHandler, ParameterTranslatorClosingHandler)
+        ParameterTranslatorCsvForm.ApplicationClosedHandler = [Delegate].Combine(ParameterTranslatorCsvForm.ApplicationClosedHandler, ParameterTranslatorClosedHandler)
 
         Return True
     End Function

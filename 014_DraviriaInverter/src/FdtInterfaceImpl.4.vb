@@ -12,7 +12,6 @@ Imports Draviria.DtmCustomInterface
 Imports Draviria.InvSafetyTransaction
 
 <ComVisible(True)> _
-<ComClass("2BCF4FD5-FB7A-4fda-8552-724D1E958ECA", "1170E5B7-0504-46d2-A4F1-EA7503D61F8C", "ECE09D99-A6E9-43a6-B2D6-F3D818EA946D")> _
 Partial Public Class FdtInterfaceImpl
     Implements UCOMIPersistStreamInit, IDtm, IDtmApplication, IDtmActiveXInformation, IDtmInformation
     Implements IDtmOnlineDiagnosis, IDtmParameter, IFdtCommunicationEvents, IDtmSingleDeviceDataAccess, IFdtEvents, IDtmOnlineParameter

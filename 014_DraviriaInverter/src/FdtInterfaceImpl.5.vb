@@ -7,7 +7,6 @@ Imports Draviria.DtmCustomInterface
 Imports Draviria.InvSafetyTransaction
 Imports Draviria.InvSafetyParameter
 
-<ComClass("2BCF4FD5-FB7A-4fda-8552-724D1E958ECA", "1170E5B7-0504-46d2-A4F1-EA7503D61F8C", "ECE09D99-A6E9-43a6-B2D6-F3D818EA946D")> _
 Partial Public Class FdtInterfaceImpl
     Implements UCOMIPersistStreamInit
     Implements IDtm
@@ -62,7 +61,7 @@ Partial Public Class FdtInterfaceImpl
 #Region "IPersistStreamInit"
 
 #Region "Temporary Implementation"
-    Public Sub GetClassID(ByRef pClassID As Guid)
+    Public Sub GetClassID(ByRef pClassID As Guid) Implements UCOMIPersistStreamInit.GetClassID
         SharedResource.trace.TraceEvent(TraceEventType.Information, 0, "IPersistStreamInit::GetClassID")
         ' Both class-ID methods return the GUID of this type, which the ComClass attribute sets.
         pClassID = Me.GetType().GUID
@@ -72,7 +71,7 @@ Partial Public Class FdtInterfaceImpl
         pClassID = Me.GetType().GUID
     End Sub
 
-    Public Sub GetSizeMax(ByRef pcbSize As Long)
+    Public Sub GetSizeMax(ByRef pcbSize As Long) Implements UCOMIPersistStreamInit.GetSizeMax
         SharedResource.trace.TraceEvent(TraceEventType.Information, 0, "IPersistStreamInit::GetSizeMax")
         Dim buffer() As Byte    ' The buffer where data is stored.
         Dim mydoc As String = "test"
@@ -91,9 +90,9 @@ Partial Public Class FdtInterfaceImpl
         ' By COM convention, S_OK means the object has unsaved changes and S_FALSE means it has
         ' none.
         If mbRequiresSave Then
-            Return COMInterop.COMResult.S_OK
+            Return Jigfdt.COMInterop.COMResult.S_OK
         Else
-            Return COMInterop.COMResult.S_FALSE
+            Return Jigfdt.COMInterop.COMResult.S_FALSE
         End If
     End Function
 

@@ -6,7 +6,6 @@ Imports System.Runtime.Serialization.Formatters.Binary
 Imports System.Windows.Forms
 Imports System.Configuration.Install
 
-<ComClass("2BCF4FD5-FB7A-4fda-8552-724D1E958ECA", "1170E5B7-0504-46d2-A4F1-EA7503D61F8C", "ECE09D99-A6E9-43a6-B2D6-F3D818EA946D")>
 Partial Public Class FdtInterfaceImpl
     Implements Jigfdt.COMInterop.UCOMIPersistStreamInit
     Implements Jigfdt.Fdt100.IDtm

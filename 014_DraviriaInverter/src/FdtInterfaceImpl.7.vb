@@ -5,7 +5,6 @@ Imports Jigfdt.Fdt100
 Imports Draviria.DeviceSchema
 Imports Draviria.MotorProgrammingCommon
 
-<ComClass("2BCF4FD5-FB7A-4fda-8552-724D1E958ECA", "1170E5B7-0504-46d2-A4F1-EA7503D61F8C", "ECE09D99-A6E9-43a6-B2D6-F3D818EA946D")>
 Partial Public Class FdtInterfaceImpl
     Implements COMInterop.UCOMIPersistStreamInit,
         Fdt100.IDtm,
@@ -254,30 +253,30 @@ Partial Public Class FdtInterfaceImpl
 
             'In order to compare to the functionId list, and return the specific GUID
             Select Case serialize.Items(0).FDTFunctionCall(0).functionId
-                Case DeviceSchema.DTMFunctionCallSchemaDTMFunctionCallFDTFunctionCallFunctionId.tag2
+                Case 2
                     guid = "BE2BC275-EFFC-4d07-B3ED-9E7E2610A821"
                     Exit Select
-                Case DeviceSchema.DTMFunctionCallSchemaDTMFunctionCallFDTFunctionCallFunctionId.tag3
+                Case 3
                     Exit Select
-                Case DeviceSchema.DTMFunctionCallSchemaDTMFunctionCallFDTFunctionCallFunctionId.tag4
+                Case 4
                     Exit Select
-                Case DeviceSchema.DTMFunctionCallSchemaDTMFunctionCallFDTFunctionCallFunctionId.tag5
+                Case 5
                     Exit Select
-                Case DeviceSchema.DTMFunctionCallSchemaDTMFunctionCallFDTFunctionCallFunctionId.tag6
+                Case 6
                     guid = "AE9761B0-7848-48f5-9EDD-F8E1881052D0"
                     Exit Select
-                Case DeviceSchema.DTMFunctionCallSchemaDTMFunctionCallFDTFunctionCallFunctionId.tag7
+                Case 7
                     guid = "ACA4E248-922F-4f40-81CE-8AB546A02488"
                     Exit Select
-                Case DeviceSchema.DTMFunctionCallSchemaDTMFunctionCallFDTFunctionCallFunctionId.tag8
+                Case 8
                     Exit Select
-                Case DeviceSchema.DTMFunctionCallSchemaDTMFunctionCallFDTFunctionCallFunctionId.tag9
+                Case 9
                     Exit Select
-                Case DeviceSchema.DTMFunctionCallSchemaDTMFunctionCallFDTFunctionCallFunctionId.tag10
+                Case 10
                     Exit Select
-                Case DeviceSchema.DTMFunctionCallSchemaDTMFunctionCallFDTFunctionCallFunctionId.tag11
+                Case 11
                     Exit Select
-                Case DeviceSchema.DTMFunctionCallSchemaDTMFunctionCallFDTFunctionCallFunctionId.tag12
+                Case 12
                     guid = "6F48B291-2ACE-4172-A5DD-6E05381245A8"
                     Exit Select
             End Select
@@ -313,32 +312,32 @@ Partial Public Class FdtInterfaceImpl
 
             'In order to compare to the functionId list, and return the specific activeX ProgId
             Select Case serialize.Items(0).FDTFunctionCall(0).functionId
-                Case DeviceSchema.DTMFunctionCallSchemaDTMFunctionCallFDTFunctionCallFunctionId.tag2
+                Case 2
                     progId = "RunStatus"
                     Exit Select
-                Case DeviceSchema.DTMFunctionCallSchemaDTMFunctionCallFDTFunctionCallFunctionId.tag3
+                Case 3
                     Exit Select
-                Case DeviceSchema.DTMFunctionCallSchemaDTMFunctionCallFDTFunctionCallFunctionId.tag4
+                Case 4
                     Exit Select
-                Case DeviceSchema.DTMFunctionCallSchemaDTMFunctionCallFDTFunctionCallFunctionId.tag5
+                Case 5
                     Exit Select
-                Case DeviceSchema.DTMFunctionCallSchemaDTMFunctionCallFDTFunctionCallFunctionId.tag6
+                Case 6
                     ' These ProgIds come from full type names, so renaming or moving those
                     ' form classes changes the ProgId the framework receives.
                     progId = GetType(Trans.ParameterTranslatorCsvForm).FullName
                     Exit Select
-                Case DeviceSchema.DTMFunctionCallSchemaDTMFunctionCallFDTFunctionCallFunctionId.tag7
+                Case 7
                     progId = GetType(Trace.Forms.MainForm).FullName
                     Exit Select
-                Case DeviceSchema.DTMFunctionCallSchemaDTMFunctionCallFDTFunctionCallFunctionId.tag8
+                Case 8
                     Exit Select
-                Case DeviceSchema.DTMFunctionCallSchemaDTMFunctionCallFDTFunctionCallFunctionId.tag9
+                Case 9
                     Exit Select
-                Case DeviceSchema.DTMFunctionCallSchemaDTMFunctionCallFDTFunctionCallFunctionId.tag10
+                Case 10
                     Exit Select
-                Case DeviceSchema.DTMFunctionCallSchemaDTMFunctionCallFDTFunctionCallFunctionId.tag11
+                Case 11
                     Exit Select
-                Case DeviceSchema.DTMFunctionCallSchemaDTMFunctionCallFDTFunctionCallFunctionId.tag12
+                Case 12
                     progId = "DataConverter"
                     Exit Select
             End Select

@@ -7,9 +7,8 @@ Imports Draviria.InvSafetyTransaction
 Imports Jigfdt.Fdt100
 Imports Jigfdt.COMInterop
 
-<ComClass("2BCF4FD5-FB7A-4fda-8552-724D1E958ECA", "1170E5B7-0504-46d2-A4F1-EA7503D61F8C", "ECE09D99-A6E9-43a6-B2D6-F3D818EA946D")> _
 Partial Public Class FdtInterfaceImpl
-    Inherits UCOMIPersistStreamInit
+    Implements UCOMIPersistStreamInit
     Implements IDtm
     Implements IDtmApplication
     Implements IDtmActiveXInformation
@@ -261,7 +260,7 @@ Partial Public Class FdtInterfaceImpl
     '      False  : Failure
     '
     ' -------------------------------------------------------------------------------------------
-    Public Function GetProgramRunStatus(ByRef prgrunstatus As ProgramRunStatus) As Boolean
+    Public Function GetProgramRunStatus(ByRef prgrunstatus As ProgramRunStatus) As Boolean Implements IMotorProgrammingInfo.GetProgramRunStatus
         'Protected-connection
         If mProtectedConnection = True Then
             ' Unlike the other requests, this returns without a message box, because it is meant
@@ -396,7 +395,7 @@ Partial Public Class FdtInterfaceImpl
     '      False  : Failure
     '
     ' -------------------------------------------------------------------------------------------
-    Public Function SetPassword(ByVal cmd As Short, ByVal passwd As String, ByRef status As Short) As Boolean
+    Public Function SetPassword(ByVal cmd As Short, ByVal passwd As String, ByRef status As Short) As Boolean Implements IMotorProgrammingInfo.SetPassword
         'Protected-connection
         If mProtectedConnection = True Then
             MessageBox.Show(My.Resources.Strings.FunctionNotSupported, _
@@ -429,7 +428,7 @@ Partial Public Class FdtInterfaceImpl
     ''' This reads and writes the same flag that SetCancelRequest sets and the worker threads test
     ''' between frames.
     ''' </summary>
-    Public Property CancelRequestStatus() As Boolean
+    Public Property CancelRequestStatus() As Boolean Implements IMotorProgrammingInfo.CancelRequestStatus
         Get
             Return mCancelRequest
         End Get
@@ -580,7 +579,7 @@ Partial Public Class FdtInterfaceImpl
                     downuploadSize = dtmComm.DownUPDataSize * (framecount + 2)
                     Dim max_Address As Short
                     max_Address = &H100
-                    If IsSpecifiedType(InvType.SJP1 Or InvType.WJC1) = True _
+                    If IsSpecifiedType(Draviria.Inverter.InvType.SJP1 Or Draviria.Inverter.InvType.WJC1) = True _
                         Then
                         'SJ-P1/WJ-C1
                         max_Address = &H200
@@ -849,7 +848,7 @@ Partial Public Class FdtInterfaceImpl
     '      mDownLoadPercent : progress rate.
     '
     ' -------------------------------------------------------------------------------------------
-    Public Function GetDownloadStatus(ByRef status As Short) As Integer
+    Public Function GetDownloadStatus(ByRef status As Short) As Integer Implements IMotorProgrammingInfo.GetDownloadStatus
         '--- Protected-connection is ignored
         status = mDownloadStatus
         ' The status codes are the ones set by DownloadProgramThread: 0, 1, 2, 3 or -1. The
@@ -874,7 +873,7 @@ Partial Public Class FdtInterfaceImpl
     '      mUploadPercent : progress rate.
     '
     ' -------------------------------------------------------------------------------------------
-    Public Function GetUploadStatus(ByRef status As Short) As Integer
+    Public Function GetUploadStatus(ByRef status As Short) As Integer Implements IMotorProgrammingInfo.GetUploadStatus
         '--- Protected-connection is ignored
         status = mUploadStatus
         ' The status codes are the ones set by UploadProgramThread: 0, 1, 2, 3 or -1. The percent

@@ -11,10 +11,8 @@ Imports Draviria.Inverter.Trans.ParameterFileAccess._360
 Imports Draviria.Inverter.Trans.ParameterFileAccess._380
 Imports Draviria.Inverter.Trans.ParameterFileAccess.ActiveRecord
 
-<ComVisible(True)> _
-<ComClass("2BCF4FD5-FB7A-4fda-8552-724D1E958ECA", "1170E5B7-0504-46d2-A4F1-EA7503D61F8C", "ECE09D99-A6E9-43a6-B2D6-F3D818EA946D")> _
 Partial Public Class FdtInterfaceImpl
-    Inherits UCOMIPersistStreamInit
+    Implements UCOMIPersistStreamInit
     Implements Jigfdt.Fdt100.IDtm
     Implements Jigfdt.Fdt100.IDtmApplication
     Implements Jigfdt.Fdt100.IDtmActiveXInformation
@@ -153,7 +151,7 @@ Partial Public Class FdtInterfaceImpl
 #End Region
 
 #Region "  theRecordList へのアクセス "
-    Public Function IsSpecifiedType(ByVal type As InvType) As Boolean Implements IInvSafetyTransaction.IsSpecifiedType
+    Public Function IsSpecifiedType(ByVal type As InvType) As Boolean Implements Draviria.InvSafetyTransaction.IInvSafetyTransaction.IsSpecifiedType
         ' The check is against this instance's InvClass, so the answer follows whatever drive
         ' class the instance currently holds.
         Return INVInfoClass.IsSpecifiedType(Me.InvClass, type)

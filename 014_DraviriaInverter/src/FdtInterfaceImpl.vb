@@ -14,6 +14,7 @@ Imports Draviria.Inverter.Trace
 Imports Jigfdt.COMInterop.ConstValue
 
 Imports Draviria.DeviceSchema
+Imports Draviria.MotorProgrammingCommon
 Imports Draviria.MotorProgrammingInfo
 Imports Draviria.DtmCustomInterface
 Imports Draviria.InvSafetyTransaction
@@ -24,7 +25,7 @@ Imports Draviria.InvSafetyParameter
             "1170E5B7-0504-46d2-A4F1-EA7503D61F8C", _
             "ECE09D99-A6E9-43a6-B2D6-F3D818EA946D")>  _
 Partial Public Class FdtInterfaceImpl
-    Inherits UCOMIPersistStreamInit
+    Implements UCOMIPersistStreamInit
     Implements IDtm
     Implements IDtmApplication
     Implements IDtmActiveXInformation
@@ -66,7 +67,7 @@ Partial Public Class FdtInterfaceImpl
     '   オンライン中インスタンス
     Private mOnlineList As IDictionary(Of String, DtmCommunication) = New Dictionary(Of String, DtmCommunication)
     '   通信先親インスタンス
-    Private mUsingParentInstance As DtmCommunication = Nothing
+    Private mUsingParentInstance As String = Nothing
     '   イベントキュー
     Private mEventQueue As IDictionary(Of String, String) = New Dictionary(Of String, String)
     '   シミュレーションフラグ
@@ -144,11 +145,9 @@ Partial Public Class FdtInterfaceImpl
     Private mFileName As String
     Private mFileCompareName As String
     Private mHodaiIni As String
-    Private mParamParent As Draviria.DeviceSchema.DtmParameter
-    Private mSJIM2 As Draviria.Inverter.SJIM2
     'ステータス情報
-    Private mStatusInfo As Draviria.Inverter.Trans.StatusInfo
-    Private mStatusInfoClient As Draviria.Inverter.Trans.StatusInfo
+    Private mStatusInfo As StatusInfo
+    Private mStatusInfoClient As StatusInfo
     Private mProgrammingCommon As ProgrammingCommon
     'インバータの状態
     Private mDeviceStatus As String = "ok"
@@ -171,10 +170,6 @@ Partial Public Class FdtInterfaceImpl
     Private mInvType As String
     Private mSetIniCls As SettingIniClass
     Private mReadInvInfo As INVInfoClass
-    ' 自動レベル調整
-    Private mInvAdjustedCtrlParams As List(Of INVInfoClass.ControlParameters)
-    ' 自動レベル調整 初期値書き込みを行うデフォルト値
-    Private mInvDefaultCtrlParams As INVInfoClass.ControlParameters
     Private mInvInfoCls As INVInfoClass
     Private mWkInvInfo As INVInfoClass
     Private mInvTraceInfo As Draviria.Inverter.Trace.InvTraceInfoClass
@@ -189,7 +184,7 @@ Partial Public Class FdtInterfaceImpl
 
 
     '---------------------------------------------------------------------[Property]
-    Public Property ProgramStatus() As String
+    Public Property ProgramStatus() As String Implements IMotorProgrammingInfo.ProgramStatus
         Get
             ProgramStatus = mProgramStatus
         End Get
@@ -201,7 +196,7 @@ Partial Public Class FdtInterfaceImpl
     ''' The status properties below read and write mStatusInfo fields directly, with no caching
     ''' or range check here.
     ''' </summary>
-    Public Property DeviceAlarm() As Boolean
+    Public Property DeviceAlarm() As Boolean Implements IMotorProgrammingInfo.DeviceAlarm
         Get
             DeviceAlarm = mStatusInfo.alarmStatus
         End Get
@@ -209,7 +204,7 @@ Partial Public Class FdtInterfaceImpl
             mStatusInfo.alarmStatus = value
         End Set
     End Property
-    Public Property FrequencyMonitorValue() As Double
+    Public Property FrequencyMonitorValue() As Double Implements IMotorProgrammingInfo.FrequencyMonitorValue
         Get
             FrequencyMonitorValue = mStatusInfo.d001
         End Get
@@ -217,7 +212,7 @@ Partial Public Class FdtInterfaceImpl
             mStatusInfo.d001 = value
         End Set
     End Property
-    Public Property DrivingRunStatus() As Long
+    Public Property DrivingRunStatus() As Long Implements IMotorProgrammingInfo.DrivingRunStatus
         Get
             DrivingRunStatus = mStatusInfo.runStatus
         End Get
@@ -225,7 +220,7 @@ Partial Public Class FdtInterfaceImpl
             mStatusInfo.runStatus = value
         End Set
     End Property
-    Public Property InputStatus() As Long
+    Public Property InputStatus() As Long Implements IMotorProgrammingInfo.InputStatus
         Get
             InputStatus = mStatusInfo.inputStatus
         End Get
@@ -233,7 +228,7 @@ Partial Public Class FdtInterfaceImpl
             mStatusInfo.inputStatus = value
         End Set
     End Property
-    Public Property OutputStatus() As Long
+    Public Property OutputStatus() As Long Implements IMotorProgrammingInfo.OutputStatus
         Get
             OutputStatus = mStatusInfo.outputStatus
         End Get
@@ -241,7 +236,7 @@ Partial Public Class FdtInterfaceImpl
             mStatusInfo.outputStatus = value
         End Set
     End Property
-    Public Property SoftLock() As Long
+    Public Property SoftLock() As Long Implements IMotorProgrammingInfo.SoftLock
         Get
             SoftLock = mStatusInfo.SFTData
         End Get
@@ -257,7 +252,7 @@ Partial Public Class FdtInterfaceImpl
             mStatusInfo.SFTDataSecond = value
         End Set
     End Property
-    Public Property TripPoint() As Long
+    Public Property TripPoint() As Long Implements IMotorProgrammingInfo.TripPoint
         Get
             TripPoint = mStatusInfo.tripPoint
         End Get
@@ -269,14 +264,14 @@ Partial Public Class FdtInterfaceImpl
     ''' Read through several levels of mProgrammingCommon on every access; no local copy is
     ''' kept.
     ''' </summary>
-    Public ReadOnly Property TaskMax() As Short
+    Public ReadOnly Property TaskMax() As Short Implements IMotorProgrammingInfo.TaskMax
         Get
             TaskMax = mProgrammingCommon.programmingTbl.ProgramSettingTbl.programTask.TaskMax
         End Get
     End Property
 
     'メッセージ
-    Public ReadOnly Property TypeChangeCheck() As String
+    Public ReadOnly Property TypeChangeCheck() As String Implements IUserTemplate.TypeChangeCheck
         Get
             ' ResourceManager.GetString returns Nothing for a missing key. A missing resource
             ' therefore leaves the field Nothing, and the lookup is repeated on every read
@@ -287,7 +282,7 @@ Partial Public Class FdtInterfaceImpl
             TypeChangeCheck = mTypeChangeCheck
         End Get
     End Property
-    Public ReadOnly Property Confirmation() As String
+    Public ReadOnly Property Confirmation() As String Implements IUserTemplate.Confirmation
         Get
             If IsNothing(mConfirmation) Then
                 mConfirmation = My.Resources.Strings.Confirmation
@@ -295,7 +290,7 @@ Partial Public Class FdtInterfaceImpl
             Confirmation = mConfirmation
         End Get
     End Property
-    Public ReadOnly Property ModeChangeCheck() As String
+    Public ReadOnly Property ModeChangeCheck() As String Implements IMotorProgrammingInfo.ModeChangeCheck
         Get
             If IsNothing(mModeChangeCheck) Then
                 mModeChangeCheck = My.Resources.Strings.ModeChangeCheck

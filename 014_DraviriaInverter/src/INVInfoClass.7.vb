@@ -137,7 +137,7 @@ Partial Public Class INVInfoClass
                 INVInfo.ParamInfo(index).DefValue = GetDefValue
             End If
         Catch ex As Exception
-            trace.TraceEvent(TraceEventType.Error, 0, ex.Message + ex.StackTrace)
+            SharedResource.trace.TraceEvent(TraceEventType.Error, 0, ex.Message + ex.StackTrace)
             GetDefValue = 0
             INVInfo.ParamInfo(index).DefValue = 0
         End Try
@@ -176,7 +176,7 @@ Partial Public Class INVInfoClass
 
         Catch ex As Exception
             ' A failure returns 0 and sets both DefValue and DefaultValue to 0.
-            trace.TraceEvent(TraceEventType.Error, 0, ex.Message + vbLf + ex.StackTrace)
+            SharedResource.trace.TraceEvent(TraceEventType.Error, 0, ex.Message + vbLf + ex.StackTrace)
             res = 0
             INVInfo.ParamInfo(index).DefValue = 0
             INVInfo.ParamInfo(index).DefaultValue = 0
@@ -211,7 +211,7 @@ Partial Public Class INVInfoClass
                 INVInfo.ParamInfo(index).UserValue = GetUserValue
             End If
         Catch ex As Exception
-            trace.TraceEvent(TraceEventType.Error, 0, ex.Message + ex.StackTrace)
+            SharedResource.trace.TraceEvent(TraceEventType.Error, 0, ex.Message + ex.StackTrace)
             GetUserValue = 0
             INVInfo.ParamInfo(index).UserValue = 0
         End Try
@@ -245,7 +245,7 @@ Partial Public Class INVInfoClass
             End If
             INVInfo.ParamInfo(index).UserValue = res
         Catch ex As Exception
-            trace.TraceEvent(TraceEventType.Error, 0, ex.Message + vbLf + ex.StackTrace)
+            SharedResource.trace.TraceEvent(TraceEventType.Error, 0, ex.Message + vbLf + ex.StackTrace)
             res = 0
             INVInfo.ParamInfo(index).UserValue = 0
         End Try
@@ -455,7 +455,7 @@ Partial Public Class INVInfoClass
             Return False
 
         Catch ex As Exception
-            trace.TraceEvent(TraceEventType.Error, 0, ex.Message + ex.StackTrace)
+            SharedResource.trace.TraceEvent(TraceEventType.Error, 0, ex.Message + ex.StackTrace)
             Return False
         End Try
     End Function
@@ -561,7 +561,7 @@ Partial Public Class INVInfoClass
             Return True
 
         Catch ex As Exception
-            trace.TraceEvent(TraceEventType.Error, 0, ex.Message)
+            SharedResource.trace.TraceEvent(TraceEventType.Error, 0, ex.Message)
             Return False
         End Try
     End Function
@@ -662,7 +662,7 @@ Partial Public Class INVInfoClass
             Return True
 
         Catch ex As Exception
-            trace.TraceEvent(TraceEventType.Error, 0, ex.Message + ex.StackTrace)
+            SharedResource.trace.TraceEvent(TraceEventType.Error, 0, ex.Message + ex.StackTrace)
             Return False
         End Try
     End Function
@@ -712,7 +712,7 @@ Partial Public Class INVInfoClass
             Return True
 
         Catch ex As Exception
-            trace.TraceEvent(TraceEventType.Error, 0, ex.Message + ex.StackTrace)
+            SharedResource.trace.TraceEvent(TraceEventType.Error, 0, ex.Message + ex.StackTrace)
             Return False
         End Try
     End Function

@@ -55,27 +55,27 @@ Partial Public Class INVInfoClass
             ' Size 1 ignores the endian argument and the change point.
             If sz = 1 Then
                 ReDim owtdt(0)
-                INV_Common_Library.GlobalModule.Int16ToByte(dta, owtdt, True, 0)
+                GlobalModule.Int16ToByte(dta, owtdt, True, 0)
             ElseIf sz = 2 Then
                 ' A signed conversion is used when the minimum is negative or a change point is
                 ' set. Otherwise the unsigned one is used. The change point is passed to the
                 ' converter either way.
                 If mFdtInterfaceImpl.InvInfoCls.INVInfo.ParamInfo(inxn).MinValue < 0 Or mFdtInterfaceImpl.InvInfoCls.INVInfo.ParamInfo(inxn).ChangePointValue <> 0 Then
-                    INV_Common_Library.GlobalModule.Int16ToByte(dta, owtdt, endian, CType(mFdtInterfaceImpl.InvInfoCls.INVInfo.ParamInfo(inxn).ChangePointValue, Long))
+                    GlobalModule.Int16ToByte(dta, owtdt, endian, CType(mFdtInterfaceImpl.InvInfoCls.INVInfo.ParamInfo(inxn).ChangePointValue, Long))
                 Else
-                    INV_Common_Library.GlobalModule.UInt16ToByte(dta, owtdt, endian, CType(mFdtInterfaceImpl.InvInfoCls.INVInfo.ParamInfo(inxn).ChangePointValue, Long))
+                    GlobalModule.UInt16ToByte(dta, owtdt, endian, CType(mFdtInterfaceImpl.InvInfoCls.INVInfo.ParamInfo(inxn).ChangePointValue, Long))
                 End If
             ElseIf sz = 4 Then
                 If mFdtInterfaceImpl.InvInfoCls.INVInfo.ParamInfo(inxn).MinValue < 0 Or mFdtInterfaceImpl.InvInfoCls.INVInfo.ParamInfo(inxn).ChangePointValue <> 0 Then
-                    INV_Common_Library.GlobalModule.Int32ToByte(dta, owtdt, endian, CType(mFdtInterfaceImpl.InvInfoCls.INVInfo.ParamInfo(inxn).ChangePointValue, Long))
+                    GlobalModule.Int32ToByte(dta, owtdt, endian, CType(mFdtInterfaceImpl.InvInfoCls.INVInfo.ParamInfo(inxn).ChangePointValue, Long))
                 Else
-                    INV_Common_Library.GlobalModule.UInt32ToByte(dta, owtdt, endian, CType(mFdtInterfaceImpl.InvInfoCls.INVInfo.ParamInfo(inxn).ChangePointValue, Long))
+                    GlobalModule.UInt32ToByte(dta, owtdt, endian, CType(mFdtInterfaceImpl.InvInfoCls.INVInfo.ParamInfo(inxn).ChangePointValue, Long))
                 End If
             ElseIf sz = 8 Then
                 If mFdtInterfaceImpl.InvInfoCls.INVInfo.ParamInfo(inxn).MinValue < 0 Or mFdtInterfaceImpl.InvInfoCls.INVInfo.ParamInfo(inxn).ChangePointValue <> 0 Then
-                    INV_Common_Library.GlobalModule.Int64ToByte(dta, owtdt, endian, CType(mFdtInterfaceImpl.InvInfoCls.INVInfo.ParamInfo(inxn).ChangePointValue, Long))
+                    GlobalModule.Int64ToByte(dta, owtdt, endian, CType(mFdtInterfaceImpl.InvInfoCls.INVInfo.ParamInfo(inxn).ChangePointValue, Long))
                 Else
-                    INV_Common_Library.GlobalModule.UInt64ToByte(dta, owtdt, endian, CType(mFdtInterfaceImpl.InvInfoCls.INVInfo.ParamInfo(inxn).ChangePointValue, Long))
+                    GlobalModule.UInt64ToByte(dta, owtdt, endian, CType(mFdtInterfaceImpl.InvInfoCls.INVInfo.ParamInfo(inxn).ChangePointValue, Long))
                 End If
             Else
                 Return False
@@ -125,24 +125,24 @@ Partial Public Class INVInfoClass
             owtdt = Nothing
             If sz = 1 Then
                 ReDim owtdt(0)
-                INV_Common_Library.GlobalModule.Int16ToByte(dta, owtdt, True, 0)
+                GlobalModule.Int16ToByte(dta, owtdt, True, 0)
             ElseIf sz = 2 Then
                 If Me.INVInfo.ParamInfo(inxn).MinValue < 0 Or Me.INVInfo.ParamInfo(inxn).ChangePointValue <> 0 Then
-                    INV_Common_Library.GlobalModule.Int16ToByte(dta, owtdt, endian, Me.INVInfo.ParamInfo(inxn).ChangePointValue)
+                    GlobalModule.Int16ToByte(dta, owtdt, endian, Me.INVInfo.ParamInfo(inxn).ChangePointValue)
                 Else
-                    INV_Common_Library.GlobalModule.UInt16ToByte(dta, owtdt, endian, Me.INVInfo.ParamInfo(inxn).ChangePointValue)
+                    GlobalModule.UInt16ToByte(dta, owtdt, endian, Me.INVInfo.ParamInfo(inxn).ChangePointValue)
                 End If
             ElseIf sz = 4 Then
                 If Me.INVInfo.ParamInfo(inxn).MinValue < 0 Or Me.INVInfo.ParamInfo(inxn).ChangePointValue <> 0 Then
-                    INV_Common_Library.GlobalModule.Int32ToByte(dta, owtdt, endian, Me.INVInfo.ParamInfo(inxn).ChangePointValue)
+                    GlobalModule.Int32ToByte(dta, owtdt, endian, Me.INVInfo.ParamInfo(inxn).ChangePointValue)
                 Else
-                    INV_Common_Library.GlobalModule.UInt32ToByte(dta, owtdt, endian, Me.INVInfo.ParamInfo(inxn).ChangePointValue)
+                    GlobalModule.UInt32ToByte(dta, owtdt, endian, Me.INVInfo.ParamInfo(inxn).ChangePointValue)
                 End If
             ElseIf sz = 8 Then
                 If Me.INVInfo.ParamInfo(inxn).MinValue < 0 Or Me.INVInfo.ParamInfo(inxn).ChangePointValue <> 0 Then
-                    INV_Common_Library.GlobalModule.Int64ToByte(dta, owtdt, endian, Me.INVInfo.ParamInfo(inxn).ChangePointValue)
+                    GlobalModule.Int64ToByte(dta, owtdt, endian, Me.INVInfo.ParamInfo(inxn).ChangePointValue)
                 Else
-                    INV_Common_Library.GlobalModule.UInt64ToByte(dta, owtdt, endian, Me.INVInfo.ParamInfo(inxn).ChangePointValue)
+                    GlobalModule.UInt64ToByte(dta, owtdt, endian, Me.INVInfo.ParamInfo(inxn).ChangePointValue)
                 End If
             Else
                 Return False

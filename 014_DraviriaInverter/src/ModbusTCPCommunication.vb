@@ -165,7 +165,7 @@ Partial Public Class ModbusTCPCommunication
 	''' escaping, so they must not contain quotes, ampersands or angle brackets.
 	''' </summary>
 	Public Overrides Function Connect(ByVal callBack As IFdtCommunicationEvents, ByVal invokeId As String, ByVal systemtag As String) As Boolean
-		trace.TraceEvent(TraceEventType.Information, 0, "call ModbusTCPCommunication::ConnectRequest")
+		SharedResource.trace.TraceEvent(TraceEventType.Information, 0, "call ModbusTCPCommunication::ConnectRequest")
 
 		Dim ip As String = mAddress
 		Dim acq() As String
@@ -188,7 +188,7 @@ Partial Public Class ModbusTCPCommunication
 	''' when DisconnectResponse is decoded.
 	''' </summary>
 	Public Overrides Function Disconnect(ByVal invokeId As String) As Boolean
-		trace.TraceEvent(TraceEventType.Information, 0, "call ModbusTCPCommunication::DisconnectRequest")
+		SharedResource.trace.TraceEvent(TraceEventType.Information, 0, "call ModbusTCPCommunication::DisconnectRequest")
 		Dim send As String
 
 		send = cModbusTCPDisconnectRequest.Replace("@communicationReference@", mCommunicationReference)
@@ -224,7 +224,7 @@ Partial Public Class ModbusTCPCommunication
 				comErr.Descriptor = doc.GetAttributeValue("//fdt:CommunicationError/@descriptor")
 			End If
 		Catch ex As Exception
-			trace.TraceEvent(TraceEventType.Error, 0, ex.Message & ex.StackTrace)
+			SharedResource.trace.TraceEvent(TraceEventType.Error, 0, ex.Message & ex.StackTrace)
 			comErr.Success = False
 			comErr.CommunicationError = "Exception"
 		End Try
@@ -258,7 +258,7 @@ Partial Public Class ModbusTCPCommunication
 				comErr.Descriptor = doc.GetAttributeValue("//fdt:CommunicationError/@descriptor")
 			End If
 		Catch ex As Exception
-			trace.TraceEvent(TraceEventType.Error, 0, ex.Message & ex.StackTrace)
+			SharedResource.trace.TraceEvent(TraceEventType.Error, 0, ex.Message & ex.StackTrace)
 			comErr.Success = False
 			comErr.CommunicationError = "Exception"
 		End Try
@@ -268,7 +268,7 @@ Partial Public Class ModbusTCPCommunication
 	End Function
 
 	Public Overrides Sub DecodeTransactionResponce(ByVal invokeId As String, ByVal response As String)
-		trace.TraceEvent(TraceEventType.Verbose, 0, "DecodeTransactionResponce(Modbus-TCP)" & invokeId)
+		SharedResource.trace.TraceEvent(TraceEventType.Verbose, 0, "DecodeTransactionResponce(Modbus-TCP)" & invokeId)
 
 		'TransactionRequestオリジナルの処理。 OK
 		SyncLock mTransmittingDataLock
@@ -276,9 +276,9 @@ Partial Public Class ModbusTCPCommunication
 			' invokeId is the one held in mTransmitting. A late or foreign reply is logged and
 			' dropped without touching the queue or any callback.
 			If mTransmitting Is Nothing OrElse mTransmitting.invokeId <> invokeId Then
-				trace.TraceEvent(TraceEventType.Warning, 0, "Unmatch invokeId(" & invokeId & "), This response have " & response)
+				SharedResource.trace.TraceEvent(TraceEventType.Warning, 0, "Unmatch invokeId(" & invokeId & "), This response have " & response)
 				If mTransmitting IsNot Nothing Then
-					trace.TraceEvent(TraceEventType.Warning, 0, "wating invokeId" & mTransmitting.invokeId)
+					SharedResource.trace.TraceEvent(TraceEventType.Warning, 0, "wating invokeId" & mTransmitting.invokeId)
 				End If
 				Exit Sub
 			End If
@@ -568,7 +568,7 @@ Partial Public Class ModbusTCPCommunication
 			End If
 
 		Catch ex As Exception
-			trace.TraceEvent(TraceEventType.Error, 0, ex.Message & ex.StackTrace)
+			SharedResource.trace.TraceEvent(TraceEventType.Error, 0, ex.Message & ex.StackTrace)
 			ret.Success = False
 			ret.CommunicationError = "Exception"
 		End Try
@@ -686,7 +686,7 @@ Partial Public Class ModbusTCPCommunication
 				mTransmitting = mTransactionRequestList(targetInvokeId)
 				mTransactionRequestList.Remove(targetInvokeId)
 			Catch ex As Exception
-				trace.TraceEvent(TraceEventType.Error, 0, ex.Message & ex.StackTrace)
+				SharedResource.trace.TraceEvent(TraceEventType.Error, 0, ex.Message & ex.StackTrace)
 				targetInvokeId = Nothing
 				Exit Sub
 			End Try
@@ -882,7 +882,7 @@ Partial Public Class ModbusTCPCommunication
 					' The register comes from the ID configured for the current drive type in
 					' SetIniCls.
 					ret = mFdtInterfaceImpl.InvInfoCls.GetIDToReg(mFdtInterfaceImpl.SetIniCls.SetInvInfo(mFdtInterfaceImpl.InvTypeInfoIndex).CdIDType, nRegNo, nRegSize)
-					trace.TraceEvent(TraceEventType.Information, 0, "Commands.GetTypeCode--")
+					SharedResource.trace.TraceEvent(TraceEventType.Information, 0, "Commands.GetTypeCode--")
 					sndText = cModbusTCPTransactionRequestReadHoldingRegisters.Replace("@communicationReference@", mCommunicationReference)
 					sndText = Replace(sndText, "@startAddress@", nRegNo.ToString)
 					sndText = Replace(sndText, "@quantity@", "1")
@@ -1064,12 +1064,12 @@ Partial Public Class ModbusTCPCommunication
 					Throw New InvalidOperationException("Commands.Unknown")
 			End Select
 
-			trace.TraceEvent(TraceEventType.Verbose, 0, "TransactionRequest(Modbus-TCP):" & targetInvokeId)
+			SharedResource.trace.TraceEvent(TraceEventType.Verbose, 0, "TransactionRequest(Modbus-TCP):" & targetInvokeId)
 			If transmitResult Then
 				ret = mIFdtCommunication.TransactionRequest(targetInvokeId, sndText)
 			End If
 		Catch ex As Exception
-			trace.TraceEvent(TraceEventType.Error, 0, ex.Message & ex.StackTrace)
+			SharedResource.trace.TraceEvent(TraceEventType.Error, 0, ex.Message & ex.StackTrace)
 			ret = False
 		End Try
 
@@ -1149,7 +1149,7 @@ Partial Public Class ModbusTCPCommunication
 			wktext.Append(DraviriaGetTrciA_Key)
 			textData = wktext.ToString
 		Catch ex As Exception
-			trace.TraceEvent(TraceEventType.Error, 0, ex.Message & ex.StackTrace)
+			SharedResource.trace.TraceEvent(TraceEventType.Error, 0, ex.Message & ex.StackTrace)
 		End Try
 	End Sub
 	'iTrc_B（データトレース応答データ取得）コマンドフレーム作成
@@ -1161,7 +1161,7 @@ Partial Public Class ModbusTCPCommunication
 			wktext.Append(maxReceiveSize.ToString("X4", System.Globalization.CultureInfo.InvariantCulture))
 			textData = wktext.ToString
 		Catch ex As Exception
-			trace.TraceEvent(TraceEventType.Error, 0, ex.Message & ex.StackTrace)
+			SharedResource.trace.TraceEvent(TraceEventType.Error, 0, ex.Message & ex.StackTrace)
 		End Try
 	End Sub
 	'iTrc_A（データトレース設定(アドレス/データの種類)・起動）コマンドフレーム作成
@@ -1178,7 +1178,7 @@ Partial Public Class ModbusTCPCommunication
 			wktext.Append(traceMode.ToString("X4", System.Globalization.CultureInfo.InvariantCulture))
 			textData = wktext.ToString
 		Catch ex As Exception
-			trace.TraceEvent(TraceEventType.Error, 0, ex.Message & ex.StackTrace)
+			SharedResource.trace.TraceEvent(TraceEventType.Error, 0, ex.Message & ex.StackTrace)
 		End Try
 	End Sub
 	'iTrc_B（データトレース設定(アドレスの種類)・起動）コマンドフレーム作成
@@ -1193,7 +1193,7 @@ Partial Public Class ModbusTCPCommunication
 			wktext.Append(traceMode.ToString("X4", System.Globalization.CultureInfo.InvariantCulture))
 			textData = wktext.ToString
 		Catch ex As Exception
-			trace.TraceEvent(TraceEventType.Error, 0, ex.Message & ex.StackTrace)
+			SharedResource.trace.TraceEvent(TraceEventType.Error, 0, ex.Message & ex.StackTrace)
 		End Try
 	End Sub
 	'iTrc_C（データトレース停止）コマンドフレーム作成
@@ -1203,7 +1203,7 @@ Partial Public Class ModbusTCPCommunication
 			wktext.Append(DraviriaStopiTrc_Key)
 			textData = wktext.ToString
 		Catch ex As Exception
-			trace.TraceEvent(TraceEventType.Error, 0, ex.Message & ex.StackTrace)
+			SharedResource.trace.TraceEvent(TraceEventType.Error, 0, ex.Message & ex.StackTrace)
 		End Try
 	End Sub
 	'iTrc_D（データトレース状態取得）コマンドフレーム作成
@@ -1213,7 +1213,7 @@ Partial Public Class ModbusTCPCommunication
 			wktext.Append(DraviriaReadiTrcSt_Key)
 			textData = wktext.ToString
 		Catch ex As Exception
-			trace.TraceEvent(TraceEventType.Error, 0, ex.Message & ex.StackTrace)
+			SharedResource.trace.TraceEvent(TraceEventType.Error, 0, ex.Message & ex.StackTrace)
 		End Try
 	End Sub
 

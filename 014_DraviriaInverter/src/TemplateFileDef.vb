@@ -224,7 +224,7 @@ Public Class TemplateData1
     ''' Example: RangeLo 10, RangeHi 500, Magnifier 10 and RangeLowWithZero -1 give "0,1...50". A
     ''' Magnifier of 0 gives "0...0". Numbers are formatted with the current culture.
     ''' </summary>
-    Public ReadOnly Property RangeDescription() As String
+    Public ReadOnly Property RangeDescription() As String Implements IUserTemplateFileData.RangeDescription
         Get
             Dim rdName As String = ""
             Dim ofst As Double = 0
@@ -268,7 +268,7 @@ Public Class TemplateData1
     ''' Example: tValue 1500 with Magnifier 100 gives 15. Like the range properties, the setter
     ''' discards the value.
     ''' </summary>
-    Public Property Value() As Double
+    Public Property Value() As Double Implements IUserTemplateFileData.Value
         Get
             Dim dss As Double = 0
             If Me.tMagnifier <> 0 Then
@@ -302,7 +302,7 @@ Public Class UserTemplateFile1
     ''' <summary>
     ''' Always empty. Read sets no device id here.
     ''' </summary>
-    Friend Property DeviceUid() As String
+    Friend Property DeviceUid() As String Implements IUserTemplateFile.DeviceUid
         Get
             Return String.Empty
         End Get
@@ -310,14 +310,14 @@ Public Class UserTemplateFile1
         End Set
     End Property
 
-    Friend Property Version() As String
+    Friend Property Version() As String Implements IUserTemplateFile.Version
         Get
             Return Me.tFileVersion
         End Get
         Set
         End Set
     End Property
-    Friend Property Name() As String
+    Friend Property Name() As String Implements IUserTemplateFile.Name
         Get
             Return Me.tTName
         End Get
@@ -331,28 +331,28 @@ Public Class UserTemplateFile1
         Set
         End Set
     End Property
-    Friend Property Description() As String
+    Friend Property Description() As String Implements IUserTemplateFile.Description
         Get
             Return Me.tDescription
         End Get
         Set
         End Set
     End Property
-    Friend Property Model() As String
+    Friend Property Model() As String Implements IUserTemplateFile.Model
         Get
             Return Me.tInvClass
         End Get
         Set
         End Set
     End Property
-    Friend Property ModelCode() As String
+    Friend Property ModelCode() As String Implements IUserTemplateFile.ModelCode
         Get
             Return Me.tInvLabel
         End Get
         Set
         End Set
     End Property
-    Friend Property AppliedTime1() As String
+    Friend Property AppliedTime1() As String Implements IUserTemplateFile.AppliedTime1
         Get
             Return Me.tAppliedTime1
         End Get
@@ -366,7 +366,7 @@ Public Class UserTemplateFile1
         Set
         End Set
     End Property
-    Friend Property Region() As String
+    Friend Property Region() As String Implements IUserTemplateFile.Region
         Get
             Return Me.tInvRegion
         End Get
@@ -537,7 +537,7 @@ Public Class TemplateData2
             Me.tIdentifier = Value
         End Set
     End Property
-    Public Property Value() As Double
+    Public Property Value() As Double Implements IUserTemplateFileData.Value
         Get
             Return Me.tValue
         End Get
@@ -586,7 +586,7 @@ Public Class TemplateData2
     ''' Lists the single permitted values, then the span. For example, {0} with min 1 and max 50
     ''' gives "0,1...50". Returns "" when RangePermission is Nothing, even if the span is set.
     ''' </summary>
-    Friend ReadOnly Property RangeDescription() As String
+    Friend ReadOnly Property RangeDescription() As String Implements IUserTemplateFileData.RangeDescription
         Get
             Dim ret As String = ""
             If Me.tRangePermission IsNot Nothing Then
@@ -620,7 +620,7 @@ Public Class UserTemplateFile2
     ''' </summary>
     Private tTemplateDatas As IDictionary(Of String, IUserTemplateFileData) = New Dictionary(Of String, IUserTemplateFileData)()
 
-    Public Property DeviceUid() As String
+    Public Property DeviceUid() As String Implements IUserTemplateFile.DeviceUid
         Get
             Return Me.tDeviceUid
         End Get
@@ -629,7 +629,7 @@ Public Class UserTemplateFile2
         End Set
     End Property
 
-    Public Property Version() As String
+    Public Property Version() As String Implements IUserTemplateFile.Version
         Get
             Return Me.tFileVersion
         End Get
@@ -638,7 +638,7 @@ Public Class UserTemplateFile2
         End Set
     End Property
     '構成ファイルの名称
-    Public Property Name() As String
+    Public Property Name() As String Implements IUserTemplateFile.Name
         Get
             Return Me.tTName
         End Get
@@ -656,7 +656,7 @@ Public Class UserTemplateFile2
         End Set
     End Property
     'ファイルの説明
-    Public Property Description() As String
+    Public Property Description() As String Implements IUserTemplateFile.Description
         Get
             Return Me.tDescription
         End Get
@@ -665,7 +665,7 @@ Public Class UserTemplateFile2
         End Set
     End Property
     'インバータのタイプ
-    Public Property Model() As String
+    Public Property Model() As String Implements IUserTemplateFile.Model
         Get
             Return Me.tInvClass
         End Get
@@ -674,7 +674,7 @@ Public Class UserTemplateFile2
         End Set
     End Property
     'インバータの型式
-    Public Property ModelCode() As String
+    Public Property ModelCode() As String Implements IUserTemplateFile.ModelCode
         Get
             Return Me.tInvLabel
         End Get
@@ -683,7 +683,7 @@ Public Class UserTemplateFile2
         End Set
     End Property
     '適用時間帯1
-    Public Property AppliedTime1() As String
+    Public Property AppliedTime1() As String Implements IUserTemplateFile.AppliedTime1
         Get
             Return Me.tAppliedTime1
         End Get
@@ -701,7 +701,7 @@ Public Class UserTemplateFile2
         End Set
     End Property
     'インバータ向地
-    Public Property Region() As String
+    Public Property Region() As String Implements IUserTemplateFile.Region
         Get
             Return Me.tInvRegion
         End Get

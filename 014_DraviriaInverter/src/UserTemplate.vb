@@ -335,7 +335,7 @@ Imports System.Xml.Serialization
         Else
           Dim tp As INVInfoClass.ParamInfoTbl = workingInvParameter.INVInfo.ParamInfo(idx)
           workingTemplate.AddVariable(msgID, tp, workingInvParameter, Not workingConvertRequired)
-          Dim tmpt As TemplateParameter = workingTemplate.Item(msgID)
+          Dim tmpt As TemplateParameter = workingTemplate(msgID)
           ' The unit from the file is set before writing, so the value is converted from the unit
           ' it was saved in.
           tmpt.Unit = tfile.Parameters(msgID).Unit
@@ -501,7 +501,7 @@ Imports System.Xml.Serialization
     'target template is not working, do nothing to result NO_EFFECTIVE_DATA
     If workingTemplate.ContainsParam(parameterId) = True Then
       ' Write-protected parameters keep their value and the call returns NO_EFFECTIVE_DATA.
-      If workingTemplate.Item(parameterId).WriteEnable = False Then
+      If workingTemplate(parameterId).WriteEnable = False Then
         Exit Function
       End If
 
@@ -514,7 +514,7 @@ Imports System.Xml.Serialization
         Dim tp As INVInfoClass.ParamInfoTbl
         tp = workingInvParameter.INVInfo.ParamInfo(idx)
 
-        Dim tmpt As TemplateParameter = workingTemplate.Item(parameterId)
+        Dim tmpt As TemplateParameter = workingTemplate(parameterId)
         Dim attribute As New ParameterAttribute
         attribute.Name = tp.Identifier
         attribute.Unit = tmpt.Unit

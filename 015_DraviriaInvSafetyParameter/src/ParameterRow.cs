@@ -208,8 +208,10 @@ namespace Draviria.InvSafetyParameter
 			CreateCells(grid);
 			Cells[0].Value = No;
 			Cells[1].Value = Name;
-			// This replaces the cell CreateCells made in column 2 with the edit cell.
-			Cells[2] = (DataGridViewCell)EditCell;
+			// This replaces the cell CreateCells made in column 2 with the edit cell. (Mono's cell
+			// indexer inserts instead of replacing, so the old cell is removed first.)
+			Cells.RemoveAt(2);
+			Cells.Insert(2, (DataGridViewCell)EditCell);
 			Cells[3].Value = (CurrentValue == null ? "" : CurrentValue.Text);
 			Cells[4].Value = Unit;
 			Cells[5].Value = DefaultText;

@@ -72,6 +72,36 @@ namespace Draviria.InvSafetyParameter
 			return (!Data.Definition.ValueSettings.ContainsKey((long)this.Value));
 		}
 
+		// Mono's combo cell neither shows DisplayMember nor parses it back, and its drop-down
+		// starts on the first item: these three map key and label through the list as .NET does.
+		protected override object GetFormattedValue(object value, int rowIndex, ref DataGridViewCellStyle cellStyle,
+			System.ComponentModel.TypeConverter valueTypeConverter, System.ComponentModel.TypeConverter formattedValueTypeConverter,
+			DataGridViewDataErrorContexts context)
+		{
+			foreach (KeyValuePair<long, string> item in (DataSource as List<KeyValuePair<long, string>>) ?? new List<KeyValuePair<long, string>>())
+			{
+				if (item.Key.Equals(value) && item.Value != "") return item.Value;
+			}
+			return base.GetFormattedValue(value, rowIndex, ref cellStyle, valueTypeConverter, formattedValueTypeConverter, context);
+		}
+
+		public override object ParseFormattedValue(object formattedValue, DataGridViewCellStyle cellStyle,
+			System.ComponentModel.TypeConverter formattedValueTypeConverter, System.ComponentModel.TypeConverter valueTypeConverter)
+		{
+			foreach (KeyValuePair<long, string> item in (DataSource as List<KeyValuePair<long, string>>) ?? new List<KeyValuePair<long, string>>())
+			{
+				if (item.Value.Equals(formattedValue)) return item.Key;
+			}
+			return base.ParseFormattedValue(formattedValue, cellStyle, formattedValueTypeConverter, valueTypeConverter);
+		}
+
+		public override void InitializeEditingControl(int rowIndex, object initialFormattedValue, DataGridViewCellStyle dataGridViewCellStyle)
+		{
+			base.InitializeEditingControl(rowIndex, initialFormattedValue, dataGridViewCellStyle);
+			ComboBox comboBox = DataGridView.EditingControl as ComboBox;
+			if (comboBox != null) comboBox.SelectedValue = GetValue(rowIndex);
+		}
+
 		protected override void OnEnter(int rowIndex, bool throughMouseClick)
 		{
 			// The value on entry is kept as text. OnLeave sets IsModified and raises OnChanged

@@ -75,7 +75,8 @@ namespace MSXML2
 			XmlSchemaException first = null;
 			reader.ValidationEventHandler += delegate(object sender, ValidationEventArgs e)
 			{
-				if (first == null && e.Severity == XmlSeverityType.Error)
+				// XDR content models are open by default: content that the schema does not declare is allowed.
+				if (first == null && e.Severity == XmlSeverityType.Error && e.Message.IndexOf("not declared", StringComparison.OrdinalIgnoreCase) < 0)
 				{
 					first = e.Exception;
 				}

@@ -1948,159 +1948,159 @@ ReturnEnd:
             With mInvTraceInfo
                 .SectGeneral = New InvTraceInfoClass.Section_General
                 With .SectGeneral
-                    .RegName_TraceEnable = New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_Regname("Ud-01")
-                    .Value_TraceEnable = New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_ValueBitmask("0,$FFFF")
-                    .RegName_TraceStart = New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_Regname("Ud-02")
-                    .Value_TraceStart = New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_ValueBitmask("1,$FFFF")
-                    .Value_TraceStop = New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_ValueBitmask("0,$FFFF")
+                    .RegName_TraceEnable = New Draviria.Inverter.Trace.InvTraceInfoClass.Key_Regname("Ud-01")
+                    .Value_TraceEnable = New Draviria.Inverter.Trace.InvTraceInfoClass.Key_ValueBitmask("0,$FFFF")
+                    .RegName_TraceStart = New Draviria.Inverter.Trace.InvTraceInfoClass.Key_Regname("Ud-02")
+                    .Value_TraceStart = New Draviria.Inverter.Trace.InvTraceInfoClass.Key_ValueBitmask("1,$FFFF")
+                    .Value_TraceStop = New Draviria.Inverter.Trace.InvTraceInfoClass.Key_ValueBitmask("0,$FFFF")
                     'Call 3.2.c
-                    .RegName_TraceMode = New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_Regname("Ud-01")
-                    .Value_TraceMode = New Dictionary(Of Double, Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_ValueBitmaskType)
-                    .Value_TraceMode.Add(0.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_ValueBitmaskType("1,$FFFF,0"))
+                    .RegName_TraceMode = New Draviria.Inverter.Trace.InvTraceInfoClass.Key_Regname("Ud-01")
+                    .Value_TraceMode = New Dictionary(Of Double, Draviria.Inverter.Trace.InvTraceInfoClass.Key_ValueBitmaskType)
+                    .Value_TraceMode.Add(0.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_ValueBitmaskType("1,$FFFF,0"))
 
-                    .Value_TraceMode.Add(1.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_ValueBitmaskType("2,$FFFF,1"))
-                    .Value_TraceMode.Add(2.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_ValueBitmaskType("3,$FFFF,2"))
+                    .Value_TraceMode.Add(1.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_ValueBitmaskType("2,$FFFF,1"))
+                    .Value_TraceMode.Add(2.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_ValueBitmaskType("3,$FFFF,2"))
 
                     'Call 3.2.g, j
-                    .RegName_TraceCycle = New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_Regname("AA101")
-                    .Scale_TraceCycle = New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_NumeratorDenominator("1,1")
-                    .Value_TraceCycle = New Dictionary(Of Double, Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_IdValue)
-                    .Value_TraceCycle.Add(1.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_IdValue("1,1"))
-                    .Value_TraceCycle.Add(2.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_IdValue("2,0.5"))
-                    .Value_TraceCycle.Add(3.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_IdValue("3,1"))
-                    .Value_TraceCycle.Add(4.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_IdValue("4,2"))
-                    .Value_TraceCycle.Add(5.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_IdValue("5,5"))
-                    .Value_TraceCycle.Add(6.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_IdValue("6,10"))
-                    .Value_TraceCycle.Add(7.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_IdValue("7,50"))
-                    .Value_TraceCycle.Add(8.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_IdValue("8,100"))
-                    .Value_TraceCycle.Add(9.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_IdValue("9,500"))
-                    .Value_TraceCycle.Add(10.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_IdValue("10,1000"))
+                    .RegName_TraceCycle = New Draviria.Inverter.Trace.InvTraceInfoClass.Key_Regname("AA101")
+                    .Scale_TraceCycle = New Draviria.Inverter.Trace.InvTraceInfoClass.Key_NumeratorDenominator("1,1")
+                    .Value_TraceCycle = New Dictionary(Of Double, Draviria.Inverter.Trace.InvTraceInfoClass.Key_IdValue)
+                    .Value_TraceCycle.Add(1.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_IdValue("1,1"))
+                    .Value_TraceCycle.Add(2.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_IdValue("2,0.5"))
+                    .Value_TraceCycle.Add(3.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_IdValue("3,1"))
+                    .Value_TraceCycle.Add(4.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_IdValue("4,2"))
+                    .Value_TraceCycle.Add(5.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_IdValue("5,5"))
+                    .Value_TraceCycle.Add(6.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_IdValue("6,10"))
+                    .Value_TraceCycle.Add(7.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_IdValue("7,50"))
+                    .Value_TraceCycle.Add(8.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_IdValue("8,100"))
+                    .Value_TraceCycle.Add(9.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_IdValue("9,500"))
+                    .Value_TraceCycle.Add(10.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_IdValue("10,1000"))
                     'Call 3.3.4.a
-                    .RegName_TraceCountA = New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_Regname("Ud-03")
+                    .RegName_TraceCountA = New Draviria.Inverter.Trace.InvTraceInfoClass.Key_Regname("Ud-03")
                     'Call 3.3.7.a
-                    .RegName_TraceCountD = New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_Regname("Ud-04")
-                    .RegName_DebugMode = New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_Regname("UC-01")
+                    .RegName_TraceCountD = New Draviria.Inverter.Trace.InvTraceInfoClass.Key_Regname("Ud-04")
+                    .RegName_DebugMode = New Draviria.Inverter.Trace.InvTraceInfoClass.Key_Regname("UC-01")
                 End With
                 'Upper is section 3.2
 
                 'Call 3.3.1.a
                 .SectChAnalogCommon = New InvTraceInfoClass.Section_ChAnalogCommon()
                 With .SectChAnalogCommon
-                    .Value_SourceA = New Dictionary(Of Double, Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_RegnameValue)
-                    .Value_SourceA.Add(10001.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_RegnameValue("dA-01,$2711"))
-                    .Value_SourceA.Add(10002.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_RegnameValue("dA-02,$2712"))
-                    .Value_SourceA.Add(10004.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_RegnameValue("dA-04,$2714"))
-                    .Value_SourceA.Add(10005.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_RegnameValue("dA-05,$2715"))
-                    .Value_SourceA.Add(10008.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_RegnameValue("dA-08,$2718"))
-                    .Value_SourceA.Add(10010.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_RegnameValue("dA-10,$271A"))
-                    .Value_SourceA.Add(10015.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_RegnameValue("dA-15,$271F"))
-                    .Value_SourceA.Add(10016.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_RegnameValue("dA-16,$2720"))
-                    .Value_SourceA.Add(10017.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_RegnameValue("dA-17,$2721"))
-                    .Value_SourceA.Add(10018.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_RegnameValue("dA-18,$2722"))
-                    .Value_SourceA.Add(10030.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_RegnameValue("dA-30,$272E"))
-                    .Value_SourceA.Add(10034.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_RegnameValue("dA-34,$2732"))
-                    .Value_SourceA.Add(10061.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_RegnameValue("dA-61,$274D"))
-                    .Value_SourceA.Add(10062.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_RegnameValue("dA-62,$274E"))
-                    .Value_SourceA.Add(10063.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_RegnameValue("dA-63,$274F"))
-                    .Value_SourceA.Add(10064.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_RegnameValue("dA-64,$2750"))
-                    .Value_SourceA.Add(10065.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_RegnameValue("dA-65,$2751"))
-                    .Value_SourceA.Add(10066.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_RegnameValue("dA-66,$2752"))
-                    .Value_SourceA.Add(10070.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_RegnameValue("dA-70,$2756"))
-                    .Value_SourceA.Add(10071.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_RegnameValue("dA-71,$2757"))
-                    .Value_SourceA.Add(10118.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_RegnameValue("db-18,$2786"))
-                    .Value_SourceA.Add(10119.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_RegnameValue("db-19,$2787"))
-                    .Value_SourceA.Add(10120.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_RegnameValue("db-20,$2788"))
-                    .Value_SourceA.Add(10121.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_RegnameValue("db-21,$2789"))
-                    .Value_SourceA.Add(10122.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_RegnameValue("db-22,$278A"))
-                    .Value_SourceA.Add(10123.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_RegnameValue("db-23,$278B"))
-                    .Value_SourceA.Add(10130.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_RegnameValue("db-30,$2792"))
-                    .Value_SourceA.Add(10132.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_RegnameValue("db-32,$2794"))
-                    .Value_SourceA.Add(10134.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_RegnameValue("db-34,$2796"))
-                    .Value_SourceA.Add(10136.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_RegnameValue("db-36,$2798"))
-                    .Value_SourceA.Add(10138.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_RegnameValue("db-38,$279A"))
-                    .Value_SourceA.Add(10140.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_RegnameValue("db-40,$279C"))
-                    .Value_SourceA.Add(10150.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_RegnameValue("db-50,$27A6"))
-                    .Value_SourceA.Add(10151.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_RegnameValue("db-51,$27A7"))
-                    .Value_SourceA.Add(10153.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_RegnameValue("db-53,$27A9"))
-                    .Value_SourceA.Add(10154.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_RegnameValue("db-54,$27AA"))
-                    .Value_SourceA.Add(10155.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_RegnameValue("db-55,$27AB"))
-                    .Value_SourceA.Add(10156.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_RegnameValue("db-56,$27AC"))
-                    .Value_SourceA.Add(10157.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_RegnameValue("db-57,$27AD"))
-                    .Value_SourceA.Add(10158.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_RegnameValue("db-58,$27AE"))
-                    .Value_SourceA.Add(10159.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_RegnameValue("db-59,$27AF"))
-                    .Value_SourceA.Add(10160.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_RegnameValue("db-60,$27B0"))
-                    .Value_SourceA.Add(10174.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_RegnameValue("db-64,$27BE"))
-                    .Value_SourceA.Add(10254.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_RegnameValue("dC-54,$280E"))
-                    .Value_SourceA.Add(10256.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_RegnameValue("dC-56,$2810"))
-                    .Value_SourceA.Add(11001.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_RegnameValue("FA-01,$2AF9"))
-                    .Value_SourceA.Add(11002.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_RegnameValue("FA-02,$2AFA"))
-                    .Value_SourceA.Add(11003.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_RegnameValue("FA-03,$2AFB"))
-                    .Value_SourceA.Add(11015.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_RegnameValue("FA-15,$2B07"))
-                    .Value_SourceA.Add(11020.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_RegnameValue("FA-16,$2B0C"))
-                    .Value_SourceA.Add(11040.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_RegnameValue("FA-30,$2B20"))
-                    .Value_SourceA.Add(11042.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_RegnameValue("FA-32,$2B22"))
-                    .Value_SourceA.Add(11044.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_RegnameValue("FA-34,$2B24"))
-                    .Value_SourceA.Add(11046.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_RegnameValue("FA-36,$2B26"))
-                    .Value_SourceA.Add(11048.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_RegnameValue("FA-38,$2B28"))
-                    .Value_SourceA.Add(11050.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_RegnameValue("FA-40,$2B2A"))
+                    .Value_SourceA = New Dictionary(Of Double, Draviria.Inverter.Trace.InvTraceInfoClass.Key_RegnameValue)
+                    .Value_SourceA.Add(10001.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_RegnameValue("dA-01,$2711"))
+                    .Value_SourceA.Add(10002.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_RegnameValue("dA-02,$2712"))
+                    .Value_SourceA.Add(10004.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_RegnameValue("dA-04,$2714"))
+                    .Value_SourceA.Add(10005.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_RegnameValue("dA-05,$2715"))
+                    .Value_SourceA.Add(10008.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_RegnameValue("dA-08,$2718"))
+                    .Value_SourceA.Add(10010.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_RegnameValue("dA-10,$271A"))
+                    .Value_SourceA.Add(10015.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_RegnameValue("dA-15,$271F"))
+                    .Value_SourceA.Add(10016.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_RegnameValue("dA-16,$2720"))
+                    .Value_SourceA.Add(10017.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_RegnameValue("dA-17,$2721"))
+                    .Value_SourceA.Add(10018.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_RegnameValue("dA-18,$2722"))
+                    .Value_SourceA.Add(10030.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_RegnameValue("dA-30,$272E"))
+                    .Value_SourceA.Add(10034.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_RegnameValue("dA-34,$2732"))
+                    .Value_SourceA.Add(10061.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_RegnameValue("dA-61,$274D"))
+                    .Value_SourceA.Add(10062.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_RegnameValue("dA-62,$274E"))
+                    .Value_SourceA.Add(10063.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_RegnameValue("dA-63,$274F"))
+                    .Value_SourceA.Add(10064.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_RegnameValue("dA-64,$2750"))
+                    .Value_SourceA.Add(10065.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_RegnameValue("dA-65,$2751"))
+                    .Value_SourceA.Add(10066.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_RegnameValue("dA-66,$2752"))
+                    .Value_SourceA.Add(10070.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_RegnameValue("dA-70,$2756"))
+                    .Value_SourceA.Add(10071.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_RegnameValue("dA-71,$2757"))
+                    .Value_SourceA.Add(10118.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_RegnameValue("db-18,$2786"))
+                    .Value_SourceA.Add(10119.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_RegnameValue("db-19,$2787"))
+                    .Value_SourceA.Add(10120.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_RegnameValue("db-20,$2788"))
+                    .Value_SourceA.Add(10121.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_RegnameValue("db-21,$2789"))
+                    .Value_SourceA.Add(10122.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_RegnameValue("db-22,$278A"))
+                    .Value_SourceA.Add(10123.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_RegnameValue("db-23,$278B"))
+                    .Value_SourceA.Add(10130.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_RegnameValue("db-30,$2792"))
+                    .Value_SourceA.Add(10132.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_RegnameValue("db-32,$2794"))
+                    .Value_SourceA.Add(10134.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_RegnameValue("db-34,$2796"))
+                    .Value_SourceA.Add(10136.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_RegnameValue("db-36,$2798"))
+                    .Value_SourceA.Add(10138.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_RegnameValue("db-38,$279A"))
+                    .Value_SourceA.Add(10140.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_RegnameValue("db-40,$279C"))
+                    .Value_SourceA.Add(10150.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_RegnameValue("db-50,$27A6"))
+                    .Value_SourceA.Add(10151.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_RegnameValue("db-51,$27A7"))
+                    .Value_SourceA.Add(10153.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_RegnameValue("db-53,$27A9"))
+                    .Value_SourceA.Add(10154.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_RegnameValue("db-54,$27AA"))
+                    .Value_SourceA.Add(10155.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_RegnameValue("db-55,$27AB"))
+                    .Value_SourceA.Add(10156.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_RegnameValue("db-56,$27AC"))
+                    .Value_SourceA.Add(10157.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_RegnameValue("db-57,$27AD"))
+                    .Value_SourceA.Add(10158.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_RegnameValue("db-58,$27AE"))
+                    .Value_SourceA.Add(10159.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_RegnameValue("db-59,$27AF"))
+                    .Value_SourceA.Add(10160.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_RegnameValue("db-60,$27B0"))
+                    .Value_SourceA.Add(10174.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_RegnameValue("db-64,$27BE"))
+                    .Value_SourceA.Add(10254.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_RegnameValue("dC-54,$280E"))
+                    .Value_SourceA.Add(10256.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_RegnameValue("dC-56,$2810"))
+                    .Value_SourceA.Add(11001.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_RegnameValue("FA-01,$2AF9"))
+                    .Value_SourceA.Add(11002.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_RegnameValue("FA-02,$2AFA"))
+                    .Value_SourceA.Add(11003.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_RegnameValue("FA-03,$2AFB"))
+                    .Value_SourceA.Add(11015.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_RegnameValue("FA-15,$2B07"))
+                    .Value_SourceA.Add(11020.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_RegnameValue("FA-16,$2B0C"))
+                    .Value_SourceA.Add(11040.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_RegnameValue("FA-30,$2B20"))
+                    .Value_SourceA.Add(11042.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_RegnameValue("FA-32,$2B22"))
+                    .Value_SourceA.Add(11044.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_RegnameValue("FA-34,$2B24"))
+                    .Value_SourceA.Add(11046.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_RegnameValue("FA-36,$2B26"))
+                    .Value_SourceA.Add(11048.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_RegnameValue("FA-38,$2B28"))
+                    .Value_SourceA.Add(11050.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_RegnameValue("FA-40,$2B2A"))
 
-                    .Calc_SourceA = New Dictionary(Of String, Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_RegnameFormula)
-                    .Calc_SourceA.Add("dA-02", New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_RegnameFormula("dA-02,""return (([dA-02]*[CurrentND]*10000+8192)/8192);"""))
-                    .Calc_SourceA.Add("dA-10", New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_RegnameFormula("dA-10,""return (([dA-10]*[dC-84]*10)/8388608);"""))
-                    .Calc_SourceA.Add("dA-17", New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_RegnameFormula("dA-17,""return ([dA-17]/10);"""))
-                    .Calc_SourceA.Add("dA-18", New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_RegnameFormula("dA-18,""fver00 = ([UC-97] == 1) ? 400 : 200;fver01 = ([dA-18] * 86602 + pow(2,32) -1)/pow(2,32);return ((fver01 * fver00 + 10000) / 10000);"""))
-                    .Calc_SourceA.Add("dA-30", New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_RegnameFormula("dA-30,""fver00 = ([UC-97] == 1) ? 400 : 200;return (([dA-30] * fver00 * 10) / 16384);"""))
-                    .Calc_SourceA.Add("dA-34", New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_RegnameFormula("dA-34,""fver00 = ([UC-97] == 1) ? 400 : 200;return (([dA-34] * fver00 * 10) / 16384);"""))
-                    .Calc_SourceA.Add("dA-40", New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_RegnameFormula("dA-40,""fver00 = ([UC-97] == 1) ? 400 : 200;return (([dA-40] * fver00 * 10000)/10000);"""))
+                    .Calc_SourceA = New Dictionary(Of String, Draviria.Inverter.Trace.InvTraceInfoClass.Key_RegnameFormula)
+                    .Calc_SourceA.Add("dA-02", New Draviria.Inverter.Trace.InvTraceInfoClass.Key_RegnameFormula("dA-02,""return (([dA-02]*[CurrentND]*10000+8192)/8192);"""))
+                    .Calc_SourceA.Add("dA-10", New Draviria.Inverter.Trace.InvTraceInfoClass.Key_RegnameFormula("dA-10,""return (([dA-10]*[dC-84]*10)/8388608);"""))
+                    .Calc_SourceA.Add("dA-17", New Draviria.Inverter.Trace.InvTraceInfoClass.Key_RegnameFormula("dA-17,""return ([dA-17]/10);"""))
+                    .Calc_SourceA.Add("dA-18", New Draviria.Inverter.Trace.InvTraceInfoClass.Key_RegnameFormula("dA-18,""fver00 = ([UC-97] == 1) ? 400 : 200;fver01 = ([dA-18] * 86602 + pow(2,32) -1)/pow(2,32);return ((fver01 * fver00 + 10000) / 10000);"""))
+                    .Calc_SourceA.Add("dA-30", New Draviria.Inverter.Trace.InvTraceInfoClass.Key_RegnameFormula("dA-30,""fver00 = ([UC-97] == 1) ? 400 : 200;return (([dA-30] * fver00 * 10) / 16384);"""))
+                    .Calc_SourceA.Add("dA-34", New Draviria.Inverter.Trace.InvTraceInfoClass.Key_RegnameFormula("dA-34,""fver00 = ([UC-97] == 1) ? 400 : 200;return (([dA-34] * fver00 * 10) / 16384);"""))
+                    .Calc_SourceA.Add("dA-40", New Draviria.Inverter.Trace.InvTraceInfoClass.Key_RegnameFormula("dA-40,""fver00 = ([UC-97] == 1) ? 400 : 200;return (([dA-40] * fver00 * 10000)/10000);"""))
 
-                    .Calc_SourceA.Add("db-30", New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_RegnameFormula("db-30,""return (([db-30]*([AH-05]-[AH-04]))/10000+[AH-04]);"""))
-                    .Calc_SourceA.Add("db-32", New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_RegnameFormula("db-32,""return (([db-32]*([AH-05]-[AH-04]))/10000+[AH-04]);"""))
-                    .Calc_SourceA.Add("db-34", New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_RegnameFormula("db-34,""return (([db-34]*([AH-05]-[AH-04]))/10000+[AH-04]);"""))
-                    .Calc_SourceA.Add("db-36", New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_RegnameFormula("db-36,""return (([db-36]*([AJ-05]-[AJ-04]))/10000+[AJ-04]);"""))
-                    .Calc_SourceA.Add("db-38", New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_RegnameFormula("db-38,""return (([db-38]*([AJ-25]-[AJ-24]))/10000+[AJ-24]);"""))
-                    .Calc_SourceA.Add("db-40", New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_RegnameFormula("db-40,""return (([db-40]*([AJ-45]-[AJ-44]))/10000+[AJ-44]);"""))
-                    .Calc_SourceA.Add("db-42", New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_RegnameFormula("db-42,""return (([db-42]*([AH-05]-[AH-04]))/10000+[AH-04]);"""))
-                    .Calc_SourceA.Add("db-44", New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_RegnameFormula("db-44,""return (([db-44]*([AH-05]-[AH-04]))/10000+[AH-04]);"""))
+                    .Calc_SourceA.Add("db-30", New Draviria.Inverter.Trace.InvTraceInfoClass.Key_RegnameFormula("db-30,""return (([db-30]*([AH-05]-[AH-04]))/10000+[AH-04]);"""))
+                    .Calc_SourceA.Add("db-32", New Draviria.Inverter.Trace.InvTraceInfoClass.Key_RegnameFormula("db-32,""return (([db-32]*([AH-05]-[AH-04]))/10000+[AH-04]);"""))
+                    .Calc_SourceA.Add("db-34", New Draviria.Inverter.Trace.InvTraceInfoClass.Key_RegnameFormula("db-34,""return (([db-34]*([AH-05]-[AH-04]))/10000+[AH-04]);"""))
+                    .Calc_SourceA.Add("db-36", New Draviria.Inverter.Trace.InvTraceInfoClass.Key_RegnameFormula("db-36,""return (([db-36]*([AJ-05]-[AJ-04]))/10000+[AJ-04]);"""))
+                    .Calc_SourceA.Add("db-38", New Draviria.Inverter.Trace.InvTraceInfoClass.Key_RegnameFormula("db-38,""return (([db-38]*([AJ-25]-[AJ-24]))/10000+[AJ-24]);"""))
+                    .Calc_SourceA.Add("db-40", New Draviria.Inverter.Trace.InvTraceInfoClass.Key_RegnameFormula("db-40,""return (([db-40]*([AJ-45]-[AJ-44]))/10000+[AJ-44]);"""))
+                    .Calc_SourceA.Add("db-42", New Draviria.Inverter.Trace.InvTraceInfoClass.Key_RegnameFormula("db-42,""return (([db-42]*([AH-05]-[AH-04]))/10000+[AH-04]);"""))
+                    .Calc_SourceA.Add("db-44", New Draviria.Inverter.Trace.InvTraceInfoClass.Key_RegnameFormula("db-44,""return (([db-44]*([AH-05]-[AH-04]))/10000+[AH-04]);"""))
 
-                    .Calc_SourceA.Add("dC-54", New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_RegnameFormula("dC-54,""return(([dC-54]*[dC-84]*10)/8388608);"""))
-                    .Calc_SourceA.Add("dC-82", New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_RegnameFormula("dC-82,""return (([dC-82]*[dC-84]*10)/8388608);"""))
+                    .Calc_SourceA.Add("dC-54", New Draviria.Inverter.Trace.InvTraceInfoClass.Key_RegnameFormula("dC-54,""return(([dC-54]*[dC-84]*10)/8388608);"""))
+                    .Calc_SourceA.Add("dC-82", New Draviria.Inverter.Trace.InvTraceInfoClass.Key_RegnameFormula("dC-82,""return (([dC-82]*[dC-84]*10)/8388608);"""))
 
-                    .Calc_SourceA.Add("FA-30", New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_RegnameFormula("FA-30,""return (([FA-30]*([AH-05]-[AH-04]))/10000+[AH-04]);"""))
-                    .Calc_SourceA.Add("FA-32", New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_RegnameFormula("FA-32,""return (([FA-32]*([AH-05]-[AH-04]))/10000+[AH-04]);"""))
-                    .Calc_SourceA.Add("FA-34", New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_RegnameFormula("FA-34,""return (([FA-34]*([AH-05]-[AH-04]))/10000+[AH-04]);"""))
-                    .Calc_SourceA.Add("FA-36", New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_RegnameFormula("FA-36,""return (([FA-36]*([AJ-05]-[AJ-04]))/10000+[AJ-04]);"""))
-                    .Calc_SourceA.Add("FA-38", New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_RegnameFormula("FA-38,""return (([FA-38]*([AJ-25]-[AJ-24]))/10000+[AJ-24]);"""))
-                    .Calc_SourceA.Add("FA-40", New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_RegnameFormula("FA-40,""return (([FA-40]*([AJ-45]-[AJ-44]))/10000+[AJ-44]);"""))
+                    .Calc_SourceA.Add("FA-30", New Draviria.Inverter.Trace.InvTraceInfoClass.Key_RegnameFormula("FA-30,""return (([FA-30]*([AH-05]-[AH-04]))/10000+[AH-04]);"""))
+                    .Calc_SourceA.Add("FA-32", New Draviria.Inverter.Trace.InvTraceInfoClass.Key_RegnameFormula("FA-32,""return (([FA-32]*([AH-05]-[AH-04]))/10000+[AH-04]);"""))
+                    .Calc_SourceA.Add("FA-34", New Draviria.Inverter.Trace.InvTraceInfoClass.Key_RegnameFormula("FA-34,""return (([FA-34]*([AH-05]-[AH-04]))/10000+[AH-04]);"""))
+                    .Calc_SourceA.Add("FA-36", New Draviria.Inverter.Trace.InvTraceInfoClass.Key_RegnameFormula("FA-36,""return (([FA-36]*([AJ-05]-[AJ-04]))/10000+[AJ-04]);"""))
+                    .Calc_SourceA.Add("FA-38", New Draviria.Inverter.Trace.InvTraceInfoClass.Key_RegnameFormula("FA-38,""return (([FA-38]*([AJ-25]-[AJ-24]))/10000+[AJ-24]);"""))
+                    .Calc_SourceA.Add("FA-40", New Draviria.Inverter.Trace.InvTraceInfoClass.Key_RegnameFormula("FA-40,""return (([FA-40]*([AJ-45]-[AJ-44]))/10000+[AJ-44]);"""))
                 End With
                 'Upper is 3.3.1.a
                 'Call 3.3.2.a
                 .SectChAnalogUnit.Add(New InvTraceInfoClass.Section_ChAnalogUnit())
                 With .SectChAnalogUnit.Item(0)
                     'Call 3.3.2.c
-                    .RegName_SourceA = New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_Regname("Ud-10")
+                    .RegName_SourceA = New Draviria.Inverter.Trace.InvTraceInfoClass.Key_Regname("Ud-10")
                     'Call 3.3.3.a & c
-                    .RegName_SourceTypeA = New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_Regname("Ud-70")
-                    .Value_SourceTypeA = New Dictionary(Of Double, Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_ValueBitmaskType)
+                    .RegName_SourceTypeA = New Draviria.Inverter.Trace.InvTraceInfoClass.Key_Regname("Ud-70")
+                    .Value_SourceTypeA = New Dictionary(Of Double, Draviria.Inverter.Trace.InvTraceInfoClass.Key_ValueBitmaskType)
                     ' The first four analog units share one source-type register, and each uses
                     ' its own bitmask. WriteOnlineWithBitmask can therefore change one unit's
                     ' source type without touching the others.
-                    .Value_SourceTypeA.Add(0.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_ValueBitmaskType("0,$0001,0"))
-                    .Value_SourceTypeA.Add(1.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_ValueBitmaskType("1,$0001,1"))
+                    .Value_SourceTypeA.Add(0.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_ValueBitmaskType("0,$0001,0"))
+                    .Value_SourceTypeA.Add(1.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_ValueBitmaskType("1,$0001,1"))
                     'Call 3.3.5.a
-                    .RegName_RamAddrH = New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_Regname("Ud-71")
+                    .RegName_RamAddrH = New Draviria.Inverter.Trace.InvTraceInfoClass.Key_Regname("Ud-71")
                     'Call 3.3.5.d
-                    .RegName_RamAddrL = New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_Regname("Ud-72")
-                    .Range_RamAddr.Add(New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_MinMax("$00000000,$FFFFFFFF"))
+                    .RegName_RamAddrL = New Draviria.Inverter.Trace.InvTraceInfoClass.Key_Regname("Ud-72")
+                    .Range_RamAddr.Add(New Draviria.Inverter.Trace.InvTraceInfoClass.Key_MinMax("$00000000,$FFFFFFFF"))
 
                     'between 3.5.1 and 3.5.4
-                    .RegName_RamType = New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_Regname("Ud-73")
+                    .RegName_RamType = New Draviria.Inverter.Trace.InvTraceInfoClass.Key_Regname("Ud-73")
                     'between SECTION 3.5 & Call 3.5.1.c
-                    .Value_RamType.Add(0.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_ValueBitmaskStypeEndian("0,$FFFF,BYTE,L"))
-                    .Value_RamType.Add(1.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_ValueBitmaskStypeEndian("1,$FFFF,CHAR,L"))
-                    .Value_RamType.Add(2.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_ValueBitmaskStypeEndian("2,$FFFF,WORD,L"))
-                    .Value_RamType.Add(3.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_ValueBitmaskStypeEndian("3,$FFFF,SHORT,L"))
-                    .Value_RamType.Add(4.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_ValueBitmaskStypeEndian("4,$FFFF,DWORD,L"))
-                    .Value_RamType.Add(5.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_ValueBitmaskStypeEndian("5,$FFFF,LONG,L"))
+                    .Value_RamType.Add(0.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_ValueBitmaskStypeEndian("0,$FFFF,BYTE,L"))
+                    .Value_RamType.Add(1.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_ValueBitmaskStypeEndian("1,$FFFF,CHAR,L"))
+                    .Value_RamType.Add(2.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_ValueBitmaskStypeEndian("2,$FFFF,WORD,L"))
+                    .Value_RamType.Add(3.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_ValueBitmaskStypeEndian("3,$FFFF,SHORT,L"))
+                    .Value_RamType.Add(4.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_ValueBitmaskStypeEndian("4,$FFFF,DWORD,L"))
+                    .Value_RamType.Add(5.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_ValueBitmaskStypeEndian("5,$FFFF,LONG,L"))
                 End With
                 'Call 3.3.2.a
                 .SectChAnalogUnit.Add(New InvTraceInfoClass.Section_ChAnalogUnit())
@@ -2108,27 +2108,27 @@ ReturnEnd:
 
 
                     'Call 3.3.2.c
-                    .RegName_SourceA = New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_Regname("Ud-11")
+                    .RegName_SourceA = New Draviria.Inverter.Trace.InvTraceInfoClass.Key_Regname("Ud-11")
                     'Call 3.3.3.a & c
-                    .RegName_SourceTypeA = New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_Regname("Ud-70")
+                    .RegName_SourceTypeA = New Draviria.Inverter.Trace.InvTraceInfoClass.Key_Regname("Ud-70")
 
-                    .Value_SourceTypeA = New Dictionary(Of Double, Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_ValueBitmaskType)
-                    .Value_SourceTypeA.Add(0.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_ValueBitmaskType("$0,$0002,0"))
-                    .Value_SourceTypeA.Add(1.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_ValueBitmaskType("$2,$0002,1"))
+                    .Value_SourceTypeA = New Dictionary(Of Double, Draviria.Inverter.Trace.InvTraceInfoClass.Key_ValueBitmaskType)
+                    .Value_SourceTypeA.Add(0.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_ValueBitmaskType("$0,$0002,0"))
+                    .Value_SourceTypeA.Add(1.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_ValueBitmaskType("$2,$0002,1"))
                     'Call 3.3.5.a
-                    .RegName_RamAddrH = New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_Regname("Ud-74")
+                    .RegName_RamAddrH = New Draviria.Inverter.Trace.InvTraceInfoClass.Key_Regname("Ud-74")
                     'Call 3.3.5.d
-                    .RegName_RamAddrL = New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_Regname("Ud-75")
-                    .Range_RamAddr.Add(New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_MinMax("$00000000,$FFFFFFFF"))
+                    .RegName_RamAddrL = New Draviria.Inverter.Trace.InvTraceInfoClass.Key_Regname("Ud-75")
+                    .Range_RamAddr.Add(New Draviria.Inverter.Trace.InvTraceInfoClass.Key_MinMax("$00000000,$FFFFFFFF"))
                     'between 3.5.1 and 3.5.4
-                    .RegName_RamType = New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_Regname("Ud-76")
+                    .RegName_RamType = New Draviria.Inverter.Trace.InvTraceInfoClass.Key_Regname("Ud-76")
                     'between SECTION 3.5 & Call 3.5.1.c
-                    .Value_RamType.Add(0.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_ValueBitmaskStypeEndian("0,$FFFF,BYTE,L"))
-                    .Value_RamType.Add(1.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_ValueBitmaskStypeEndian("1,$FFFF,CHAR,L"))
-                    .Value_RamType.Add(2.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_ValueBitmaskStypeEndian("2,$FFFF,WORD,L"))
-                    .Value_RamType.Add(3.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_ValueBitmaskStypeEndian("3,$FFFF,SHORT,L"))
-                    .Value_RamType.Add(4.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_ValueBitmaskStypeEndian("4,$FFFF,DWORD,L"))
-                    .Value_RamType.Add(5.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_ValueBitmaskStypeEndian("5,$FFFF,LONG,L"))
+                    .Value_RamType.Add(0.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_ValueBitmaskStypeEndian("0,$FFFF,BYTE,L"))
+                    .Value_RamType.Add(1.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_ValueBitmaskStypeEndian("1,$FFFF,CHAR,L"))
+                    .Value_RamType.Add(2.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_ValueBitmaskStypeEndian("2,$FFFF,WORD,L"))
+                    .Value_RamType.Add(3.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_ValueBitmaskStypeEndian("3,$FFFF,SHORT,L"))
+                    .Value_RamType.Add(4.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_ValueBitmaskStypeEndian("4,$FFFF,DWORD,L"))
+                    .Value_RamType.Add(5.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_ValueBitmaskStypeEndian("5,$FFFF,LONG,L"))
                 End With
                 'Call 3.3.2.a
                 .SectChAnalogUnit.Add(New InvTraceInfoClass.Section_ChAnalogUnit())
@@ -2136,26 +2136,26 @@ ReturnEnd:
 
 
                     'Call 3.3.2.c
-                    .RegName_SourceA = New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_Regname("Ud-12")
+                    .RegName_SourceA = New Draviria.Inverter.Trace.InvTraceInfoClass.Key_Regname("Ud-12")
                     'Call 3.3.3.a & c
-                    .RegName_SourceTypeA = New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_Regname("Ud-70")
-                    .Value_SourceTypeA = New Dictionary(Of Double, Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_ValueBitmaskType)
-                    .Value_SourceTypeA.Add(0.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_ValueBitmaskType("$0,$0004,0"))
-                    .Value_SourceTypeA.Add(1.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_ValueBitmaskType("$4,$0004,1"))
+                    .RegName_SourceTypeA = New Draviria.Inverter.Trace.InvTraceInfoClass.Key_Regname("Ud-70")
+                    .Value_SourceTypeA = New Dictionary(Of Double, Draviria.Inverter.Trace.InvTraceInfoClass.Key_ValueBitmaskType)
+                    .Value_SourceTypeA.Add(0.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_ValueBitmaskType("$0,$0004,0"))
+                    .Value_SourceTypeA.Add(1.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_ValueBitmaskType("$4,$0004,1"))
                     'Call 3.3.5.a
-                    .RegName_RamAddrH = New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_Regname("Ud-77")
+                    .RegName_RamAddrH = New Draviria.Inverter.Trace.InvTraceInfoClass.Key_Regname("Ud-77")
                     'Call 3.3.5.d
-                    .RegName_RamAddrL = New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_Regname("Ud-78")
-                    .Range_RamAddr.Add(New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_MinMax("$00000000,$FFFFFFFF"))
+                    .RegName_RamAddrL = New Draviria.Inverter.Trace.InvTraceInfoClass.Key_Regname("Ud-78")
+                    .Range_RamAddr.Add(New Draviria.Inverter.Trace.InvTraceInfoClass.Key_MinMax("$00000000,$FFFFFFFF"))
                     'between 3.5.1 and 3.5.4
-                    .RegName_RamType = New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_Regname("Ud-79")
+                    .RegName_RamType = New Draviria.Inverter.Trace.InvTraceInfoClass.Key_Regname("Ud-79")
                     'between SECTION 3.5 & Call 3.5.1.c
-                    .Value_RamType.Add(0.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_ValueBitmaskStypeEndian("0,$FFFF,BYTE,L"))
-                    .Value_RamType.Add(1.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_ValueBitmaskStypeEndian("1,$FFFF,CHAR,L"))
-                    .Value_RamType.Add(2.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_ValueBitmaskStypeEndian("2,$FFFF,WORD,L"))
-                    .Value_RamType.Add(3.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_ValueBitmaskStypeEndian("3,$FFFF,SHORT,L"))
-                    .Value_RamType.Add(4.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_ValueBitmaskStypeEndian("4,$FFFF,DWORD,L"))
-                    .Value_RamType.Add(5.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_ValueBitmaskStypeEndian("5,$FFFF,LONG,L"))
+                    .Value_RamType.Add(0.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_ValueBitmaskStypeEndian("0,$FFFF,BYTE,L"))
+                    .Value_RamType.Add(1.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_ValueBitmaskStypeEndian("1,$FFFF,CHAR,L"))
+                    .Value_RamType.Add(2.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_ValueBitmaskStypeEndian("2,$FFFF,WORD,L"))
+                    .Value_RamType.Add(3.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_ValueBitmaskStypeEndian("3,$FFFF,SHORT,L"))
+                    .Value_RamType.Add(4.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_ValueBitmaskStypeEndian("4,$FFFF,DWORD,L"))
+                    .Value_RamType.Add(5.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_ValueBitmaskStypeEndian("5,$FFFF,LONG,L"))
 
                 End With
                 'Call 3.3.2.a
@@ -2164,28 +2164,28 @@ ReturnEnd:
 
 
                     'Call 3.3.2.c
-                    .RegName_SourceA = New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_Regname("Ud-13")
+                    .RegName_SourceA = New Draviria.Inverter.Trace.InvTraceInfoClass.Key_Regname("Ud-13")
                     'Call 3.3.3.a & c
-                    .RegName_SourceTypeA = New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_Regname("Ud-70")
+                    .RegName_SourceTypeA = New Draviria.Inverter.Trace.InvTraceInfoClass.Key_Regname("Ud-70")
 
-                    .Value_SourceTypeA = New Dictionary(Of Double, Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_ValueBitmaskType)
-                    .Value_SourceTypeA.Add(0.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_ValueBitmaskType("$0,$0008,0"))
-                    .Value_SourceTypeA.Add(1.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_ValueBitmaskType("$8,$0008,1"))
+                    .Value_SourceTypeA = New Dictionary(Of Double, Draviria.Inverter.Trace.InvTraceInfoClass.Key_ValueBitmaskType)
+                    .Value_SourceTypeA.Add(0.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_ValueBitmaskType("$0,$0008,0"))
+                    .Value_SourceTypeA.Add(1.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_ValueBitmaskType("$8,$0008,1"))
 
                     'Call 3.3.5.a
-                    .RegName_RamAddrH = New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_Regname("Ud-80")
+                    .RegName_RamAddrH = New Draviria.Inverter.Trace.InvTraceInfoClass.Key_Regname("Ud-80")
                     'Call 3.3.5.d
-                    .RegName_RamAddrL = New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_Regname("Ud-81")
-                    .Range_RamAddr.Add(New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_MinMax("$00000000,$FFFFFFFF"))
+                    .RegName_RamAddrL = New Draviria.Inverter.Trace.InvTraceInfoClass.Key_Regname("Ud-81")
+                    .Range_RamAddr.Add(New Draviria.Inverter.Trace.InvTraceInfoClass.Key_MinMax("$00000000,$FFFFFFFF"))
                     'between 3.5.1 and 3.5.4
-                    .RegName_RamType = New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_Regname("Ud-82")
+                    .RegName_RamType = New Draviria.Inverter.Trace.InvTraceInfoClass.Key_Regname("Ud-82")
                     'between SECTION 3.5 & Call 3.5.1.c
-                    .Value_RamType.Add(0.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_ValueBitmaskStypeEndian("0,$FFFF,BYTE,L"))
-                    .Value_RamType.Add(1.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_ValueBitmaskStypeEndian("1,$FFFF,CHAR,L"))
-                    .Value_RamType.Add(2.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_ValueBitmaskStypeEndian("2,$FFFF,WORD,L"))
-                    .Value_RamType.Add(3.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_ValueBitmaskStypeEndian("3,$FFFF,SHORT,L"))
-                    .Value_RamType.Add(4.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_ValueBitmaskStypeEndian("4,$FFFF,DWORD,L"))
-                    .Value_RamType.Add(5.0, New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_ValueBitmaskStypeEndian("5,$FFFF,LONG,L"))
+                    .Value_RamType.Add(0.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_ValueBitmaskStypeEndian("0,$FFFF,BYTE,L"))
+                    .Value_RamType.Add(1.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_ValueBitmaskStypeEndian("1,$FFFF,CHAR,L"))
+                    .Value_RamType.Add(2.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_ValueBitmaskStypeEndian("2,$FFFF,WORD,L"))
+                    .Value_RamType.Add(3.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_ValueBitmaskStypeEndian("3,$FFFF,SHORT,L"))
+                    .Value_RamType.Add(4.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_ValueBitmaskStypeEndian("4,$FFFF,DWORD,L"))
+                    .Value_RamType.Add(5.0, New Draviria.Inverter.Trace.InvTraceInfoClass.Key_ValueBitmaskStypeEndian("5,$FFFF,LONG,L"))
 
                 End With
                 'Call 3.3.2.a
@@ -2194,162 +2194,162 @@ ReturnEnd:
                 ' channels, with no address or RAM type.
                 With .SectChAnalogUnit.Item(4)
                     'Call 3.3.2.c
-                    .RegName_SourceA = New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_Regname("Ud-14")
+                    .RegName_SourceA = New Draviria.Inverter.Trace.InvTraceInfoClass.Key_Regname("Ud-14")
                 End With
                 'Call 3.3.2.a
                 .SectChAnalogUnit.Add(New InvTraceInfoClass.Section_ChAnalogUnit())
                 With .SectChAnalogUnit.Item(5)
                     'Call 3.3.2.c
-                    .RegName_SourceA = New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_Regname("Ud-15")
+                    .RegName_SourceA = New Draviria.Inverter.Trace.InvTraceInfoClass.Key_Regname("Ud-15")
                 End With
                 'Call 3.3.2.a
                 .SectChAnalogUnit.Add(New InvTraceInfoClass.Section_ChAnalogUnit())
                 With .SectChAnalogUnit.Item(6)
                     'Call 3.3.2.c
-                    .RegName_SourceA = New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_Regname("Ud-16")
+                    .RegName_SourceA = New Draviria.Inverter.Trace.InvTraceInfoClass.Key_Regname("Ud-16")
                 End With
                 'Call 3.3.2.a
                 .SectChAnalogUnit.Add(New InvTraceInfoClass.Section_ChAnalogUnit())
                 With .SectChAnalogUnit.Item(7)
                     'Call 3.3.2.c
-                    .RegName_SourceA = New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_Regname("Ud-17")
+                    .RegName_SourceA = New Draviria.Inverter.Trace.InvTraceInfoClass.Key_Regname("Ud-17")
                 End With
                 'Call 3.3.6.a
                 .SectChDigitalUnit.Add(New InvTraceInfoClass.Section_ChDigitalUnit())
                 With .SectChDigitalUnit.Item(0)
                     'Call 3.3.6.c
-                    .RegName_SourceD_Input = New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_Regname("Ud-21")
+                    .RegName_SourceD_Input = New Draviria.Inverter.Trace.InvTraceInfoClass.Key_Regname("Ud-21")
                     'Call 3.3.7.c
-                    .RegName_SourceD_Output = New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_Regname("Ud-22")
+                    .RegName_SourceD_Output = New Draviria.Inverter.Trace.InvTraceInfoClass.Key_Regname("Ud-22")
                     'between 3.6.6 & 6.7
-                    .RegName_DIO = New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_Regname("Ud-20")
-                    .Value_DIO_Input = New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_ValueBitmask("0,$FFFF")
-                    .Value_DIO_Output = New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_ValueBitmask("1,$FFFF")
+                    .RegName_DIO = New Draviria.Inverter.Trace.InvTraceInfoClass.Key_Regname("Ud-20")
+                    .Value_DIO_Input = New Draviria.Inverter.Trace.InvTraceInfoClass.Key_ValueBitmask("0,$FFFF")
+                    .Value_DIO_Output = New Draviria.Inverter.Trace.InvTraceInfoClass.Key_ValueBitmask("1,$FFFF")
                 End With
                 'Call 3.3.6.a
                 .SectChDigitalUnit.Add(New InvTraceInfoClass.Section_ChDigitalUnit())
                 With .SectChDigitalUnit.Item(1)
                     'Call 3.3.6.c
-                    .RegName_SourceD_Input = New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_Regname("Ud-24")
+                    .RegName_SourceD_Input = New Draviria.Inverter.Trace.InvTraceInfoClass.Key_Regname("Ud-24")
                     'Call 3.3.7.c
-                    .RegName_SourceD_Output = New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_Regname("Ud-25")
+                    .RegName_SourceD_Output = New Draviria.Inverter.Trace.InvTraceInfoClass.Key_Regname("Ud-25")
                     'between 3.6.6 & 6.7
-                    .RegName_DIO = New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_Regname("Ud-23")
-                    .Value_DIO_Input = New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_ValueBitmask("0,$FFFF")
-                    .Value_DIO_Output = New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_ValueBitmask("1,$FFFF")
+                    .RegName_DIO = New Draviria.Inverter.Trace.InvTraceInfoClass.Key_Regname("Ud-23")
+                    .Value_DIO_Input = New Draviria.Inverter.Trace.InvTraceInfoClass.Key_ValueBitmask("0,$FFFF")
+                    .Value_DIO_Output = New Draviria.Inverter.Trace.InvTraceInfoClass.Key_ValueBitmask("1,$FFFF")
                 End With
                 'Call 3.3.6.a
                 .SectChDigitalUnit.Add(New InvTraceInfoClass.Section_ChDigitalUnit())
                 With .SectChDigitalUnit.Item(2)
                     'Call 3.3.6.c
-                    .RegName_SourceD_Input = New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_Regname("Ud-27")
+                    .RegName_SourceD_Input = New Draviria.Inverter.Trace.InvTraceInfoClass.Key_Regname("Ud-27")
                     'Call 3.3.7.c
-                    .RegName_SourceD_Output = New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_Regname("Ud-28")
+                    .RegName_SourceD_Output = New Draviria.Inverter.Trace.InvTraceInfoClass.Key_Regname("Ud-28")
                     'between 3.6.6 & 6.7
-                    .RegName_DIO = New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_Regname("Ud-26")
-                    .Value_DIO_Input = New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_ValueBitmask("0,$FFFF")
-                    .Value_DIO_Output = New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_ValueBitmask("1,$FFFF")
+                    .RegName_DIO = New Draviria.Inverter.Trace.InvTraceInfoClass.Key_Regname("Ud-26")
+                    .Value_DIO_Input = New Draviria.Inverter.Trace.InvTraceInfoClass.Key_ValueBitmask("0,$FFFF")
+                    .Value_DIO_Output = New Draviria.Inverter.Trace.InvTraceInfoClass.Key_ValueBitmask("1,$FFFF")
                 End With
                 'Call 3.3.6.a
                 .SectChDigitalUnit.Add(New InvTraceInfoClass.Section_ChDigitalUnit())
                 With .SectChDigitalUnit.Item(3)
                     'Call 3.3.6.c
-                    .RegName_SourceD_Input = New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_Regname("Ud-30")
+                    .RegName_SourceD_Input = New Draviria.Inverter.Trace.InvTraceInfoClass.Key_Regname("Ud-30")
                     'Call 3.3.7.c
-                    .RegName_SourceD_Output = New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_Regname("Ud-31")
+                    .RegName_SourceD_Output = New Draviria.Inverter.Trace.InvTraceInfoClass.Key_Regname("Ud-31")
                     'between 3.6.6 & 6.7
-                    .RegName_DIO = New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_Regname("Ud-29")
-                    .Value_DIO_Input = New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_ValueBitmask("0,$FFFF")
-                    .Value_DIO_Output = New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_ValueBitmask("1,$FFFF")
+                    .RegName_DIO = New Draviria.Inverter.Trace.InvTraceInfoClass.Key_Regname("Ud-29")
+                    .Value_DIO_Input = New Draviria.Inverter.Trace.InvTraceInfoClass.Key_ValueBitmask("0,$FFFF")
+                    .Value_DIO_Output = New Draviria.Inverter.Trace.InvTraceInfoClass.Key_ValueBitmask("1,$FFFF")
                 End With
                 'Call 3.3.6.a
                 .SectChDigitalUnit.Add(New InvTraceInfoClass.Section_ChDigitalUnit())
                 With .SectChDigitalUnit.Item(4)
                     'Call 3.3.6.c
-                    .RegName_SourceD_Input = New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_Regname("Ud-33")
+                    .RegName_SourceD_Input = New Draviria.Inverter.Trace.InvTraceInfoClass.Key_Regname("Ud-33")
                     'Call 3.3.7.c
-                    .RegName_SourceD_Output = New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_Regname("Ud-34")
+                    .RegName_SourceD_Output = New Draviria.Inverter.Trace.InvTraceInfoClass.Key_Regname("Ud-34")
                     'between 3.6.6 & 6.7
-                    .RegName_DIO = New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_Regname("Ud-32")
-                    .Value_DIO_Input = New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_ValueBitmask("0,$FFFF")
-                    .Value_DIO_Output = New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_ValueBitmask("1,$FFFF")
+                    .RegName_DIO = New Draviria.Inverter.Trace.InvTraceInfoClass.Key_Regname("Ud-32")
+                    .Value_DIO_Input = New Draviria.Inverter.Trace.InvTraceInfoClass.Key_ValueBitmask("0,$FFFF")
+                    .Value_DIO_Output = New Draviria.Inverter.Trace.InvTraceInfoClass.Key_ValueBitmask("1,$FFFF")
                 End With
                 'Call 3.3.6.a
                 .SectChDigitalUnit.Add(New InvTraceInfoClass.Section_ChDigitalUnit())
                 With .SectChDigitalUnit.Item(5)
                     'Call 3.3.6.c
-                    .RegName_SourceD_Input = New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_Regname("Ud-36")
+                    .RegName_SourceD_Input = New Draviria.Inverter.Trace.InvTraceInfoClass.Key_Regname("Ud-36")
                     'Call 3.3.7.c
-                    .RegName_SourceD_Output = New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_Regname("Ud-37")
+                    .RegName_SourceD_Output = New Draviria.Inverter.Trace.InvTraceInfoClass.Key_Regname("Ud-37")
                     'between 3.6.6 & 6.7
-                    .RegName_DIO = New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_Regname("Ud-35")
-                    .Value_DIO_Input = New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_ValueBitmask("0,$FFFF")
-                    .Value_DIO_Output = New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_ValueBitmask("1,$FFFF")
+                    .RegName_DIO = New Draviria.Inverter.Trace.InvTraceInfoClass.Key_Regname("Ud-35")
+                    .Value_DIO_Input = New Draviria.Inverter.Trace.InvTraceInfoClass.Key_ValueBitmask("0,$FFFF")
+                    .Value_DIO_Output = New Draviria.Inverter.Trace.InvTraceInfoClass.Key_ValueBitmask("1,$FFFF")
                 End With
                 'Call 3.3.6.a
                 .SectChDigitalUnit.Add(New InvTraceInfoClass.Section_ChDigitalUnit())
                 With .SectChDigitalUnit.Item(6)
                     'Call 3.3.6.c
-                    .RegName_SourceD_Input = New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_Regname("Ud-39")
+                    .RegName_SourceD_Input = New Draviria.Inverter.Trace.InvTraceInfoClass.Key_Regname("Ud-39")
                     'Call 3.3.7.c
-                    .RegName_SourceD_Output = New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_Regname("Ud-40")
+                    .RegName_SourceD_Output = New Draviria.Inverter.Trace.InvTraceInfoClass.Key_Regname("Ud-40")
                     'between 3.6.6 & 6.7
-                    .RegName_DIO = New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_Regname("Ud-38")
-                    .Value_DIO_Input = New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_ValueBitmask("0,$FFFF")
-                    .Value_DIO_Output = New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_ValueBitmask("1,$FFFF")
+                    .RegName_DIO = New Draviria.Inverter.Trace.InvTraceInfoClass.Key_Regname("Ud-38")
+                    .Value_DIO_Input = New Draviria.Inverter.Trace.InvTraceInfoClass.Key_ValueBitmask("0,$FFFF")
+                    .Value_DIO_Output = New Draviria.Inverter.Trace.InvTraceInfoClass.Key_ValueBitmask("1,$FFFF")
                 End With
                 'Call 3.3.6.a
                 .SectChDigitalUnit.Add(New InvTraceInfoClass.Section_ChDigitalUnit())
                 With .SectChDigitalUnit.Item(7)
                     'Call 3.3.6.c
-                    .RegName_SourceD_Input = New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_Regname("Ud-42")
+                    .RegName_SourceD_Input = New Draviria.Inverter.Trace.InvTraceInfoClass.Key_Regname("Ud-42")
                     'Call 3.3.7.c
-                    .RegName_SourceD_Output = New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_Regname("Ud-43")
+                    .RegName_SourceD_Output = New Draviria.Inverter.Trace.InvTraceInfoClass.Key_Regname("Ud-43")
                     'between 3.6.6 & 6.7
-                    .RegName_DIO = New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_Regname("Ud-41")
-                    .Value_DIO_Input = New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_ValueBitmask("0,$FFFF")
-                    .Value_DIO_Output = New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_ValueBitmask("1,$FFFF")
+                    .RegName_DIO = New Draviria.Inverter.Trace.InvTraceInfoClass.Key_Regname("Ud-41")
+                    .Value_DIO_Input = New Draviria.Inverter.Trace.InvTraceInfoClass.Key_ValueBitmask("0,$FFFF")
+                    .Value_DIO_Output = New Draviria.Inverter.Trace.InvTraceInfoClass.Key_ValueBitmask("1,$FFFF")
                 End With
                 'Call 3.3.8.1
                 .SectTriggerConv = New InvTraceInfoClass.Section_TriggerConv()
                 With .SectTriggerConv
                     'Call 3.3.8.2.a
-                    .RegName_TriggerCondition = New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_Regname("Ud-58")
+                    .RegName_TriggerCondition = New Draviria.Inverter.Trace.InvTraceInfoClass.Key_Regname("Ud-58")
                     'Call 3.3.8.2.b
-                    .RegName_PreTrigger = New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_Regname("Ud-59")
+                    .RegName_PreTrigger = New Draviria.Inverter.Trace.InvTraceInfoClass.Key_Regname("Ud-59")
                 End With
                 'Call 3.3.8.3.a ( inject SectTriggerUnit)
                 .SectTriggerUnit.Add(New InvTraceInfoClass.Section_TriggerUnit())
                 With .SectTriggerUnit.Item(0)
                     'Call 3.3.8.a
-                    .RegName_TriggerSelect = New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_Regname("Ud-50")
+                    .RegName_TriggerSelect = New Draviria.Inverter.Trace.InvTraceInfoClass.Key_Regname("Ud-50")
                     'Call 3. 3.8.3.c.i.2.f.a
-                    .RegName_TriggerLevel = New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_Regname("Ud-52")
+                    .RegName_TriggerLevel = New Draviria.Inverter.Trace.InvTraceInfoClass.Key_Regname("Ud-52")
                     'Call 3.3.8.3.c.i.3.c.a
-                    .RegName_TriggerActionA = New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_Regname("Ud-51")
+                    .RegName_TriggerActionA = New Draviria.Inverter.Trace.InvTraceInfoClass.Key_Regname("Ud-51")
                     'Call 3.3.8.3.c.ii.3.c.a
-                    .RegName_TriggerActionD = New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_Regname("Ud-53")
+                    .RegName_TriggerActionD = New Draviria.Inverter.Trace.InvTraceInfoClass.Key_Regname("Ud-53")
                     ' call 3.3.8.3.b.iii.1.1
-                    .Item_TriggerSelect = New Dictionary(Of Double, Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_ValueBitmaskType)
+                    .Item_TriggerSelect = New Dictionary(Of Double, Draviria.Inverter.Trace.InvTraceInfoClass.Key_ValueBitmaskType)
                     ' Each trigger unit lists only selection 0. Reading or writing any other
                     ' selection throws in the Item_TriggerSelect lookup.
-                    .Item_TriggerSelect.Add(CDbl(0), New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_ValueBitmaskType("0,$FFFF,1"))
+                    .Item_TriggerSelect.Add(CDbl(0), New Draviria.Inverter.Trace.InvTraceInfoClass.Key_ValueBitmaskType("0,$FFFF,1"))
 
                 End With
                 'Call 3.3.8.3.a
                 .SectTriggerUnit.Add(New InvTraceInfoClass.Section_TriggerUnit())
                 With .SectTriggerUnit.Item(1)
                     'Call 3.3.8.a
-                    .RegName_TriggerSelect = New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_Regname("Ud-54")
+                    .RegName_TriggerSelect = New Draviria.Inverter.Trace.InvTraceInfoClass.Key_Regname("Ud-54")
                     'Call 3.3.8.3.c.a.a
-                    .RegName_TriggerLevel = New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_Regname("Ud-56")
+                    .RegName_TriggerLevel = New Draviria.Inverter.Trace.InvTraceInfoClass.Key_Regname("Ud-56")
                     'Call 3.3.8.3.c.i.3.c.a
-                    .RegName_TriggerActionA = New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_Regname("Ud-55")
+                    .RegName_TriggerActionA = New Draviria.Inverter.Trace.InvTraceInfoClass.Key_Regname("Ud-55")
                     'Call 3.3.8.3.c.ii.3.c.a
-                    .RegName_TriggerActionD = New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_Regname("Ud-57")
+                    .RegName_TriggerActionD = New Draviria.Inverter.Trace.InvTraceInfoClass.Key_Regname("Ud-57")
                     ' call 3.3.8.3.b.iii.1.1
-                    .Item_TriggerSelect = New Dictionary(Of Double, Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_ValueBitmaskType)
-                    .Item_TriggerSelect.Add(CDbl(0), New Draviria.Inverter.InvInfo.InvTraceInfoClass.Key_ValueBitmaskType("0,$FFFF,1"))
+                    .Item_TriggerSelect = New Dictionary(Of Double, Draviria.Inverter.Trace.InvTraceInfoClass.Key_ValueBitmaskType)
+                    .Item_TriggerSelect.Add(CDbl(0), New Draviria.Inverter.Trace.InvTraceInfoClass.Key_ValueBitmaskType("0,$FFFF,1"))
 
                 End With
 

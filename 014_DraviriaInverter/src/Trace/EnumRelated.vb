@@ -15,6 +15,7 @@ Namespace Trace
         MinValue = &H4
         MaxValue = &H8
         UserRead = (UserValue Or ReadValue)
+        Dec = &H10
     End Enum
 
     Public Enum EnumCompareResult

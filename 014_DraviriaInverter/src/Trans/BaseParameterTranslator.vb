@@ -71,7 +71,7 @@ Partial Friend Class BaseParameterTranslator
 
     End Sub
 
-    Friend ReadOnly Property SourceParameter() As Draviria.MotorProgrammingInfo.INVInfoClass
+    Friend ReadOnly Property SourceParameter() As Draviria.Inverter.INVInfoClass
         Get
             Return mSrcParameter
         End Get
@@ -95,7 +95,7 @@ Partial Friend Class BaseParameterTranslator
         End Get
     End Property
 
-    Friend ReadOnly Property DestinationParameter() As Draviria.MotorProgrammingInfo.INVInfoClass
+    Friend ReadOnly Property DestinationParameter() As Draviria.Inverter.INVInfoClass
         Get
             Return mDstParameter
         End Get
@@ -458,11 +458,11 @@ Partial Friend Class BaseParameterTranslator
                         ElseIf cvtvalueSave > mDstParameter.INVInfo.ParamInfo(parameterIndex1).MaxValue Then
                             mDstParameter.INVInfo.ParamInfo(parameterIndex1).UserValue = mDstParameter.INVInfo.ParamInfo(parameterIndex1).MaxValue
                         End If
-                        thisQuality = DirectCast(Math.Max(DirectCast(thisQuality, Integer), DirectCast(TransItem.QualityLevel.Warnning, Integer)), TransItem.QualityLevel)
+                        thisQuality = DirectCast(Math.Max(DirectCast(thisQuality, Integer), DirectCast(TransItem.QualityLevel.Warning, Integer)), TransItem.QualityLevel)
                         messagestr = String.Format(My.Resources.Strings.ParametorTranslatorOutOfRangeB, methods(classindex).ParID2, methods(classindex).ParID1)
                     Case TransItem.LimitType.SetDefault
                         mDstParameter.INVInfo.ParamInfo(parameterIndex1).UserValue = mDstParameter.INVInfo.ParamInfo(parameterIndex1).DefaultValue
-                        thisQuality = DirectCast(Math.Max(DirectCast(thisQuality, Integer), DirectCast(TransItem.QualityLevel.Warnning, Integer)), TransItem.QualityLevel)
+                        thisQuality = DirectCast(Math.Max(DirectCast(thisQuality, Integer), DirectCast(TransItem.QualityLevel.Warning, Integer)), TransItem.QualityLevel)
                         messagestr = String.Format(My.Resources.Strings.ParametorTranslatorOutOfRangeC, methods(classindex).ParID2, methods(classindex).ParID1)
                     Case Else
                         ' With an unknown limit type the out-of-range value stays written. The

@@ -962,7 +962,7 @@ Public Class ParameterTranslatorCsvForm
             Dim d_key As String = lstDstParam.Item(i)
             Dim ar_key As String = "dummy"
             d_key.Equals(ar_key)
-            Dim srcParamInfoTable As INVInfoClass.ParamInfoTbl = mParameterTranslator.Item(d_key)
+            Dim srcParamInfoTable As INVInfoClass.ParamInfoTbl = mParameterTranslator(d_key)
             '   変換テーブルを使い変換元のデータIDに対応する変換先のパラメータIDリストを取得------------------------
             Dim lstDstParamID_conv As New List(Of String)
             If Not IsNothing(srcParamInfoTable.Identifier) Then

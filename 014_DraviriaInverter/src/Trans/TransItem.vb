@@ -43,6 +43,7 @@ Friend Class TransItem
         Confirmation = 1
         Warning = 2
         Bad = 3
+        UnSupported = 4
     End Enum
     Friend Quality As QualityLevel = QualityLevel.Good
     Friend Func As String         '処理

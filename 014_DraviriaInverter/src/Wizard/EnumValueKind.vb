@@ -14,5 +14,6 @@ Namespace Wizard
         MinValue = &H4
         MaxValue = &H8
         UserRead = UserValue Or ReadValue
+        EditValue = &H10
     End Enum
 End Namespace

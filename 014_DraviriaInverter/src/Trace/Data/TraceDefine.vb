@@ -36,7 +36,7 @@ Namespace Trace.Data
         ''' Loads every part from the device through dataAccess; Graph and MainFormSetting always
         ''' start with defaults.
         ''' </summary>
-        Public Sub New(ByVal dataAccess As Trace.Data.DataAccess)
+        Public Sub New(ByVal dataAccess As Trace.DataAccess)
             Me.mDataAccess = dataAccess
             Me.mInvTraceInfo = dataAccess.mInvTraceInfo
             InitializeMember()
@@ -45,7 +45,7 @@ Namespace Trace.Data
         ''' Deep copies newValue's parts but takes the device info from dataAccess, not from
         ''' newValue; a Nothing newValue loads from the device instead.
         ''' </summary>
-        Public Sub New(ByVal dataAccess As Trace.Data.DataAccess, ByVal newValue As Setting)
+        Public Sub New(ByVal dataAccess As Trace.DataAccess, ByVal newValue As Setting)
             Me.mDataAccess = dataAccess
             Me.mInvTraceInfo = dataAccess.mInvTraceInfo
             If (newValue Is Nothing) Then
@@ -66,7 +66,7 @@ Namespace Trace.Data
         ''' Builds defaults without a DataAccess: channel lists are sized from the device info but
         ''' no values are read, and mDataAccess stays Nothing.
         ''' </summary>
-        Public Sub New(ByVal invTraceInfo As Trace.Data.InvTraceInfoClass)
+        Public Sub New(ByVal invTraceInfo As Trace.InvTraceInfoClass)
             Me.mInvTraceInfo = invTraceInfo
             Me.Mode = New ModeSetting()
             Me.Data = New DataSetting(Me.mInvTraceInfo)
@@ -93,7 +93,7 @@ Namespace Trace.Data
         ''' </summary>
         Public Function ToPdnTraceMode(ByVal paramValue As Double) As PdnParser.Modes
             With Me.mInvTraceInfo.SectGeneral
-                For Each conv As KeyValuePair(Of Double, Trace.Data.InvTraceInfoClass.Key_ValueBitmaskType) In .Value_TraceMode
+                For Each conv As KeyValuePair(Of Double, Trace.InvTraceInfoClass.Key_ValueBitmaskType) In .Value_TraceMode
                     If (conv.Value.value = paramValue) Then
                         Return System.Convert.ToInt16(conv.Value.type)
                     End If
@@ -106,7 +106,7 @@ Namespace Trace.Data
         ''' </summary>
         Public Function ToParameterTraceMode(ByVal traceMode As Integer) As Double
             With Me.mInvTraceInfo.SectGeneral
-                Dim ret As Trace.Data.InvTraceInfoClass.Key_ValueBitmaskType = Nothing
+                Dim ret As Trace.InvTraceInfoClass.Key_ValueBitmaskType = Nothing
                 If (.Value_TraceMode.TryGetValue(traceMode, ret) = False) Then
                     Return -1
                 End If
@@ -500,7 +500,7 @@ Namespace Trace.Data
         ''' </summary>
         Public Sub ShowMsgUpdateTraceMode()
             With Me.mInvTraceInfo.SectGeneral
-                Dim conv As Trace.Data.InvTraceInfoClass.Key_ValueBitmaskType = Nothing
+                Dim conv As Trace.InvTraceInfoClass.Key_ValueBitmaskType = Nothing
                 If (.Value_TraceMode.TryGetValue(Me.Mode.TraceMode, conv) = True) Then
                     Dim value As String = .RegName_TraceMode.regname & "=" & System.Convert.ToInt16(conv.value).ToString
                     Dim msg As String = String.Format(My.Resources.Strings.TraceInverterModeChange, value)
@@ -528,7 +528,7 @@ Namespace Trace.Data
         End Property
 #End Region
 #Region "Constructor"
-        Public Sub New(ByVal invTraceInfo As Trace.Data.InvTraceInfoClass, ByVal dataAccess As Trace.Data.DataAccess)
+        Public Sub New(ByVal invTraceInfo As Trace.InvTraceInfoClass, ByVal dataAccess As Trace.DataAccess)
             InitializeMember(invTraceInfo, dataAccess)
         End Sub
         Public Sub New(ByVal newValue As ModeSetting)
@@ -566,14 +566,14 @@ Namespace Trace.Data
                 Me.TraceModeText = String.Empty
             End If
         End Sub
-        Private Sub InitializeMember(ByVal invTraceInfo As Trace.Data.InvTraceInfoClass, ByVal dataAccess As Trace.Data.DataAccess)
+        Private Sub InitializeMember(ByVal invTraceInfo As Trace.InvTraceInfoClass, ByVal dataAccess As Trace.DataAccess)
             Me.TraceMode = 0       'Set default value
             Me.mIsValid = False
             With invTraceInfo.SectGeneral
                 Dim inv As INVInfoClass.ParamInfoTbl = New INVInfoClass.ParamInfoTbl
                 ' If the mode cannot be read, the setting stays invalid with mode 0.
                 If dataAccess.GetParam(.RegName_TraceMode.regname, inv) = False Then Return
-                For Each conv As KeyValuePair(Of Double, Trace.Data.InvTraceInfoClass.Key_ValueBitmaskType) In .Value_TraceMode
+                For Each conv As KeyValuePair(Of Double, Trace.InvTraceInfoClass.Key_ValueBitmaskType) In .Value_TraceMode
                     If (conv.Value.value = inv.UserValue) Then
                         Me.TraceMode = System.Convert.ToInt32(conv.Value.type)
                         Exit For
@@ -605,7 +605,7 @@ Namespace Trace.Data
         End Property
 #End Region
 #Region "Constructor"
-        Public Sub New(ByVal invTraceInfo As Trace.Data.InvTraceInfoClass, ByVal dataAccess As Trace.Data.DataAccess)
+        Public Sub New(ByVal invTraceInfo As Trace.InvTraceInfoClass, ByVal dataAccess As Trace.DataAccess)
             InitializeMember(invTraceInfo, dataAccess)
         End Sub
         Public Sub New(ByVal newValue As DataSetting)
@@ -630,7 +630,7 @@ Namespace Trace.Data
         ''' One placeholder channel with defaults per device analog channel; nothing is read from
         ''' the device, so the setting is invalid.
         ''' </summary>
-        Public Sub New(ByVal invTraceInfo As Trace.Data.InvTraceInfoClass)
+        Public Sub New(ByVal invTraceInfo As Trace.InvTraceInfoClass)
             Me.DataCount = 0 'Set default value
             Me.Channels = New List(Of Trace.Data.DataSettingChannel)
             For dataCh As Integer = 0 To invTraceInfo.SectChAnalogUnit.Count - 1
@@ -640,7 +640,7 @@ Namespace Trace.Data
             Next
             Me.mIsValid = False
         End Sub
-        Private Sub InitializeMember(ByVal invTraceInfo As Trace.Data.InvTraceInfoClass, ByVal dataAccess As Trace.Data.DataAccess)
+        Private Sub InitializeMember(ByVal invTraceInfo As Trace.InvTraceInfoClass, ByVal dataAccess As Trace.DataAccess)
             Me.DataCount = 0    'Set default value
             Me.Channels = New List(Of Trace.Data.DataSettingChannel)
             Me.mIsValid = False

@@ -10,12 +10,12 @@ Namespace Trace.Data
     End Enum
 
     ''' <summary>
-    ''' _Single carries an underscore because Single is a keyword. Notdefined = -1 puts the first
+    ''' [Single] is bracketed because Single is a keyword. Notdefined = -1 puts the first
     ''' real mode at 0.
     ''' </summary>
     Public Enum Modes
         Notdefined = -1
-        _Single
+        [Single]
         Auto
         Roll
     End Enum

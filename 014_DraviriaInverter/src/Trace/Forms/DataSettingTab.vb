@@ -130,7 +130,7 @@ __UPDATE_SETTING_:
             End If
             If Me.mSetting.Data.isValid Then
                ' データ設定が有効の場合。
-               Me.UpDownDataCount.Value = CDec(Me.mSetting.Data.DataCount())
+               Me.UpDownDataCount.Value = CDec(Me.mSetting.Data.DataCount)
             Else
                ' 以前に作成されたレコーダ情報向け。 
                Me.UpDownDataCount.Value = CDec(Math.Min(Math.Max(maxMinVal.UserValue, maxMinVal.MinValue), maxMinVal.MaxValue))

@@ -14,7 +14,6 @@ Partial Public Class MainForm
     ''' <summary>
     ''' This state is set when the trace settings are invalid, and it displays the idle text.
     ''' </summary>
-    Private Const STATE_CANNOTT_USE As Integer = &HF
 
 #End Region
 

@@ -320,7 +320,7 @@ Partial Public Class MainForm
             Case STATE_TRACEPROC_CHECK_TRACESTATE
                 If (mDataAccess.GetTraceState(traceState) = True) Then
                     Dim start As UInt64
-                    start = mFdtInterfaceImpl.InvTraceInfo.SectGeneral.Value_TraceStart.value
+                    start = CULng(mFdtInterfaceImpl.InvTraceInfo.SectGeneral.Value_TraceStart.value)
                     ' Polling goes on while the device still reports the trace-start value. Any
                     ' other value ends polling and returns to idle.
                     If traceState = start Then

@@ -1,4 +1,4 @@
-Imports Draviria.MotorProgrammingInfo.INVInfoClass
+Imports Draviria.Inverter.INVInfoClass
 Imports Draviria.Inverter.Trace.Data
 
 Namespace Trace.Forms
@@ -262,7 +262,7 @@ Partial Public Class SignalSettingControl
                     End If
                 End If
             End If
-            PictureBoxColor.BackColor = setChannel.LineColor()
+            PictureBoxColor.BackColor = setChannel.LineColor
             setChannel = Nothing
         End If
 

@@ -83,7 +83,7 @@ EXIT_UPDATE:
                 values = New List(Of KeyValuePair(Of Double, String))
                 Dim index As Integer = 0
                 For Each val As Integer In info.Values
-                    values.Add(New KeyValuePair(Of Double, String)(val, info.ValueStrings.Item(index)))
+                    values.Add(New KeyValuePair(Of Double, String)(val, info.ValueStrings(index)))
                     index += 1
                 Next val
 

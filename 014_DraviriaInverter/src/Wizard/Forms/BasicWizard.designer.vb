@@ -27,10 +27,10 @@ Partial Class BasicWizard
         Me.stepItem3 = New Draviria.Inverter.Wizard.Forms.StepItem
         Me.stepItem4 = New Draviria.Inverter.Wizard.Forms.StepItem
         Me.stepItem5 = New Draviria.Inverter.Wizard.Forms.StepItem
-        Me.ArrowRight1 = New Draviria.Inverter.Wizard.Forms.ArrowRight
-        Me.ArrowRight2 = New Draviria.Inverter.Wizard.Forms.ArrowRight
-        Me.ArrowRight3 = New Draviria.Inverter.Wizard.Forms.ArrowRight
-        Me.ArrowRight4 = New Draviria.Inverter.Wizard.Forms.ArrowRight
+        Me.ArrowRight1 = New Draviria.Inverter.ArrowRight
+        Me.ArrowRight2 = New Draviria.Inverter.ArrowRight
+        Me.ArrowRight3 = New Draviria.Inverter.ArrowRight
+        Me.ArrowRight4 = New Draviria.Inverter.ArrowRight
         Me.SuspendLayout()
         '
         'stepItem1
@@ -161,10 +161,10 @@ Partial Class BasicWizard
     Friend WithEvents stepItem3 As Draviria.Inverter.Wizard.Forms.StepItem
     Friend WithEvents stepItem2 As Draviria.Inverter.Wizard.Forms.StepItem
     Friend WithEvents stepItem1 As Draviria.Inverter.Wizard.Forms.StepItem
-    Friend WithEvents ArrowRight3 As Draviria.Inverter.Wizard.Forms.ArrowRight
-    Friend WithEvents ArrowRight2 As Draviria.Inverter.Wizard.Forms.ArrowRight
-    Friend WithEvents ArrowRight1 As Draviria.Inverter.Wizard.Forms.ArrowRight
-    Friend WithEvents ArrowRight4 As Draviria.Inverter.Wizard.Forms.ArrowRight
+    Friend WithEvents ArrowRight3 As Draviria.Inverter.ArrowRight
+    Friend WithEvents ArrowRight2 As Draviria.Inverter.ArrowRight
+    Friend WithEvents ArrowRight1 As Draviria.Inverter.ArrowRight
+    Friend WithEvents ArrowRight4 As Draviria.Inverter.ArrowRight
 
 End Class
 

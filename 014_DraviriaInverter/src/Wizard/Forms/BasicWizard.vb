@@ -144,7 +144,7 @@ Public Class BasicWizard
 
         ' If the user declines the result list, the wizard stays open. The steps already committed
         ' stay committed.
-        If Not Forms.Manager.ShowResult(moDataAccess.moEditingInfo, lstChangedParam.ToArray) Then
+        If Not Manager.ShowResult(moDataAccess.moEditingInfo, lstChangedParam.ToArray) Then
             Exit Sub
         End If
 

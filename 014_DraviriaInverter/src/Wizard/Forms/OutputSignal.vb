@@ -775,7 +775,7 @@ Public Class OutputSignal
     ''' </summary>
     ''' <remarks></remarks>
     Private Sub ShowC031(Optional ByVal bInitialize As Boolean = True)
-        Dim oInfoTbl As ParamInfoTbl
+        Dim oInfoTbl As INVInfoClass.ParamInfoTbl
         oInfoTbl = GetParam("C031")
 
         Dim eValueKind As EnumValueKind = EnumValueKind.None
@@ -794,7 +794,7 @@ Public Class OutputSignal
     ''' </summary>
     ''' <remarks></remarks>
     Private Sub ShowC032(Optional ByVal bInitialize As Boolean = True)
-        Dim oInfoTbl As ParamInfoTbl
+        Dim oInfoTbl As INVInfoClass.ParamInfoTbl
         oInfoTbl = GetParam("C032")
 
         Dim eValueKind As EnumValueKind = EnumValueKind.None
@@ -811,7 +811,7 @@ Public Class OutputSignal
     ''' </summary>
     ''' <remarks></remarks>
     Private Sub ShowC036(Optional ByVal bInitialize As Boolean = True)
-        Dim oInfoTbl As ParamInfoTbl
+        Dim oInfoTbl As INVInfoClass.ParamInfoTbl
         oInfoTbl = GetParam("C036")
 
         Dim eValueKind As EnumValueKind = EnumValueKind.None
@@ -828,7 +828,7 @@ Public Class OutputSignal
     ''' </summary>
     ''' <remarks></remarks>
     Private Sub ShowC021(Optional ByVal bInitialize As Boolean = True)
-        Dim oInfoTbl As ParamInfoTbl
+        Dim oInfoTbl As INVInfoClass.ParamInfoTbl
         oInfoTbl = GetParam("C021")
 
         Dim eValueKind As EnumValueKind = EnumValueKind.None
@@ -848,7 +848,7 @@ Public Class OutputSignal
     ''' </summary>
     ''' <remarks></remarks>
     Private Sub ShowC022(Optional ByVal bInitialize As Boolean = True)
-        Dim oInfoTbl As ParamInfoTbl
+        Dim oInfoTbl As INVInfoClass.ParamInfoTbl
         oInfoTbl = GetParam("C022")
 
         Dim eValueKind As EnumValueKind = EnumValueKind.None
@@ -869,7 +869,7 @@ Public Class OutputSignal
     ''' </summary>
     ''' <remarks></remarks>
     Private Sub ShowC026(Optional ByVal bInitialize As Boolean = True)
-        Dim oInfoTbl As ParamInfoTbl
+        Dim oInfoTbl As INVInfoClass.ParamInfoTbl
         oInfoTbl = GetParam("C026")
 
         Dim eValueKind As EnumValueKind = EnumValueKind.None
@@ -915,7 +915,7 @@ Public Class OutputSignal
     ''' </summary>
     ''' <remarks></remarks>
     Private Sub ShowC028(Optional ByVal bInitialize As Boolean = True)
-        Dim oInfoTbl As ParamInfoTbl
+        Dim oInfoTbl As INVInfoClass.ParamInfoTbl
         oInfoTbl = GetParam("C028")
 
         Dim eValueKind As EnumValueKind = EnumValueKind.None
@@ -943,7 +943,7 @@ Public Class OutputSignal
     ''' </summary>
     ''' <remarks></remarks>
     Private Sub ShowC106(Optional ByVal bInitialize As Boolean = True)
-        Dim oInfoTbl As ParamInfoTbl
+        Dim oInfoTbl As INVInfoClass.ParamInfoTbl
         oInfoTbl = GetParam("C106")
 
         Dim eValueKind As EnumValueKind = EnumValueKind.None
@@ -964,7 +964,7 @@ Public Class OutputSignal
     ''' </summary>
     ''' <remarks></remarks>
     Private Sub ShowC109(Optional ByVal bInitialize As Boolean = True)
-        Dim oInfoTbl As ParamInfoTbl
+        Dim oInfoTbl As INVInfoClass.ParamInfoTbl
         oInfoTbl = GetParam("C109")
 
         Dim eValueKind As EnumValueKind = EnumValueKind.None
@@ -1010,7 +1010,7 @@ Public Class OutputSignal
     ''' </summary>
     ''' <remarks></remarks>
     Private Sub ShowC027(Optional ByVal bInitialize As Boolean = True)
-        Dim oInfoTbl As ParamInfoTbl
+        Dim oInfoTbl As INVInfoClass.ParamInfoTbl
         oInfoTbl = GetParam("C027")
 
         Dim eValueKind As EnumValueKind = EnumValueKind.None
@@ -1056,7 +1056,7 @@ Public Class OutputSignal
     ''' </summary>
     ''' <remarks></remarks>
     Private Sub ShowC105(Optional ByVal bInitialize As Boolean = True)
-        Dim oInfoTbl As ParamInfoTbl
+        Dim oInfoTbl As INVInfoClass.ParamInfoTbl
         oInfoTbl = GetParam("C105")
 
         Dim eValueKind As EnumValueKind = EnumValueKind.None
@@ -1077,7 +1077,7 @@ Public Class OutputSignal
     ''' </summary>
     ''' <remarks></remarks>
     Private Sub ShowC030(Optional ByVal bInitialize As Boolean = True)
-        Dim oInfoTbl As ParamInfoTbl
+        Dim oInfoTbl As INVInfoClass.ParamInfoTbl
         oInfoTbl = GetParam("C030")
 
         Dim eValueKind As EnumValueKind = EnumValueKind.None
@@ -1098,7 +1098,7 @@ Public Class OutputSignal
     ''' </summary>
     ''' <remarks></remarks>
     Private Sub ShowC047(Optional ByVal bInitialize As Boolean = True)
-        Dim oInfoTbl As ParamInfoTbl
+        Dim oInfoTbl As INVInfoClass.ParamInfoTbl
         oInfoTbl = GetParam("C047")
 
         ' When C047 is hidden, its name, unit, input and text are all hidden and the rest of the
@@ -1168,7 +1168,7 @@ Public Class OutputSignal
 
 #Region "Terminal"
 
-    Private Function GetTerminalParam(ByVal nTerminalNo As Integer) As ParamInfoTbl
+    Private Function GetTerminalParam(ByVal nTerminalNo As Integer) As INVInfoClass.ParamInfoTbl
         Return GetParam(GetTerminalId(nTerminalNo))
     End Function
 
@@ -1180,7 +1180,7 @@ Public Class OutputSignal
 
     Private Sub ShowTerminalMark(ByVal nTerminalNo As Integer, ByVal nValue As Integer, ByVal bValid As Boolean)
         Dim strText As String = String.Empty
-        Dim infoTbl As ParamInfoTbl
+        Dim infoTbl As INVInfoClass.ParamInfoTbl
         infoTbl = GetTerminalParam(nTerminalNo)
         strText = infoTbl.GetStringMark(nValue)
 
@@ -1225,7 +1225,7 @@ Public Class OutputSignal
     Private Sub ShowC026Mark(ByVal nValue As Integer, ByVal bValid As Boolean)
         Dim strText As String = String.Empty
 
-        Dim infoTbl As ParamInfoTbl
+        Dim infoTbl As INVInfoClass.ParamInfoTbl
         infoTbl = GetTerminalParam(TermConst.Num26)
         strText = infoTbl.GetStringMark(nValue)
 

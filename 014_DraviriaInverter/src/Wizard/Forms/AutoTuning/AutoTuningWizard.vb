@@ -161,10 +161,10 @@ Namespace Wizard.Forms.AutoTuning
 
             If mbIMMotor Then
                 meCurrentPage = EnumCurrentPage.IMMotor1
-                Me.CurrentControl = New Wizard.IMMotor1(moDataAccess)
+                Me.CurrentControl = New IMMotor1(moDataAccess)
             Else
                 meCurrentPage = EnumCurrentPage.PMMotor1
-                Me.CurrentControl = New Wizard.PMMotor1(moDataAccess)
+                Me.CurrentControl = New PMMotor1(moDataAccess)
             End If
 
             Dim control As IAutoTuningControl = DirectCast(Me.CurrentControl, IAutoTuningControl)
@@ -191,7 +191,7 @@ Namespace Wizard.Forms.AutoTuning
             End Select
         End Sub
 
-        Public Overrides Sub OnButtonChanging(ByVal sender As Object, ByVal e As Draviria.Inverter.Wizard.UI.Control.BaseEditControl.ButtonChangingEventargs)
+        Public Overrides Sub OnButtonChanging(ByVal sender As Object, ByVal e As Draviria.Inverter.Wizard.Forms.BaseEditControl.ButtonChangingEventargs)
             Me.btnComplete.Enabled = e.CompleteButton
             Me.btnBack.Enabled = e.BackButton
             Me.btnNext.Enabled = e.NextButton
@@ -268,10 +268,10 @@ Namespace Wizard.Forms.AutoTuning
             Select Case meCurrentPage
                 Case EnumCurrentPage.IMMotor2
                     meCurrentPage = EnumCurrentPage.IMMotor1
-                    Me.CurrentControl = New Wizard.IMMotor1(moDataAccess)
+                    Me.CurrentControl = New IMMotor1(moDataAccess)
                 Case EnumCurrentPage.PMMotor2
                     meCurrentPage = EnumCurrentPage.PMMotor1
-                    Me.CurrentControl = New Wizard.PMMotor1(moDataAccess)
+                    Me.CurrentControl = New PMMotor1(moDataAccess)
             End Select
 
             Me.Cursor = System.Windows.Forms.Cursors.Default
@@ -292,10 +292,10 @@ Namespace Wizard.Forms.AutoTuning
             Select Case meCurrentPage
                 Case EnumCurrentPage.IMMotor1
                     meCurrentPage = EnumCurrentPage.IMMotor2
-                    Me.CurrentControl = New Wizard.IMMotor2(moDataAccess)
+                    Me.CurrentControl = New IMMotor2(moDataAccess)
                 Case EnumCurrentPage.PMMotor1
                     meCurrentPage = EnumCurrentPage.PMMotor2
-                    Me.CurrentControl = New Wizard.PMMotor2(moDataAccess)
+                    Me.CurrentControl = New PMMotor2(moDataAccess)
             End Select
 
             Me.Cursor = System.Windows.Forms.Cursors.Default

@@ -264,10 +264,10 @@ Public Class PMMotor2
         e.Result = False
         Me.msTuningError = String.Empty
 
-        Dim oDtmCom As DtmCustomInterface.DtmCommunication = Nothing
+        Dim oDtmCom As DtmCommunication = Nothing
         ' If several entries are tagged "Main", the last one wins. With none, the work ends
         ' without setting an error text.
-        For Each oDtm As DtmCustomInterface.DtmCommunication In Me.moDataAccess.moInterface.OnlineList.Values
+        For Each oDtm As DtmCommunication In Me.moDataAccess.moInterface.OnlineList.Values
             If oDtm.Tag = "Main" Then
                 oDtmCom = oDtm
             End If

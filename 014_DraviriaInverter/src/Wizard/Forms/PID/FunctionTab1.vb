@@ -77,7 +77,7 @@ Namespace Wizard.Forms.PID
                 Me.lblA061Name.Text = pt.GetNameLabel()
                 eValueKind = EnumValueKind.UserValue
             End If
-            Me.Manager.SetUpDownControl(Me.nudA061, pt, eValueKind, True)
+            Manager.SetUpDownControl(Me.nudA061, pt, eValueKind, True)
             Me.lblA061Unit.Text = pt.GetUnitRangeString(1, , True)
         End Sub
 
@@ -88,7 +88,7 @@ Namespace Wizard.Forms.PID
                 Me.lblA062Name.Text = pt.GetNameLabel()
                 eValueKind = EnumValueKind.UserValue
             End If
-            Me.Manager.SetUpDownControl(Me.nudA062, pt, eValueKind, True)
+            Manager.SetUpDownControl(Me.nudA062, pt, eValueKind, True)
             Me.lblA062Unit.Text = pt.GetUnitRangeString(1, , True)
         End Sub
 
@@ -99,7 +99,7 @@ Namespace Wizard.Forms.PID
                 Me.lblA078Name.Text = pt.GetNameLabel()
                 eValueKind = EnumValueKind.UserValue
             End If
-            Me.Manager.SetUpDownControl(Me.nudA078, pt, eValueKind, True)
+            Manager.SetUpDownControl(Me.nudA078, pt, eValueKind, True)
             Me.lblA078Unit.Text = pt.GetUnitRangeString(1, , True)
         End Sub
 

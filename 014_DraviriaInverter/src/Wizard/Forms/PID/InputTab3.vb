@@ -8,7 +8,7 @@ Public Class InputTab3
     Inherits BaseEditControl
     Private mbInitialized As Boolean = False
 
-    Public Sub New(ByVal oDataAccess As Inverter.DataAccess)
+    Public Sub New(ByVal oDataAccess As Wizard.DataAccess)
         MyBase.New(oDataAccess)
 
         ' この呼び出しは、Windows フォーム デザイナで必要です。

@@ -1,6 +1,6 @@
 Namespace Wizard.Forms.PID
 Partial Class OutputTab
-    Inherits Draviria.Inverter.Wizard.Forms.PID.BaseEditControl
+    Inherits Draviria.Inverter.Wizard.Forms.BaseEditControl
 
     'Control parent overrides dispose to clean up the component list.
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)

@@ -28,9 +28,9 @@ Partial Class PidWizard
 		Me.stepItem2 = New Draviria.Inverter.Wizard.Forms.StepItem
 		Me.stepItem3 = New Draviria.Inverter.Wizard.Forms.StepItem
 		Me.stepItem4 = New Draviria.Inverter.Wizard.Forms.StepItem
-		Me.ctlRight1 = New Draviria.Inverter.Wizard.Forms.ArrowRight
-		Me.ctlRight2 = New Draviria.Inverter.Wizard.Forms.ArrowRight
-		Me.ctlRight3 = New Draviria.Inverter.Wizard.Forms.ArrowRight
+		Me.ctlRight1 = New Draviria.Inverter.ArrowRight
+		Me.ctlRight2 = New Draviria.Inverter.ArrowRight
+		Me.ctlRight3 = New Draviria.Inverter.ArrowRight
 		Me.spcWizard.Panel1.SuspendLayout()
 		Me.spcWizard.SuspendLayout()
 		Me.SuspendLayout()
@@ -194,8 +194,8 @@ Partial Class PidWizard
 	Friend WithEvents stepItem3 As Draviria.Inverter.Wizard.Forms.StepItem
 	Friend WithEvents stepItem2 As Draviria.Inverter.Wizard.Forms.StepItem
 	Friend WithEvents stepItem1 As Draviria.Inverter.Wizard.Forms.StepItem
-	Friend WithEvents ctlRight1 As Draviria.Inverter.Wizard.Forms.ArrowRight
-	Friend WithEvents ctlRight3 As Draviria.Inverter.Wizard.Forms.ArrowRight
-	Friend WithEvents ctlRight2 As Draviria.Inverter.Wizard.Forms.ArrowRight
+	Friend WithEvents ctlRight1 As Draviria.Inverter.ArrowRight
+	Friend WithEvents ctlRight3 As Draviria.Inverter.ArrowRight
+	Friend WithEvents ctlRight2 As Draviria.Inverter.ArrowRight
 End Class
 End Namespace

@@ -1,0 +1,93 @@
+Imports Draviria.Inverter
+
+Public Class InverterTests
+
+    Private Shared Function LoadWJ200() As INVInfoClass
+        Dim inv As New INVInfoClass(Nothing)
+        inv.SetPath(Path.Combine(AppContext.BaseDirectory, "Data", "WJ200.isf"))
+        Assert.True(inv.Read())
+        inv.InitValue_EX()
+        Return inv
+    End Function
+
+    <Fact>
+    Public Sub ReadsDeviceDefinitionIntoTables()
+        Dim inv As INVInfoClass = LoadWJ200()
+        Assert.Equal("WJ200", inv.INVInfo.InvClass)
+        Dim a004 As INVInfoClass.ParamInfoTbl = inv.INVInfo.ParamInfo(inv.GetParamInfoIndex("A004"))
+        ' Region 1 (d109 default) selects the first DefCondition line: 50 Hz.
+        Assert.Equal(50.0, a004.DefaultValue)
+        Assert.Equal(400.0, a004.MaxValue)
+        Assert.Equal("002LF", inv.GetInvType(1, 2))
+        Dim c001 As INVInfoClass.ParamInfoTbl = inv.INVInfo.ParamInfo(inv.GetParamInfoIndex("C001"))
+        Assert.Equal("FW", c001.GetUserValueStringCulture())
+        Assert.Equal(-1, inv.GetParamInfoIndex("X999"))
+    End Sub
+
+    <Fact>
+    Public Sub MaxValueFollowsTheParameterItRefersTo()
+        Dim inv As INVInfoClass = LoadWJ200()
+        Dim i As Integer = inv.GetParamInfoIndex("F001")
+        inv.INVInfo.ParamInfo(inv.GetParamInfoIndex("A004")).UserValue = 120
+        Assert.Equal(120.0, inv.GetMaxValue(i, 0))
+        Assert.True(inv.INVInfo.ParamInfo(i).ValidateValue(120))
+        Assert.False(inv.INVInfo.ParamInfo(i).ValidateValue(120.5 + 1))
+    End Sub
+
+    <Fact>
+    Public Sub ConvertsRegisterTextAndEditedText()
+        Dim inv As INVInfoClass = LoadWJ200()
+        Dim value As Double
+        ' F001: 4 bytes, two decimal places.
+        Assert.True(inv.ChangeReadData("F001", "00001770", 4, value, False))
+        Assert.Equal(60.0, value)
+        Dim p As INVInfoClass.ParamInfoTbl = inv.INVInfo.ParamInfo(inv.GetParamInfoIndex("A001"))
+        Dim parsed As Double
+        Assert.True(p.SetUserValueCulture("Modbus", parsed))
+        Assert.Equal(3.0, parsed)
+        Assert.False(p.SetUserValueCulture("not a value", parsed))
+    End Sub
+
+    <Fact>
+    Public Sub BrokenDefinitionIsRefused()
+        Dim file As String = Path.GetTempFileName()
+        System.IO.File.WriteAllText(file, "[Inverter]" & vbCrLf & "Class = X" & vbCrLf & "[parameter]" & vbCrLf & "Identifier = P1" & vbCrLf & "AccessType = Sometimes" & vbCrLf, System.Text.Encoding.Unicode)
+        Dim inv As New INVInfoClass(Nothing)
+        inv.SetPath(file)
+        Assert.False(inv.Read())
+        inv.SetPath(file & ".missing")
+        Assert.False(inv.Read())
+    End Sub
+
+    <Fact>
+    Public Sub TraceFormulaIsComputed()
+        Dim parameters As Dictionary(Of String, String) = Nothing
+        Dim formula As String = "fver00 = ([UC-97] == 1) ? 400 : 200;return (([dA-30] * fver00 * 10) / 16384);"
+        PdnParser.PdnParser.CollectParameter(formula, parameters)
+        Assert.Equal(New String() {"UC-97", "dA-30"}, parameters.Keys)
+        parameters("UC-97") = "1"
+        parameters("dA-30") = "8192"
+        Dim value As Double
+        Assert.Equal(0, PdnParser.PdnParser.Interpret(PdnParser.PdnParser.ReplaceParameter(formula, parameters), value))
+        Assert.Equal(2000.0, value)
+        Assert.Equal(1, PdnParser.PdnParser.Interpret("return unknown + 1;", value))
+        Assert.Throws(Of DivideByZeroException)(Function() PdnParser.PdnParser.Interpret("return 1 / 0;", value))
+    End Sub
+
+    <Fact>
+    Public Sub OfflineChannelRefusesCommands()
+        Dim channel As New DtmCommunication(Nothing, Nothing, "59629a40-285f-11db-a98b-0800200c9a66", Nothing)
+        Dim value As Double
+        Assert.False(channel.CommandRun(BasicCommunication.Commands.Reset))
+        Assert.False(channel.CommandRun(BasicCommunication.Commands.GetData, "F001", value))
+        Assert.Equal("Offline", channel.communicationError)
+    End Sub
+
+    <Fact>
+    Public Sub DtmIsCreatedByItsProgId()
+        Dim dtm As Object = CreateObject("Draviria.Inverter.FdtInterfaceImpl")
+        Assert.IsAssignableFrom(Of Jigfdt.Fdt100.IDtm)(dtm)
+        Assert.IsAssignableFrom(Of Draviria.DtmCustomInterface.IUserTemplate)(dtm)
+        Assert.IsAssignableFrom(Of Draviria.MotorProgrammingInfo.IMotorProgrammingInfo)(dtm)
+    End Sub
+End Class
