@@ -138,7 +138,7 @@ namespace Draviria.DeviceContainer
             catch (Exception e)
             {
                 NetworkTopology.Trace.TraceEvent(System.Diagnostics.TraceEventType.Error,
-                 (int)NetworkTopology.TraceItem.NetworkEditorError, channelPath + ", " + e.Message + "\n" + e.StackTrace);
+                 (int)NetworkTopology.TraceId.Channel, channelPath + ", " + e.Message + "\n" + e.StackTrace);
             }
            
             return chaParam;
@@ -165,7 +165,7 @@ namespace Draviria.DeviceContainer
             catch (Exception e)
             {
                 NetworkTopology.Trace.TraceEvent(System.Diagnostics.TraceEventType.Error,
-                (int)NetworkTopology.TraceItem.NetworkEditorError, channelPath + ", " + e.Message + "\n" + e.StackTrace);
+                (int)NetworkTopology.TraceId.Channel, channelPath + ", " + e.Message + "\n" + e.StackTrace);
             }
             
             return result;
@@ -322,8 +322,7 @@ namespace Draviria.DeviceContainer
                 // A malformed GUID or a class that cannot be created is only traced, and null is
                 // returned.
                 Guid axCls = new Guid(activeXGuid);
-                Type axControlType = Type.GetTypeFromCLSID(axCls);
-                object activeXObject = Activator.CreateInstance(axControlType);
+                object activeXObject = UnsafeNativeMethods.CreateObject(axCls);
 
                 if (activeXObject != null)
                 {
@@ -351,7 +350,7 @@ namespace Draviria.DeviceContainer
             catch(Exception e)
             {
                 NetworkTopology.Trace.TraceEvent(System.Diagnostics.TraceEventType.Error,
-                (int)NetworkTopology.TraceItem.ActiveXError, channelPath + ", " + e.Message + "\n" + e.StackTrace);
+                (int)NetworkTopology.TraceId.ActiveX, channelPath + ", " + e.Message + "\n" + e.StackTrace);
             }
 
             return axControl;

@@ -282,7 +282,10 @@ namespace Draviria.DeviceContainer
                 }
             }
 
-            bool rtv = TryWriteCatalogFile(Path.Combine(Application.CommonAppDataPath, CATALOG_FILE));
+            string commonPath = Path.Combine(Application.CommonAppDataPath, CATALOG_FILE);
+            // A common file whose owner cannot be accepted is never read back, so the user file is
+            // written then too.
+            bool rtv = TryWriteCatalogFile(commonPath) && HasAcceptedOwner(commonPath);
             if (!rtv)
             {
                 //fallback to user level catalog file
@@ -531,7 +534,10 @@ namespace Draviria.DeviceContainer
                 }
             }
 
-            bool rtv = TryWriteCatalogFile(Path.Combine(Application.CommonAppDataPath, CATALOG_FILE));
+            string commonPath = Path.Combine(Application.CommonAppDataPath, CATALOG_FILE);
+            // A common file whose owner cannot be accepted is never read back, so the user file is
+            // written then too.
+            bool rtv = TryWriteCatalogFile(commonPath) && HasAcceptedOwner(commonPath);
             if (!rtv)
             {
                 //fallback to user level catalog file

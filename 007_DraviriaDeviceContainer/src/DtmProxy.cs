@@ -280,8 +280,7 @@ namespace Draviria.DeviceContainer
             this.stateMachine = "up";
             // DTMをインスタンス化
             Guid dtmGuid = new Guid(strClsId);
-            Type tipe = Type.GetTypeFromCLSID(dtmGuid);
-            Object obj = Activator.CreateInstance(tipe);
+            Object obj = UnsafeNativeMethods.CreateObject(dtmGuid);
             this.comIDtm = (IDtm)obj;
             Guid g = Guid.NewGuid();
             // Each proxy gets a fresh GUID as its system tag, so two proxies for the same DTM
@@ -1094,7 +1093,7 @@ namespace Draviria.DeviceContainer
                 if ((uuid == null) || (uuid == string.Empty))
                 {
                     progid = activex.GetActiveXProgId(functionCallXml);
-                    if ((progid != null) || (progid != string.Empty))
+                    if ((progid != null) && (progid != string.Empty))
                     {
                         Guid guid;
                         int ret = UnsafeNativeMethods.CLSIDFromProgID(progid, out guid);
@@ -1309,8 +1308,7 @@ namespace Draviria.DeviceContainer
             try
             {
                 Guid guid = new Guid(uuid);
-                Type tipe = Type.GetTypeFromCLSID(guid);
-                object obj = Activator.CreateInstance(tipe);
+                object obj = UnsafeNativeMethods.CreateObject(guid);
                 // The object is created only to decide between wrappers. For a COM object, the
                 // wrapper is given the uuid rather than this instance.
                 if (obj != null)
