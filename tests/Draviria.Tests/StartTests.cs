@@ -26,7 +26,7 @@ public class StartTests
 		ToolStripMenuItem file = menus[0];
 		file.ShowDropDown();
 		Assert.Equal("Save As", file.DropDownItems["File.SaveAs"].Text);
-		Assert.False(file.DropDownItems["File.New"].Enabled);
+		Assert.False(file.DropDownItems["File.Print"].Enabled);
 		Assert.True(file.DropDownItems["Application.Exit"].Enabled);
 		file.HideDropDown();
 		ui.MainForm.Dispose();

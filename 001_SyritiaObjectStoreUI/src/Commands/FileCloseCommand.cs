@@ -79,18 +79,18 @@ namespace Syritia.ObjectStoreUI.Commands
 				if (Solution.IsDirty)
 				{
 					string message;
-					// Project and clipboard solutions share the catalog question; any other type
+					// Catalog and clipboard solutions share the catalog question; any other type
 					// gets the lexicon one.
 					if (Solution.SolutionType == SolutionType.Solution)
 						message = Resources.QST_SaveSolution;
-					else if (Solution.SolutionType == SolutionType.Project)
+					else if (Solution.SolutionType == SolutionType.Catalog)
 						message = Resources.QST_SaveCatalog;
 					else if (Solution.SolutionType == SolutionType.Clipboard)
 						message = Resources.QST_SaveCatalog;
 					else
 						message = Resources.QST_SaveLexicon;
 					DialogResult result = MessageBox.Show(Service.UIFramework.MainForm,
-						message,
+						string.Format(message, Solution.DisplayName),
 						Resources.TI_Close,
 						MessageBoxButtons.YesNoCancel,
 						MessageBoxIcon.Question);

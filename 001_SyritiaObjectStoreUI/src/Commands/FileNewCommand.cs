@@ -76,7 +76,7 @@ namespace Syritia.ObjectStoreUI.Commands
 					case SolutionType.Solution:
 						ObjectStore.Solution.New();
 						break;
-					case SolutionType.Project:
+					case SolutionType.Catalog:
 						ObjectStore.Solution.NewCatalog();
 						break;
 					case SolutionType.Clipboard:
@@ -139,7 +139,7 @@ namespace Syritia.ObjectStoreUI.Commands
 					case SolutionType.Solution:
 						WriteError(Resources.NewProjectFailed);
 						break;
-					case SolutionType.Project:
+					case SolutionType.Catalog:
 						WriteError(Resources.NewCatalogFailed);
 						break;
 					case SolutionType.Clipboard:

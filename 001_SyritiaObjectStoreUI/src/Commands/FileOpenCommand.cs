@@ -150,7 +150,7 @@ public class FileOpenCommand : ObjectStoreUICommand
 
                 Control control = context as Control;
                 DialogResult result = MessageBox.Show( control,
-                                                       type,
+                                                       string.Format( type, Solution.DisplayName ),
                                                        Properties.Resources.TI_Close,
                                                        MessageBoxButtons.YesNoCancel,
                                                        MessageBoxIcon.Question );

@@ -320,8 +320,15 @@ namespace Syritia.ObjectStoreUI.Views {
 		private static void page_Enter(object sender, EventArgs e) {
 			TabPage page = sender as TabPage;
 			if (page != null) {
-				if (page.Controls.Count > 0) {
-					page.Controls[0].Select();
+				// Mono raises Enter again while the selection below is under way; the flag ends that loop.
+				if (page.Controls.Count > 0 && !selecting) {
+					selecting = true;
+					try {
+						page.Controls[0].Select();
+					}
+					finally {
+						selecting = false;
+					}
 				}
 			}
 		}
@@ -704,11 +711,20 @@ namespace Syritia.ObjectStoreUI.Views {
 		#region other event handling
 
 		private void CatalogView_Enter(object sender, EventArgs e) {
+			// Mono raises Enter again while the selection below is under way; the flag ends that loop.
 			Control view = this.StructureViewControl as Control;
-			if (view != null) {
-				view.Select();
+			if (view != null && !selecting) {
+				selecting = true;
+				try {
+					view.Select();
+				}
+				finally {
+					selecting = false;
+				}
 			}
 		}
+
+		private static bool selecting;
 
 		/// <summary>
 		/// When the panel becomes visible again, the catalog it shows becomes the selected catalog.

@@ -456,9 +456,18 @@ namespace Syritia.ObjectStoreUI.Views
         private static void page_Enter(object sender, EventArgs e)
         {
             TabPage tab = sender as TabPage;
-            if (tab != null && tab.Controls.Count > 0)
+            // Mono raises Enter again while the selection below is under way; the flag ends that loop.
+            if (tab != null && tab.Controls.Count > 0 && !selecting)
             {
-                tab.Controls[0].Select();
+                selecting = true;
+                try
+                {
+                    tab.Controls[0].Select();
+                }
+                finally
+                {
+                    selecting = false;
+                }
             }
         }
 
@@ -624,6 +633,33 @@ namespace Syritia.ObjectStoreUI.Views
             SetWorkingRoot(objectStore.Solution.WorkingProject);
         }
 
+        /// <summary>
+        /// The views go back to the working project, which is null once the last project has gone.
+        /// </summary>
+        private void Solution_ProjectRemoved(object sender, ProjectEventArgs e)
+        {
+            if (InvokeRequired)
+            {
+                Invoke(new EventHandler<ProjectEventArgs>(Solution_ProjectRemoved), sender, e);
+                return;
+            }
+
+            if (theView != null)
+            {
+                theView.RootObject = objectStore.Solution.WorkingProject;
+            }
+            else
+            {
+                foreach (TabPage tabPage in tabControl.TabPages)
+                {
+                    IStructureViewControl aView = (IStructureViewControl)tabPage.Controls[0];
+                    aView.RootObject = objectStore.Solution.WorkingProject;
+                }
+            }
+            SetSelectedObject(objectStore.Solution.WorkingProject);
+            SetWorkingRoot(objectStore.Solution.WorkingProject);
+        }
+
         private void Solution_CatalogAdded(object sender, CatalogEventArgs e)
         {
             // Only the working catalog is shown and other catalogs are ignored. The check runs
@@ -661,12 +697,23 @@ namespace Syritia.ObjectStoreUI.Views
         /// </summary>
         private void SolutionView_Enter(object sender, EventArgs e)
         {
+            // Mono raises Enter again while the selection below is under way; the flag ends that loop.
             Control control = this.StructureViewControl as Control;
-            if (control != null)
+            if (control != null && !selecting)
             {
-                control.Select();
+                selecting = true;
+                try
+                {
+                    control.Select();
+                }
+                finally
+                {
+                    selecting = false;
+                }
             }
         }
+
+        private static bool selecting;
 
         #endregion
 

@@ -1026,13 +1026,14 @@ namespace Syritia.ObjectStoreUI.Views
                 {
                     editNode = e.Node;
 
-                    // The native edit started here is cancelled below. A separate thread then
-                    // marshals back through Invoke to load the editable text and call BeginEdit
-                    // again. editNode stays set until after BeginEdit, so that re-entry takes the
-                    // else branch and the edit proceeds.
-                    System.Threading.Thread Thread2 = new System.Threading.Thread(new System.Threading.ThreadStart(SetEditableNodeText));
-                    Thread2.Name = "BeforeLabelEdit";
-                    Thread2.Start();
+                    // The native edit started here is cancelled below. A timer then runs
+                    // SetEditableNodeText once this request has ended, to load the editable text
+                    // and call BeginEdit again. editNode stays set until after BeginEdit, so that
+                    // re-entry takes the else branch and the edit proceeds.
+                    System.Windows.Forms.Timer timer = new System.Windows.Forms.Timer();
+                    timer.Interval = 50;
+                    timer.Tick += delegate { timer.Dispose(); SetEditableNodeText(); };
+                    timer.Start();
                 }
 
                 // This always cancels the first edit request: either the node cannot be renamed,

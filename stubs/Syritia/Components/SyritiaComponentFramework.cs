@@ -31,6 +31,7 @@ namespace Syritia.Components
 		{
 			services[typeof(IComponentFramework)] = this;
 			services[typeof(ISyritiaConfigurationService)] = new XmlConfigurationService(configurationFile);
+			services[typeof(ICommonResourceService2)] = new CommonResourceService();
 		}
 
 		public ISyritiaConfigurationService ConfigurationService

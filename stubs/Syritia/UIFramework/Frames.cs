@@ -109,6 +109,7 @@ namespace Syritia.UIFramework
 			foreach (ControlBarConfiguration page in pages)
 			{
 				var control = (Control)Activator.CreateInstance(Type.GetType(page.Type, true));
+				control.Site = framework.CreateSite(control);
 				var tab = new TabPage(framework.Caption(page.Name));
 				control.Dock = DockStyle.Fill;
 				tab.Controls.Add(control);

@@ -77,3 +77,32 @@ namespace Syritia.UIFramework
 		event ContextValueChangedEventHandler ValueChanged;
 	}
 }
+
+namespace Syritia.UIFramework
+{
+	/// <summary>A selection of several objects, one of them focused, or of one object.</summary>
+	public interface ISelectedObject
+	{
+		object SelectedObject { get; }
+		System.Collections.IEnumerable SelectedObjects { get; }
+		object FocusedObject { get; }
+	}
+
+	public interface ISyritiaContextMenu
+	{
+		void Show(Control control, Point position);
+	}
+
+	/// <summary>The context menus that the program's configuration names, made of command names.</summary>
+	public interface ISyritiaContextMenuManager
+	{
+		ISyritiaContextMenu GetContextMenu(string name);
+	}
+
+	/// <summary>An entry of section "Syritia.UIFramework.UILanguages": a language the program's texts are given in.</summary>
+	[System.Xml.Serialization.XmlRoot("UILanguage")]
+	public class UILanguageConfiguration : Syritia.Components.SyritiaComponentConfigurationListItem
+	{
+		[System.Xml.Serialization.XmlAttribute] public string LanguageName { get; set; }
+	}
+}

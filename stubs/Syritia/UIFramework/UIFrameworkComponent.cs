@@ -11,7 +11,7 @@ using Syritia.Components;
 
 namespace Syritia.UIFramework
 {
-	public class UIFrameworkComponent : SyritiaComponent, IUIFramework, ISyritiaCommandManager
+	public class UIFrameworkComponent : SyritiaComponent, IUIFramework, ISyritiaCommandManager, ISyritiaContextMenuManager
 	{
 		public const string ExitCommand = "Application.Exit";
 		public const string OptionsCommand = "Extras.Options";
@@ -19,6 +19,7 @@ namespace Syritia.UIFramework
 		private readonly Form mainForm = new Form();
 		private readonly TabControl editorTabs = new TabControl();
 		private readonly Dictionary<string, Command> commands = new Dictionary<string, Command>();
+		private bool commandsGathered;
 		private readonly Dictionary<string, IContext> contexts = new Dictionary<string, IContext>();
 		private readonly Dictionary<string, IControlBarFrame> controlBars = new Dictionary<string, IControlBarFrame>();
 		private readonly EditorFrameCollection editors = new EditorFrameCollection();
@@ -109,7 +110,7 @@ namespace Syritia.UIFramework
 		public CommandInfo GetCommandInfo(string name)
 		{
 			Command command;
-			return commands.TryGetValue(name, out command) ? new CommandInfo(command, Caption(name)) : null;
+			return Commands().TryGetValue(name, out command) ? new CommandInfo(command, Caption(name)) : null;
 		}
 
 		/// <summary>The caption of a menu or command name, else the name itself.</summary>
@@ -128,16 +129,27 @@ namespace Syritia.UIFramework
 			if (handler != null) handler(this, EventArgs.Empty);
 		}
 
-		/// <summary>After every component has started: gathers their commands, creates the control bars, menus and tool bars.</summary>
+		/// <summary>The commands of all components, gathered the first time one is needed, when every component has started.</summary>
+		private Dictionary<string, Command> Commands()
+		{
+			if (!commandsGathered)
+			{
+				commandsGathered = true;
+				foreach (SyritiaComponent component in ((SyritiaComponentFramework)ComponentFramework).Components)
+					if (component != this)
+						foreach (Command command in component.Commands)
+							AddCommand(command);
+			}
+			return commands;
+		}
+
+		/// <summary>After every component has started: creates the control bars, menus and tool bars.</summary>
 		private void BuildWindow()
 		{
-			foreach (SyritiaComponent component in ((SyritiaComponentFramework)ComponentFramework).Components)
-				if (component != this)
-					foreach (Command command in component.Commands)
-						AddCommand(command);
 			foreach (ControlBarConfiguration bar in configuration.ControlBars ?? new ControlBarConfiguration[0])
 			{
 				var control = (Control)Activator.CreateInstance(Type.GetType(bar.Type, true));
+				control.Site = CreateSite(control);
 				var frame = new ControlBarFrame(this, control, Caption(bar.Name), bar.Dock);
 				controlBars[bar.Name] = frame;
 				mainForm.Controls.Add(frame.Splitter);
@@ -180,7 +192,31 @@ namespace Syritia.UIFramework
 		private void Run(string name)
 		{
 			Command command;
-			if (commands.TryGetValue(name, out command)) command.Execute(mainForm);
+			if (Commands().TryGetValue(name, out command)) command.Execute(CommandContext);
+		}
+
+		/// <summary>The context a command runs in: the control of the focused control bar or editor, else the main window.</summary>
+		private object CommandContext
+		{
+			get { return focusedWindow != null ? (object)focusedWindow.Control : mainForm; }
+		}
+
+		/// <summary>A context menu of the configuration, its items enabled by their commands' states when it opens.</summary>
+		public ISyritiaContextMenu GetContextMenu(string name)
+		{
+			MenuConfiguration m = Array.Find(configuration.ContextMenus ?? new MenuConfiguration[0], c => c.Name == name);
+			if (m == null) return null;
+			var strip = new ContextMenuStrip();
+			foreach (string item in m.Items ?? new object[0]) strip.Items.Add(CreateItem(item, false));
+			strip.Opening += delegate { UpdateItems(strip.Items); };
+			return new ContextMenu(strip);
+		}
+
+		private class ContextMenu : ISyritiaContextMenu
+		{
+			private readonly ContextMenuStrip strip;
+			public ContextMenu(ContextMenuStrip strip) { this.strip = strip; }
+			public void Show(Control control, System.Drawing.Point position) { strip.Show(control, position); }
 		}
 
 		/// <summary>Enables, checks or hides each item by its command's state; a collection command shows its sub-commands in its place.</summary>
@@ -191,8 +227,8 @@ namespace Syritia.UIFramework
 				ToolStripItem item = items[i];
 				if (item.Tag is CommandInfo) { items.RemoveAt(i); continue; }
 				Command command;
-				if (item is ToolStripSeparator || !commands.TryGetValue(item.Name, out command)) { item.Enabled = item is ToolStripSeparator || item.Tag != null; continue; }
-				CommandStates state = command.GetCommandState(mainForm);
+				if (item is ToolStripSeparator || !Commands().TryGetValue(item.Name, out command)) { item.Enabled = item is ToolStripSeparator || item.Tag != null; continue; }
+				CommandStates state = command.GetCommandState(CommandContext);
 				item.Enabled = state == CommandStates.Enabled || state == CommandStates.Checked;
 				item.Visible = state != CommandStates.Invisible;
 				if (item is ToolStripMenuItem) ((ToolStripMenuItem)item).Checked = state == CommandStates.Checked;
@@ -206,7 +242,7 @@ namespace Syritia.UIFramework
 					var info = (CommandInfo)subs[j];
 					ToolStripItem sub = info.DisplayName == "-" ? (ToolStripItem)new ToolStripSeparator() : new ToolStripMenuItem(info.DisplayName ?? info.SystemName);
 					sub.Tag = info;
-					sub.Click += delegate { info.Execute(string.Empty, mainForm); };
+					if (info.Command != null) sub.Click += delegate { info.Execute(string.Empty, mainForm); };
 					if (info.Command != null && !(sub is ToolStripSeparator))
 						sub.Enabled = info.Command.GetCommandState(mainForm) != CommandStates.Disabled;
 					items.Insert(i + 1, sub);
@@ -248,6 +284,11 @@ namespace Syritia.UIFramework
 		{
 			using (var dialog = new OptionsDialog(configuration.OptionsPages, this)) dialog.ShowDialog(mainForm);
 		}
+
+		internal ISite CreateSite(IComponent component)
+		{
+			return new ServiceSite(Site, component);
+		}
 	}
 
 	public class EditorFrameCollection : System.Collections.ObjectModel.Collection<IEditorFrame>
@@ -257,6 +298,18 @@ namespace Syritia.UIFramework
 		{
 			foreach (IEditorFrame editor in new List<IEditorFrame>(this)) editor.Close();
 		}
+	}
+
+	/// <summary>Sites a control that the shell creates, so that it reaches the framework's services.</summary>
+	internal class ServiceSite : ISite
+	{
+		private readonly IServiceProvider services;
+		public ServiceSite(IServiceProvider services, IComponent component) { this.services = services; Component = component; }
+		public IComponent Component { get; private set; }
+		public IContainer Container { get { return null; } }
+		public bool DesignMode { get { return false; } }
+		public string Name { get; set; }
+		public object GetService(Type serviceType) { return services.GetService(serviceType); }
 	}
 
 	internal class Context : IContext

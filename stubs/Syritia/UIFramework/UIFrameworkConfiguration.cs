@@ -14,6 +14,7 @@ namespace Syritia.UIFramework
 		[XmlElement("ToolBar")] public MenuConfiguration[] ToolBars;
 		[XmlElement("ControlBar")] public ControlBarConfiguration[] ControlBars;
 		[XmlElement("OptionsPage")] public ControlBarConfiguration[] OptionsPages;
+		[XmlElement("ContextMenu")] public MenuConfiguration[] ContextMenus;
 	}
 
 	public class MenuConfiguration

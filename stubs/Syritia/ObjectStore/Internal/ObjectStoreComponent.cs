@@ -1,0 +1,410 @@
+// Stand-in for the host framework "Syritia" (not in the repo): the object store component. It keeps the solution,
+// the transaction domain that records every change for undo, the clipboard, the catalog registry and the store's
+// configuration, and answers IObjectStore, IDomainObjectManager, IObjectManager, ICatalogRegistry and IMessageHandler.
+using System;
+using System.Collections;
+using System.Collections.Generic;
+using System.Linq;
+using System.Reflection;
+using System.Windows.Forms;
+using System.Xml.Linq;
+using Syritia.Components;
+using Syritia.Internal.ObjectStore.DomainObjects;
+using Syritia.ObjectStore;
+using Syritia.ObjectStore.DomainObjects;
+using Syritia.ObjectStore.Model;
+
+namespace Syritia.Internal.ObjectStore
+{
+	public class ObjectStoreComponent : SyritiaComponent, IObjectStore, IDomainObjectManager, IObjectManager, IServiceProvider
+	{
+		private Solution solution;
+		private ClipboardManager clipboard;
+		private ObjectStoreConfiguration configuration;
+		private ITransactionDomain currentDomain;
+		private readonly IMessageHandler messageBoxes = new MessageBoxHandler();
+
+		public event EventHandler<ObjectStoreChangeEventArgs> ObjectStoreChanged;
+		public event EventHandler<EventArgs> TransactionDomainChanged;
+
+		public override void Initialize()
+		{
+			configuration = ObjectStoreConfiguration.Read(ConfigurationService);
+			Registry = new CatalogRegistry(ConfigurationService);
+			currentDomain = new TransactionDomain(this);
+			solution = new Solution(this);
+			clipboard = new ClipboardManager(this);
+		}
+
+		public ISolution Solution { get { return solution; } }
+		public IClipboardManager ClipboardManager { get { return clipboard; } }
+		public ObjectStoreConfiguration Configuration { get { return configuration; } }
+		public ICatalogRegistry CatalogRegistry { get { return Registry; } }
+		internal CatalogRegistry Registry { get; private set; }
+		public IDomainObjectManager DomainObjectManager { get { return this; } }
+		public IObjectManager ObjectManager { get { return this; } }
+
+		/// <summary>The handler the framework offers, else message boxes.</summary>
+		public IMessageHandler MessageHandler
+		{
+			get { return (Site == null ? null : Site.GetService(typeof(IMessageHandler)) as IMessageHandler) ?? messageBoxes; }
+		}
+
+		public ITransactionDomain CurrentTransactionDomain
+		{
+			get { return currentDomain; }
+			set
+			{
+				if (value == currentDomain) return;
+				currentDomain = value;
+				if (TransactionDomainChanged != null) TransactionDomainChanged(this, EventArgs.Empty);
+			}
+		}
+
+		/// <summary>The domain whose transaction is running, if any.</summary>
+		internal TransactionDomain Active { get; set; }
+		/// <summary>True while an undo or redo plays changes back, which are not recorded again.</summary>
+		internal bool Replaying { get; set; }
+
+		internal void Record(Action undo, Action redo)
+		{
+			if (Replaying || !solution.IsOpen) return;
+			(Active ?? currentDomain as TransactionDomain).Record(undo, redo);
+			solution.SetDirty();
+		}
+
+		internal void Changed()
+		{
+			solution.SetDirty();
+		}
+
+		internal void OnRemoved(DomainObject obj)
+		{
+			if (ObjectStoreChanged != null) ObjectStoreChanged(this, new ObjectStoreChangeEventArgs(obj.Descendants().Cast<IObject>().ToList()));
+		}
+
+		internal IEnumerable<DomainObject> AllObjects()
+		{
+			return solution.Roots.SelectMany(r => r.Descendants());
+		}
+
+		public object GetObject(string id)
+		{
+			return AllObjects().FirstOrDefault(o => o.Id == id);
+		}
+
+		public bool IsDescendant(IDomainObject ancestor, IDomainObject obj)
+		{
+			for (; obj != null; obj = obj.Parent)
+				if (obj == ancestor) return true;
+			return false;
+		}
+
+		public void Move(IDomainObject obj, IDomainObjectList destination, int index)
+		{
+			Detach(obj);
+			if (index < 0) destination.Add(obj);
+			else destination.Insert(index, obj);
+		}
+
+		public void Move(IDomainObject obj, IDomainObject parent, PropertyInfo property)
+		{
+			Detach(obj);
+			property.SetValue(parent, obj, null);
+		}
+
+		private static void Detach(IDomainObject obj)
+		{
+			var o = (DomainObject)obj;
+			if (o.Container != null) o.Container.Remove(o);
+			else if (o.Parent != null) DomainObjectsHelper.GetParentProperty(o).SetValue(o.Parent, null, null);
+		}
+
+		public void Validate(bool repair)
+		{
+			int problems = 0;
+			var all = new HashSet<DomainObject>(AllObjects());
+			foreach (DomainObject obj in all.ToList())
+			{
+				foreach (IEnumerable children in obj.Compositions())
+					foreach (DomainObject child in children.Cast<DomainObject>().ToList())
+						if (child.Parent != obj)
+						{
+							problems++;
+							MessageHandler.WriteError(string.Format("{0} is held by {1} but names another parent.", child.ToString(true), obj.ToString(true)));
+							if (repair) child.SetParent(obj, children as IDomainObjectList);
+						}
+				foreach (PropertyInfo info in obj.Members(DomainObjectsHelper.IsAssociation))
+				{
+					var list = info.GetValue(obj, null) as IList;
+					foreach (DomainObject target in (list == null ? new[] { info.GetValue(obj, null) } : list.Cast<object>()).OfType<DomainObject>().ToList())
+						if (!all.Contains(target))
+						{
+							problems++;
+							MessageHandler.WriteError(string.Format("{0} refers to {1}, which is not in the solution.", obj.ToString(true), target.ToString(true)));
+							if (!repair) continue;
+							if (list != null) list.Remove(target);
+							else info.SetValue(obj, null, null);
+						}
+				}
+			}
+			MessageHandler.WriteInformation(string.Format(repair ? "Validation: {0} problems found and repaired." : "Validation: {0} problems found.", problems));
+		}
+
+		object IServiceProvider.GetService(Type service)
+		{
+			if (service == typeof(IMessageHandler)) return messageBoxes;
+			if (service == typeof(ICatalogRegistry)) return Registry;
+			return null;
+		}
+
+		private class MessageBoxHandler : IMessageHandler
+		{
+			public void WriteError(string message)
+			{
+				MessageBox.Show(Form.ActiveForm, message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error);
+			}
+
+			public void WriteError(string message, Exception exception)
+			{
+				WriteError(message + Environment.NewLine + exception.Message);
+			}
+
+			public void WriteInformation(string message)
+			{
+				MessageBox.Show(Form.ActiveForm, message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Information);
+			}
+		}
+	}
+
+	/// <summary>Undo and redo lists of transactions; a change made outside a transaction is a transaction of its own.</summary>
+	internal class TransactionDomain : ITransactionDomain
+	{
+		private class Transaction : ITransaction
+		{
+			public readonly List<Action> Undo = new List<Action>(), Redo = new List<Action>();
+			public Transaction(ITransactionDomain domain, string name) { Domain = domain; Name = name; }
+			public ITransactionDomain Domain { get; private set; }
+			public string Name { get; private set; }
+		}
+
+		private readonly ObjectStoreComponent store;
+		private readonly Stack<Transaction> undo = new Stack<Transaction>(), redo = new Stack<Transaction>();
+		/// <summary>For each running (nested) transaction, the number of changes recorded before it started.</summary>
+		private readonly Stack<int> levels = new Stack<int>();
+		private Transaction active;
+
+		public TransactionDomain(ObjectStoreComponent store)
+		{
+			this.store = store;
+		}
+
+		public ITransaction NextUndo { get { return undo.Count > 0 ? undo.Peek() : null; } }
+		public ITransaction NextRedo { get { return redo.Count > 0 ? redo.Peek() : null; } }
+		public bool IsTransactionActive { get { return levels.Count > 0; } }
+
+		public void StartTransaction(string name)
+		{
+			if (active == null) active = new Transaction(this, name);
+			levels.Push(active.Undo.Count);
+			store.Active = this;
+		}
+
+		public ITransaction CommitTransaction()
+		{
+			if (levels.Count == 0) throw new InvalidOperationException("No transaction is running.");
+			levels.Pop();
+			Transaction t = active;
+			if (levels.Count == 0) End(t);
+			return t;
+		}
+
+		public void RollbackTransaction()
+		{
+			if (levels.Count == 0) throw new InvalidOperationException("No transaction is running.");
+			int start = levels.Pop();
+			Transaction t = active;
+			Play(t.Undo.Skip(start).Reverse());
+			t.Undo.RemoveRange(start, t.Undo.Count - start);
+			t.Redo.RemoveRange(start, t.Redo.Count - start);
+			if (levels.Count == 0)
+			{
+				active = null;
+				store.Active = null;
+			}
+		}
+
+		private void End(Transaction t)
+		{
+			active = null;
+			store.Active = null;
+			if (t.Undo.Count == 0) return;
+			undo.Push(t);
+			redo.Clear();
+		}
+
+		internal void Record(Action undoAction, Action redoAction)
+		{
+			Transaction t = active ?? new Transaction(this, "Change");
+			t.Undo.Add(undoAction);
+			t.Redo.Add(redoAction);
+			if (active == null) End(t);
+		}
+
+		public void Undo()
+		{
+			Transaction t = undo.Pop();
+			Play(Enumerable.Reverse(t.Undo));
+			redo.Push(t);
+		}
+
+		public void Redo()
+		{
+			Transaction t = redo.Pop();
+			Play(t.Redo);
+			undo.Push(t);
+		}
+
+		private void Play(IEnumerable<Action> actions)
+		{
+			store.Replaying = true;
+			try
+			{
+				foreach (Action action in actions.ToList()) action();
+			}
+			finally
+			{
+				store.Replaying = false;
+			}
+			store.Changed();
+		}
+
+		public void ClearTransactions()
+		{
+			undo.Clear();
+			redo.Clear();
+		}
+	}
+
+	/// <summary>Copies of the copied or cut objects, pasted as new copies; drag data names the dragged objects themselves.</summary>
+	internal class ClipboardManager : IClipboardManager
+	{
+		private const string Format = "Syritia.ObjectStore.ObjectDescriptors";
+		private readonly ObjectStoreComponent store;
+		private readonly List<XElement> items = new List<XElement>();
+		private readonly List<Type> types = new List<Type>();
+
+		public ClipboardManager(ObjectStoreComponent store)
+		{
+			this.store = store;
+		}
+
+		public ObjectDescriptor[] GetDropData(IDataObject data)
+		{
+			return data != null && data.GetDataPresent(Format) ? data.GetData(Format) as ObjectDescriptor[] : null;
+		}
+
+		public IDataObject GetDragData(object[] objects)
+		{
+			return new DataObject(Format, Array.ConvertAll(objects, o => new ObjectDescriptor(o)));
+		}
+
+		public object GetObject(ObjectDescriptor descriptor)
+		{
+			return descriptor.Object;
+		}
+
+		public object GetObject(ObjectDescriptor descriptor, IDomainRoot root)
+		{
+			var obj = descriptor.Object as DomainObject;
+			return obj == null ? descriptor.Object : Copy(obj.Write());
+		}
+
+		private static DomainObject Copy(XElement element)
+		{
+			var read = new Dictionary<string, DomainObject>();
+			var links = new List<Action>();
+			DomainObject copy = DomainObject.Read(element, read, links, true);
+			links.ForEach(link => link());
+			return copy;
+		}
+
+		/// <summary>The domain objects (not roots) that the data is or holds; role objects stand for their suppliers.</summary>
+		private static List<DomainObject> Objects(object data)
+		{
+			IEnumerable all = data is IEnumerable && !(data is DomainObject) ? (IEnumerable)data : new[] { data };
+			var objects = new List<DomainObject>();
+			foreach (object o in all)
+			{
+				var obj = (o is IAssociationRoleObject ? ((IAssociationRoleObject)o).Supplier : o) as DomainObject;
+				if (obj == null || obj is IDomainRoot) return new List<DomainObject>();
+				objects.Add(obj);
+			}
+			return objects;
+		}
+
+		public bool IsSupported(object data)
+		{
+			return Objects(data).Count > 0;
+		}
+
+		public void Copy(object data)
+		{
+			List<DomainObject> objects = Objects(data);
+			if (objects.Count == 0) return;
+			items.Clear();
+			types.Clear();
+			items.AddRange(objects.Select(o => o.Write()));
+			types.AddRange(objects.Select(o => o.InterfaceType));
+		}
+
+		public void Cut(IObject[] objects)
+		{
+			Copy(objects);
+			foreach (IObject obj in objects) obj.Remove();
+		}
+
+		public void Paste(IComposite target)
+		{
+			for (int i = 0; i < items.Count; i++) Target(target, types[i]).Add(Copy(items[i]));
+		}
+
+		public bool CanPaste(IComposite target)
+		{
+			var obj = target as DomainObject;
+			return items.Count > 0 && obj != null && !((IObject)obj).Root.IsReadOnly && types.All(t => Target(target, t) != null);
+		}
+
+		/// <summary>The first composition list of the target that takes objects of the type.</summary>
+		private static IDomainObjectList Target(IComposite target, Type type)
+		{
+			return ((DomainObject)target).Compositions().OfType<IDomainObjectList>().FirstOrDefault(l => l.CanAdd(type, -1));
+		}
+
+		public void ClearClipboard()
+		{
+			items.Clear();
+			types.Clear();
+		}
+	}
+
+	/// <summary>The registered catalog files, section "Syritia.ObjectStore.CatalogRegistry" of the program's configuration.</summary>
+	internal class CatalogRegistry : ICatalogRegistry
+	{
+		private const string SectionName = "Syritia.ObjectStore.CatalogRegistry";
+		private readonly ISyritiaConfigurationService configuration;
+
+		public CatalogRegistry(ISyritiaConfigurationService configuration)
+		{
+			this.configuration = configuration;
+			Catalogs = new List<string>(configuration.ReadConfiguration(SectionName) as string[] ?? new string[0]);
+		}
+
+		public IList<string> Catalogs { get; private set; }
+
+		public void Save()
+		{
+			configuration.WriteConfiguration(SectionName, Catalogs.ToArray());
+		}
+	}
+}
