@@ -66,4 +66,87 @@ Public Class InverterOperatorCommTests
         Assert.True(frame.ResponseArrived.WaitOne(5000))
         Assert.Contains("errorCode=""10""", frame.Responses(1))
     End Sub
+
+    ''' <summary>The DTM set to COMn in its settings control, online, with device-1 connected; reference gets its communication reference.</summary>
+    Private Shared Function ConnectDevice(frame As FakeFrame, comNo As Integer, ByRef online As Boolean, ByRef reference As String) As IFdtCommunication
+        Dim dtm As Object = NewDtm(frame)
+        Using host As New Form()
+            Dim control As New ConnectSettingControl()
+            host.Controls.Add(control)
+            host.Show()
+            Assert.True(control.Init("invoke-1", FakeFrame.FunctionCall(1), DirectCast(dtm, IDtm)))
+            Dim port As ComboBox = DirectCast(control.Controls.Find("ComNoCmb", True)(0), ComboBox)
+            port.SelectedIndex = port.Items.Add("COM" & comNo)
+            DirectCast(control.Controls.Find("SetBtn", True)(0), Button).PerformClick()
+        End Using
+        online = DirectCast(dtm, IDtm).SetCommunication(Nothing)
+        Dim channel As Object = DirectCast(dtm, IDtmChannel).GetChannels().Cast(Of IFdtChannel)().Single()
+        DirectCast(channel, IFdtChannelSubTopology).OnAddChild("device-1")
+        Dim communication As IFdtCommunication = DirectCast(channel, IFdtCommunication)
+        Assert.True(communication.ConnectRequest(frame, "invoke-connect", OperatorUuid, "<FDT><ConnectRequest fdt:systemTag=""device-1""/></FDT>"))
+        Dim response As String = WaitResponse(frame, 0)
+        reference = Text.RegularExpressions.Regex.Match(response, "communicationReference=""([^""]+)""").Groups(1).Value
+        Return communication
+    End Function
+
+    Private Shared Function WaitResponse(frame As FakeFrame, index As Integer) As String
+        Do While frame.Responses.Count <= index
+            Assert.True(frame.ResponseArrived.WaitOne(10000), "no response")
+        Loop
+        Return frame.Responses(index)
+    End Function
+
+    ''' <summary>One command (header and text in hex) and the channel's response document.</summary>
+    Private Shared Function Transact(frame As FakeFrame, communication As IFdtCommunication, reference As String, header As String, text As String) As String
+        Dim index As Integer = frame.Responses.Count
+        Assert.True(communication.TransactionRequest("invoke-" & index, "<FDT><TransactionRequest communicationReference=""" & reference & """ headerByte=""" & header & """ textByte=""" & text & """/></FDT>"))
+        Return WaitResponse(frame, index)
+    End Function
+
+    ' READ (22h) of register 1201h (A001): header SOH 22 0002 BCC, text STX 01 12 BCC.
+    Const ReadA001Header As String = "0122020020", ReadA001Text As String = "02011213"
+
+    <Fact>
+    Public Sub ValueWrittenOverTheOperatorLinkReadsBack()
+        Using drive As New DriveSimProcess("--operator", "COM41")
+            Dim frame As New FakeFrame()
+            Dim online As Boolean, reference As String = Nothing
+            Dim communication As IFdtCommunication = ConnectDevice(frame, 41, online, reference)
+            Assert.True(online)
+            Assert.NotEmpty(reference)
+            ' The drive answers with its header (ACK, status 0, length 2) and the value 2 low byte first.
+            Dim response As String = Transact(frame, communication, reference, ReadA001Header, ReadA001Text)
+            Assert.Contains("headerByte=""0600020002""", response)
+            Assert.Contains("textByte=""02020002""", response)
+            ' COPY (21h): register 1201h := 3, then read back.
+            Assert.Contains("TransactionResponse", Transact(frame, communication, reference, "0121040025", "020112030010"))
+            Assert.Contains("textByte=""02030003""", Transact(frame, communication, reference, ReadA001Header, ReadA001Text))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub UnansweredOrBrokenHeaderGivesTheLinkErrorAfterThreeTries()
+        Using drive As New DriveSimProcess("--operator", "COM42")
+            Dim frame As New FakeFrame()
+            Dim online As Boolean, reference As String = Nothing
+            Dim communication As IFdtCommunication = ConnectDevice(frame, 42, online, reference)
+            ' No ACK to the header: 102 (TxHedResTimeout).
+            drive.Command("silent 3")
+            Assert.Contains("errorCode=""102""", Transact(frame, communication, reference, ReadA001Header, ReadA001Text))
+            ' A reply header whose BCC is wrong: 204 (RxHedBccError).
+            drive.Command("badcheck 3")
+            Assert.Contains("errorCode=""204""", Transact(frame, communication, reference, ReadA001Header, ReadA001Text))
+            ' The link works again afterwards.
+            Assert.Contains("textByte=""02020002""", Transact(frame, communication, reference, ReadA001Header, ReadA001Text))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub WithoutTheDriveThePortDoesNotOpenAndConnectFails()
+        Dim frame As New FakeFrame()
+        Dim online As Boolean, reference As String = Nothing
+        ConnectDevice(frame, 49, online, reference)
+        Assert.False(online)
+        Assert.Contains("connectionFailed", frame.Responses(0))
+    End Sub
 End Class

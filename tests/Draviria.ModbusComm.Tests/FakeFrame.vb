@@ -4,11 +4,14 @@ Imports Jigfdt.Fdt100
 
 ''' <summary>The frame side a DTM talks to in these tests: container, events, ActiveX host, topology.</summary>
 Public Class FakeFrame
-    Implements IFdtContainer, IDtmEvents, IFdtActiveX, IFdtTopology, IFdtCommunicationEvents
+    Implements IFdtContainer, IDtmEvents, IFdtActiveX, IFdtTopology, IFdtCommunicationEvents, IFdtDialog, IDtmSingleDeviceDataAccessEvents
 
     Public ReadOnly Messages As New List(Of String)
     Public ReadOnly Responses As New List(Of String)
     Public ReadOnly ResponseArrived As New Threading.AutoResetEvent(False)
+    ''' <summary>What the DTMs report back: "upload/download/function invokeId success", "scan/read/write invokeId response", "online tag state", "released tag".</summary>
+    Public ReadOnly Reports As New List(Of String)
+    Public ReadOnly ReportArrived As New Threading.AutoResetEvent(False)
     Public Child As IDtm
 
     Public Function GetXmlSchemaPath() As String Implements IFdtContainer.GetXmlSchemaPath
@@ -34,29 +37,41 @@ Public Class FakeFrame
     Public Sub OnChannelFunctionChanged(systemTag As String, channelPath As String) Implements IDtmEvents.OnChannelFunctionChanged
     End Sub
     Public Sub OnDownloadFinished(invokeId As String, success As Boolean) Implements IDtmEvents.OnDownloadFinished
+        Report("download " & invokeId & " " & success)
     End Sub
     Public Sub OnFunctionChanged(systemTag As String) Implements IDtmEvents.OnFunctionChanged
     End Sub
     Public Sub OnInvokedFunctionFinished(invokeId As String, success As Boolean) Implements IDtmEvents.OnInvokedFunctionFinished
+        Report("function " & invokeId & " " & success)
     End Sub
     Public Sub OnNavigation(systemTag As String) Implements IDtmEvents.OnNavigation
     End Sub
     Public Sub OnOnlineStateChanged(systemTag As String, onlineState As Boolean) Implements IDtmEvents.OnOnlineStateChanged
+        Report("online " & systemTag & " " & onlineState)
     End Sub
     Public Sub OnParameterChanged(systemTag As String, parameter As String) Implements IDtmEvents.OnParameterChanged
     End Sub
     Public Sub OnPreparedToRelease(systemTag As String) Implements IDtmEvents.OnPreparedToRelease
     End Sub
     Public Sub OnPreparedToReleaseCommunication(systemTag As String) Implements IDtmEvents.OnPreparedToReleaseCommunication
+        Report("released " & systemTag)
     End Sub
     Public Sub OnPrint(systemTag As String, functionCall As String) Implements IDtmEvents.OnPrint
     End Sub
     Public Sub OnProgress(systemTag As String, title As String, percent As Short, show As Boolean) Implements IDtmEvents.OnProgress
     End Sub
     Public Sub OnScanResponse(invokeId As String, response As String) Implements IDtmEvents.OnScanResponse
+        Report("scan " & invokeId & " " & response)
     End Sub
     Public Sub OnUploadFinished(invokeId As String, success As Boolean) Implements IDtmEvents.OnUploadFinished
+        Report("upload " & invokeId & " " & success)
     End Sub
+
+    ''' <summary>A message the DTM shows through the frame: kept with the errors, answered with OK.</summary>
+    Public Function UserDialog(systemTag As String, userMessage As String) As String Implements IFdtDialog.UserDialog
+        OnErrorMessage(systemTag, userMessage)
+        Return "<FDT><UserDialog resultMessage=""ok""/></FDT>"
+    End Function
 
     Public Function CloseActiveXControlRequest(invokeId As String) As Boolean Implements IFdtActiveX.CloseActiveXControlRequest
         Return True
@@ -83,12 +98,24 @@ Public Class FakeFrame
     Public Function GetDtmInfoList() As String Implements IFdtTopology.GetDtmInfoList
         Return Nothing
     End Function
+    ''' <summary>No DTM stands above any other here: an empty parent list.</summary>
     Public Function GetParentNodes(systemTag As String) As String Implements IFdtTopology.GetParentNodes
-        Return Nothing
+        Return "<FDT xmlns=""x-schema:DTMSystemTagListSchema.xml"" xmlns:fdt=""x-schema:FDTDataTypesSchema.xml""><DtmParentList><DtmSystemTagList/></DtmParentList></FDT>"
     End Function
     Public Function MoveChild(systemTag As String, destinationchannelPath As String) As Boolean Implements IFdtTopology.MoveChild
         Return False
     End Function
+
+    Public Sub OnDeviceItemListChanged(systemTag As String) Implements IDtmSingleDeviceDataAccessEvents.OnDeviceItemListChanged
+    End Sub
+    Public Sub OnItemListResponse(invokeId As String, response As String) Implements IDtmSingleDeviceDataAccessEvents.OnItemListResponse
+    End Sub
+    Public Sub OnReadResponse(invokeId As String, response As String) Implements IDtmSingleDeviceDataAccessEvents.OnReadResponse
+        Report("read " & invokeId & " " & response)
+    End Sub
+    Public Sub OnWriteResponse(invokeId As String, response As String) Implements IDtmSingleDeviceDataAccessEvents.OnWriteResponse
+        Report("write " & invokeId & " " & response)
+    End Sub
 
     Public Sub OnAbort(communicationReference As String) Implements IFdtCommunicationEvents.OnAbort
     End Sub
@@ -101,6 +128,28 @@ Public Class FakeFrame
     Public Sub OnTransactionResponse(invokeId As String, response As String) Implements IFdtCommunicationEvents.OnTransactionResponse
         Respond(response)
     End Sub
+    Private Sub Report(text As String)
+        SyncLock Reports
+            Reports.Add(text)
+        End SyncLock
+        ReportArrived.Set()
+    End Sub
+
+    ''' <summary>The first report starting with prefix, waiting up to timeout ms for it.</summary>
+    Public Function WaitReport(prefix As String, Optional timeout As Integer = 20000) As String
+        Dim limit As DateTime = DateTime.Now.AddMilliseconds(timeout)
+        Do
+            SyncLock Reports
+                Dim found As String = Reports.FirstOrDefault(Function(r) r.StartsWith(prefix))
+                If found IsNot Nothing Then Return found
+            End SyncLock
+            ' Reports may come through this thread's message loop.
+            Application.DoEvents()
+            ReportArrived.WaitOne(50)
+        Loop While DateTime.Now < limit
+        Return Nothing
+    End Function
+
     Private Sub Respond(response As String)
         SyncLock Responses
             Responses.Add(response)

@@ -82,4 +82,112 @@ Public Class ModbusCommTests
             Assert.False(control.Init("invoke-1", FakeFrame.FunctionCall(2), DirectCast(dtm, IDtm)))
         End Using
     End Sub
+
+    Const TcpUuid As String = "59629a41-285f-11db-a98b-0800200c9a66"
+    ''' <summary>The system tag the channels give a connection made for a scan (no device DTM behind it).</summary>
+    Const ScanTag As String = "00000000-0000-0000-0000-000000000000"
+    Const TcpNamespaces As String = "xmlns=""x-schema:HITModbusCommunicationSchema.xml"" xmlns:fdt=""x-schema:FDTDataTypesSchema.xml"" xmlns:mb=""x-schema:HITModbusAddressSchema.xml"""
+
+    ''' <summary>Sets a text setting of the DTM (ScanStartIP, PortName ...) as its settings controls write it.</summary>
+    Private Shared Sub SetSetting(dtm As Object, name As String, value As String)
+        Dim doc As String = DirectCast(dtm, IDtmParameter).GetParameters("FDT")
+        doc = Text.RegularExpressions.Regex.Replace(doc, "(name=""" & name & """[\s\S]*?string="")[^""]*""", "${1}" & value & """")
+        Assert.True(DirectCast(dtm, IDtmParameter).SetParameters("FDT", doc))
+    End Sub
+
+    Private Shared Function WaitResponse(frame As FakeFrame, index As Integer) As String
+        Do While frame.Responses.Count <= index
+            Assert.True(frame.ResponseArrived.WaitOne(15000), "no response")
+        Loop
+        Return frame.Responses(index)
+    End Function
+
+    ''' <summary>The online TCP channel of a new DTM with a connection to unit 1 at 127.0.0.1:port; reference gets its reference or Nothing.</summary>
+    Private Shared Function TcpConnect(frame As FakeFrame, port As Integer, ByRef reference As String) As IFdtCommunication
+        Dim dtm As Object = NewDtm(frame, TcpUuid)
+        Assert.True(DirectCast(dtm, IDtm).SetCommunication(Nothing))
+        Dim channel As IFdtCommunication = DirectCast(dtm, IDtmChannel).GetChannels().Cast(Of IFdtCommunication)().Single()
+        Assert.True(channel.ConnectRequest(frame, "connect", TcpUuid, "<FDT " & TcpNamespaces & "><ConnectRequest fdt:systemTag=""" & ScanTag & """>" &
+            "<mb:ModbusTCP tcpAddress=""127.0.0.1"" tcpPort=""" & port & """ slaveAddress=""1""/></ConnectRequest></FDT>"))
+        Dim response As String = WaitResponse(frame, 0)
+        Dim m As Text.RegularExpressions.Match = Text.RegularExpressions.Regex.Match(response, "<ConnectResponse[^>]*communicationReference=""([^""]+)""")
+        reference = If(m.Success, m.Groups(1).Value, Nothing)
+        Return channel
+    End Function
+
+    Private Shared Function Transact(frame As FakeFrame, channel As IFdtCommunication, request As String) As String
+        Dim index As Integer = frame.Responses.Count
+        Assert.True(channel.TransactionRequest("invoke-" & index, "<FDT " & TcpNamespaces & ">" & request & "</FDT>"))
+        Return WaitResponse(frame, index)
+    End Function
+
+    <Fact>
+    Public Sub TcpScanFindsTheDrivesModel()
+        ' The scan asks port 502 of every address in the range: the stand-in listens on one loopback address of its own.
+        Dim ip As String = "127.0.0." & New Random().Next(2, 250)
+        Using sim As New DriveSimProcess("--tcp", ip & ":502")
+            Dim frame As New FakeFrame()
+            Dim dtm As Object = NewDtm(frame, TcpUuid)
+            SetSetting(dtm, "ScanStartIP", ip)
+            SetSetting(dtm, "ScanEndIP", ip)
+            Assert.True(DirectCast(dtm, IDtm).SetCommunication(Nothing))
+            Dim channel As Object = DirectCast(dtm, IDtmChannel).GetChannels().Cast(Of IFdtChannel)().Single()
+            Assert.True(DirectCast(channel, IFdtChannelSubTopology).ScanRequest("scan-1"))
+            Dim report As String = frame.WaitReport("scan scan-1")
+            Assert.Contains("fdt:manufacturerId=""999"" fdt:deviceTypeId=""1"" fdt:subDeviceType=""WJ200""", report)
+            Assert.Contains("tcpAddress=""" & ip & """ tcpPort=""502""", report)
+            ' The drive DTM takes its model, region, capacity and voltage from these variants.
+            Assert.Contains("orderCode=""d105"" deviceTypeVariant=""0001""", report)
+            Assert.Contains("orderCode=""d103"" deviceTypeVariant=""0001""", report)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TcpRegisterWrittenReadsBackAndFaultsAreReported()
+        Dim port As Integer = DriveSimProcess.FreePort()
+        Using sim As New DriveSimProcess("--tcp", "127.0.0.1:" & port)
+            Dim frame As New FakeFrame()
+            Dim reference As String = Nothing
+            Dim channel As IFdtCommunication = TcpConnect(frame, port, reference)
+            Assert.NotNull(reference)
+            ' Register 1201h (4609) := 3 and read back.
+            Assert.Contains("WriteSingleRegisterRsp", Transact(frame, channel, "<WriteSingleRegisterReq communicationReference=""" & reference & """ outputAddress=""4609"" singleRegister=""0003""/>"))
+            Assert.Contains("registerValues=""0003""", Transact(frame, channel, "<ReadHoldingRegistersReq communicationReference=""" & reference & """ startAddress=""4609"" quantity=""1""/>"))
+            ' A register the drive does not have: its exception 02 (illegal data address).
+            Dim absent As String = Transact(frame, channel, "<ReadHoldingRegistersReq communicationReference=""" & reference & """ startAddress=""20481"" quantity=""1""/>")
+            Assert.Contains("ModbusExceptionRsp", absent)
+            Assert.Contains("modbusExceptionCode=""02""", absent)
+            ' No answer within the receive timeout (3 s).
+            sim.Command("silent 1")
+            Assert.Contains("communicationError=""DeviceTimeout""", Transact(frame, channel, "<ReadHoldingRegistersReq communicationReference=""" & reference & """ startAddress=""4609"" quantity=""1""/>"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TcpConnectWithoutTheDriveFails()
+        Dim frame As New FakeFrame()
+        Dim reference As String = Nothing
+        TcpConnect(frame, DriveSimProcess.FreePort(), reference)
+        Assert.Null(reference)
+        Assert.Contains("communicationError=""DeviceDisconnected""", frame.Responses(0))
+    End Sub
+
+    <Fact>
+    Public Sub TcpDriveProgramDownloadedUploadsAgain()
+        Dim port As Integer = DriveSimProcess.FreePort()
+        Using sim As New DriveSimProcess("--tcp", "127.0.0.1:" & port)
+            Dim frame As New FakeFrame()
+            Dim reference As String = Nothing
+            Dim channel As IFdtCommunication = TcpConnect(frame, port, reference)
+            Dim ref As String = "communicationReference=""" & reference & """ "
+            ' The drive program's private requests (functions 64h, 41h, 42h, 43h, 46h, 67h) as the drive DTM sends them.
+            Assert.Contains("EzsqDownLoadReadyRsp", Transact(frame, channel, "<EzsqDownLoadReadyReq " & ref & "requestCode=""1"" frameCount=""00000001""/>"))
+            Assert.Contains("EzsqDownLoadReqRsp", Transact(frame, channel, "<EzsqDownLoadReqReq " & ref & "programData=""0102030405060708""/>"))
+            Assert.Contains("EzsqEepromReqRsp", Transact(frame, channel, "<EzsqEepromReqReq " & ref & "requestCode=""1"" requestParam=""1""/>"))
+            Assert.Contains("frameCount=""00000001""", Transact(frame, channel, "<EzsqUpLoadReadyReq " & ref & "requestCode=""1""/>"))
+            Assert.Contains("programData=""0102030405060708""", Transact(frame, channel, "<EzsqUpLoadReqReq " & ref & "requestCode=""1""/>"))
+            ' A password set is reported as set.
+            Assert.Contains("monitorState=""0001""", Transact(frame, channel, "<EzsqSetPasswordReq " & ref & "pwCtrlCode=""1"" password=""4142000000000000""/>"))
+        End Using
+    End Sub
 End Class

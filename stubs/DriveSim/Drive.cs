@@ -1,0 +1,259 @@
+// Stands in for the drive (inverter) itself: its holding registers and coils as the device definition (.isf) of its
+// model lays them out, EEPROM, run state, drive program and trace data. Own code, written from the request
+// frames the communication DTMs (parts 004, 005, 014) send. Registers are kept by the 1-based number the .isf and the
+// DTMs' XML frames use; a Modbus PDU carries that number less one.
+using System;
+using System.Collections.Generic;
+using System.Globalization;
+using System.IO;
+using System.Text;
+
+namespace DriveSim
+{
+    public sealed class Drive
+    {
+        /// <summary>The register that stores all registers into EEPROM when 1 is written to it (014's Eeprom command).</summary>
+        public const int EepromStoreRegister = 2304;
+        /// <summary>Coils: 1 run, 2 reverse, 4 trip reset, which stops the drive (014's DrivingRun and Reset commands).</summary>
+        public const int RunCoil = 1, ReverseCoil = 2, ResetCoil = 4;
+
+        private readonly object mLock = new object();
+        private readonly Dictionary<int, ushort> mRegisters = new Dictionary<int, ushort>();
+        private Dictionary<int, ushort> mEeprom;
+        private readonly bool[] mCoils = new bool[65537];
+        private readonly List<byte> mProgram = new List<byte>();
+        private byte[] mProgramEeprom = new byte[0];
+        private int mUploadFrame;
+        private byte[] mPassword = new byte[0];
+        private int mTraceSample;
+
+        public string Model { get; private set; }
+
+        /// <summary>Loads the registers of a model from its device definition: each parameter at its default value.</summary>
+        public Drive(string isfPath)
+        {
+            Model = Path.GetFileNameWithoutExtension(isfPath);
+            bool littleEndian = false;
+            Dictionary<string, string> section = null;
+            foreach (string raw in File.ReadAllLines(isfPath, Encoding.Unicode))
+            {
+                string line = raw.Trim();
+                if (line.StartsWith("[", StringComparison.Ordinal))
+                {
+                    AddParameter(section, littleEndian);
+                    section = line == "[parameter]" ? new Dictionary<string, string>() : null;
+                    continue;
+                }
+                int eq = line.IndexOf('=');
+                if (eq < 0 || line.StartsWith("!", StringComparison.Ordinal)) continue;
+                string key = line.Substring(0, eq).Trim(), value = line.Substring(eq + 1).Trim();
+                if (section != null) { if (!section.ContainsKey(key)) section[key] = value; }
+                else if (key == "EndianFlag") littleEndian = value.Equals("True", StringComparison.OrdinalIgnoreCase);
+            }
+            AddParameter(section, littleEndian);
+            mEeprom = new Dictionary<int, ushort>(mRegisters);
+        }
+
+        private void AddParameter(Dictionary<string, string> p, bool littleEndian)
+        {
+            string address, text;
+            if (p == null) return;
+            if (!p.TryGetValue("RegisterNo", out address) && !p.TryGetValue("Address", out address)) return;
+            int reg = Convert.ToInt32(address.TrimStart('$'), 16);
+            int size = p.TryGetValue("Size", out text) ? int.Parse(text, CultureInfo.InvariantCulture) : 2;
+            int decimals = p.TryGetValue("DecimalPlaces", out text) ? int.Parse(text, CultureInfo.InvariantCulture) : 0;
+            double value = p.TryGetValue("DefaultValue", out text) ? double.Parse(text, CultureInfo.InvariantCulture) : 0;
+            long raw = (long)Math.Round(value * Math.Pow(10, decimals));
+            int words = Math.Max(1, size / 2);
+            for (int i = 0; i < words; i++)
+            {
+                int shift = 16 * (littleEndian ? i : words - 1 - i);
+                if (!mRegisters.ContainsKey(reg + i)) mRegisters[reg + i] = (ushort)(raw >> shift);
+            }
+        }
+
+        /// <summary>Sets a register as the drive itself would (a value changed at the drive's own panel).</summary>
+        public void SetRegister(int register, ushort value)
+        {
+            lock (mLock) mRegisters[register] = value;
+        }
+
+        public bool TryGetRegister(int register, out ushort value)
+        {
+            lock (mLock) return mRegisters.TryGetValue(register, out value);
+        }
+
+        /// <summary>Answers one Modbus request PDU (function code first) with the reply PDU.</summary>
+        public byte[] Answer(byte[] pdu)
+        {
+            lock (mLock)
+            {
+                try { return AnswerLocked(pdu); }
+                catch (IndexOutOfRangeException) { return Exception(pdu[0], 3); }
+            }
+        }
+
+        private static byte[] Exception(byte function, byte code) { return new byte[] { (byte)(function | 0x80), code }; }
+
+        private static int Word(byte[] b, int i) { return (b[i] << 8) | b[i + 1]; }
+
+        private byte[] AnswerLocked(byte[] q)
+        {
+            var r = new List<byte> { q[0] };
+            switch (q[0])
+            {
+                case 0x01: // read coils
+                {
+                    int start = Word(q, 1) + 1, count = Word(q, 3);
+                    if (count < 1 || start + count > mCoils.Length) return Exception(q[0], 2);
+                    var bits = new byte[(count + 7) / 8];
+                    for (int i = 0; i < count; i++) if (mCoils[start + i]) bits[i / 8] |= (byte)(1 << (i % 8));
+                    r.Add((byte)bits.Length); r.AddRange(bits);
+                    return r.ToArray();
+                }
+                case 0x03: // read holding registers: only registers the model has
+                {
+                    int start = Word(q, 1) + 1, count = Word(q, 3);
+                    if (count < 1 || count > 125) return Exception(q[0], 3);
+                    r.Add((byte)(count * 2));
+                    for (int i = 0; i < count; i++)
+                    {
+                        ushort v;
+                        if (!mRegisters.TryGetValue(start + i, out v)) return Exception(q[0], 2);
+                        r.Add((byte)(v >> 8)); r.Add((byte)v);
+                    }
+                    return r.ToArray();
+                }
+                case 0x05: // write single coil
+                    WriteCoil(Word(q, 1) + 1, Word(q, 3) == 0xFF00);
+                    return q;
+                case 0x06: // write single register
+                {
+                    int reg = Word(q, 1) + 1;
+                    if (!WriteRegister(reg, (ushort)Word(q, 3))) return Exception(q[0], 2);
+                    return q;
+                }
+                case 0x08: // diagnostics: the query comes back
+                    return q;
+                case 0x0F: // write multiple coils
+                {
+                    int start = Word(q, 1) + 1, count = Word(q, 3);
+                    for (int i = 0; i < count; i++) WriteCoil(start + i, (q[6 + i / 8] & (1 << (i % 8))) != 0);
+                    return new byte[] { q[0], q[1], q[2], q[3], q[4] };
+                }
+                case 0x10: // write multiple registers
+                {
+                    int start = Word(q, 1) + 1, count = Word(q, 3);
+                    for (int i = 0; i < count; i++)
+                        if (!mRegisters.ContainsKey(start + i)) return Exception(q[0], 2);
+                    for (int i = 0; i < count; i++) WriteRegister(start + i, (ushort)Word(q, 6 + 2 * i));
+                    return new byte[] { q[0], q[1], q[2], q[3], q[4] };
+                }
+                case 0x2B: // read device identification (basic: vendor, product code, revision)
+                {
+                    string[] objects = { "Draviria", Model, "1.0" };
+                    r.AddRange(new byte[] { 0x0E, q[2], 0x01, 0x00, 0x00, (byte)objects.Length });
+                    for (int i = 0; i < objects.Length; i++)
+                    {
+                        byte[] text = Encoding.ASCII.GetBytes(objects[i]);
+                        r.Add((byte)i); r.Add((byte)text.Length); r.AddRange(text);
+                    }
+                    return r.ToArray();
+                }
+                case 0x64: // drive program download ready: a new program follows
+                    mProgram.Clear();
+                    r.Add(0);
+                    return r.ToArray();
+                case 0x41: // one frame of drive program
+                    for (int i = 1; i < q.Length; i++) mProgram.Add(q[i]);
+                    r.Add(0);
+                    return r.ToArray();
+                case 0x42: // upload ready: the number of 8-byte frames, low byte first
+                {
+                    mUploadFrame = 0;
+                    int frames = (mProgram.Count + 7) / 8;
+                    r.Add(0); r.AddRange(BitConverter.GetBytes(frames));
+                    return r.ToArray();
+                }
+                case 0x43: // the next 8 bytes of program
+                    r.Add(0);
+                    for (int i = 0; i < 8; i++)
+                    {
+                        int at = mUploadFrame * 8 + i;
+                        r.Add(at < mProgram.Count ? mProgram[at] : (byte)0);
+                    }
+                    mUploadFrame++;
+                    return r.ToArray();
+                case 0x46: // program EEPROM: 0 load, 1 save, 2 clear
+                    switch (Word(q, 1))
+                    {
+                        case 0: mProgram.Clear(); mProgram.AddRange(mProgramEeprom); break;
+                        case 1: mProgramEeprom = mProgram.ToArray(); break;
+                        default: mProgramEeprom = new byte[0]; break;
+                    }
+                    r.Add(0);
+                    return r.ToArray();
+                case 0x67: // program password: 0 query, 1 set, 2 release; the state (1 = set) comes back
+                {
+                    var password = new byte[q[2]];
+                    Array.Copy(q, 3, password, 0, password.Length);
+                    if (q[1] == 1) mPassword = password;
+                    else if (q[1] == 2)
+                    {
+                        if (!Equal(password, mPassword)) return Exception(q[0], 4);
+                        mPassword = new byte[0];
+                    }
+                    r.Add(0); r.Add((byte)(mPassword.Length > 0 ? 1 : 0)); r.Add(0);
+                    return r.ToArray();
+                }
+                case 0x69: // trace data: length, reserve, flags, then samples (2 bytes each) taken since the last read
+                {
+                    var data = new List<byte>();
+                    for (int i = 0; i < 8; i++, mTraceSample++)
+                    {
+                        var v = (short)(1000 * Math.Sin(mTraceSample / 10.0));
+                        data.Add((byte)(v >> 8)); data.Add((byte)v);
+                    }
+                    r.Add((byte)(data.Count + 2)); r.Add(0); r.Add(0); r.AddRange(data);
+                    return r.ToArray();
+                }
+                case 0x6A: // delete trace data read
+                    r.Add(0);
+                    return r.ToArray();
+                default:
+                    return Exception(q[0], 1);
+            }
+        }
+
+        private static bool Equal(byte[] a, byte[] b)
+        {
+            if (a.Length != b.Length) return false;
+            for (int i = 0; i < a.Length; i++) if (a[i] != b[i]) return false;
+            return true;
+        }
+
+        private void WriteCoil(int coil, bool on)
+        {
+            if (coil == ResetCoil) { if (on) mCoils[RunCoil] = false; return; }
+            mCoils[coil] = on;
+        }
+
+        private bool WriteRegister(int reg, ushort value)
+        {
+            if (reg == EepromStoreRegister)
+            {
+                if (value == 1) mEeprom = new Dictionary<int, ushort>(mRegisters);
+                return true;
+            }
+            if (!mRegisters.ContainsKey(reg)) return false;
+            mRegisters[reg] = value;
+            return true;
+        }
+
+        /// <summary>The value a register will have after a power cycle (its EEPROM copy).</summary>
+        public bool TryGetEeprom(int register, out ushort value)
+        {
+            lock (mLock) return mEeprom.TryGetValue(register, out value);
+        }
+    }
+}
