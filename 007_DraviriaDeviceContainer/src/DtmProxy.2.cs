@@ -30,6 +30,10 @@ namespace Draviria.DeviceContainer
                 }
                 this.isPrivateDataDirty = true;
             }
+            else
+            {
+                this.GetParams();
+            }
             this.stateMachine = "running";
             this.GetChannels();
             this.GetFunctions();

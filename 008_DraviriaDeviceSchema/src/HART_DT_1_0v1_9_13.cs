@@ -541,6 +541,9 @@ namespace Draviria.DeviceSchema {
         }
     }
 
+    /// <summary>The values of Fdt_Value's readAccess and writeAccess (1: access).</summary>
+    public static class Fdt_Access { public const int Common_Access_none = 0; }
+
     [System.CodeDom.Compiler.GeneratedCodeAttribute("xsd", "2.0.50727.42")]
     [System.SerializableAttribute()]
     [System.Xml.Serialization.XmlTypeAttribute(AnonymousType=true)]

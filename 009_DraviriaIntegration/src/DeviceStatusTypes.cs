@@ -28,6 +28,26 @@ namespace Draviria.Integration
         /// <summary>
         /// 対象外
         /// </summary>
-        Invalid
+        Invalid,
+        /// <summary>機器状態表示なし(別名)</summary>
+        None = Empty,
+        /// <summary>状態不明</summary>
+        Unknown,
+        /// <summary>準備完了</summary>
+        Ready,
+        /// <summary>接続中</summary>
+        Connected,
+        /// <summary>接続中(別名)</summary>
+        Online = Connected,
+        /// <summary>アップロード中</summary>
+        Uploading,
+        /// <summary>ダウンロード中</summary>
+        Downloading,
+        /// <summary>接続中(エラー)</summary>
+        OnlineError,
+        /// <summary>接続中(警告)</summary>
+        OnlineWarning,
+        /// <summary>機器状態エラー</summary>
+        StatusError
     }
 }

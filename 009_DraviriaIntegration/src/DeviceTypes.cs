@@ -23,6 +23,24 @@ namespace Draviria.Integration
         /// <summary>
         /// 計器本体
         /// </summary>
-        Device
+        Device,
+        /// <summary>不明(別名)</summary>
+        None = Unknown,
+        /// <summary>ドライブ(計器本体の別名)</summary>
+        Driver = Device,
+        /// <summary>フィールドバス</summary>
+        Fieldbus,
+        /// <summary>ホスト</summary>
+        Host,
+        /// <summary>モータ</summary>
+        Motor,
+        /// <summary>シミュレーションモータ</summary>
+        SimuMotor,
+        /// <summary>コントローラ</summary>
+        Controller,
+        /// <summary>インデクサ</summary>
+        Indexer,
+        /// <summary>通信(HAB)</summary>
+        CommunicationHAB
     }
 }

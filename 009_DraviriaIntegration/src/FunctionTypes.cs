@@ -34,5 +34,27 @@ namespace Draviria.Integration
         /// 標準機能
         /// </summary>
         StandardFunction,
+        /// <summary>標準機能(別名)</summary>
+        Standard = StandardFunction,
+        /// <summary>接続</summary>
+        Connection,
+        /// <summary>診断</summary>
+        Diagnosis,
+        /// <summary>モニタ</summary>
+        Monitor,
+        /// <summary>アクションボタン</summary>
+        ActionButton,
+        /// <summary>アクションボタン(通常)</summary>
+        ActionButtonNormal,
+        /// <summary>COMポートコマンド</summary>
+        COM_PortCommand,
+        /// <summary>コマンド</summary>
+        Command,
+        /// <summary>履歴メモ読込</summary>
+        LoadMemo,
+        /// <summary>履歴メモ保存</summary>
+        SaveMemo,
+        /// <summary>設定</summary>
+        Config,
     }
 }

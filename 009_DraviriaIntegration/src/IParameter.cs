@@ -138,6 +138,24 @@ namespace Draviria.Integration
         /// <summary>
         /// 対象外
         /// </summary>
-        Invalid
+        Invalid,
+        /// <summary>状態なし(別名)</summary>
+        None = Unknown,
+        /// <summary>警告(別名)</summary>
+        WARNING = Warning,
+        /// <summary>異常(別名)</summary>
+        ERROR = Error,
+        /// <summary>有効</summary>
+        Enabled,
+        /// <summary>非表示</summary>
+        Hidden,
+        /// <summary>非表示(別名)</summary>
+        NOT_DISPLAY = Hidden,
+        /// <summary>読み出し専用</summary>
+        ReadOnly,
+        /// <summary>値なし</summary>
+        Empty,
+        /// <summary>変更あり</summary>
+        Changed
     }
 }

@@ -18,6 +18,8 @@ namespace Draviria.Integration
         /// <summary>
         /// 取消による変更
         /// </summary>
-        Undo
+        Undo,
+        /// <summary>値の変更(読み出し・書き込み)</summary>
+        Value
     }
 }

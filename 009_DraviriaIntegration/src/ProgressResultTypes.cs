@@ -16,6 +16,12 @@ namespace Draviria.Integration
         /// <summary>
         /// キャンセルが押下された
         /// </summary>
-        Canceled
+        Canceled,
+        /// <summary>正常終了(別名)</summary>
+        Succeeded = Success,
+        /// <summary>エラー(別名)</summary>
+        Failed = Error,
+        /// <summary>キャンセル(別名)</summary>
+        Cancelled = Canceled
     }
 }

@@ -1,4 +1,4 @@
-using System.Collections.Generic;
+﻿using System.Collections.Generic;
 using Draviria.IntegrationDomain.Converter;
 
 namespace Draviria.IntegrationDomain
@@ -16,6 +16,14 @@ namespace Draviria.IntegrationDomain
 		/// <summary>
 		/// Graph形式
 		/// </summary>
-		Graph
+		Graph,
+		/// <summary>List形式(別名)</summary>
+		Normal = List,
+		/// <summary>Graph形式(別名)</summary>
+		PlotGraph = Graph,
+		/// <summary>タイムチャート</summary>
+		TimeChart,
+		/// <summary>FFT</summary>
+		FFT
 	}
 }

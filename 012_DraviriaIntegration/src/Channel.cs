@@ -307,7 +307,7 @@ namespace Draviria.Integration
 
             // The channel data is moved to the same index so its order matches mDevices; this
             // relies on both lists having the same order before the move.
-            mChannelData.Move(device.DeviceData, index);
+            mChannelData.Move((IDeviceData)device.DeviceData, index);
         }
 
         /// <summary>

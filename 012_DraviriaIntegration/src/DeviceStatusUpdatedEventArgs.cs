@@ -31,7 +31,7 @@ namespace Draviria.Integration
             {
                 mDeviceStatus = DeviceStatusTypes.Ready;
             }
-            else if (string.Compare(deviceStatus, DeviceStatusTypes.Connected.ToString(), StringComparison.InvariantCultureIgnoreCase) == 0)
+            else if (string.Compare(deviceStatus, nameof(DeviceStatusTypes.Connected), StringComparison.InvariantCultureIgnoreCase) == 0)
             {
                 mDeviceStatus = DeviceStatusTypes.Connected;
             }

@@ -45,6 +45,7 @@ namespace Draviria.Integration
 
 		/// <summary>
 		/// 起動しているエディタフレーム種類を示す定義です。
+		/// 呼び出し側が別の名前で読む画面は、最も詳しい名前(…Window)の値を指します。
 		/// </summary>
 		public enum EnumEditorFrame
 		{
@@ -52,27 +53,38 @@ namespace Draviria.Integration
 			/// <summary>
 			/// デバイス追加画面
 			/// </summary>
-			AddDevice = 0,
+			DeviceAddingWindow = 0,
+			AddDevice = DeviceAddingWindow,
+			DeviceAddingEditor = DeviceAddingWindow,
 
 			/// <summary>
 			/// デバイスビュー
 			/// </summary>
-			DeviceView = 1,
+			DeviceViewWindow = 1,
+			DeviceView = DeviceViewWindow,
+			Device = DeviceViewWindow,
 
 			/// <summary>
 			/// コンフィグレーション
 			/// </summary>
-			Configuration = 2,
+			ConfigurationWindow = 2,
+			Configuration = ConfigurationWindow,
 
 			/// <summary>
 			/// パラメータエディタ
 			/// </summary>
-			Parameter = 3,
+			ParameterSetWindow = 3,
+			Parameter = ParameterSetWindow,
+			ParameterSet = ParameterSetWindow,
+			ParameterViewerEditor = ParameterSetWindow,
 
 			/// <summary>
 			/// プログラムエディタ
 			/// </summary>
-			Program = 4,
+			ProgramWindow = 4,
+			Program = ProgramWindow,
+			ProgramEditor = ProgramWindow,
+			PmacViewerEditor = ProgramWindow,
 
 			/// <summary>
 			/// モニタエディタ(リスト)

@@ -269,7 +269,7 @@ namespace Draviria.Integration
         {
             // The data item is added before the wrapper, so both lists end with the new item at
             // the same index.
-            this.mMonitorData.Items.Add(item.MonitorItemData);
+            this.mMonitorData.Items.Add((IMonitorItemData)item.MonitorItemData);
             this.mItems.Add(item);
             this.OnPropertyChanged("Items");
         }

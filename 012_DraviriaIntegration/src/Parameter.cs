@@ -763,7 +763,7 @@ namespace Draviria.Integration
                 }
 
                 // ステータスがV_HIDDENの場合は、「Hidden」を返す。
-                if (String.Compare(status, ParameterStatuses.Hidden.ToString(),
+                if (String.Compare(status, nameof(ParameterStatuses.Hidden),
                     StringComparison.InvariantCultureIgnoreCase) == 0)
                 {
                     return ParameterStatuses.Hidden;

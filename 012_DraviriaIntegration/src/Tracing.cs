@@ -12,6 +12,15 @@ namespace Draviria.Integration
         /// </summary>
         private static TraceSource mTraceSource = new TraceSource("Draviria.IntegrationImpl", SourceLevels.All);
 
+        /// <summary>
+        /// Trace IDs of the classes that trace.
+        /// </summary>
+        internal static class TraceID
+        {
+            public const int Channel = 1;
+            public const int CreateNewProjectCommand = 2;
+        }
+
         #region Interface
 
         /// <summary>

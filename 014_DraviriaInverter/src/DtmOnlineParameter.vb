@@ -8,7 +8,7 @@ Public Class DtmOnlineParameter
     Implements IDisposable
 
 
-    Private WithEvents mFdtInterfaceImpl As FdtInterfaceImpl
+    <NonSerialized()> Private WithEvents mFdtInterfaceImpl As FdtInterfaceImpl
     Public WriteOnly Property FdtInterface() As FdtInterfaceImpl
         Set(ByVal value As FdtInterfaceImpl)
             mFdtInterfaceImpl = value

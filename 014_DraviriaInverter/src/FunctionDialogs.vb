@@ -69,6 +69,7 @@ Friend Class DialogBase
                 items.Add(New KeyValuePair(Of Integer, String)(values(i), If(texts IsNot Nothing AndAlso i < texts.Length, texts(i), values(i).ToString())))
             Next
         End If
+        cb.BindingContext = New BindingContext()
         cb.DataSource = items
         For i As Integer = 0 To items.Count - 1
             If items(i).Key = current Then cb.SelectedIndex = i

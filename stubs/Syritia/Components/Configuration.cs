@@ -11,6 +11,8 @@ namespace Syritia.Components
 	{
 		object ReadConfiguration(string name);
 		void WriteConfiguration(string name, object configuration);
+		/// <summary>Drops the user's copy of the section: the program's configuration is read again.</summary>
+		void ResetUserSection(string name);
 	}
 
 	/// <summary>Base of the configuration classes kept by the configuration service.</summary>
@@ -77,6 +79,15 @@ namespace Syritia.Components
 			inner.LoadXml(text.ToString());
 			section.AppendChild(doc.ImportNode(inner.DocumentElement, true));
 			Directory.CreateDirectory(Path.GetDirectoryName(Path.GetFullPath(userFile)));
+			doc.Save(userFile);
+		}
+
+		public void ResetUserSection(string name)
+		{
+			XmlDocument doc = Load(userFile);
+			XmlElement section = Find(doc, name);
+			if (section == null) return;
+			section.ParentNode.RemoveChild(section);
 			doc.Save(userFile);
 		}
 

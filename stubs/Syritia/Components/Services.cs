@@ -30,12 +30,19 @@ namespace Syritia.Components
 		void Message(string text, MessageSeverity severity);
 		void Message(string text, object tag);
 		void Message(string text, Uri jump);
+		void Message(string text, object tag, MessageSeverity severity);
+		void Message(string text, object tag, Uri jump);
+		void Message(string text, Uri jump, MessageSeverity severity);
+		void Message(string text, object tag, Uri jump, MessageSeverity severity);
+		void Message(string text, object tag, Uri jump, Uri help, MessageSeverity severity);
 	}
 
 	public interface IMessageLogs2
 	{
 		IMessageLog2 GetMessageLog(string name);
 		void ClearMessageLog(string name);
+		/// <summary>Brings the message log of that name to view.</summary>
+		void Show(string name);
 	}
 
 	public interface IJumpResolver

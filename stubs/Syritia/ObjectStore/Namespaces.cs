@@ -3,3 +3,5 @@
 namespace Syritia.ObjectStore.Persistence { internal class NamespaceDoc { } }
 namespace Syritia.Aop { internal class NamespaceDoc { } }
 namespace Syritia.Transactions { internal class NamespaceDoc { } }
+namespace Syritia.ObjectStoreExtensions { internal class NamespaceDoc { } }
+namespace Syritia.ObjectStore.Commands { internal class NamespaceDoc { } }

@@ -22,6 +22,8 @@ namespace Syritia.ObjectStore
 		ObjectStoreConfiguration Configuration { get; }
 		/// <summary>The domain that records the changes made outside a running transaction and that commands use.</summary>
 		ITransactionDomain CurrentTransactionDomain { get; set; }
+		/// <summary>A transaction domain of its own (e.g. of an editor); changes made while it is current are recorded there.</summary>
+		ITransactionDomain CreateTransactionDomain();
 		ICatalogRegistry CatalogRegistry { get; }
 		IMessageHandler MessageHandler { get; }
 		IDomainObjectManager DomainObjectManager { get; }
@@ -73,6 +75,7 @@ namespace Syritia.ObjectStore
 		bool Contains(CultureInfo language);
 
 		event EventHandler<SolutionCancelEventArgs> SolutionCreating;
+		event EventHandler<SolutionEventArgs> SolutionCreated;
 		event EventHandler<EventArgs> SolutionOpened;
 		event EventHandler<SolutionCancelEventArgs> SolutionSaving;
 		event EventHandler<EventArgs> SolutionSaved;
@@ -89,6 +92,8 @@ namespace Syritia.ObjectStore
 	}
 
 	public class SolutionCancelEventArgs : CancelEventArgs { }
+
+	public class SolutionEventArgs : EventArgs { }
 
 	/// <summary>A solution file of another version; Cancel refuses to open it as it is.</summary>
 	public class SolutionVersionConflictEventArgs : CancelEventArgs
@@ -125,6 +130,12 @@ namespace Syritia.ObjectStore
 
 	public interface IDomainObjectManager
 	{
+		/// <summary>The project of the open solution.</summary>
+		IDomainProject WorkingProject { get; }
+		/// <summary>A new object of the class (of a loaded or configured domain object assembly) behind the interface.</summary>
+		object CreateDomainObject(Type interfaceType);
+		/// <summary>The objects that the object's compositions hold at any depth, and the object itself if includeSelf.</summary>
+		IEnumerable<IDomainObject> SelectDescendants(IDomainObject obj, bool includeSelf);
 		bool IsDescendant(IDomainObject ancestor, IDomainObject obj);
 		/// <summary>Takes the object from the single composition that holds it and inserts it into the list.</summary>
 		void Move(IDomainObject obj, IDomainObjectList destination, int index);
@@ -189,6 +200,14 @@ namespace Syritia.ObjectStore
 	{
 		ITransactionDomain Domain { get; }
 		string Name { get; }
+		/// <summary>The command that ran in the transaction, else null.</summary>
+		ICommand Command { get; }
+	}
+
+	public class UndoRedoEventArgs : EventArgs
+	{
+		public UndoRedoEventArgs(ITransaction transaction) { Transaction = transaction; }
+		public ITransaction Transaction { get; private set; }
 	}
 
 	public interface ITransactionDomain
@@ -197,12 +216,22 @@ namespace Syritia.ObjectStore
 		ITransaction NextRedo { get; }
 		bool IsTransactionActive { get; }
 		void StartTransaction(string name);
+		/// <summary>Starts a transaction named by the command and kept on the undo list with it.</summary>
+		void StartTransaction(ICommand command);
 		/// <summary>Ends the innermost transaction; the outermost one goes onto the undo list.</summary>
 		ITransaction CommitTransaction();
 		void RollbackTransaction();
 		void Undo();
 		void Redo();
 		void ClearTransactions();
+		/// <summary>The undo list, the last one undone first.</summary>
+		IList<ITransaction> UndoStack { get; }
+		/// <summary>Undoes the transactions down to and including the one given.</summary>
+		void Undo(ITransaction transaction);
+		/// <summary>Clears the lists; the domain is no more used.</summary>
+		void Close();
+		event EventHandler<UndoRedoEventArgs> UndoneTransaction;
+		event EventHandler<UndoRedoEventArgs> RedoneTransaction;
 	}
 
 	public interface ICommand
@@ -230,8 +259,13 @@ namespace Syritia.ObjectStore
 
 		public void Execute()
 		{
-			ITransactionDomain domain = ObjectStore.CurrentTransactionDomain;
-			domain.StartTransaction(CommandName);
+			Execute(ObjectStore.CurrentTransactionDomain);
+		}
+
+		/// <summary>Runs the command in a transaction of the given domain.</summary>
+		public void Execute(ITransactionDomain domain)
+		{
+			domain.StartTransaction(this);
 			try
 			{
 				DoExecute();
@@ -283,6 +317,10 @@ namespace Syritia.ObjectStore
 		[XmlAttribute] public string DefaultCatalogDirectory { get; set; }
 		/// <summary>A new solution gets a catalog of its own ("prjcat").</summary>
 		[XmlAttribute, DefaultValue(false)] public bool UseProjectCatalog { get; set; }
+		/// <summary>Assemblies of domain object classes that nothing references (CreateDomainObject looks in them too).</summary>
+		[XmlElement("DomainObjectAssembly")] public string[] DomainObjectAssemblies { get; set; }
+		/// <summary>The file extension of project solutions.</summary>
+		[XmlIgnore] public string ProjectExtension { get { return FileTypes.Project; } }
 
 		public static ObjectStoreConfiguration Read(ISyritiaConfigurationService service)
 		{

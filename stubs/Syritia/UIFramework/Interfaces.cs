@@ -99,6 +99,23 @@ namespace Syritia.UIFramework
 		ISyritiaContextMenu GetContextMenu(string name);
 	}
 
+	/// <summary>A category of an editor's toolbox: a control (by assembly and type name) that the toolbox shows.</summary>
+	public class CategoryItem
+	{
+		public string Name { get; set; }
+		public string ControlAssemblyName { get; set; }
+		public string ControlType { get; set; }
+		public bool Selected { get; set; }
+	}
+
+	/// <summary>An editor control that offers toolbox categories.</summary>
+	public interface IToolboxCategoryProvider
+	{
+		IList<CategoryItem> Categories { get; }
+		Control GetCategoryControl(int index);
+		event EventHandler CategoriesChanged;
+	}
+
 	/// <summary>An entry of section "Syritia.UIFramework.UILanguages": a language the program's texts are given in.</summary>
 	[System.Xml.Serialization.XmlRoot("UILanguage")]
 	public class UILanguageConfiguration : Syritia.Components.SyritiaComponentConfigurationListItem

@@ -1,23 +1,30 @@
 // Stand-in for the host framework "Syritia" (not in the repo): the base of the domain objects kept in a solution.
 // Its [Persistent] members, [Composition] children and [Association] references are written to and read from the
-// solution file by reflection over the object's interface; every change is recorded for undo in the store.
+// solution file by reflection over the object's interface, or by the object's own OnWriting and OnReading; compositions
+// are kept by name; every change is recorded for undo in the store.
 using System;
 using System.Collections;
 using System.Collections.Generic;
 using System.ComponentModel;
 using System.Linq;
 using System.Reflection;
+using System.Runtime.Serialization;
 using System.Xml.Linq;
 using Syritia.Internal.ObjectStore;
+using Syritia.Internal.ObjectStore.Data;
+using Syritia.Internal.ObjectStore.Model;
 using Syritia.ObjectStore;
 using Syritia.ObjectStore.DomainObjects;
 using Syritia.ObjectStore.Model;
 
 namespace Syritia.Internal.ObjectStore.DomainObjects
 {
-	public abstract class DomainObject : IDomainObject, IComposite
+	public abstract class DomainObject : AutomationComposite, IDomainObject, IComposite, ISerializable
 	{
 		private DomainObject parent;
+		private string name;
+		/// <summary>The compositions kept by name (see CompositionList).</summary>
+		private readonly Dictionary<string, DomainObjectList<IDomainObject>> compositions = new Dictionary<string, DomainObjectList<IDomainObject>>();
 		/// <summary>The solution of a root object.</summary>
 		internal Solution Owner;
 		/// <summary>The list that holds the object, if one does.</summary>
@@ -30,13 +37,46 @@ namespace Syritia.Internal.ObjectStore.DomainObjects
 			Id = Guid.NewGuid().ToString("N");
 		}
 
+		protected DomainObject(AutomationRoot root, AutomationComposite container, int id, string name, int index, short switches, AutomationComposite parent) : this() { }
+
+		protected DomainObject(AutomationRoot root, string name, InitializeArgs args) : this() { }
+
+		protected DomainObject(DomainObject original, AutomationComposite parent, CopyArguments args) : this() { }
+
+		protected DomainObject(DomainObject original) : this() { }
+
+		protected DomainObject(SerializationInfo info, StreamingContext context)
+		{
+			Id = info.GetString("Id");
+		}
+
+		public override void GetObjectData(SerializationInfo info, StreamingContext context)
+		{
+			info.AddValue("Id", Id);
+		}
+
+		/// <summary>The composition of that name, made on first use.</summary>
+		internal DomainObjectList<IDomainObject> GetComposition(string compositionName)
+		{
+			DomainObjectList<IDomainObject> list;
+			if (!compositions.TryGetValue(compositionName, out list))
+				compositions.Add(compositionName, list = new DomainObjectList<IDomainObject>(this, compositionName, true));
+			return list;
+		}
+
 		public string Id { get; internal set; }
 
 		public abstract Type InterfaceType { get; }
 
-		public virtual string Name
+		public override string Name
 		{
-			get { return Container == null ? InterfaceType.Name : Container.Name + "#" + Id; }
+			get { return name ?? (Container == null ? InterfaceType.Name : Container.Name + "#" + Id); }
+			set { name = value; }
+		}
+
+		public override string[] SystemPath
+		{
+			get { return parent == null ? new[] { Name } : parent.SystemPath.Concat(new[] { Name }).ToArray(); }
 		}
 
 		public DomainObject Parent
@@ -128,6 +168,7 @@ namespace Syritia.Internal.ObjectStore.DomainObjects
 			foreach (PropertyInfo info in Members(DomainObjectsHelper.IsComposition))
 			{
 				object value = info.GetValue(this, null);
+				if (value is string) continue;
 				if (value is IEnumerable) yield return (IEnumerable)value;
 				else if (value != null) yield return new[] { value };
 			}
@@ -143,16 +184,34 @@ namespace Syritia.Internal.ObjectStore.DomainObjects
 			return Attribute.IsDefined(info, typeof(PersistentAttribute), true);
 		}
 
+		/// <summary>Writes the object's fields; by default its [Persistent] members.</summary>
+		protected virtual void OnWriting(IFieldWriter writer)
+		{
+			if (Overrides("OnWriting")) return;
+			foreach (PropertyInfo info in Members(IsPersistent))
+				writer.Write(info.Name, info.GetValue(this, null));
+		}
+
+		/// <summary>Reads the object's fields; by default its [Persistent] members.</summary>
+		protected virtual void OnReading(IFieldReader reader)
+		{
+			if (Overrides("OnReading")) return;
+			var fields = (XmlFieldAccess)reader;
+			foreach (PropertyInfo info in Members(IsPersistent))
+				if (fields.Contains(info.Name)) info.SetValue(this, fields.ReadValue(info.Name, info.PropertyType), null);
+		}
+
+		/// <summary>Whether a class below DomainObject reads or writes its own fields.</summary>
+		private bool Overrides(string method)
+		{
+			return GetType().GetMethod(method, BindingFlags.Instance | BindingFlags.NonPublic).DeclaringType != typeof(DomainObject);
+		}
+
 		/// <summary>The object as XML: its type and id, its persistent fields, its children and its references.</summary>
 		internal XElement Write()
 		{
 			var element = new XElement("Object", new XAttribute("Type", GetType().FullName + ", " + GetType().Assembly.GetName().Name), new XAttribute("Id", Id));
-			foreach (PropertyInfo info in Members(IsPersistent))
-			{
-				object value = info.GetValue(this, null);
-				if (value != null)
-					element.Add(new XElement("Field", new XAttribute("Name", info.Name), TypeDescriptor.GetConverter(info.PropertyType).ConvertToInvariantString(value)));
-			}
+			OnWriting(new XmlFieldAccess(element));
 			foreach (PropertyInfo info in Members(DomainObjectsHelper.IsComposition))
 				element.Add(new XElement("Composition", new XAttribute("Name", info.Name), Items(info).Select(o => o.Write())));
 			foreach (PropertyInfo info in Members(DomainObjectsHelper.IsAssociation))
@@ -163,7 +222,7 @@ namespace Syritia.Internal.ObjectStore.DomainObjects
 		private IEnumerable<DomainObject> Items(PropertyInfo info)
 		{
 			object value = info.GetValue(this, null);
-			return value is IEnumerable ? ((IEnumerable)value).Cast<DomainObject>() : value == null ? new DomainObject[0] : new[] { (DomainObject)value };
+			return value is IEnumerable ? ((IEnumerable)value).OfType<DomainObject>() : value is DomainObject ? new[] { (DomainObject)value } : new DomainObject[0];
 		}
 
 		/// <summary>
@@ -176,18 +235,15 @@ namespace Syritia.Internal.ObjectStore.DomainObjects
 			string id = (string)element.Attribute("Id");
 			if (!newIds) obj.Id = id;
 			read[id] = obj;
-			foreach (XElement field in element.Elements("Field"))
-			{
-				PropertyInfo info = obj.Member((string)field.Attribute("Name"));
-				info.SetValue(obj, TypeDescriptor.GetConverter(info.PropertyType).ConvertFromInvariantString(field.Value), null);
-			}
+			obj.OnReading(new XmlFieldAccess(element));
 			foreach (XElement composition in element.Elements("Composition"))
 			{
 				PropertyInfo info = obj.Member((string)composition.Attribute("Name"));
 				foreach (XElement child in composition.Elements("Object"))
 				{
 					DomainObject item = Read(child, read, links, newIds);
-					var list = info.GetValue(obj, null) as IList;
+					object value = info.GetValue(obj, null);
+					var list = value as IList ?? (value is ICompositionList ? (IList)((ICompositionList)value).List : null);
 					if (list != null) list.Add(item);
 					else info.SetValue(obj, item, null);
 				}

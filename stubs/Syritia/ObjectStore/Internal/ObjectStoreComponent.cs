@@ -22,6 +22,10 @@ namespace Syritia.Internal.ObjectStore
 		private ClipboardManager clipboard;
 		private ObjectStoreConfiguration configuration;
 		private ITransactionDomain currentDomain;
+		/// <summary>The store's own domain, current when no other is set.</summary>
+		private ITransactionDomain defaultDomain;
+		/// <summary>The class behind each domain object interface asked for.</summary>
+		private readonly Dictionary<Type, Type> classes = new Dictionary<Type, Type>();
 		private readonly IMessageHandler messageBoxes = new MessageBoxHandler();
 
 		public event EventHandler<ObjectStoreChangeEventArgs> ObjectStoreChanged;
@@ -31,7 +35,7 @@ namespace Syritia.Internal.ObjectStore
 		{
 			configuration = ObjectStoreConfiguration.Read(ConfigurationService);
 			Registry = new CatalogRegistry(ConfigurationService);
-			currentDomain = new TransactionDomain(this);
+			currentDomain = defaultDomain = new TransactionDomain(this);
 			solution = new Solution(this);
 			clipboard = new ClipboardManager(this);
 		}
@@ -55,6 +59,7 @@ namespace Syritia.Internal.ObjectStore
 			get { return currentDomain; }
 			set
 			{
+				value = value ?? defaultDomain;
 				if (value == currentDomain) return;
 				currentDomain = value;
 				if (TransactionDomainChanged != null) TransactionDomainChanged(this, EventArgs.Empty);
@@ -69,7 +74,8 @@ namespace Syritia.Internal.ObjectStore
 		internal void Record(Action undo, Action redo)
 		{
 			if (Replaying || !solution.IsOpen) return;
-			(Active ?? currentDomain as TransactionDomain).Record(undo, redo);
+			TransactionDomain domain = Active ?? currentDomain as TransactionDomain;
+			if (domain != null) domain.Record(undo, redo);
 			solution.SetDirty();
 		}
 
@@ -86,6 +92,44 @@ namespace Syritia.Internal.ObjectStore
 		internal IEnumerable<DomainObject> AllObjects()
 		{
 			return solution.Roots.SelectMany(r => r.Descendants());
+		}
+
+		public ITransactionDomain CreateTransactionDomain()
+		{
+			return new TransactionDomain(this);
+		}
+
+		public IDomainProject WorkingProject
+		{
+			get { return solution.WorkingProject as IDomainProject; }
+		}
+
+		public IEnumerable<IDomainObject> SelectDescendants(IDomainObject obj, bool includeSelf)
+		{
+			return ((DomainObject)obj).Descendants().Where(o => includeSelf || o != obj).Cast<IDomainObject>().ToList();
+		}
+
+		public object CreateDomainObject(Type interfaceType)
+		{
+			Type type;
+			if (!classes.TryGetValue(interfaceType, out type))
+			{
+				foreach (string name in configuration.DomainObjectAssemblies ?? new string[0]) Assembly.Load(name);
+				var candidates = AppDomain.CurrentDomain.GetAssemblies().SelectMany(Types)
+					.Where(t => !t.IsAbstract && typeof(DomainObject).IsAssignableFrom(t) && interfaceType.IsAssignableFrom(t)).ToList();
+				// The class whose InterfaceType is the interface, else one that implements it.
+				type = candidates.FirstOrDefault(t => ((DomainObject)Activator.CreateInstance(t, true)).InterfaceType == interfaceType) ?? candidates.FirstOrDefault();
+				if (type == null) throw new ArgumentException("No domain object class implements " + interfaceType.FullName + ".", "interfaceType");
+				classes[interfaceType] = type;
+			}
+			return Activator.CreateInstance(type, true);
+		}
+
+		private static IEnumerable<Type> Types(Assembly assembly)
+		{
+			try { return assembly.GetTypes(); }
+			catch (ReflectionTypeLoadException e) { return e.Types.Where(t => t != null); }
+			catch (NotSupportedException) { return new Type[0]; }
 		}
 
 		public object GetObject(string id)
@@ -186,28 +230,44 @@ namespace Syritia.Internal.ObjectStore
 			public Transaction(ITransactionDomain domain, string name) { Domain = domain; Name = name; }
 			public ITransactionDomain Domain { get; private set; }
 			public string Name { get; private set; }
+			public ICommand Command { get; set; }
 		}
 
 		private readonly ObjectStoreComponent store;
-		private readonly Stack<Transaction> undo = new Stack<Transaction>(), redo = new Stack<Transaction>();
+		/// <summary>The undo and redo lists, the last entry undone or redone first.</summary>
+		private readonly List<ITransaction> undo = new List<ITransaction>(), redo = new List<ITransaction>();
 		/// <summary>For each running (nested) transaction, the number of changes recorded before it started.</summary>
 		private readonly Stack<int> levels = new Stack<int>();
 		private Transaction active;
+		/// <summary>The domain whose transaction ran when this one's started (a domain of its own used inside a command).</summary>
+		private TransactionDomain outer;
+
+		public event EventHandler<UndoRedoEventArgs> UndoneTransaction;
+		public event EventHandler<UndoRedoEventArgs> RedoneTransaction;
 
 		public TransactionDomain(ObjectStoreComponent store)
 		{
 			this.store = store;
 		}
 
-		public ITransaction NextUndo { get { return undo.Count > 0 ? undo.Peek() : null; } }
-		public ITransaction NextRedo { get { return redo.Count > 0 ? redo.Peek() : null; } }
+		public ITransaction NextUndo { get { return undo.Count > 0 ? undo[undo.Count - 1] : null; } }
+		public ITransaction NextRedo { get { return redo.Count > 0 ? redo[redo.Count - 1] : null; } }
 		public bool IsTransactionActive { get { return levels.Count > 0; } }
+		public IList<ITransaction> UndoStack { get { return undo.AsReadOnly(); } }
 
 		public void StartTransaction(string name)
 		{
 			if (active == null) active = new Transaction(this, name);
+			if (levels.Count == 0) outer = store.Active;
 			levels.Push(active.Undo.Count);
 			store.Active = this;
+		}
+
+		/// <summary>The command is kept with the outermost transaction.</summary>
+		public void StartTransaction(ICommand command)
+		{
+			StartTransaction(command.CommandName);
+			if (active.Command == null) active.Command = command;
 		}
 
 		public ITransaction CommitTransaction()
@@ -215,7 +275,11 @@ namespace Syritia.Internal.ObjectStore
 			if (levels.Count == 0) throw new InvalidOperationException("No transaction is running.");
 			levels.Pop();
 			Transaction t = active;
-			if (levels.Count == 0) End(t);
+			if (levels.Count == 0)
+			{
+				store.Active = outer;
+				End(t);
+			}
 			return t;
 		}
 
@@ -230,16 +294,15 @@ namespace Syritia.Internal.ObjectStore
 			if (levels.Count == 0)
 			{
 				active = null;
-				store.Active = null;
+				store.Active = outer;
 			}
 		}
 
 		private void End(Transaction t)
 		{
 			active = null;
-			store.Active = null;
-			if (t.Undo.Count == 0) return;
-			undo.Push(t);
+			if (t.Undo.Count == 0 && t.Command == null) return;
+			undo.Add(t);
 			redo.Clear();
 		}
 
@@ -253,16 +316,26 @@ namespace Syritia.Internal.ObjectStore
 
 		public void Undo()
 		{
-			Transaction t = undo.Pop();
+			var t = (Transaction)undo[undo.Count - 1];
+			undo.RemoveAt(undo.Count - 1);
 			Play(Enumerable.Reverse(t.Undo));
-			redo.Push(t);
+			redo.Add(t);
+			if (UndoneTransaction != null) UndoneTransaction(this, new UndoRedoEventArgs(t));
+		}
+
+		public void Undo(ITransaction transaction)
+		{
+			if (!undo.Contains(transaction)) return;
+			while (redo.Count == 0 || redo[redo.Count - 1] != transaction) Undo();
 		}
 
 		public void Redo()
 		{
-			Transaction t = redo.Pop();
+			var t = (Transaction)redo[redo.Count - 1];
+			redo.RemoveAt(redo.Count - 1);
 			Play(t.Redo);
-			undo.Push(t);
+			undo.Add(t);
+			if (RedoneTransaction != null) RedoneTransaction(this, new UndoRedoEventArgs(t));
 		}
 
 		private void Play(IEnumerable<Action> actions)
@@ -283,6 +356,11 @@ namespace Syritia.Internal.ObjectStore
 		{
 			undo.Clear();
 			redo.Clear();
+		}
+
+		public void Close()
+		{
+			ClearTransactions();
 		}
 	}
 

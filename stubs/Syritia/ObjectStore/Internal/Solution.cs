@@ -23,6 +23,7 @@ namespace Syritia.Internal.ObjectStore
 		private readonly List<CultureInfo> languages = new List<CultureInfo>();
 
 		public event EventHandler<SolutionCancelEventArgs> SolutionCreating;
+		public event EventHandler<SolutionEventArgs> SolutionCreated;
 		public event EventHandler<EventArgs> SolutionOpened;
 		public event EventHandler<SolutionCancelEventArgs> SolutionSaving;
 		public event EventHandler<EventArgs> SolutionSaved;
@@ -103,6 +104,7 @@ namespace Syritia.Internal.ObjectStore
 			if (WorkingProject != null && ProjectAdded != null) ProjectAdded(this, new ProjectEventArgs(WorkingProject));
 			foreach (ICatalog catalog in catalogs.Values.ToList())
 				if (CatalogAdded != null) CatalogAdded(this, new CatalogEventArgs(catalog));
+			if (SolutionCreated != null) SolutionCreated(this, new SolutionEventArgs());
 			OnStateChanged();
 		}
 
