@@ -15,7 +15,7 @@ namespace Draviria.DeviceContainer.Tests
     /// requires that protocol; "OtherDevice" requires a protocol no channel has.
     /// </summary>
     [Guid("7d3c1e52-5a0b-4c1e-9b7a-2f6d8e9a0c11")]
-    public class TestDtm : IDtm, IDtmInformation, IDtmChannel, UCOMIPersistStreamInit
+    public class TestDtm : IDtm, IDtmInformation, IDtmChannel, IDtmParameter, UCOMIPersistStreamInit
     {
         public const string Protocol = "9e1f3a20-0000-4000-8000-00000000a001";
         const string Ns = "xmlns:fdt=\"x-schema:FDTDataTypesSchema.xml\"";
@@ -56,6 +56,14 @@ namespace Draviria.DeviceContainer.Tests
             Container = container;
             return true;
         }
+
+        public string GetParameters(string parameterPath)
+        {
+            return "<FDT xmlns=\"x-schema:DTMParameterSchema.xml\" " + Ns + "><DtmDevice><ExportedVariables><fdt:DtmVariables fdt:name=\""
+                + DeviceName + "\"/></ExportedVariables></DtmDevice></FDT>";
+        }
+
+        public bool SetParameters(string parameterPath, string xmlDocument) { return true; }
 
         public bool InitNew(string deviceType)
         {
