@@ -968,7 +968,7 @@ namespace Draviria.IntegrationUI
                 x = this.ConfigurationDisplay.basePointX + this.ConfigurationDisplay.Items[0].Bounds.Width / 2 - 16;
 
                 index = (int)this.imageList1.Images.IndexOfKey("dummy");
-                this.ConfigurationDisplay.AddItem("", Draviria.Integration.DeviceTypes.None, index, 420, 0, null);
+                this.ConfigurationDisplay.AddItem("", Draviria.Integration.DeviceTypes.None, index, 420, 0, (IList<IDevice>)null);
 
                 beforeitempoint = new Point();
                 tmpp = new Point();
@@ -1063,14 +1063,14 @@ namespace Draviria.IntegrationUI
                 this.ConfigurationDisplay.Visible = true;
                 // The partial view has no host. Item 0 is a dummy at (0,0) that serves only as the
                 // base point.
-                this.ConfigurationDisplay.AddItem("", Draviria.Integration.DeviceTypes.None, index, 0, 0, null);
+                this.ConfigurationDisplay.AddItem("", Draviria.Integration.DeviceTypes.None, index, 0, 0, (IList<IDevice>)null);
                 this.ConfigurationDisplay.basePointX = this.ConfigurationDisplay.Items[0].Bounds.Left;
                 this.ConfigurationDisplay.basePointY = this.ConfigurationDisplay.Items[0].Bounds.Top;
                 x = this.ConfigurationDisplay.basePointX + this.ConfigurationDisplay.Items[0].Bounds.Width / 2 - 16;
                 itempoint = 0;
 
                 index = (int)this.imageList1.Images.IndexOfKey("dummy");
-                this.ConfigurationDisplay.AddItem("", Draviria.Integration.DeviceTypes.None, index, 420, 0, null);
+                this.ConfigurationDisplay.AddItem("", Draviria.Integration.DeviceTypes.None, index, 420, 0, (IList<IDevice>)null);
 
                 y = 10;
                 beforeitempoint.X = x;

@@ -16,6 +16,9 @@ namespace Draviria.IntegrationUI
     /// </summary>
     public class MonitorSet : FormAccessingCommonResources
     {
+        /// <summary>ChannelListGrd の列（No, Device, ID, Name, Unit, Coefficient）。</summary>
+        private enum Items { No, DeviceName, DataName, DataExplain, Unit, Coefficient }
+
         /// <summary>
         /// Inclusive lower bound of the monitor cycle; a parsed value below it is rejected on Set
         /// with the range message.

@@ -1,21 +1,27 @@
 using System;
-using System.Runtime.InteropServices;
+using System.Collections.Generic;
 using System.Drawing;
+using System.Windows.Forms;
 
 namespace Draviria.IntegrationUI
 {
     /// <summary>
     /// ネイティブAPIの宣言を集約したクラス
+    /// Managed stand-ins for the user32 and comctl32 calls (there are no Windows DLLs here): the window DC through
+    /// Graphics, item positions through the list view; scroll bars and drag images only served looks and do nothing.
     /// </summary>
     internal static class NativeMethods
     {
+        private const uint LVM_SETITEMPOSITION32 = 0x1000 + 49;
+        private static Dictionary<IntPtr, Graphics> windowGraphics = new Dictionary<IntPtr, Graphics>();
+
         /// <summary>
         /// ウィンドウコンテキストを取得する
         /// </summary>
         /// <param name="hWnd">対象ウィンドウのハンドル</param>
         /// <returns>対象ウィンドウの描画コンテキスト</returns>
-        [DllImport("user32.dll")]
-        internal extern static IntPtr GetWindowDC(IntPtr hWnd);
+        internal static IntPtr GetWindowDC(IntPtr hWnd)
+        { Graphics graphics = Graphics.FromHwnd(hWnd); IntPtr hdc = graphics.GetHdc(); windowGraphics[hdc] = graphics; return hdc; }
 
         /// <summary>
         /// 指定したコンテキストを解放する
@@ -23,8 +29,8 @@ namespace Draviria.IntegrationUI
         /// <param name="hWnd">対象ウィンドウのハンドル</param>
         /// <param name="hDC">解放する描画コンテキスト</param>
         /// <returns>解放できたか</returns>
-        [DllImport("user32.dll")]
-        internal extern static int ReleaseDC(IntPtr hWnd, IntPtr hDC);
+        internal static int ReleaseDC(IntPtr hWnd, IntPtr hDC)
+        { Graphics graphics; if (!windowGraphics.TryGetValue(hDC, out graphics)) return 0; windowGraphics.Remove(hDC); graphics.ReleaseHdc(hDC); graphics.Dispose(); return 1; }
 
         /// <summary>
         /// スクロールバーの位置を取得する
@@ -32,8 +38,8 @@ namespace Draviria.IntegrationUI
         /// <param name="hWnd">対象ウィンドウのハンドル</param>
         /// <param name="nBar">スクロールバーの方向</param>
         /// <returns>スクロールバーの位置</returns>
-        [DllImport("user32.dll")]
-        internal extern static int GetScrollPos(IntPtr hWnd, int nBar);
+        internal static int GetScrollPos(IntPtr hWnd, int nBar)
+        { return 0; }
 
         /// <summary>
         /// スクロールバーの位置を変更する
@@ -43,15 +49,15 @@ namespace Draviria.IntegrationUI
         /// <param name="nPos">変更後の位置</param>
         /// <param name="bRedraw">描画するか</param>
         /// <returns>成否</returns>
-        [DllImport("user32.dll")]
-        internal extern static int SetScrollPos(IntPtr hWnd, int nBar, int nPos, bool bRedraw);
+        internal static int SetScrollPos(IntPtr hWnd, int nBar, int nPos, bool bRedraw)
+        { return 0; }
 
         /// <summary>
         /// コモンコントロールを初期化する
         /// </summary>
         /// <returns>成否</returns>
-        [DllImport("comctl32.dll")]
-        internal extern static bool InitCommonControls();
+        internal static bool InitCommonControls()
+        { return true; }
 
         /// <summary>
         /// ドラッグ操作を開始する。
@@ -61,8 +67,8 @@ namespace Draviria.IntegrationUI
         /// <param name="dxHotspot">イメージの左上頂点に対するカーソルの相対x座標</param>
         /// <param name="dyHotspot">イメージの左上頂点に対するカーソルの相対y座標</param>
         /// <returns>成功したらTrue、失敗したらFalse。</returns>
-        [DllImport("comctl32.dll", CharSet = CharSet.Auto)]
-        internal extern static bool ImageList_BeginDrag(IntPtr himlTrack, int iTrack, int dxHotspot, int dyHotspot);
+        internal static bool ImageList_BeginDrag(IntPtr himlTrack, int iTrack, int dxHotspot, int dyHotspot)
+        { return false; }
 
         /// <summary>
         /// ドラッグ中のイメージを移動する。
@@ -70,14 +76,14 @@ namespace Draviria.IntegrationUI
         /// <param name="x">指定した座標系でのドラッグ位置。</param>
         /// <param name="y">指定した座標系でのドラッグ位置。</param>
         /// <returns>成功したらTrue、失敗したらFalse。</returns>
-        [DllImport("comctl32.dll", CharSet = CharSet.Auto)]
-        internal extern static bool ImageList_DragMove(int x, int y);
+        internal static bool ImageList_DragMove(int x, int y)
+        { return false; }
 
         /// <summary>
         /// ドラッグ操作を終了する。
         /// </summary>
-        [DllImport("comctl32.dll", CharSet = CharSet.Auto)]
-        internal extern static void ImageList_EndDrag();
+        internal static void ImageList_EndDrag()
+        { }
 
         /// <summary>
         /// プロトタイプが指定する場所にドラッグ中のイメージをを表示したり、全画面でドラッグ操作を行えるようにする。
@@ -86,24 +92,24 @@ namespace Draviria.IntegrationUI
         /// <param name="x">漠たるイメージを描画するウィンドウのクライアント座標系でのカーソルの初期位置。</param>
         /// <param name="y">漠たるイメージを描画するウィンドウのクライアント座標系でのカーソルの初期位置。</param>
         /// <returns>成功したらTrue、失敗したらFalse。</returns>
-        [DllImport("comctl32.dll", CharSet = CharSet.Auto)]
-        internal extern static bool ImageList_DragEnter(IntPtr hwndLock, int x, int y);
+        internal static bool ImageList_DragEnter(IntPtr hwndLock, int x, int y)
+        { return false; }
 
         /// <summary>
         /// ドラッグ中のイメージを隠し、画面全体でドラッグ操作を行えるようにする。
         /// </summary>
         /// <param name="hwndLock">ドラッグ中のイメージを描画するウィンドウのハンドル。ImageList_DragEnter関数に渡されたものと同じ値を指定する。</param>
         /// <returns>成功したらTrue、失敗したらFalse</returns>
-        [DllImport("comctl32.dll", CharSet = CharSet.Auto)]
-        internal extern static bool ImageList_DragLeave(IntPtr hwndLock);
+        internal static bool ImageList_DragLeave(IntPtr hwndLock)
+        { return false; }
 
         /// <summary>
         /// イメージリストを削除する
         /// </summary>
         /// <param name="imgaeList">削除するイメージリスト</param>
         /// <returns>削除できたか</returns>
-        [DllImport("comctl32.dll")]
-        internal extern static bool ImageList_Destroy(IntPtr imgaeList);
+        internal static bool ImageList_Destroy(IntPtr imgaeList)
+        { return false; }
 
         /// <summary>
         /// 二つのイメージリスト内のイメージを結合して、第三のイメージリストに返す。
@@ -115,8 +121,8 @@ namespace Draviria.IntegrationUI
         /// <param name="x">第三のイメージの左上頂点に対する最初のイメージ（二つ目のイメージ）のX軸方向のオフセット</param>
         /// <param name="y">第三のイメージの左上頂点に対する最初のイメージ（二つ目のイメージ）のY軸方向のオフセット</param>
         /// <returns>新しく集約されて作られたイメージリストのハンドル</returns>
-        [DllImport("comctl32.dll")]
-        internal extern static IntPtr ImageList_Merge(IntPtr imgaeList1, int index1, IntPtr imageList2, int index2, int x, int y);
+        internal static IntPtr ImageList_Merge(IntPtr imgaeList1, int index1, IntPtr imageList2, int index2, int x, int y)
+        { return IntPtr.Zero; }
 
         /// <summary>
         /// Win32APIを直接呼び出してテキストボックスのキャレット位置を取得する
@@ -126,8 +132,8 @@ namespace Draviria.IntegrationUI
         /// <param name="index">カーソルから取得するインデックス</param>
         /// <param name="p">位置が返る Point</param>
         /// <returns>次の文字へのカーソルの位置</returns>
-        [DllImport("User32.dll")]
-        internal extern static int SendMessage(IntPtr hWnd, uint message, int index, ref Point p);
+        internal static int SendMessage(IntPtr hWnd, uint message, int index, ref Point p)
+        { ListView view = Control.FromHandle(hWnd) as ListView; if (message == LVM_SETITEMPOSITION32 && view != null && index < view.Items.Count) view.Items[index].Position = p; return 0; }
 
         /// <summary>
         /// Win32APIを直接呼び出してテキストボックスのキャレットを目的の位置までスクロールさせる
@@ -137,7 +143,7 @@ namespace Draviria.IntegrationUI
         /// <param name="siftx">横方向のオフセット</param>
         /// <param name="sifty">縦方向のオフセット</param>
         /// <returns>次の文字へのカーソルの位置</returns>
-        [DllImport("User32.dll")]
-        internal extern static int SendMessage(IntPtr hWnd, uint message, int siftx, int sifty);
+        internal static int SendMessage(IntPtr hWnd, uint message, int siftx, int sifty)
+        { return 0; }
     }
 }

@@ -21,6 +21,9 @@ namespace Draviria.IntegrationUI
     /// </summary>
     public class ParameterDataGridView : DataGridView
     {
+        /// <summary>列: ID, 名称, 設定値, 機器の値, 単位, 初期値, 範囲, コメント。</summary>
+        public enum ColumnIndex { DataId, DataName, ValueText, UploadText, Unit, DiscrepancyText, Range, Comment }
+
         /// <summary>
         /// パラメータグループ構造体
         /// </summary>

@@ -42,7 +42,10 @@ namespace Syritia.UIFramework
 			framework.ActivateEditor(this);
 		}
 
-		public void EndInit() { }
+		public void EndInit()
+		{
+			framework.ActivateEditor(this);
+		}
 
 		public void Close()
 		{

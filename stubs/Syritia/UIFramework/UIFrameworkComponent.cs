@@ -11,7 +11,7 @@ using Syritia.Components;
 
 namespace Syritia.UIFramework
 {
-	public class UIFrameworkComponent : SyritiaComponent, IUIFramework, ISyritiaCommandManager, ISyritiaContextMenuManager
+	public class UIFrameworkComponent : SyritiaComponent, IUIFramework, ISyritiaCommandManager, ISyritiaContextMenuManager, IMessageLogs2
 	{
 		public const string ExitCommand = "Application.Exit";
 		public const string OptionsCommand = "Extras.Options";
@@ -27,6 +27,7 @@ namespace Syritia.UIFramework
 		private ResourceManager captions;
 		private object selectedObject;
 		private IFrameworkWindow focusedWindow;
+		private MessageWindow messages;
 
 		public event EventHandler SelectedObjectChanged;
 		public event EventHandler CurrentEditorChanged;
@@ -34,6 +35,7 @@ namespace Syritia.UIFramework
 
 		public override void Initialize()
 		{
+			messages = new MessageWindow(this);
 			configuration = (UIFrameworkConfiguration)ConfigurationService.ReadConfiguration("Syritia.UIFramework") ?? new UIFrameworkConfiguration();
 			if (!string.IsNullOrEmpty(configuration.Captions))
 			{
@@ -80,22 +82,24 @@ namespace Syritia.UIFramework
 
 		public IEditorFrame OpenEditorWindow(string documentType, Control control)
 		{
+			// The editor is shown by EndInit, after the opener has given the control its frame.
 			var frame = new EditorFrame(this, documentType, control);
 			editors.Add(frame);
-			editorTabs.TabPages.Add(frame.Page);
-			frame.Activate();
 			return frame;
 		}
 
 		internal void RemoveEditor(EditorFrame frame)
 		{
 			editors.Remove(frame);
+			// Mono's tab control paints a stale selected tab once the last one is gone.
+			if (editorTabs.TabPages.Count == 1 && editorTabs.TabPages.Contains(frame.Page)) editorTabs.SelectedIndex = -1;
 			editorTabs.TabPages.Remove(frame.Page);
 			OnEvent(CurrentEditorChanged);
 		}
 
 		internal void ActivateEditor(EditorFrame frame)
 		{
+			if (!editorTabs.TabPages.Contains(frame.Page)) editorTabs.TabPages.Add(frame.Page);
 			editorTabs.SelectedTab = frame.Page;
 			SetFocusedWindow(frame);
 		}
@@ -146,6 +150,10 @@ namespace Syritia.UIFramework
 		/// <summary>After every component has started: creates the control bars, menus and tool bars.</summary>
 		private void BuildWindow()
 		{
+			var messageBar = new ControlBarFrame(this, messages, "Messages", DockStyle.Bottom);
+			controlBars["Messages"] = messageBar;
+			mainForm.Controls.Add(messageBar.Splitter);
+			mainForm.Controls.Add(messageBar.Panel);
 			foreach (ControlBarConfiguration bar in configuration.ControlBars ?? new ControlBarConfiguration[0])
 			{
 				var control = (Control)Activator.CreateInstance(Type.GetType(bar.Type, true));
@@ -278,6 +286,15 @@ namespace Syritia.UIFramework
 				item.Click += delegate { frame.Activate(); };
 				window.DropDownItems.Add(item);
 			}
+		}
+
+		public IMessageLog2 GetMessageLog(string name) { return messages.GetMessageLog(name); }
+		public void ClearMessageLog(string name) { messages.ClearMessageLog(name); }
+		public void Show(string name) { messages.Show(name); }
+
+		internal void ShowControlBar(Control control)
+		{
+			foreach (IControlBarFrame bar in controlBars.Values) if (bar.Control == control) bar.Visible = true;
 		}
 
 		private void ShowOptions()
