@@ -358,7 +358,7 @@ public partial class ProgrammingEditor : UserControl, IToolboxCategoryProvider, 
 				point = dataGridView.CurrentCellAddress;
 			}
 			TaskFindResultInfo taskFindResultInfo = findResultInfo.InfoList[num];
-			int notStayPosition = taskFindResultInfo.GetNotStayPosition(point, isColumnPriority: true);
+			int notStayPosition = taskFindResultInfo.GetNotStayPosition(point, taskRepeatFlag: true);
 			// When the previous search reported every match visited, the match at the current
 			// position has already been shown, so the search moves one step past it.
 			if (notStayPosition >= 0 && mIsAllQuickFinded)
@@ -450,7 +450,7 @@ public partial class ProgrammingEditor : UserControl, IToolboxCategoryProvider, 
 		DataGridView dataGridView = GetDataGridView(tabPage);
 		Point currentCellAddress = dataGridView.CurrentCellAddress;
 		TaskFindResultInfo taskFindResultInfo = findResultInfo.InfoList[belongTaskTabIndex];
-		int notStayPosition = taskFindResultInfo.GetNotStayPosition(currentCellAddress, isColumnPriority: false);
+		int notStayPosition = taskFindResultInfo.GetNotStayPosition(currentCellAddress, taskRepeatFlag: false);
 		// Same skip rule as the repeat variant, except the next position may be searched in both
 		// directions.
 		if (notStayPosition >= 0 && mIsAllQuickFinded)

@@ -80,6 +80,8 @@ namespace Draviria.MotorProgrammingUI
 
             StringBuilder builder = new StringBuilder(this.URI);
             builder.Append("/");
+            builder.Append(ProgramData.DisplayName);
+            builder.Append("/");
             builder.Append(programTabControl.TabPages[functionTabIndex].Text);
             builder.Append("/");
             builder.Append(taskTabControl.TabPages[taskTabIndex].Text);

@@ -2,23 +2,7 @@ namespace Draviria.MotorProgrammingUI
 {
     partial class ProgrammingEditor
     {
-        /// <summary>
-        /// 必要なデザイナ変数です。
-        /// </summary>
-        private System.ComponentModel.IContainer components = null;
-
-        /// <summary>
-        /// 使用中のリソースをすべてクリーンアップします。
-        /// </summary>
-        /// <param name="disposing">マネージ リソースを破棄する場合は true を指定し、その他の場合は false を指定</param>
-        protected override void Dispose(bool disposing)
-        {
-            if (disposing && (components != null))
-            {
-                components.Dispose();
-            }
-            base.Dispose(disposing);
-        }
+        // components and Dispose stand in ProgrammingEditor.cs and ProgrammingEditor.8.cs.
 
         #region コンポーネント デザイナで生成されたコード
 

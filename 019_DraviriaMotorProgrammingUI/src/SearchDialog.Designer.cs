@@ -3,7 +3,7 @@ using System.Windows.Forms;
 using Draviria.MotorProgrammingUI.CustomControl;
 using System.Collections.Generic;
 using Draviria.MotorProgrammingUI.FindReplace;
-using ProgrammingEditor;
+using static Draviria.MotorProgrammingUI.ProgrammingEditor;
 
 namespace Draviria.MotorProgrammingUI
 {
