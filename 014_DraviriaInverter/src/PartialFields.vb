@@ -50,3 +50,7 @@ Namespace Wizard
         Friend moInterface As FdtInterfaceImpl
     End Class
 End Namespace
+
+Partial Public Class ProgressDialog
+    Private mFdtInterfaceImpl As FdtInterfaceImpl
+End Class

@@ -26,6 +26,8 @@ namespace DriveSim
         private int mUploadFrame;
         private byte[] mPassword = new byte[0];
         private int mTraceSample;
+        /// <summary>Register of each parameter identifier of the .isf (d001, d003, F001, d081 ...).</summary>
+        private readonly Dictionary<string, int> mIds = new Dictionary<string, int>();
 
         public string Model { get; private set; }
 
@@ -60,6 +62,7 @@ namespace DriveSim
             if (p == null) return;
             if (!p.TryGetValue("RegisterNo", out address) && !p.TryGetValue("Address", out address)) return;
             int reg = Convert.ToInt32(address.TrimStart('$'), 16);
+            if (p.TryGetValue("Identifier", out text)) mIds[text] = reg;
             int size = p.TryGetValue("Size", out text) ? int.Parse(text, CultureInfo.InvariantCulture) : 2;
             int decimals = p.TryGetValue("DecimalPlaces", out text) ? int.Parse(text, CultureInfo.InvariantCulture) : 0;
             double value = p.TryGetValue("DefaultValue", out text) ? double.Parse(text, CultureInfo.InvariantCulture) : 0;
@@ -75,7 +78,40 @@ namespace DriveSim
         /// <summary>Sets a register as the drive itself would (a value changed at the drive's own panel).</summary>
         public void SetRegister(int register, ushort value)
         {
-            lock (mLock) mRegisters[register] = value;
+            lock (mLock) { mRegisters[register] = value; UpdateRunStatus(); }
+        }
+
+        /// <summary>A trip with its factor code (shown by d081): the drive stops until a reset.</summary>
+        public void Trip(ushort code)
+        {
+            lock (mLock)
+            {
+                int d081;
+                if (mIds.TryGetValue("d081", out d081)) mRegisters[d081] = code;
+                mCoils[RunCoil] = false;
+                UpdateRunStatus();
+            }
+        }
+
+        /// <summary>Runs (1 forward, 2 reverse) or stops (0) the drive as its own panel does.</summary>
+        public void Run(int direction)
+        {
+            lock (mLock)
+            {
+                mCoils[RunCoil] = direction != 0;
+                mCoils[ReverseCoil] = direction == 2;
+                UpdateRunStatus();
+            }
+        }
+
+        /// <summary>The monitors follow the run coils: d003 (0 stop, 1 forward, 2 reverse), d001 the set frequency F001 while running.</summary>
+        private void UpdateRunStatus()
+        {
+            int d003, d001, f001;
+            bool run = mCoils[RunCoil];
+            if (mIds.TryGetValue("d003", out d003)) mRegisters[d003] = (ushort)(run ? (mCoils[ReverseCoil] ? 2 : 1) : 0);
+            if (mIds.TryGetValue("d001", out d001) && mIds.TryGetValue("F001", out f001))
+                for (int i = 0; i < 2; i++) mRegisters[d001 + i] = run && mRegisters.ContainsKey(f001 + i) ? mRegisters[f001 + i] : (ushort)0;
         }
 
         public bool TryGetRegister(int register, out ushort value)
@@ -234,8 +270,13 @@ namespace DriveSim
 
         private void WriteCoil(int coil, bool on)
         {
-            if (coil == ResetCoil) { if (on) mCoils[RunCoil] = false; return; }
-            mCoils[coil] = on;
+            int d081;
+            if (coil == ResetCoil)
+            {
+                if (on) { mCoils[RunCoil] = false; if (mIds.TryGetValue("d081", out d081)) mRegisters[d081] = 0; }
+            }
+            else mCoils[coil] = on;
+            UpdateRunStatus();
         }
 
         private bool WriteRegister(int reg, ushort value)
@@ -247,6 +288,7 @@ namespace DriveSim
             }
             if (!mRegisters.ContainsKey(reg)) return false;
             mRegisters[reg] = value;
+            UpdateRunStatus();
             return true;
         }
 

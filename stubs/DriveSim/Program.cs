@@ -9,6 +9,8 @@
 //   get REG         prints the register's value and its EEPROM value
 //   silent N        the next N requests get no answer
 //   badcheck N      the next N answers carry a wrong CRC (RTU) or BCC (operator link)
+//   run N           the drive is run at its own panel: 1 forward, 2 reverse, 0 stop
+//   trip CODE       the drive trips with that factor (d081) and stops until a reset
 //   quit            ends it (so does a kill; its socat ends with it)
 using System;
 using System.Collections.Generic;
@@ -74,6 +76,8 @@ namespace DriveSim
                         break;
                     case "silent": faults.Silence(int.Parse(word[1], CultureInfo.InvariantCulture)); break;
                     case "badcheck": faults.BreakCheck(int.Parse(word[1], CultureInfo.InvariantCulture)); break;
+                    case "run": drive.Run(int.Parse(word[1], CultureInfo.InvariantCulture)); break;
+                    case "trip": drive.Trip(ushort.Parse(word[1], CultureInfo.InvariantCulture)); break;
                 }
                 Console.WriteLine("ok");
                 Console.Out.Flush();

@@ -53,7 +53,7 @@ Public Class DriveOnlineTests
     End Function
 
     ''' <summary>The drive DTM under the Modbus DTM's channel, connected (Configuration > Connect).</summary>
-    Private Shared Function Connect(frame As FakeFrame, port As Integer, ByRef drive As Object, Optional serialPort As String = Nothing) As Boolean
+    Friend Shared Function Connect(frame As FakeFrame, port As Integer, ByRef drive As Object, Optional serialPort As String = Nothing) As Boolean
         Dim comm As Object = NewModbusDtm(frame, If(serialPort Is Nothing, TcpUuid, SerialUuid), serialPort)
         drive = NewDriveDtm(frame, If(serialPort Is Nothing, TcpUuid, SerialUuid), port)
         Dim channel As Object = DirectCast(comm, IDtmChannel).GetChannels().Cast(Of IFdtChannel)().Single()
@@ -122,7 +122,7 @@ Public Class DriveOnlineTests
     ''' once it is enabled, then closed when the function has reported back. Returns that report, and in dialogText
     ''' the type names and control texts of the dialogs seen.
     ''' </summary>
-    Private Shared Function RunWithDialogs(frame As FakeFrame, run As Func(Of Boolean), ByRef dialogText As String, Optional reportPrefix As String = Nothing) As Boolean
+    Friend Shared Function RunWithDialogs(frame As FakeFrame, run As Func(Of Boolean), ByRef dialogText As String, Optional reportPrefix As String = Nothing) As Boolean
         Dim seen As New Text.StringBuilder()
         Dim clicked As New HashSet(Of Form)
         Dim limit As DateTime = DateTime.Now.AddSeconds(30)
