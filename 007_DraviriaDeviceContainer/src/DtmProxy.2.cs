@@ -15,7 +15,7 @@ namespace Draviria.DeviceContainer
     {
         /// <summary>
         /// Gives a new DTM its device type (IDtm.InitNew; a loaded DTM has it from its private
-        /// data), then reads its channels and functions.
+        /// data), then reads its parameters, channels and functions.
         /// </summary>
         internal void Init(string initXml)
         {
@@ -30,10 +30,7 @@ namespace Draviria.DeviceContainer
                 }
                 this.isPrivateDataDirty = true;
             }
-            else
-            {
-                this.GetParams();
-            }
+            this.GetParams();
             this.stateMachine = "running";
             this.GetChannels();
             this.GetFunctions();

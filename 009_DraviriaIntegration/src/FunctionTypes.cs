@@ -48,13 +48,13 @@ namespace Draviria.Integration
         ActionButtonNormal,
         /// <summary>COMポートコマンド</summary>
         COM_PortCommand,
-        /// <summary>コマンド</summary>
-        Command,
         /// <summary>履歴メモ読込</summary>
         LoadMemo,
         /// <summary>履歴メモ保存</summary>
         SaveMemo,
         /// <summary>設定</summary>
         Config,
+        /// <summary>コマンド: a function of the DTM (013 gives it a button and a menu entry that runs it)</summary>
+        Command = Function,
     }
 }

@@ -256,6 +256,19 @@ namespace Draviria.Integration
 
         public virtual void AddDevice(IDeviceInformation deviceInformation, IDevice parentDevice, IChannel parentChannel)
         {
+            // The add-device window, the configuration diagram and the scan leave the channel to the configuration:
+            // the parent's channel whose protocol fits the device.
+            for (int i = 0; parentChannel == null && i < parentDevice.Channels.Count; i++)
+            {
+                if (IsAllowToAddDevice(deviceInformation, parentDevice, parentDevice.Channels[i]))
+                {
+                    parentChannel = parentDevice.Channels[i];
+                }
+            }
+            if (parentChannel == null)
+            {
+                throw new InvalidOperationException(Properties.Messages.AddingDeviceFailed);
+            }
             IChannelData channelData = (IChannelData)parentChannel.ChannelData;
             IDeviceData deviceData = CreateDeviceData(deviceInformation);
             channelData.Devices.Add(deviceData);

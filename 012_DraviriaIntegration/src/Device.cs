@@ -199,6 +199,26 @@ namespace Draviria.Integration {
 				channelData.DisplayName = this.GetUniqueChannelName(channelTag);
 				deviceData.Channels.Add(channelData);
 			}
+			// A device whose DTM gives parameters keeps one parameter list: the node the parameter sheet opens from.
+			if (this.mDeviceTool != null && this.mDeviceData.ParameterLists.Count == 0 && this.mDeviceTool.Parameters != null) {
+				deviceData.ParameterLists.Add((IParameterListData)objectManager.CreateDomainObject(typeof(IParameterListData)));
+			}
+			// A device whose DTM keeps user templates lists them in a collection made with the device (it is not kept in
+			// the file): the templates of its data (their ids kept as the values), named as the DTM names them.
+			IUserTemplate userTemplate = this.ComIDtm as IUserTemplate;
+			if (userTemplate != null && this.mDeviceData.UserTemplateDataCollection == null) {
+				IUserTemplateStoreDataCollection collection = (IUserTemplateStoreDataCollection)objectManager.CreateDomainObject(typeof(IUserTemplateStoreDataCollection));
+				collection.Owner = this.mDeviceData;
+				foreach (IPersistPropertyData template in this.mDeviceData.DtmPrivateDataPersist) {
+					template.TemplateId = Convert.ToString(template.Value, CultureInfo.InvariantCulture);
+					TemplateInfo info = userTemplate.GetTemplateInfo(template.TemplateId);
+					template.DisplayName = info.Name;
+					template.Description = info.Description;
+					template.Owner = collection;
+					collection.Items.Add(template);
+				}
+				this.mDeviceData.UserTemplateDataCollection = collection;
+			}
 
             // build channels
             this.mChannels = new List<IChannel>();

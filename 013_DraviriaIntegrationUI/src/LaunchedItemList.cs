@@ -407,7 +407,7 @@ namespace Draviria.IntegrationUI
 
         /// <summary>
         /// Opens the modal settings dialog for one row. A negative index does nothing. The edited
-        /// result is applied in the Activated handler, not here.
+        /// result is applied by the Activated handler.
         /// </summary>
         public void OpenLauncherConfigForm(int selectIndex)
         {
@@ -417,6 +417,8 @@ namespace Draviria.IntegrationUI
                 // Passed by ref so that the dialog can assign this field.
                 LaunchedItemSettings lis = new LaunchedItemSettings(this.CommonResources, ref this.launcherConfig);
                 lis.ShowDialog();
+                // Mono raises no Activated when the dialog closes; the handler applies the result once.
+                LaunchedItemList_Activated(this, EventArgs.Empty);
             }
         }
 

@@ -85,6 +85,17 @@ namespace Draviria.IntegrationUI
                 node.ImageKey = node.SelectedImageKey = node.IsExpanded ? "OpenFolderIcon" : "ClosedFolderIcon";
             }
 
+            // Each kind of node has its context menu; the Opening handlers act on the node that the right-click selects.
+            node.ContextMenuStrip = value is IConfigurationData ? contextMenuStripConfiguration
+                : value is IDeviceData ? contextMenuStripDevice
+                : value is IParameterListData ? contextMenuStripParameter
+                : value is IProgramCollectionData ? contextMenuStripProgramCollection
+                : value is IProgramData ? contextMenuStripProgram
+                : value is IMonitorCollectionData ? contextMenuStripMonitorCollection
+                : value is IMonitorData ? contextMenuStripMonitor
+                : value is IUserTemplateStoreDataCollection ? contextMenuStripUserTemplateCollection
+                : value is IUserTemplateStoreData ? contextMenuStripUserTemplate
+                : null;
             CreateChildNodes(node.Nodes, value);
         }
 

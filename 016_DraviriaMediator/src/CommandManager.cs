@@ -688,9 +688,9 @@ namespace Draviria.Mediator {
 			if (File.Exists(optimizeApp) && File.Exists(this.mOptimizationSolutionFile)) {
 				System.Diagnostics.Process proc = new System.Diagnostics.Process();
 				proc.StartInfo.WindowStyle = System.Diagnostics.ProcessWindowStyle.Hidden;
-				// Both paths are quoted so that folders with spaces stay one argument. The process
-				// is not waited on.
-				proc.StartInfo.FileName = "\"" + optimizeApp + "\"";
+				// The argument is quoted so that folders with spaces stay one argument (the file name needs no quotes,
+				// and Mono finds no file of a quoted name). The process is not waited on.
+				proc.StartInfo.FileName = optimizeApp;
 				proc.StartInfo.Arguments = "\"" + this.mOptimizationSolutionFile + "\"";
 				proc.Start();
 			}
@@ -5525,8 +5525,8 @@ namespace Draviria.Mediator {
 				isNetworkDrive = driveInfo.DriveType == DriveType.Network;
 			}
 			else {
-				// UNCパスの場合は、とにかく警告を出すようにする
-				isNetworkDrive = true;
+				// UNCパスの場合は、とにかく警告を出すようにする (a path of this machine's file system has no drive letter either)
+				isNetworkDrive = FileConnectionString.StartsWith(@"\\");
 			}
 			if (isNetworkDrive) {
 				string Caption = CommonResources.GetApplicationName(this);

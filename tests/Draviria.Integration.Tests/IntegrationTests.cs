@@ -5,6 +5,7 @@ using System.Linq;
 using System.Resources;
 using System.Windows.Forms;
 using Draviria.Integration;
+using Draviria.DtmCustomInterface;
 using Draviria.Integration.Commands;
 using Draviria.IntegrationDomain;
 using Syritia.Components;
@@ -69,6 +70,16 @@ public class IntegrationTests : IDisposable
 		return configuration.LastDevice;
 	}
 
+	/// <summary>A drive under Modbus-TCP, added as the add-device window, the diagram and the scan add it: with no channel.</summary>
+	private IDevice AddDriveUnderTcp()
+	{
+		store.Solution.New();
+		new AddCommunicationCommand(store, configuration) { DeviceInformation = catalog.Communications.First(i => i.DisplayName == "Modbus-TCP") }.Execute();
+		IDevice communication = configuration.LastDevice;
+		new AddDeviceCommand(store, configuration) { DeviceInformation = catalog.Devices.First(), ParentDevice = communication }.Execute();
+		return configuration.LastDevice;
+	}
+
 	private static string Value(IDevice device, IParameter parameter)
 	{
 		return device.AllParameters.First(p => p.Path == parameter.Path).ValueString.Trim();
@@ -123,5 +134,75 @@ public class IntegrationTests : IDisposable
 		refused = Assert.Throws<ArgumentException>(() => drive.DisplayName = configuration.Communications[0].DisplayName);
 		Assert.EndsWith(": the name is already used by another device", refused.Message);
 		Assert.NotEqual(configuration.Communications[0].DisplayName, drive.DisplayName);
+	}
+
+	[Fact]
+	public void DriveAddedWithNoChannelGoesToTheChannelOfItsProtocolWithItsParameterList()
+	{
+		IDevice drive = AddDriveUnderTcp();
+		IDevice communication = configuration.Communications.Single();
+		Assert.Same(communication.Channels.Single(), drive.Parent);
+		Assert.Equal(new[] { drive }, drive.Parent.Devices);
+		Assert.Single(((IDeviceData)drive.DeviceData).ParameterLists);
+		Assert.Contains(drive.Function.AllSubFunctions, f => f.Type == FunctionTypes.Command && f.Name == "Version");
+	}
+
+	[Fact]
+	public void DeviceThatFitsNoChannelIsRefusedAndNothingIsAdded()
+	{
+		IDevice drive = AddDriveUnderTcp();
+		IDeviceInformation operatorLink = catalog.Communications.First(i => i.DisplayName.Contains("Operator"));
+		var command = new AddDeviceCommand(store, configuration) { DeviceInformation = operatorLink, ParentDevice = drive.Parent.Parent };
+		InvalidOperationException refused = Assert.Throws<InvalidOperationException>(() => command.Execute());
+		Assert.Equal(Messages.GetString("AddingDeviceFailed"), refused.Message);
+		Assert.Equal(new[] { drive }, configuration.Devices);
+		Assert.Single(((IChannelData)drive.Parent.ChannelData).Devices);
+	}
+
+	[Fact]
+	public void UserTemplatesAreMadeImportedKeptThroughSaveAndOpenAndDeleted()
+	{
+		IDevice drive = AddDriveUnderTcp();
+		IUserTemplateStoreDataCollection templates = ((IDeviceData)drive.DeviceData).UserTemplateDataCollection;
+		var dtm = (IUserTemplate)drive.ComIDtm;
+		// What the template dialog does with a new template, then the tree with the command.
+		var made = new CreateNewUserTemplateCommand(store, templates);
+		made.Execute();
+		made.Template.TemplateId = Guid.NewGuid().ToString();
+		Assert.Equal(UserTmplResult.OK, dtm.OpenTemplate(made.Template.TemplateId));
+		Assert.Equal(UserTmplResult.OK, dtm.AddTemplateItem(new[] { "F002" }, false));
+		Assert.Equal(UserTmplResult.OK, dtm.WriteTemplateValue("F002", "15"));
+		Assert.Equal(UserTmplResult.OK, dtm.SaveTemplate());
+		TemplateInfo info = dtm.GetTemplateInfo(made.Template.TemplateId);
+		info.Name = "Ramp";
+		dtm.SetTemplateInfo(made.Template.TemplateId, info);
+		string exported = Path.ChangeExtension(file, ".pnt");
+		Assert.Equal(UserTmplResult.OK, dtm.ExportTemplateFile(exported));
+		dtm.CloseTemplate(made.Template.TemplateId);
+		var imported = new CreateNewUserTemplateCommand(store, templates);
+		imported.Execute();
+		imported.Template.TemplateId = Guid.NewGuid().ToString();
+		Assert.Equal(UserTmplResult.OK, dtm.ImportTemplate(imported.Template.TemplateId, exported));
+		Assert.Equal(UserTmplResult.OK, dtm.SaveTemplate());
+		dtm.CloseTemplate(imported.Template.TemplateId);
+		File.Delete(exported);
+
+		store.Solution.SaveAs(file);
+		store.Solution.Close();
+		store.Solution.Open(file);
+		IDevice reopened = configuration.Devices.Single();
+		templates = ((IDeviceData)reopened.DeviceData).UserTemplateDataCollection;
+		Assert.Equal(2, templates.Items.Count);
+		Assert.Equal("Ramp", templates.Items[0].DisplayName);
+		dtm = (IUserTemplate)reopened.ComIDtm;
+		Assert.Equal(UserTmplResult.OK, dtm.OpenTemplate(templates.Items[1].TemplateId));
+		Assert.Equal("15", dtm.GetTemplateItems(templates.Items[1].TemplateId).Single().TemplateValue.Trim().Split('.')[0]);
+		dtm.CloseTemplate(templates.Items[1].TemplateId);
+
+		IUserTemplateStoreData first = templates.Items[0];
+		Assert.True(reopened.DeleteUserTemplate(first.TemplateId));
+		new DeleteUserTemplateCommand(store, templates) { Template = first }.Execute();
+		Assert.Single(templates.Items);
+		Assert.Single(((IDeviceData)reopened.DeviceData).DtmPrivateDataPersist);
 	}
 }

@@ -1,8 +1,16 @@
 using System;
+using System.Collections;
+using System.Collections.Generic;
+using System.IO;
 using System.Linq;
+using System.Windows.Forms;
+using Draviria.Integration;
+using Draviria.Integration.Commands;
+using Draviria.IntegrationDomain;
 using Draviria.IntegrationUI;
 using Draviria.Mediator;
 using Syritia.Components;
+using Syritia.ObjectStore;
 using Syritia.UIFramework;
 using Xunit;
 
@@ -43,6 +51,145 @@ public class CommandManagerTests
 		var manager = (CommandManager)framework.GetComponent("Draviria.Mediator.CommandManager");
 		Assert.False(manager.CanJump(new Uri("parameter:NoSuchDevice/All/A001")));
 		Assert.False(manager.CanJump(new Uri("program:NoSuchDevice/1")));
+		ui.MainForm.Dispose();
+	}
+
+	/// <summary>
+	/// A new project with a drive under Modbus-TCP, added as the add-device window adds it (no channel given); the drive
+	/// DTM's model selection is answered as the user would, with the model offered.
+	/// </summary>
+	static IDevice AddDrive(SyritiaComponentFramework framework)
+	{
+		DtmSetup.Program.Main(new string[0]);
+		var containerCatalog = (IDeviceContainerCatalog)framework.GetService(typeof(IDeviceContainerCatalog));
+		containerCatalog.UpdateCatalog();
+		var store = (IObjectStore)framework.GetService(typeof(IObjectStore));
+		var configuration = (IConfiguration)framework.GetService(typeof(IConfiguration));
+		store.Solution.New();
+		new AddCommunicationCommand(store, configuration) { DeviceInformation = containerCatalog.Catalog.Communications.First(i => i.DisplayName == "Modbus-TCP") }.Execute();
+		using (Timer modelSelection = Answer(form => form.GetType().Name == "TypeSelDlg" ? (Control)form.AcceptButton : null))
+		{
+			new AddDeviceCommand(store, configuration) { DeviceInformation = containerCatalog.Catalog.Devices.First(), ParentDevice = configuration.LastDevice }.Execute();
+		}
+		return configuration.LastDevice;
+	}
+
+	/// <summary>Clicks, in the dialog open on top, the button the answer names; closes any other dialog.</summary>
+	static Timer Answer(Func<Form, Control> answer)
+	{
+		var timer = new Timer { Interval = 200 };
+		timer.Tick += (s, e) =>
+		{
+			Form form = Application.OpenForms.Cast<Form>().LastOrDefault(f => f.Modal);
+			if (form == null) return;
+			var button = answer(form) as IButtonControl;
+			// After this tick: a click that opens another dialog must not hold the timer.
+			form.BeginInvoke((MethodInvoker)delegate { if (button != null) button.PerformClick(); else form.Close(); });
+		};
+		timer.Start();
+		return timer;
+	}
+
+	static IEnumerable<Control> Descendants(Control control)
+	{
+		return control.Controls.Cast<Control>().SelectMany(c => new[] { c }.Concat(Descendants(c)));
+	}
+
+	static IEnumerable<TreeNode> All(TreeNodeCollection nodes)
+	{
+		return nodes.Cast<TreeNode>().SelectMany(n => new[] { n }.Concat(All(n.Nodes)));
+	}
+
+	[Fact]
+	public void TheProjectTreeShowsTheOfflineDriveWithItsParameterListAndUserTemplates()
+	{
+		SyritiaComponentFramework framework;
+		IUIFramework ui = Start(out framework);
+		ui.MainForm.Show();
+		IDevice drive = AddDrive(framework);
+		Application.DoEvents();
+		ProjectTreeView tree = Descendants(ui.MainForm).OfType<ProjectTreeView>().Single();
+		TreeNode driveNode = All(tree.Nodes).Single(n => n.Tag == drive.DeviceData);
+		Assert.Equal(drive.Parent.Parent.DeviceData, driveNode.Parent.Tag);
+		Assert.Equal(new[] { "Parameter", "User Template" }, driveNode.Nodes.Cast<TreeNode>().Select(n => n.Text));
+		Assert.IsAssignableFrom<IParameterListData>(driveNode.Nodes[0].Tag);
+		ui.MainForm.Dispose();
+	}
+
+	[Fact]
+	public void AParameterJumpOpensTheParameterSheetAtTheParameter()
+	{
+		SyritiaComponentFramework framework;
+		IUIFramework ui = Start(out framework);
+		ui.MainForm.Show();
+		IDevice drive = AddDrive(framework);
+		var manager = (CommandManager)framework.GetComponent("Draviria.Mediator.CommandManager");
+		var jump = new Uri("parameter:" + Uri.EscapeDataString(drive.SystemTag) + "/Monitor/Basic/F002");
+		Assert.True(manager.CanJump(jump));
+		manager.JumpTo(jump, null);
+		Application.DoEvents();
+		var sheet = (ParameterSet)ui.Editors.Single(e => e.Control is ParameterSet).Control;
+		Assert.Same(drive, sheet.Device);
+		ParameterDataGridView grid = Descendants(sheet).OfType<ParameterDataGridView>().Single(g => g.Visible);
+		Assert.Equal("F002", grid.CurrentRow.Cells[0].Value);
+		ui.MainForm.Dispose();
+	}
+
+	[Fact]
+	public void LauncherSettingsKeepAnEntryThatTheLauncherMenuRuns()
+	{
+		SyritiaComponentFramework framework;
+		IUIFramework ui = Start(out framework);
+		string launched = Path.Combine(Path.GetTempPath(), "Launched" + Guid.NewGuid().ToString("N"));
+		// The user adds an entry in the settings and confirms both dialogs.
+		using (Answer(form =>
+		{
+			if (form is LaunchedItemList)
+				return form.Controls.Find(Descendants(form).OfType<DataGridView>().Single().Rows.Count == 0 ? "buttonAdd" : "buttonSet", true)[0];
+			form.Controls.Find("textBoxDisplayName", true)[0].Text = "Touch";
+			form.Controls.Find("textBoxFilePath", true)[0].Text = "/usr/bin/touch";
+			form.Controls.Find("textBoxArgument", true)[0].Text = launched;
+			return form.Controls.Find("buttonSet", true)[0];
+		}))
+		{
+			CommandOf(ui, "Extras.LauncherSettings").Execute(ui.MainForm);
+		}
+		try
+		{
+			var entries = (IList)((CollectionCommand)CommandOf(ui, "Extras.LauncherItemCollection")).SubCommandInfos;
+			CommandInfo entry = entries.Cast<CommandInfo>().Single();
+			Assert.Equal("Touch", entry.DisplayName);
+			entry.Command.Execute(ui.MainForm);
+			for (int i = 0; i < 50 && !File.Exists(launched); i++) System.Threading.Thread.Sleep(100);
+			Assert.True(File.Exists(launched));
+		}
+		finally
+		{
+			((ISyritiaConfigurationService)framework.GetService(typeof(ISyritiaConfigurationService))).ResetUserSection("Draviria.IntegrationUI.Launcher");
+			File.Delete(launched);
+			ui.MainForm.Dispose();
+		}
+	}
+
+	[Fact]
+	public void AProjectOfThisMachineOpensWithoutTheNetworkFileQuestion()
+	{
+		SyritiaComponentFramework framework;
+		IUIFramework ui = Start(out framework);
+		var store = (IObjectStore)framework.GetService(typeof(IObjectStore));
+		string file = Path.Combine(Path.GetTempPath(), "Local" + Guid.NewGuid().ToString("N") + ".xprj");
+		store.Solution.New();
+		store.Solution.SaveAs(file);
+		store.Solution.Close();
+		var asked = new List<string>();
+		using (Answer(form => { asked.Add(form.Text); return null; }))
+		{
+			CommandOf(ui, "File.Open").Execute(ui.MainForm, file);
+		}
+		Assert.Empty(asked);
+		Assert.True(store.Solution.IsOpen);
+		store.Solution.Close();
+		File.Delete(file);
 		ui.MainForm.Dispose();
 	}
 }

@@ -94,9 +94,11 @@ namespace Syritia.Components
 		private static object Read(string file, string name)
 		{
 			XmlElement section = Find(Load(file), name);
-			if (section == null || !(section.FirstChild is XmlElement)) return null;
+			// The section's document is its first element; comments may stand before it.
+			XmlNode document = section == null ? null : section.SelectSingleNode("*");
+			if (document == null) return null;
 			var serializer = new XmlSerializer(Type.GetType(section.GetAttribute("Type"), true));
-			return serializer.Deserialize(new XmlNodeReader(section.FirstChild));
+			return serializer.Deserialize(new XmlNodeReader(document));
 		}
 
 		private static XmlDocument Load(string file)

@@ -75,7 +75,8 @@ namespace Syritia.UIFramework
 
 		public IEditorFrame CurrentEditor
 		{
-			get { return editorTabs.SelectedTab == null ? null : (IEditorFrame)editorTabs.SelectedTab.Tag; }
+			// Mono's tab control may keep a selected index with no tab to select.
+			get { return editorTabs.SelectedIndex < 0 || editorTabs.SelectedIndex >= editorTabs.TabPages.Count ? null : (IEditorFrame)editorTabs.SelectedTab.Tag; }
 		}
 
 		public IFrameworkWindow FocusedFrameworkWindow { get { return focusedWindow; } }
@@ -164,6 +165,7 @@ namespace Syritia.UIFramework
 				mainForm.Controls.Add(frame.Panel);
 				if (control is IControlBarControl) ((IControlBarControl)control).Initialize();
 			}
+			BuildToolbox();
 			foreach (MenuConfiguration tools in configuration.ToolBars ?? new MenuConfiguration[0])
 			{
 				var strip = new ToolStrip();
@@ -175,6 +177,35 @@ namespace Syritia.UIFramework
 			foreach (MenuConfiguration m in configuration.Menus ?? new MenuConfiguration[0]) menu.Items.Add(CreateMenu(m));
 			mainForm.MainMenuStrip = menu;
 			mainForm.Controls.Add(menu);
+		}
+
+		/// <summary>
+		/// The toolbox control bar: a tab for each category that the current editor's control offers
+		/// (IToolboxCategoryProvider), holding the category's control; filled anew when the editor or its categories change.
+		/// </summary>
+		private void BuildToolbox()
+		{
+			var toolbox = new TabControl();
+			var frame = new ControlBarFrame(this, toolbox, Caption("Toolbox"), DockStyle.Right);
+			controlBars["Toolbox"] = frame;
+			mainForm.Controls.Add(frame.Splitter);
+			mainForm.Controls.Add(frame.Panel);
+			IList<CategoryItem> shown = null;
+			Application.Idle += delegate
+			{
+				var provider = CurrentEditor == null ? null : CurrentEditor.Control as IToolboxCategoryProvider;
+				IList<CategoryItem> categories = provider == null ? null : provider.Categories;
+				if (categories == shown) return;
+				shown = categories;
+				toolbox.TabPages.Clear();
+				for (int i = 0; categories != null && i < categories.Count; i++)
+				{
+					var page = new TabPage(categories[i].Name);
+					Control control = provider.GetCategoryControl(i);
+					if (control != null) page.Controls.Add(control);
+					toolbox.TabPages.Add(page);
+				}
+			};
 		}
 
 		private ToolStripMenuItem CreateMenu(MenuConfiguration m)

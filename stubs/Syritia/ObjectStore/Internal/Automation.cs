@@ -141,8 +141,11 @@ namespace Syritia.Internal.ObjectStore.DomainObjects
 		IDomainObjectList List { get; }
 	}
 
-	/// <summary>A typed view of the owner's composition of that name; the objects stay in the owner.</summary>
-	public class CompositionList<T> : IList<T>, ICompositionList where T : class
+	/// <summary>
+	/// A typed view of the owner's composition of that name; the objects stay in the owner. Views of the structure
+	/// (001's providers) see it as the composition's domain object list.
+	/// </summary>
+	public class CompositionList<T> : IList<T>, ICompositionList, IDomainObjectList where T : class
 	{
 		private readonly DomainObjectList<IDomainObject> list;
 
@@ -177,5 +180,29 @@ namespace Syritia.Internal.ObjectStore.DomainObjects
 		{
 			list.Move((IDomainObject)item, target.list, insertIndex);
 		}
+
+		private IDomainObjectList Inner { get { return list; } }
+		IDomainObject IDomainObjectList.Context { get { return Inner.Context; } }
+		string IDomainObjectList.Name { get { return Inner.Name; } }
+		Type IDomainObjectList.InterfaceType { get { return typeof(T); } }
+		int IDomainObjectList.UpperMultiplicity { get { return Inner.UpperMultiplicity; } }
+		bool IDomainObjectList.CanAdd(Type interfaceType, int index) { return typeof(T).IsAssignableFrom(interfaceType) && Inner.CanAdd(interfaceType, index); }
+		bool IDomainObjectList.CanAdd(IDomainObject obj, int index) { return obj is T && Inner.CanAdd(obj, index); }
+		bool IDomainObjectList.CanMove(IDomainObject obj, IList destination, int index) { return Inner.CanMove(obj, Unwrap(destination), index); }
+		bool IDomainObjectList.CanMove(IDomainObject obj, IDomainObject destination, System.Reflection.PropertyInfo property) { return Inner.CanMove(obj, destination, property); }
+		void IDomainObjectList.Move(IDomainObject obj, IList destination, int index) { Inner.Move(obj, Unwrap(destination), index); }
+		void IDomainObjectList.Move(IDomainObject obj, IDomainObject destination, System.Reflection.PropertyInfo property) { Inner.Move(obj, destination, property); }
+		event ListChangedEventHandler IDomainObjectList.ListChanged { add { Inner.ListChanged += value; } remove { Inner.ListChanged -= value; } }
+		private static IList Unwrap(IList destination) { ICompositionList view = destination as ICompositionList; return view == null ? destination : view.List; }
+		object IList.this[int index] { get { return list[index]; } set { list[index] = (IDomainObject)value; } }
+		bool IList.IsFixedSize { get { return false; } }
+		int IList.Add(object value) { Add((T)value); return Count - 1; }
+		bool IList.Contains(object value) { return Contains(value as T); }
+		int IList.IndexOf(object value) { return IndexOf(value as T); }
+		void IList.Insert(int index, object value) { Insert(index, (T)value); }
+		void IList.Remove(object value) { Remove(value as T); }
+		void ICollection.CopyTo(Array array, int index) { ((ICollection)list).CopyTo(array, index); }
+		bool ICollection.IsSynchronized { get { return false; } }
+		object ICollection.SyncRoot { get { return Inner.SyncRoot; } }
 	}
 }
