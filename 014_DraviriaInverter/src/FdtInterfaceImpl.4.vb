@@ -304,6 +304,7 @@ Partial Public Class FdtInterfaceImpl
 
             DeviceTypetmplate = DocTemplate.ReadXmlTextFile("InverterDTMInformation_DeviceType.xml")
             DeviceTypetmplate = DeviceTypetmplate.Replace("@version@", version.ToString)
+            DeviceTypetmplate = DeviceTypetmplate.Replace("@icon@", SharedResource.installPath & "Data\Inverter.ico")
 
             InvBusCategory = DocTemplate.ReadXmlTextFile("InverterDTMInformation_BusCategorieTemp.xml")
 
