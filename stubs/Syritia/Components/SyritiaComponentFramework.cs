@@ -70,11 +70,15 @@ namespace Syritia.Components
 			component.Initialize();
 		}
 
-		/// <summary>Asks the components whether the program may end; false when one cancels.</summary>
+		/// <summary>
+		/// Asks the components whether the program may end, the last created first (those that build on others
+		/// ask before those they build on close anything); false when one cancels.
+		/// </summary>
 		public bool Terminate()
 		{
 			var e = new CancelEventArgs();
-			if (Terminating != null) Terminating(this, e);
+			Delegate[] handlers = Terminating == null ? new Delegate[0] : Terminating.GetInvocationList();
+			for (int i = handlers.Length - 1; i >= 0 && !e.Cancel; i--) ((CancelEventHandler)handlers[i])(this, e);
 			if (e.Cancel) return false;
 			OnEvent(Terminated);
 			return true;

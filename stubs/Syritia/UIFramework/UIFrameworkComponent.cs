@@ -92,9 +92,17 @@ namespace Syritia.UIFramework
 		internal void RemoveEditor(EditorFrame frame)
 		{
 			editors.Remove(frame);
-			// Mono's tab control paints a stale selected tab once the last one is gone.
-			if (editorTabs.TabPages.Count == 1 && editorTabs.TabPages.Contains(frame.Page)) editorTabs.SelectedIndex = -1;
+			// Mono's tab control keeps a stale selected index when a tab goes: the tab to show (the one before the removed
+			// selected tab, or none for the last) is selected before and again after the removal.
+			TabPage keep = editorTabs.SelectedTab;
+			if (keep == frame.Page)
+			{
+				int i = editorTabs.SelectedIndex;
+				keep = editorTabs.TabPages.Count == 1 ? null : editorTabs.TabPages[i == 0 ? 1 : i - 1];
+				editorTabs.SelectedIndex = keep == null ? -1 : editorTabs.TabPages.IndexOf(keep);
+			}
 			editorTabs.TabPages.Remove(frame.Page);
+			if (keep != null) editorTabs.SelectedTab = keep;
 			OnEvent(CurrentEditorChanged);
 		}
 
