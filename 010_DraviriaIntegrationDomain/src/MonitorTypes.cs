@@ -21,9 +21,9 @@ namespace Draviria.IntegrationDomain
 		Normal = List,
 		/// <summary>Graph形式(別名)</summary>
 		PlotGraph = Graph,
-		/// <summary>タイムチャート</summary>
-		TimeChart,
-		/// <summary>FFT</summary>
-		FFT
+		/// <summary>タイムチャート(List形式の別名)</summary>
+		TimeChart = List,
+		/// <summary>FFT(Graph形式の別名)</summary>
+		FFT = Graph
 	}
 }

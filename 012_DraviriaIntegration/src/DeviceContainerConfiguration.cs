@@ -255,6 +255,13 @@ namespace Draviria.Integration
         {
             if (handler != null)
             {
+                // The DTMs call back on their own threads: the windows take the notices on theirs, as COM's apartment gave them.
+                System.Windows.Forms.Form main = System.Windows.Forms.Application.OpenForms.Count > 0 ? System.Windows.Forms.Application.OpenForms[0] : null;
+                if (main != null && main.InvokeRequired)
+                {
+                    main.BeginInvoke(handler, this, e);
+                    return;
+                }
                 handler(this, e);
             }
         }

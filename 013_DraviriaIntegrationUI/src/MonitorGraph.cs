@@ -1,5 +1,6 @@
 using System;
 using System.Collections.Generic;
+using System.Drawing;
 using System.Globalization;
 using System.IO;
 using System.Text;
@@ -19,7 +20,8 @@ namespace Draviria.IntegrationUI
     /// The plot-graph editor of a monitor: one line per monitor item, plotted from the data file it was imported
     /// from, or live while monitoring (Monitor > Start / Stop).
     /// </summary>
-    public class MonitorGraph : UserControl, IEditorControl, IMonitorStartCommand, IMonitorStopCommand
+    public class MonitorGraph : UserControl, IEditorControl, IMonitorStartCommand, IMonitorStopCommand,
+        IMonitorZoomInCommand, IMonitorZoomOutCommand, IMonitorGraphSettingsCommand, IMonitorExportCommand
     {
         private IMonitor mMonitor;
         private IEditorFrame mEditorFrame;
@@ -38,17 +40,15 @@ namespace Draviria.IntegrationUI
             graph.XAxes.Add(new XAxis());
             graph.YAxes.Add(new YAxis());
             graph.XAxes[0].MajorDivisions.GridVisible = graph.YAxes[0].MajorDivisions.GridVisible = true;
-            decimal min = 0, max = 0;
             foreach (IMonitorItem item in monitor.Items)
             {
                 WaveformPlot plot = new WaveformPlot();
                 plot.LineColor = item.DisplayColor;
-                plot.DefaultIncrement = monitor.Interval / 1000.0;
+                // The time axis counts milliseconds, as the monitor's interval and display span do.
+                plot.DefaultIncrement = monitor.Interval;
                 graph.Plots.Add(plot);
-                min = Math.Min(min, item.MinValue);
-                max = Math.Max(max, item.MaxValue);
             }
-            SetRanges((double)min, max > min ? (double)max : (double)min + 10);
+            SetRanges();
             Controls.Add(graph);
             cycleTimer.Tick += cycleTimer_Tick;
             if (!string.IsNullOrEmpty(fileName))
@@ -101,8 +101,15 @@ namespace Draviria.IntegrationUI
             }
         }
 
-        private void SetRanges(double min, double max)
+        private void SetRanges()
         {
+            decimal low = 0, high = 0;
+            foreach (IMonitorItem item in mMonitor.Items)
+            {
+                low = Math.Min(low, item.MinValue);
+                high = Math.Max(high, item.MaxValue);
+            }
+            double min = (double)low, max = high > low ? (double)high : (double)low + 10;
             graph.YAxes[0].Range = new Range(min, max);
             graph.YAxes[0].MajorDivisions.Interval = (max - min) / 10;
             double span = Math.Max(1, mMonitor.DisplayTimeSpan);
@@ -214,6 +221,114 @@ namespace Draviria.IntegrationUI
         void IMonitorStopCommand.Execute()
         {
             MonitorStatus = false;
+        }
+
+        CommandStates IMonitorZoomInCommand.GetCommandState()
+        {
+            return CommandStates.Enabled;
+        }
+
+        void IMonitorZoomInCommand.Execute()
+        {
+            Zoom(0.5);
+        }
+
+        CommandStates IMonitorZoomOutCommand.GetCommandState()
+        {
+            return CommandStates.Enabled;
+        }
+
+        void IMonitorZoomOutCommand.Execute()
+        {
+            Zoom(2);
+        }
+
+        /// <summary>Shows factor times the span of the time axis, from its start.</summary>
+        private void Zoom(double factor)
+        {
+            Range range = graph.XAxes[0].Range;
+            double span = (range.Maximum - range.Minimum) * factor;
+            graph.XAxes[0].Range = new Range(range.Minimum, range.Minimum + span);
+            graph.XAxes[0].MajorDivisions.Interval = span / 10;
+        }
+
+        CommandStates IMonitorGraphSettingsCommand.GetCommandState()
+        {
+            return monitorStatus ? CommandStates.Disabled : CommandStates.Enabled;
+        }
+
+        void IMonitorGraphSettingsCommand.Execute()
+        {
+            using (MonitorGraphSet dialog = new MonitorGraphSet((IServiceProvider)mEditorFrame, mMonitor))
+            {
+                if (dialog.ShowDialog(this) == DialogResult.OK)
+                {
+                    for (int i = 0; i < graph.Plots.Count; i++)
+                    {
+                        graph.Plots[i].LineColor = mMonitor.Items[i].DisplayColor;
+                    }
+                    SetRanges();
+                }
+            }
+        }
+
+        CommandStates IMonitorExportCommand.GetCommandState()
+        {
+            return monitorStatus || graph.Plots.Count == 0 || graph.Plots[0].GetXData().Length == 0 ? CommandStates.Disabled : CommandStates.Enabled;
+        }
+
+        /// <summary>
+        /// Writes the plotted data in the form that Monitor > Import reads (FileVer20110: the monitor's settings and
+        /// items, then a time and a value column per item).
+        /// </summary>
+        void IMonitorExportCommand.Execute()
+        {
+            using (SaveFileDialog dialog = new SaveFileDialog())
+            {
+                dialog.Filter = Properties.Strings.MonitorFileFilter;
+                if (dialog.ShowDialog(this) != DialogResult.OK)
+                {
+                    return;
+                }
+                string separator = CultureInfo.CurrentCulture.TextInfo.ListSeparator;
+                Func<string, string> quoted = text => "\"" + text.Replace("\"", "\"\"") + "\"";
+                int rows = 0;
+                foreach (WaveformPlot plot in graph.Plots)
+                {
+                    rows = Math.Max(rows, plot.GetYData().Length);
+                }
+                using (StreamWriter writer = new StreamWriter(dialog.FileName, false, Encoding.Default))
+                {
+                    writer.WriteLine("FileVer20110");
+                    writer.WriteLine(string.Join(separator, "Title", quoted(mMonitor.DisplayName)));
+                    writer.WriteLine(string.Join(separator, "CycleTimeSetting", mMonitor.Interval.ToString(CultureInfo.CurrentCulture)));
+                    writer.WriteLine(string.Join(separator, "DataRowCount", rows.ToString(CultureInfo.CurrentCulture)));
+                    writer.WriteLine(string.Join(separator, "MonitorItemCount", mMonitor.Items.Count.ToString(CultureInfo.CurrentCulture)));
+                    List<string> header = new List<string>();
+                    foreach (IMonitorItem item in mMonitor.Items)
+                    {
+                        Color color = item.DisplayColor;
+                        writer.WriteLine(string.Join(separator, "Item", quoted(item.DeviceName), item.ParameterId, item.DisplayUnit,
+                            item.TransformCoefficient.ToString(CultureInfo.CurrentCulture), item.MinValue.ToString(CultureInfo.CurrentCulture),
+                            item.MaxValue.ToString(CultureInfo.CurrentCulture),
+                            quoted(string.Join(separator, color.A, color.R, color.G, color.B)), item.Offset.ToString(CultureInfo.CurrentCulture)));
+                        header.Add("Time" + (header.Count / 2 + 1));
+                        header.Add(item.ParameterId);
+                    }
+                    writer.WriteLine(string.Join(separator, header.ToArray()));
+                    for (int row = 0; row < rows; row++)
+                    {
+                        List<string> fields = new List<string>();
+                        foreach (WaveformPlot plot in graph.Plots)
+                        {
+                            double[] xs = plot.GetXData(), ys = plot.GetYData();
+                            fields.Add(row < xs.Length ? xs[row].ToString(CultureInfo.CurrentCulture) : string.Empty);
+                            fields.Add(row < ys.Length ? ys[row].ToString(CultureInfo.CurrentCulture) : string.Empty);
+                        }
+                        writer.WriteLine(string.Join(separator, fields.ToArray()));
+                    }
+                }
+            }
         }
 
         protected override void Dispose(bool disposing)

@@ -562,6 +562,8 @@ Partial Public Class FdtInterfaceImpl
                     SyncLock mOnlineList
                         mOnlineList.Add(ref, channel)
                     End SyncLock
+                    ' The online functions (run status, EEPROM, reset ...) are offered now: the frame re-reads them.
+                    mFunction.NotifyChanged()
 
                 End If
 

@@ -187,14 +187,19 @@ namespace DriveSim
         protected override void Run()
         {
             var frame = new List<byte>();
+            int next = -1;
             while (true)
             {
                 // A pause of 50 ms ends whatever was received: a frame whose CRC never fitted is dropped.
-                int b = ReadByte(frame.Count == 0 ? 1000 : 50);
+                int b = next >= 0 ? next : ReadByte(frame.Count == 0 ? 1000 : 50);
+                next = -1;
                 if (b < 0) { frame.Clear(); continue; }
                 frame.Add((byte)b);
                 byte[] f = frame.ToArray();
                 if (f.Length < 4 || Crc(f, f.Length - 2) != (f[f.Length - 2] | (f[f.Length - 1] << 8))) continue;
+                // A frame ends with a silence: a byte that follows at once belongs to it (a part of it had a fitting CRC).
+                next = ReadByte(5);
+                if (next >= 0) continue;
                 frame.Clear();
                 if (f[0] != mUnit) continue;
                 var pdu = new byte[f.Length - 3];

@@ -1,13 +1,18 @@
 using System;
 using System.Collections.Generic;
 using System.IO;
+using System.Diagnostics;
 using System.Linq;
+using System.Net;
+using System.Net.Sockets;
+using System.Text.RegularExpressions;
 using System.Resources;
 using System.Windows.Forms;
 using Draviria.Integration;
 using Draviria.DtmCustomInterface;
 using Draviria.Integration.Commands;
 using Draviria.IntegrationDomain;
+using Jigfdt.Fdt100;
 using Syritia.Components;
 using Syritia.ObjectStore;
 using Xunit;
@@ -204,5 +209,53 @@ public class IntegrationTests : IDisposable
 		new DeleteUserTemplateCommand(store, templates) { Template = first }.Execute();
 		Assert.Single(templates.Items);
 		Assert.Single(((IDeviceData)reopened.DeviceData).DtmPrivateDataPersist);
+	}
+
+	[Fact]
+	public void GraphChosenInTheMonitorSettingsOpensAsAGraph()
+	{
+		store.Solution.New();
+		// The settings dialog (MonitorSet) makes its graph as FFT and its list as TimeChart; the project tree opens a
+		// PlotGraph monitor in the graph editor and any other in the list.
+		var command = new CreateNewMonitorCommand(store, monitors) { MonitorType = MonitorTypes.FFT, Interval = 100 };
+		command.Execute();
+		Assert.Equal(MonitorTypes.PlotGraph, command.CreatedMonitor.MonitorType);
+	}
+
+	/// <summary>
+	/// Configuration > Connect of a drive under Modbus-TCP whose bus address is the stand-in drive's: the drive is
+	/// online and offers the functions it offers online only (EEPROM store, reset).
+	/// </summary>
+	[Fact]
+	public void ConnectedDriveIsOnlineAndOffersItsOnlineFunctions()
+	{
+		var listener = new TcpListener(IPAddress.Loopback, 0);
+		listener.Start();
+		int port = ((IPEndPoint)listener.LocalEndpoint).Port;
+		listener.Stop();
+		string root = Path.GetFullPath(Path.Combine(AppContext.BaseDirectory, "..", "..", "..", ".."));
+		var start = new ProcessStartInfo("mono", "\"" + Path.Combine(root, "bin", "DriveSim.exe") + "\" --data \"" +
+			Path.Combine(root, "014_DraviriaInverter", "src", "Data") + "\" --tcp 127.0.0.1:" + port) { UseShellExecute = false, RedirectStandardInput = true, RedirectStandardOutput = true };
+		using (Process sim = Process.Start(start))
+		{
+			Assert.StartsWith("ready", sim.StandardOutput.ReadLine());
+			IDevice drive = AddDriveUnderTcp();
+			var parameters = (IDtmParameter)drive.ComIDtm;
+			string bus = parameters.GetParameters("FDT");
+			bus = Regex.Replace(bus, "tcpAddress=\"[^\"]*\"", "tcpAddress=\"127.0.0.1\"");
+			bus = Regex.Replace(bus, "tcpPort=\"[^\"]*\"", "tcpPort=\"" + port + "\"");
+			Assert.True(parameters.SetParameters("FDT/DtmDevice/BusInformation", bus));
+			Func<bool> eeprom = () => drive.Function.AllSubFunctions.First(f => f.Name == "Eeprom").Enabled;
+			Assert.False(eeprom());
+
+			configuration.Connect(drive.Parent.Parent);
+			configuration.Connect(drive);
+			Assert.True(drive.IsConnected);
+			Assert.True(eeprom());
+			configuration.Disconnect(drive);
+			configuration.Disconnect(drive.Parent.Parent);
+			sim.StandardInput.WriteLine("quit");
+			sim.WaitForExit(5000);
+		}
 	}
 }
