@@ -203,6 +203,12 @@ namespace Draviria.Integration {
 			if (this.mDeviceTool != null && this.mDeviceData.ParameterLists.Count == 0 && this.mDeviceTool.Parameters != null) {
 				deviceData.ParameterLists.Add((IParameterListData)objectManager.CreateDomainObject(typeof(IParameterListData)));
 			}
+			// A device that the program configuration gives an editor keeps one program of the type it names: the node
+			// the program editor opens from (the project tree shows it for a programmable device).
+			ProgramConfigurationListItem program = ProgramConfigurationListItem.GetProgramConfiguration((Syritia.Components.ISyritiaConfigurationService)serviceProvider.GetService(typeof(Syritia.Components.ISyritiaConfigurationService)), this.mDeviceInformation);
+			if (this.mDeviceTool != null && this.mDeviceData.Program.Count == 0 && program != null) {
+				deviceData.Program.Add((IProgramData)objectManager.CreateDomainObject(System.Reflection.Assembly.Load(program.DomainObjectAssemblyName).GetType(program.DomainObjectInterfaceType)));
+			}
 			// A device whose DTM keeps user templates lists them in a collection made with the device (it is not kept in
 			// the file): the templates of its data (their ids kept as the values), named as the DTM names them.
 			IUserTemplate userTemplate = this.ComIDtm as IUserTemplate;

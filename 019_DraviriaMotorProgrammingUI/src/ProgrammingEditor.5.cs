@@ -539,10 +539,10 @@ namespace Draviria.MotorProgrammingUI
                     //プログラム名が16バイトを超える場合16バイト分で切る
 
                     string prgName = "";
-                    // The program name is the file name after the last backslash, without the part
+                    // The program name is the file name after the last backslash (or this system's directory separator), without the part
                     // from the last dot. A name with no dot, or one that starts with its only dot,
                     // leaves prgName empty.
-                    string[] splitFileName = filePath.Split(new char[] { '\\' });
+                    string[] splitFileName = filePath.Split(new char[] { '\\', Path.DirectorySeparatorChar });
                     if (splitFileName != null && splitFileName.Length > 0)
                     {
                         vLineData = splitFileName[splitFileName.Length - 1];

@@ -268,8 +268,8 @@ namespace Draviria.MotorProgrammingUI
                 }
                 else
                 {
-                    DialogResult = DialogResult.Abort;
                     closeFlag = true;
+                    DialogResult = DialogResult.Abort;
                     this.Close();
                     return;
 
@@ -284,9 +284,9 @@ namespace Draviria.MotorProgrammingUI
                 {
                     EndProgress(Strings.Finished);
                     progressTimer.Stop();
-                    DialogResult = DialogResult.OK;
-                    // Set before Close, otherwise FormClosing cancels the close.
+                    // Set before DialogResult and Close, otherwise FormClosing cancels the close (Mono raises it when DialogResult is set).
                     closeFlag = true;
+                    DialogResult = DialogResult.OK;
                     this.Close();
                     return;
                 }
@@ -294,8 +294,8 @@ namespace Draviria.MotorProgrammingUI
                 {
                     EndProgress(Strings.Cancel);
                     progressTimer.Stop();
-                    DialogResult = DialogResult.Cancel;
                     closeFlag = true;
+                    DialogResult = DialogResult.Cancel;
                     this.Close();
                     return;
                 }
@@ -303,8 +303,8 @@ namespace Draviria.MotorProgrammingUI
                 {
                     EndProgress(Strings.Error);
                     progressTimer.Stop();
-                    DialogResult = DialogResult.Cancel;
                     closeFlag = true;
+                    DialogResult = DialogResult.Cancel;
                     this.Close();
                     return;
                 }
@@ -312,8 +312,8 @@ namespace Draviria.MotorProgrammingUI
             }
             else
             {
-                DialogResult = DialogResult.Abort;
                 closeFlag = true;
+                DialogResult = DialogResult.Abort;
                 this.Close();
             }
         }

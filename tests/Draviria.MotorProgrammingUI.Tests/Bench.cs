@@ -72,13 +72,10 @@ public sealed class Bench : IDisposable
 			Assert(parameters.SetParameters("FDT/DtmDevice/BusInformation", bus), "bus address");
 		}
 
-		// The program of the device, made as the project tree makes it from the program configuration.
+		// The program of the device, made with the device; the editor named by the program configuration.
 		var configurationService = (ISyritiaConfigurationService)framework.GetService(typeof(ISyritiaConfigurationService));
 		ProgramConfigurationListItem item = ProgramConfigurationListItem.GetProgramConfiguration(configurationService, Drive.Information);
-		Type programType = Assembly.Load(new AssemblyName(item.DomainObjectAssemblyName)).GetType(item.DomainObjectInterfaceType);
-		var add = new AddProgramCommand(Store) { DeviceData = (IDeviceData)Drive.DeviceData, ProgramType = programType };
-		add.Execute();
-		Program = add.Program;
+		Program = ((IDeviceData)Drive.DeviceData).Program.Single();
 
 		Editor = (ProgrammingEditor)Assembly.Load(new AssemblyName(item.ControlAssemblyName)).CreateInstance(item.ControlType);
 		EditorFrame = new Frame(Editor, Store);
@@ -172,24 +169,6 @@ public sealed class Bench : IDisposable
 		answering.Dispose();
 		Window.Dispose();
 		Store.Solution.Close();
-	}
-
-	/// <summary>Adds the device's program (as 012's CreateNewProgramCommand does in a program folder).</summary>
-	private sealed class AddProgramCommand : CommandBase
-	{
-		public IDeviceData DeviceData;
-		public Type ProgramType;
-		public IProgramData Program;
-
-		public AddProgramCommand(IObjectStore store) : base(store) { }
-
-		public override string CommandName { get { return "AddProgram"; } }
-
-		protected override void DoExecute()
-		{
-			Program = (IProgramData)ObjectStore.DomainObjectManager.CreateDomainObject(ProgramType);
-			DeviceData.Program.Add(Program);
-		}
 	}
 
 	/// <summary>The editor window's frame: the object store and the message log as its services.</summary>

@@ -12,6 +12,7 @@ using Xunit;
 
 // The drive program editor (019) on the WJ200 definition (014's Data/WJ200_Program), its program kept in the project
 // (018), driven through the commands the menus give it; online jobs against the stand-in drive.
+[Collection("Bench")]
 public class ProgramEditorTests
 {
 	// Main program calling a subroutine that sets U(00) to 5.
@@ -217,6 +218,7 @@ public class ProgramEditorTests
 			{
 				Write(editor, Program);
 				Call(editor, "ExportProgrammingCode", file);
+				Assert.Equal("ProgramEditorTes", File.ReadLines(file).First());
 				bench.Run(() => ((IProgramNewCommand)editor).Execute());
 				Assert.Equal("||", Rows(editor, 3)[2]);
 				Assert.True((bool)Call(editor, "ImportProgrammingCode", file), string.Join("\n", bench.Dialogs));
