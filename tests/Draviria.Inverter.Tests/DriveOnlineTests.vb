@@ -61,7 +61,7 @@ Public Class DriveOnlineTests
         Return DirectCast(drive, IDtm).SetCommunication(DirectCast(channel, IFdtCommunication))
     End Function
 
-    Private Shared Function ValueOf(drive As Object, id As String) As String
+    Friend Shared Function ValueOf(drive As Object, id As String) As String
         Dim parameters As New DTMParameterSchema()
         parameters.Deserialize(DirectCast(drive, IDtmParameter).GetParameters("FDT"))
         Return CStr(DirectCast(parameters.VariableList(id).Value.GroupInValue, Fdt_Variant).ToValue())

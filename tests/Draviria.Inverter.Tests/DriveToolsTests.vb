@@ -5,6 +5,7 @@ Imports Jigfdt.Fdt100
 ''' The drive DTM's tool pages (run status, data converter) as the frame opens them: the ProgId the DTM gives for the
 ''' function, the page made by that ProgId and Init with the DTM, online to the stand-in drive.
 ''' </summary>
+<Collection("Drive windows")>
 Public Class DriveToolsTests
 
     ''' <summary>The ActiveX page of functionId, opened on the drive DTM.</summary>

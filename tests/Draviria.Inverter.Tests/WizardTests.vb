@@ -1,0 +1,106 @@
+Imports Draviria.Inverter
+Imports Draviria.Inverter.Wizard.Forms
+Imports Jigfdt.Fdt100
+
+''' <summary>
+''' The drive DTM's wizards as the frame starts them (InvokeFunctionRequest with the function's id), online to the
+''' stand-in drive; the wizard's windows are worked step by step as they open.
+''' </summary>
+<Collection("Drive windows")>
+Public Class WizardTests
+
+    ''' <summary>Runs function functionId of the drive; each step waits for its window and then acts on it.</summary>
+    Private Shared Sub RunFunction(drive As Object, functionId As Integer, ParamArray steps() As Func(Of Boolean))
+        Dim todo As New Queue(Of Func(Of Boolean))(steps)
+        Using timer As New Timer() With {.Interval = 300}
+            AddHandler timer.Tick, Sub() If todo.Count > 0 AndAlso todo.Peek()() Then todo.Dequeue()
+            timer.Start()
+            Assert.True(DirectCast(drive, IDtm).InvokeFunctionRequest("wizard", FakeFrame.FunctionCall(functionId)))
+        End Using
+        Assert.Empty(todo)
+    End Sub
+
+    ''' <summary>A step: the enabled control name of the open window of type T (a message box when T is Form) is clicked.</summary>
+    Private Shared Function Click(Of T As Form)(name As String) As Func(Of Boolean)
+        Return Function()
+                   Dim window As Form = Application.OpenForms.OfType(Of T)().LastOrDefault(Function(f) f.Visible AndAlso (GetType(T) IsNot GetType(Form) OrElse f.GetType().Name.Contains("MessageBox")))
+                   Dim target As Control = If(window Is Nothing, Nothing, window.Controls.Find(name, True).FirstOrDefault(Function(c) c.Enabled))
+                   If window Is Nothing OrElse target Is Nothing Then Return False
+                   If TypeOf target Is RadioButton Then DirectCast(target, RadioButton).Checked = True Else window.BeginInvoke(New Action(AddressOf DirectCast(target, Button).PerformClick))
+                   Return True
+               End Function
+    End Function
+
+    ''' <summary>A step: the OK button of the open message box.</summary>
+    Private Shared Function AnswerOk() As Func(Of Boolean)
+        Return Function()
+                   Dim box As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Visible AndAlso f.GetType().Name.Contains("MessageBox"))
+                   Dim ok As Button = If(box Is Nothing, Nothing, box.Controls.OfType(Of Button)().FirstOrDefault(Function(b) b.DialogResult = DialogResult.OK OrElse b.Text = "OK"))
+                   If ok Is Nothing Then Return False
+                   box.BeginInvoke(New Action(AddressOf ok.PerformClick))
+                   Return True
+               End Function
+    End Function
+
+    <Fact>
+    Public Sub BasicWizardAppliesTheRunCommandSourceToTheProject()
+        Dim port As Integer = DriveSimProcess.FreePort()
+        Using sim As New DriveSimProcess("--tcp", "127.0.0.1:" & port)
+            Dim frame As New FakeFrame()
+            Dim drive As Object = Nothing
+            Assert.True(DriveOnlineTests.Connect(frame, port, drive))
+            Assert.Equal("2:Run key", DriveOnlineTests.ValueOf(drive, "A002"))
+            ' Drive instruct: run by the FW/RV terminals; on to the input signal page; Complete, Apply in the result list.
+            RunFunction(drive, 40, Click(Of BasicWizard)("rdbFreqFWRV"), Click(Of BasicWizard)("btnNext"),
+                        Click(Of BasicWizard)("btnComplete"), Click(Of WizardResult)("btnApply"))
+            Assert.Equal("1:Terminal", DriveOnlineTests.ValueOf(drive, "A002"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CancelledPidWizardLeavesTheProjectUnchanged()
+        Dim port As Integer = DriveSimProcess.FreePort()
+        Using sim As New DriveSimProcess("--tcp", "127.0.0.1:" & port)
+            Dim frame As New FakeFrame()
+            Dim drive As Object = Nothing
+            Assert.True(DriveOnlineTests.Connect(frame, port, drive))
+            Dim before As String = DirectCast(drive, IDtmParameter).GetParameters("FDT")
+            ' Reverse PID on the type page, on to the input page (taken into the wizard's copy), then Cancel and OK.
+            Dim onInputPage As Func(Of Boolean) = Function() Application.OpenForms.OfType(Of PID.PidWizard)().Any(Function(w) w.Controls.Find("tabInput", True).Any())
+            RunFunction(drive, 41, Click(Of PID.PidWizard)("rdbReverse"), Click(Of PID.PidWizard)("btnNext"), onInputPage,
+                        Click(Of PID.PidWizard)("btnCancel"), AnswerOk())
+            Assert.Equal(before, DirectCast(drive, IDtmParameter).GetParameters("FDT"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AutoTuningWritesTheMotorDataAndCancelWritesTheOldValuesBack()
+        Dim port As Integer = DriveSimProcess.FreePort()
+        Using sim As New DriveSimProcess("--tcp", "127.0.0.1:" & port)
+            Dim frame As New FakeFrame()
+            Dim drive As Object = Nothing
+            Assert.True(DriveOnlineTests.Connect(frame, port, drive))
+            Dim written As String = Nothing
+            ' Induction motor (C198 0): base frequency 45 Hz on the motor data page, Next writes it to the drive.
+            Dim setA003 As Func(Of Boolean) =
+                Function()
+                    Dim wizard As AutoTuning.AutoTuningWizard = Application.OpenForms.OfType(Of AutoTuning.AutoTuningWizard)().FirstOrDefault()
+                    If wizard Is Nothing Then Return False
+                    DirectCast(wizard.Controls.Find("nudA003", True).Single(), NumericUpDown).Value = 45
+                    Return True
+                End Function
+            Dim readDrive As Func(Of Boolean) =
+                Function()
+                    Dim wizard As AutoTuning.AutoTuningWizard = Application.OpenForms.OfType(Of AutoTuning.AutoTuningWizard)().FirstOrDefault()
+                    If wizard Is Nothing OrElse Not wizard.Controls.Find("btnStart", True).Any() Then Return False
+                    written = sim.Command("get 1203")
+                    Return True
+                End Function
+            RunFunction(drive, 42, setA003, Click(Of AutoTuning.AutoTuningWizard)("btnNext"), readDrive,
+                        Click(Of AutoTuning.AutoTuningWizard)("btnCancel"))
+            Assert.StartsWith("45 ", written)
+            ' The drive's A003 before the wizard (asked twice: the stand-in may still owe the first get's "ok").
+            Assert.Contains(New String() {sim.Command("get 1203"), sim.Command("get 1203")}, Function(line) line.StartsWith("60 "))
+        End Using
+    End Sub
+End Class
