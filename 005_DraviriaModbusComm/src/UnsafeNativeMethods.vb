@@ -3,7 +3,7 @@ Imports System.Runtime.InteropServices
 ''' <summary>
 ''' The USB driver library of the drives (husbd.dll), as the USB channel calls it: a device opened
 ''' by vendor id, product id and serial number, frames sent and received in bulk transfers, vendor
-''' requests and the background (trace) bulk-in. Not available here: see the README.
+''' requests and the background (trace) bulk-in. Here its stand-in in stubs/native (libhusbd.so, mapped in app.config).
 ''' </summary>
 <ComVisible(False)> _
 Friend NotInheritable Class UnsafeNativeMethods

@@ -3,8 +3,8 @@ Imports System.Globalization
 
 ''' <summary>
 ''' One communication channel of the DTM to its parent communication DTM. It picks the frame
-''' builder for the protocol (ModbusTCPCommunication for Modbus TCP, ModbusSerialCommunication for
-''' the Modbus RTU links) and turns the DTM's commands into queued transactions: CommandRun waits
+''' builder for the protocol (ModbusTCPCommunication for Modbus TCP, ModbusUSBCommunication for Modbus
+''' USB, ModbusSerialCommunication for the Modbus RTU links) and turns the DTM's commands into queued transactions: CommandRun waits
 ''' for the reply and converts register data with the device definition (INVInfoClass).
 ''' </summary>
 <System.Runtime.InteropServices.ComVisible(False)> _
@@ -15,6 +15,7 @@ Public Class DtmCommunication
     Public Delegate Sub callbackFunction(ByVal result As CommunicationResult)
 
     Private Const ModbusTcpProtocolId As String = "59629a41-285f-11db-a98b-0800200c9a66"
+    Private Const ModbusUsbProtocolId As String = "5b5d1cb2-a05e-4d7c-9726-dc47a9567ac2"
     Private Const DefaultTimeout As Integer = 6000
 
     Private mFdtInterfaceImpl As FdtInterfaceImpl
@@ -28,6 +29,8 @@ Public Class DtmCommunication
         mFdtInterfaceImpl = parent
         If String.Equals(protocolId, ModbusTcpProtocolId, StringComparison.OrdinalIgnoreCase) Then
             mCommunication = New ModbusTCPCommunication(parent, communication, protocolId, cpInvInfo)
+        ElseIf String.Equals(protocolId, ModbusUsbProtocolId, StringComparison.OrdinalIgnoreCase) Then
+            mCommunication = New ModbusUSBCommunication(parent, communication, protocolId, cpInvInfo)
         Else
             mCommunication = New ModbusSerialCommunication(parent, communication, protocolId, cpInvInfo)
         End If
@@ -292,14 +295,14 @@ Public Class DtmCommunication
         Dim result As CommunicationResult = Run(cmd, Nothing, CStr(data1), CStr(data2), CStr(data3))
         If result Is Nothing OrElse Not result.Success Then Return False
         Select Case cmd
-            Case BasicCommunication.EzSQCommands.DownLoadReq, BasicCommunication.EzSQCommands.UpLoadReady
+            Case BasicCommunication.EzSQCommands.DownLoadReq
                 data2 = Val(result.ReceiveData)
+            Case BasicCommunication.EzSQCommands.UpLoadReady
+                ' The frame count comes as hex text (eight digits).
+                data2 = Convert.ToInt32(result.ReceiveData, 16)
             Case BasicCommunication.EzSQCommands.UpLoadReq
-                Dim bytes As New List(Of Byte)
-                For i As Integer = 0 To result.ReceiveData.Length - 2 Step 2
-                    bytes.Add(Convert.ToByte(result.ReceiveData.Substring(i, 2), 16))
-                Next
-                data2 = bytes
+                ' The frame's program data as hex text, as UploadProgramThread reads it.
+                data2 = result.ReceiveData
             Case BasicCommunication.EzSQCommands.SetPassword
                 data3 = CShort(Val(result.ReceiveData))
         End Select

@@ -740,6 +740,9 @@ Partial Public Class DtmFunction
                             Exit Select
                         End If
                         '直接通信をする可能性があるため、通信中の場合は終了を待機する
+                        ' An online device lets go of its own channel first (the parent's stays open):
+                        ' the safety tool connects through the parent's channel itself (ChannelConnect).
+                        If mFdtInterfaceImpl.GetChannelState() = 1 Then mFdtInterfaceImpl.FuncPrepareToReleaseCommunication()
                         Dim waitCancelStatus As Boolean = False
                         ' This polls at most 30 times, 100 ms apart, so it waits up to about 3 s.
                         ' The loop does not stop early. waitCancelStatus becomes True if any of

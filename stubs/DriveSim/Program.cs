@@ -1,9 +1,9 @@
 // DriveSim: stands in for the drive (inverter) that this machine lacks, for the communication DTMs (parts 004, 005,
 // 014). Own code. Usage:
-//   DriveSim.exe [--model WJ200] [--data DIR] [--tcp 127.0.0.1:5020]... [--rtu COM2] [--unit 1] [--operator COM1]
+//   DriveSim.exe [--model WJ200] [--data DIR] [--tcp 127.0.0.1:5020]... [--rtu COM2] [--unit 1] [--operator COM1] [--usb USB1]
 // --tcp listens for Modbus TCP (any number of addresses; the project's bus settings point there). --rtu and
 // --operator make a pseudo-terminal with socat whose other end is /tmp/draviria-COMn (or the path given): Modbus RTU
-// for unit --unit, and the operator link. The registers are those of Data/<model>.isf beside this program (--data
+// for unit --unit, and the operator link; --usb is the USB link of libhusbd.so (UsbLink). The registers are those of Data/<model>.isf beside this program (--data
 // names another folder). "ready" is printed once every port is up. Lines on the standard input steer it:
 //   set REG VALUE   a register (hex number as in the .isf) changed at the drive itself
 //   get REG         prints the register's value and its EEPROM value
@@ -40,6 +40,7 @@ namespace DriveSim
                     case "--rtu": rtu = PortPath(args[i + 1]); break;
                     case "--unit": unit = byte.Parse(args[i + 1], CultureInfo.InvariantCulture); break;
                     case "--operator": op = PortPath(args[i + 1]); break;
+                    case "--usb": new UsbLink(PortPath(args[i + 1]), tcp).Start(); break;
                     default: Console.Error.WriteLine("DriveSim: unknown option " + args[i]); return 2;
                 }
             }
