@@ -1443,9 +1443,11 @@ Public Class ChannelUsbImpl
         mIsOpened = False
 
         ' After Close the lock is gone, so Open must run again before any Connect, Send or
-        ' Receive.
-        mCommResourceLock.Close()
-        mCommResourceLock = Nothing
+        ' Receive. A second Close (the channels are closed on release after going offline) finds none.
+        If mCommResourceLock IsNot Nothing Then
+            mCommResourceLock.Close()
+            mCommResourceLock = Nothing
+        End If
         mOnlineDtmList.Clear()
 
         mUsbHandleList.Clear()
