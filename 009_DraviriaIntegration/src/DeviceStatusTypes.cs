@@ -32,7 +32,7 @@ namespace Draviria.Integration
         /// <summary>機器状態表示なし(別名)</summary>
         None = Empty,
         /// <summary>状態不明</summary>
-        Unknown,
+        Unknown = Invalid + 1,
         /// <summary>準備完了</summary>
         Ready,
         /// <summary>接続中</summary>

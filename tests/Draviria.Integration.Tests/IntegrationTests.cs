@@ -251,6 +251,7 @@ public class IntegrationTests : IDisposable
 			configuration.Connect(drive.Parent.Parent);
 			configuration.Connect(drive);
 			Assert.True(drive.IsConnected);
+			Assert.NotEqual(DeviceStatusTypes.Error, drive.Status);
 			Assert.True(eeprom());
 			configuration.Disconnect(drive);
 			configuration.Disconnect(drive.Parent.Parent);
