@@ -3,6 +3,9 @@ Imports Draviria.DeviceSchema
 Imports Jigfdt.COMInterop
 Imports Jigfdt.Fdt100
 
+' The test classes answer and close the windows they find open, so they run one after another, never side by side.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' The drive DTM online through the Modbus DTM's TCP (or RTU) channel to the stand-in drive (bin/DriveSim.exe), both
 ''' made as the frame makes them: by ProgId, InitNew, Environment and InitNew with the device type.

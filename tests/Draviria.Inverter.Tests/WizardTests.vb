@@ -9,11 +9,24 @@ Imports Jigfdt.Fdt100
 <Collection("Drive windows")>
 Public Class WizardTests
 
-    ''' <summary>Runs function functionId of the drive; each step waits for its window and then acts on it.</summary>
+    ''' <summary>
+    ''' Runs function functionId of the drive; each step waits for its window and then acts on it. Windows still open
+    ''' after a minute are closed, so that a step that never comes fails the test instead of holding it.
+    ''' </summary>
     Private Shared Sub RunFunction(drive As Object, functionId As Integer, ParamArray steps() As Func(Of Boolean))
         Dim todo As New Queue(Of Func(Of Boolean))(steps)
+        Dim limit As DateTime = DateTime.Now.AddMinutes(1)
         Using timer As New Timer() With {.Interval = 300}
-            AddHandler timer.Tick, Sub() If todo.Count > 0 AndAlso todo.Peek()() Then todo.Dequeue()
+            AddHandler timer.Tick,
+                Sub()
+                    If DateTime.Now > limit Then
+                        For Each window As Form In Application.OpenForms.Cast(Of Form)().Reverse().ToList()
+                            window.Close()
+                        Next
+                    ElseIf todo.Count > 0 AndAlso todo.Peek()() Then
+                        todo.Dequeue()
+                    End If
+                End Sub
             timer.Start()
             Assert.True(DirectCast(drive, IDtm).InvokeFunctionRequest("wizard", FakeFrame.FunctionCall(functionId)))
         End Using
