@@ -46,6 +46,18 @@ Public Class ModbusUSBCommunication
 		Return mIFdtCommunication.ConnectRequest(callBack, invokeId, ProtocolId, send)
 	End Function
 
+	''' <summary>The safety request while it awaits its reply (the DTM passes on only the reply of this id), else the queue's.</summary>
+	Public Overrides ReadOnly Property TransmittingInvokeId() As String
+		Get
+			SyncLock mSafetyLock
+				If mSafetyRequest IsNot Nothing Then
+					Return mSafetyRequest.invokeId
+				End If
+			End SyncLock
+			Return MyBase.TransmittingInvokeId
+		End Get
+	End Property
+
 	''' <summary>
 	''' The safety command goes out at once as a PrivateModbusReq of dataText (the frame as hex text); every other
 	''' command takes the queue of ModbusTCPCommunication.

@@ -13,6 +13,7 @@ Imports Jigfdt.Fdt100
 Public Class DriveOnlineTests
     Const TcpUuid As String = "59629a41-285f-11db-a98b-0800200c9a66"
     Const SerialUuid As String = "59629a40-285f-11db-a98b-0800200c9a66"
+    Const UsbUuid As String = "5b5d1cb2-a05e-4d7c-9726-dc47a9567ac2"
     Const A001 As String = "FDT/DtmDevice/ExportedVariables/fdt:DtmVariables[@name='A']/fdt:DtmVariable[@name='A001']"
 
     ''' <summary>The Modbus DTM with its channel for protocol, opened; a serial one on portName.</summary>
@@ -117,6 +118,28 @@ Public Class DriveOnlineTests
             sim.Command("badcheck 100")
             Assert.True(DirectCast(drive, IDtmOnlineParameter).UploadRequest("bad", A001))
             Assert.Equal("upload bad False", frame.WaitReport("upload bad"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub OverModbusUsbTheDrivesSafetyReplyComesBack()
+        Dim serial As Integer = New Random().Next(100, 1000)
+        Using sim As New DriveSimProcess("--tcp", "127.0.0.1:" & DriveSimProcess.FreePort(), "--usb", "USB" & serial)
+            Dim frame As New FakeFrame()
+            Dim comm As Object = NewModbusDtm(frame, UsbUuid)
+            Dim drive As Object = NewDriveDtm(frame, UsbUuid, 0)
+            ' The drive's USB address: the stand-in's link of this serial number.
+            Dim bus As String = DirectCast(drive, IDtmParameter).GetParameters("FDT")
+            bus = Regex.Replace(bus, "slaveId=""1188/141/\d+""", "slaveId=""1188/141/" & serial & """")
+            Assert.True(DirectCast(drive, IDtmParameter).SetParameters("FDT/DtmDevice/BusInformation", bus))
+            Dim channel As Object = DirectCast(comm, IDtmChannel).GetChannels().Cast(Of IFdtChannel)().Single()
+            DirectCast(channel, IFdtChannelSubTopology).OnAddChild("drive")
+            Assert.True(DirectCast(drive, IDtm).SetCommunication(DirectCast(channel, IFdtCommunication)))
+            ' The safety tool's first frame (PC access start) through the drive DTM's safety transaction: finished
+            ' only when the drive's reply has come back to it.
+            Dim safety As New Draviria.InvSafetyParameter.SafetyTransferChannel(DirectCast(drive, Draviria.InvSafetyTransaction.IInvSafetyTransaction))
+            Dim accessStart As Reflection.MethodInfo = GetType(Draviria.InvSafetyParameter.SafetyTransferChannel).GetMethod("FsCmdPcAccessStart", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+            Assert.True(CBool(accessStart.Invoke(safety, New Object() {False, CByte(0)})))
         End Using
     End Sub
 
