@@ -1,5 +1,5 @@
 // Stands in for the drive (inverter) itself: its holding registers and coils as the device definition (.isf) of its
-// model lays them out, EEPROM, run state, drive program and trace data. Own code, written from the request
+// model lays them out, EEPROM, run state, auto-tuning, drive program and trace data. Own code, written from the request
 // frames the communication DTMs (parts 004, 005, 014) send. Registers are kept by the 1-based number the .isf and the
 // DTMs' XML frames use; a Modbus PDU carries that number less one.
 using System;
@@ -26,6 +26,7 @@ namespace DriveSim
         private int mUploadFrame;
         private byte[] mPassword = new byte[0];
         private int mTraceSample;
+        private System.Threading.Timer mTuning;
         /// <summary>Register of each parameter identifier of the .isf (d001, d003, F001, d081 ...).</summary>
         private readonly Dictionary<string, int> mIds = new Dictionary<string, int>();
 
@@ -276,7 +277,33 @@ namespace DriveSim
                 if (on) { mCoils[RunCoil] = false; if (mIds.TryGetValue("d081", out d081)) mRegisters[d081] = 0; }
             }
             else mCoils[coil] = on;
+            if (coil == RunCoil && on) StartTuning();
             UpdateRunStatus();
+        }
+
+        /// <summary>
+        /// A run while H001 (auto-tuning, 1 stationary, 2 rotating) is set measures the motor: J002 reads 1 meanwhile;
+        /// three seconds later the measured constants H030-H034 take the values of the standard ones H020-H024, H001
+        /// and J002 go back to 0 and the drive stops (014's auto-tuning wizard waits for H001 to read 0).
+        /// </summary>
+        private void StartTuning()
+        {
+            int h001, j002;
+            if (!mIds.TryGetValue("H001", out h001) || mRegisters[h001] == 0 || !mIds.TryGetValue("J002", out j002)) return;
+            mRegisters[j002] = 1;
+            mTuning = new System.Threading.Timer(state =>
+            {
+                lock (mLock)
+                {
+                    int standard, measured;
+                    for (int i = 0; i < 5; i++)
+                        if (mIds.TryGetValue("H02" + i, out standard) && mIds.TryGetValue("H03" + i, out measured)) mRegisters[measured] = mRegisters[standard];
+                    mRegisters[h001] = 0;
+                    mRegisters[j002] = 0;
+                    mCoils[RunCoil] = false;
+                    UpdateRunStatus();
+                }
+            }, null, 3000, System.Threading.Timeout.Infinite);
         }
 
         private bool WriteRegister(int reg, ushort value)

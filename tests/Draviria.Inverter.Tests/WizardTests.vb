@@ -44,11 +44,11 @@ Public Class WizardTests
                End Function
     End Function
 
-    ''' <summary>A step: the OK button of the open message box.</summary>
+    ''' <summary>A step: the OK (or Yes) button of the open message box.</summary>
     Private Shared Function AnswerOk() As Func(Of Boolean)
         Return Function()
                    Dim box As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Visible AndAlso f.GetType().Name.Contains("MessageBox"))
-                   Dim ok As Button = If(box Is Nothing, Nothing, box.Controls.OfType(Of Button)().FirstOrDefault(Function(b) b.DialogResult = DialogResult.OK OrElse b.Text = "OK"))
+                   Dim ok As Button = If(box Is Nothing, Nothing, box.Controls.OfType(Of Button)().FirstOrDefault(Function(b) b.Text = "OK" OrElse b.Text = "Yes"))
                    If ok Is Nothing Then Return False
                    box.BeginInvoke(New Action(AddressOf ok.PerformClick))
                    Return True
@@ -114,6 +114,23 @@ Public Class WizardTests
             Assert.StartsWith("45 ", written)
             ' The drive's A003 before the wizard (asked twice: the stand-in may still owe the first get's "ok").
             Assert.Contains(New String() {sim.Command("get 1203"), sim.Command("get 1203")}, Function(line) line.StartsWith("60 "))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AutoTuningMeasuresTheMotorAndCompleteStoresTheResult()
+        Dim port As Integer = DriveSimProcess.FreePort()
+        Using sim As New DriveSimProcess("--tcp", "127.0.0.1:" & port)
+            Dim frame As New FakeFrame()
+            Dim drive As Object = Nothing
+            Assert.True(DriveOnlineTests.Connect(frame, port, drive))
+            ' The drive's standard constant H020 (register 2099h), which its tuning measures as H030 (20A3h).
+            sim.Command("set 2099 1500")
+            ' Motor data page, Next; rotating test, Start; Complete once the result is in, and Yes to use it.
+            RunFunction(drive, 42, Click(Of AutoTuning.AutoTuningWizard)("btnNext"), Click(Of AutoTuning.AutoTuningWizard)("rdbRotate"),
+                        Click(Of AutoTuning.AutoTuningWizard)("btnStart"), Click(Of AutoTuning.AutoTuningWizard)("btnComplete"), AnswerOk())
+            ' Measured, and stored in the drive's EEPROM by Complete.
+            Assert.Equal("1500 1500", sim.Command("get 20A3"))
         End Using
     End Sub
 End Class
