@@ -33,12 +33,12 @@ namespace Draviria.Integration
         None = Empty,
         /// <summary>状態不明</summary>
         Unknown = Invalid + 1,
-        /// <summary>準備完了</summary>
-        Ready,
         /// <summary>接続中</summary>
         Connected,
         /// <summary>接続中(別名)</summary>
         Online = Connected,
+        /// <summary>準備完了: connected, the state the frame sets as Online (別名)</summary>
+        Ready = Connected,
         /// <summary>アップロード中</summary>
         Uploading,
         /// <summary>ダウンロード中</summary>

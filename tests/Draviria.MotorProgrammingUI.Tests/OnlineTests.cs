@@ -36,11 +36,8 @@ public class OnlineTests
 	{
 		Assert.Equal(CommandStates.Disabled, ((IProgramDownloadCommand)bench.Editor).GetCommandState());
 		bench.Configuration.Connect(bench.Drive);
-		Assert.True(Bench.WaitFor(() => bench.Drive.IsConnected), string.Join("\n", bench.Dialogs));
-		// The drive's "Ready" comes with the container's device status notice, which nothing raises yet (012's
-		// DeviceStatusUpdated): the test gives the device that status.
-		((Device)bench.Drive).UpdateStatus(DeviceStatusTypes.Ready);
-		Assert.Equal(CommandStates.Enabled, ((IProgramDownloadCommand)bench.Editor).GetCommandState());
+		// Online, the state the editor reads as "Ready", comes with the drive's online notice.
+		Assert.True(Bench.WaitFor(() => ((IProgramDownloadCommand)bench.Editor).GetCommandState() == CommandStates.Enabled), string.Join("\n", bench.Dialogs));
 	}
 
 	[Fact]
