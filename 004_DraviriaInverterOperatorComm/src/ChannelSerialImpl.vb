@@ -20,6 +20,11 @@ Public Class ChannelSerialImpl
     Private Const cCommErrResponse As String = "<?xml version=""1.0"" encoding=""utf-16""?><FDT " & cCommunicationNamespace & "><fdt:CommunicationError tag=""@systemTag@"" communicationError=""@errorSymbol@""/></FDT>"
     Private Const cSupportedProtocolResponse As String = "<?xml version=""1.0"" encoding=""utf-16""?><FDT xmlns=""x-schema:DTMProtocolsSchema.xml"" xmlns:fdt=""x-schema:FDTDataTypesSchema.xml""><fdt:BusCategories><fdt:BusCategory busCategory=""@protocolId@"" busCategoryName=""@protocolName@""><fdt:CommunicationTypeEntry communicationType=""supported""/></fdt:BusCategory></fdt:BusCategories></FDT>"
 
+    Private Const cScanResponseFrame As String = "<?xml version=""1.0"" encoding=""utf-16""?><TopologyScan xmlns=""x-schema:HITTopologyScanSchema.xml"" xmlns:hitdevice=""x-schema:HITDeviceSchema.xml"" xmlns:addr=""HITModbusAddressSchema"" xmlns:inf=""x-schema:DTMParameterSchema.xml"" xmlns:fdt=""x-schema:FDTDataTypesSchema.xml"" >@detectDeviceItems@</TopologyScan>"
+    ''' <summary>The one device of the link: its busAddress is always 1.</summary>
+    Private Const cScanResponseItem As String = "<hitdevice:HitDevice fdt:manufacturerId=""{0}"" fdt:deviceTypeId=""{1}"" fdt:subDeviceType=""{2}"" busAddress=""1""><fdt:DeviceTypeVariants>{3}</fdt:DeviceTypeVariants></hitdevice:HitDevice>"
+    Private Const cScanResponseVarItem As String = "<fdt:DeviceTypeVariant orderCode=""{0}"" deviceTypeVariant=""{1}""/>"
+
     Private mCommMainImpl As CommMainImpl
     Private mConnection As Connection
     ''' <summary>The device DTMs under this channel, keyed by system tag.</summary>
@@ -98,13 +103,71 @@ Public Class ChannelSerialImpl
         mLinkedDtmList.Remove(childsystemTag)
     End Sub
 
-    ''' <summary>The operator link has no scan.</summary>
+    ''' <summary>Starts the scan of the link (ScanDevice); a channel that is not open has no scan.</summary>
     Public Function ScanRequest(ByVal invokeId As String) As Boolean Implements IFdtChannelSubTopology.ScanRequest
-        If TypeOf mCommMainImpl.FdtContainer Is IDtmEvents Then
-            DirectCast(mCommMainImpl.FdtContainer, IDtmEvents).OnErrorMessage(mCommMainImpl.SystemTag, My.Resources.Strings.ScanRequestNotAvailable)
+        If Not mConnection.COM_Status() Then
+            If TypeOf mCommMainImpl.FdtContainer Is IDtmEvents Then
+                DirectCast(mCommMainImpl.FdtContainer, IDtmEvents).OnErrorMessage(mCommMainImpl.SystemTag, My.Resources.Strings.ScanRequestNotAvailable)
+            End If
+            Return False
         End If
-        Return False
+        StartTask(invokeId, "Category:Scan", AddressOf ScanDevice, Nothing)
+        Return True
     End Function
+
+    ''' <summary>
+    ''' Reads the id registers of XmlTemplate\Rs422TranslationTable.xml from the device, one READ (22h) each
+    ''' (text: STX, byte count, register number low byte first, BCC), and answers OnScanResponse with the
+    ''' devices of the table whose values match ('*' matches any digit).
+    ''' </summary>
+    Private Sub ScanDevice(ByVal invokeId As String, ByVal args As Object)
+        Dim table As New Rs422TranslationTable
+        table.Deserialize(DocTemplate.ReadXmlTextFile("Rs422TranslationTable.xml"))
+
+        Dim requests As New Dictionary(Of String, List(Of Byte()))
+        For Each idRegister As Rs422TranslationTable_Register In table.IdRegisters.Items
+            Dim address As Integer = Convert.ToInt32(idRegister.Address, 16)
+            Dim text As Byte() = {Connection.CD_STX, CByte(2 * CInt(idRegister.Count)), CByte(address And &HFF), CByte(address >> 8), 0}
+            text(4) = text(1) Xor text(2) Xor text(3)
+            Dim header As Byte() = {Connection.CD_SOH, Connection.CMD_READ, 3, 0, Connection.CMD_READ Xor CByte(3)}
+            requests.Add(idRegister.Address, New List(Of Byte())(New Byte()() {header, text}))
+        Next
+        Dim conn As New DeviceConnection(Me)
+        conn.DeviceSystemTag = "00000000-0000-0000-0000-000000000000"
+        Dim responses As Dictionary(Of String, String) = conn.TransactionForScan(invokeId, requests)
+
+        ' Each value read as four hex digits per register, high byte first (the device sends the low byte first).
+        Dim values As New Dictionary(Of String, String)
+        If responses IsNot Nothing Then
+            For Each response As KeyValuePair(Of String, String) In responses
+                Dim textByte As String = AttributeOf(response.Value, "TransactionResponse", "textByte")
+                If textByte IsNot Nothing Then
+                    Dim value As String = String.Empty
+                    For i As Integer = 0 To textByte.Length - 4 Step 4
+                        value = value & textByte.Substring(i + 2, 2) & textByte.Substring(i, 2)
+                    Next
+                    values.Add(response.Key, value)
+                End If
+            Next
+        End If
+
+        Dim detectDeviceItems As String = String.Empty
+        For Each device As Rs422TranslationTable_ScanDevice In table.ScanDevices
+            Dim variants As String = String.Empty
+            Dim matchDevice As Boolean = True
+            For Each item As Rs422TranslationTable_Register In device.Items
+                If Not values.ContainsKey(item.Addressref) OrElse Not values(item.Addressref) Like item.Value.Replace("*", "?") Then
+                    matchDevice = False
+                    Exit For
+                End If
+                variants = variants & String.Format(cScanResponseVarItem, item.Name, values(item.Addressref))
+            Next
+            If matchDevice Then
+                detectDeviceItems = detectDeviceItems & String.Format(cScanResponseItem, device.ManufactureId, device.DeviceTypeId, device.SubDeviceType, variants)
+            End If
+        Next
+        DirectCast(mCommMainImpl.FdtContainer, IDtmEvents).OnScanResponse(invokeId, cScanResponseFrame.Replace("@detectDeviceItems@", detectDeviceItems))
+    End Sub
 
     Public Function ValidateAddChild(ByVal childsystemTag As String) As Boolean Implements IFdtChannelSubTopology.ValidateAddChild
         Return True

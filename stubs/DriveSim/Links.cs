@@ -222,7 +222,9 @@ namespace DriveSim
     /// The operator link (part 004's Connection): the host sends a header (SOH, command, text length low/high, BCC of
     /// bytes 1 to 3), the drive answers ACK (NAK for a broken header), the host sends the text (STX, payload, XOR of
     /// the payload); the drive sends its header (ACK, status 0, length, BCC), waits for the host's ACK and sends its
-    /// text. Commands: READ (22h) payload register numbers, low byte first, answers their values; COPY (21h) payload
+    /// text. Commands: READ (22h) payload register numbers, low byte first, answers their values (a payload of odd
+    /// length is a byte count and the first register number, answered with that many bytes from there: 004's scan);
+    /// COPY (21h) payload
     /// pairs of register number and value writes them; EEPROM request (46h) stores all registers; any other
     /// command is answered with an empty text.
     /// </summary>
@@ -284,6 +286,17 @@ namespace DriveSim
             switch (command)
             {
                 case 0x22:
+                    if (length % 2 == 1)
+                    {
+                        // A read by byte count (004's scan): the count, then the first register number, low byte first.
+                        for (int n = 0; n < text[1] / 2; n++)
+                        {
+                            ushort v;
+                            mDrive.TryGetRegister((text[2] | (text[3] << 8)) + n, out v);
+                            reply.Add((byte)v); reply.Add((byte)(v >> 8));
+                        }
+                        break;
+                    }
                     for (int i = 1; i + 1 <= length; i += 2)
                     {
                         ushort v;

@@ -142,6 +142,21 @@ Public Class InverterOperatorCommTests
     End Sub
 
     <Fact>
+    Public Sub ScanFindsTheDrivesModelOnTheLink()
+        Using drive As New DriveSimProcess("--operator", "COM71")
+            Dim frame As New FakeFrame()
+            Dim online As Boolean, reference As String = Nothing
+            Dim channel As Object = ConnectDevice(frame, 71, online, reference)
+            Assert.True(DirectCast(channel, IFdtChannelSubTopology).ScanRequest("scan-1"))
+            Dim report As String = frame.WaitReport("scan scan-1")
+            Assert.Contains("fdt:manufacturerId=""999"" fdt:deviceTypeId=""1"" fdt:subDeviceType=""WJ200""", report)
+            ' The drive DTM takes its model, region, capacity and voltage from these variants.
+            Assert.Contains("orderCode=""d105"" deviceTypeVariant=""0001""", report)
+            Assert.Contains("orderCode=""d103"" deviceTypeVariant=""0001""", report)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub WithoutTheDriveThePortDoesNotOpenAndConnectFails()
         Dim frame As New FakeFrame()
         Dim online As Boolean, reference As String = Nothing
