@@ -46,6 +46,12 @@ namespace Syritia.UIFramework
 			mainForm.Size = new System.Drawing.Size(1024, 720);
 			editorTabs.Dock = DockStyle.Fill;
 			editorTabs.SelectedIndexChanged += delegate { OnEvent(CurrentEditorChanged); SetFocusedWindow(CurrentEditor); };
+			// A middle click on an editor's tab closes that editor (its Closing may keep it open).
+			editorTabs.MouseUp += delegate(object s, MouseEventArgs e)
+			{
+				for (int i = 0; e.Button == MouseButtons.Middle && i < editorTabs.TabCount; i++)
+					if (editorTabs.GetTabRect(i).Contains(e.Location)) { ((IEditorFrame)editorTabs.TabPages[i].Tag).Close(); break; }
+			};
 			mainForm.Controls.Add(editorTabs);
 			mainForm.FormClosing += delegate(object s, FormClosingEventArgs e) { e.Cancel = !((SyritiaComponentFramework)ComponentFramework).Terminate(); };
 			AddCommand(new GlobalSyritiaCommand(ExitCommand, () => mainForm.Close(), () => CommandStates.Enabled));
