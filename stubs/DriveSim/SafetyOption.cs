@@ -16,14 +16,16 @@ namespace DriveSim
         public const int FrameSize = 64;
         private const byte Uncomplete = 0x15, SequenceError = 50, Busy = 51;
 
-        private readonly Dictionary<int, byte[]> mBlocks = new Dictionary<int, byte[]>();
+        /// <summary>The three parameter blocks (1 to 3) and the password, as the drive holds them.</summary>
+        public readonly Dictionary<int, byte[]> Blocks = new Dictionary<int, byte[]>();
+        public string Password = "pass1";
         private readonly Dictionary<int, byte[]> mWritten = new Dictionary<int, byte[]>();
-        private string mPassword = "pass1", mNewPassword;
+        private string mNewPassword;
         private bool mAccess, mSignedIn, mFlashBusy;
 
         public SafetyOption()
         {
-            for (int i = 1; i <= 3; i++) mBlocks[i] = new byte[24];
+            for (int i = 1; i <= 3; i++) Blocks[i] = new byte[24];
         }
 
         public static uint Crc32(byte[] data, int start, int length)
@@ -42,7 +44,7 @@ namespace DriveSim
             return BitConverter.ToUInt32(f, at) == Crc32(f, start, length);
         }
 
-        private static byte[] Frame(byte command, byte[] data)
+        public static byte[] Frame(byte command, byte[] data)
         {
             var f = new byte[FrameSize];
             f[0] = 0x03;
@@ -56,7 +58,7 @@ namespace DriveSim
         }
 
         /// <summary>The password of data bytes 1 to 8 (bytes 2 and 3 come swapped; FFh ends it).</summary>
-        private static string Password(byte[] d)
+        private static string DecodePassword(byte[] d)
         {
             var p = new byte[8];
             Array.Copy(d, 1, p, 0, 8);
@@ -80,22 +82,22 @@ namespace DriveSim
             {
                 case 0x61: mAccess = true; mSignedIn = false; break;
                 case 0x62:
-                    mSignedIn = Password(d) == mPassword;
+                    mSignedIn = DecodePassword(d) == Password;
                     r[1] = r[2] = (byte)(mSignedIn ? 0x00 : 0xFF);
                     break;
                 case 0x63:
                     Encoding.ASCII.GetBytes("p1-FS").CopyTo(r, 1);
-                    r[6] = 0x00; r[7] = 0x01;   // safety MCU revision 01.00 (its major is the parameter version)
-                    r[8] = 0x00; r[9] = 0x01;   // second MCU revision 01.00
+                    r[6] = 0x02; r[7] = 0x01;   // safety MCU revision 01.02 (its major is the parameter version)
+                    r[8] = 0x00; r[9] = 0x03;   // second MCU revision 03.00
                     break;
                 case 0x65:
                     byte[] block;
-                    if (!mBlocks.TryGetValue(d[0] >> 4, out block)) return Error(r, SequenceError);
+                    if (!Blocks.TryGetValue(d[0] >> 4, out block)) return Error(r, SequenceError);
                     Array.Copy(block, 0, r, 1, 24);
                     break;
                 case 0x66: mWritten.Clear(); break;
                 case 0x67:
-                    if (!mBlocks.ContainsKey(d[0] >> 4)) { r[1] = r[2] = 0xFF; break; }
+                    if (!Blocks.ContainsKey(d[0] >> 4)) { r[1] = r[2] = 0xFF; break; }
                     var written = new byte[24];
                     Array.Copy(d, 1, written, 0, 24);
                     mWritten[d[0] >> 4] = written;
@@ -103,11 +105,11 @@ namespace DriveSim
                 case 0x69:
                 case 0x6B:
                     if (mFlashBusy = !mFlashBusy) return Error(r, Busy);
-                    if (command == 0x6B) mPassword = mNewPassword ?? mPassword;
-                    else foreach (KeyValuePair<int, byte[]> pair in mWritten) mBlocks[pair.Key] = pair.Value;
+                    if (command == 0x6B) Password = mNewPassword ?? Password;
+                    else foreach (KeyValuePair<int, byte[]> pair in mWritten) Blocks[pair.Key] = pair.Value;
                     mWritten.Clear();
                     break;
-                case 0x6A: mNewPassword = Password(d); break;
+                case 0x6A: mNewPassword = DecodePassword(d); break;
                 case 0x6C: mAccess = mSignedIn = false; break;
             }
             return Frame(command, r);

@@ -113,7 +113,7 @@ public class SafetyParameterTests
         byte[] covered = new byte[48];
         drive.Blocks[1].CopyTo(covered, 0);
         drive.Blocks[2].CopyTo(covered, 24);
-        Assert.Equal(FakeDrive.Crc32(covered, 0, 48), BitConverter.ToUInt32(drive.Blocks[3], 0));
+        Assert.Equal(DriveSim.SafetyOption.Crc32(covered, 0, 48), BitConverter.ToUInt32(drive.Blocks[3], 0));
         Assert.Contains((byte)0x69, drive.Commands);
     }
 
