@@ -41,7 +41,7 @@ public class OnlineTests
 	}
 
 	[Fact]
-	public void CompiledProgramIsDownloadedToTheDrive()
+	public void CompiledProgramIsDownloadedAndUploadsBack()
 	{
 		int port = DriveSimProcess.FreePort();
 		using (new DriveSimProcess("--tcp", "127.0.0.1:" + port))
@@ -56,20 +56,6 @@ public class OnlineTests
 			Assert.Contains(bench.Dialogs, d => d.StartsWith("ProgressDialog"));
 			Assert.DoesNotContain(bench.Dialogs, d => d.Contains("The download failed.") || d.Contains("rror"));
 			Assert.Equal(2, bench.Dialogs.Count(d => d.StartsWith("MessageBoxForm")));
-		}
-	}
-
-	[Fact]
-	public void DownloadedProgramUploadsBack()
-	{
-		int port = DriveSimProcess.FreePort();
-		using (new DriveSimProcess("--tcp", "127.0.0.1:" + port))
-		using (var bench = new Bench(port))
-		{
-			ProgrammingEditor editor = bench.Editor;
-			Connect(bench);
-			Write(editor);
-			bench.Run(() => ((IProgramCompileDownloadCommand)editor).Execute());
 			bench.Run(() => ((IProgramNewCommand)editor).Execute());
 			bench.Run(() => ((IProgramUploadCommand)editor).Execute());
 			Assert.True(bench.Dialogs.Any(d => d.Contains("The program was uploaded.")), string.Join("\n", bench.Dialogs));
