@@ -44,6 +44,25 @@ public class CommandManagerTests
 	}
 
 	[Fact]
+	public void ARenameOutsideACommandIsUndoneWhileTheAddDeviceWindowIsOpen()
+	{
+		SyritiaComponentFramework framework;
+		IUIFramework ui = Start(out framework);
+		var store = (IObjectStore)framework.GetService(typeof(IObjectStore));
+		store.Solution.New();
+		CommandOf(ui, "Configuration.AddDevice").Execute(ui.MainForm);
+		ui.MainForm.Show();
+		Application.DoEvents();
+		var window = (DeviceAddingWindow)ui.Editors.Single().Control;
+		store.CurrentTransactionDomain = window.TransactionDomain;
+		var project = (Syritia.ObjectStore.DomainObjects.IDomainProject)store.Solution.WorkingProject;
+		project.DisplayName = "Plant A";
+		window.TransactionDomain.Undo();
+		Assert.Equal("Project", project.DisplayName);
+		ui.MainForm.Dispose();
+	}
+
+	[Fact]
 	public void JumpsAreRefusedWithoutTheirDeviceOrProgramConfiguration()
 	{
 		SyritiaComponentFramework framework;

@@ -1,6 +1,10 @@
+using System.Drawing;
 using System.Linq;
+using System.Reflection;
 using System.Windows.Forms;
 using Syritia.Components;
+using Syritia.ObjectStore;
+using Syritia.ObjectStore.DomainObjects;
 using Syritia.UIFramework;
 using Xunit;
 
@@ -29,6 +33,29 @@ public class StartTests
 		Assert.False(file.DropDownItems["File.Print"].Enabled);
 		Assert.True(file.DropDownItems["Application.Exit"].Enabled);
 		file.HideDropDown();
+		ui.MainForm.Dispose();
+	}
+
+	[Fact]
+	public void TheSolutionViewsContextMenuDeletesTheSelectedObjectThroughTheObjectStoreUIsDelete()
+	{
+		IUIFramework ui;
+		SyritiaComponentFramework framework = Start(out ui);
+		ui.MainForm.Show();
+		var store = (IObjectStore)framework.GetService(typeof(IObjectStore));
+		store.Solution.New();
+		IDomainObjectList<IDomainObject> contents = ((IDomainProject)store.Solution.WorkingProject).Contents;
+		IDomainObject selected = contents.Last();
+		ui.SelectedObject = selected;
+		ISyritiaContextMenu menu = ((ISyritiaContextMenuManager)ui).GetContextMenu("SolutionView");
+		var strip = (ContextMenuStrip)menu.GetType().GetField("strip", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(menu);
+		menu.Show(ui.MainForm, Point.Empty);
+		ToolStripItem delete = strip.Items["Edit.Delete"];
+		Assert.Equal("Delete", delete.Text);
+		Assert.True(delete.Enabled);
+		delete.PerformClick();
+		Assert.DoesNotContain(selected, contents);
+		strip.Close();
 		ui.MainForm.Dispose();
 	}
 

@@ -200,7 +200,7 @@ namespace Syritia.ObjectStore
 	{
 		ITransactionDomain Domain { get; }
 		string Name { get; }
-		/// <summary>The command that ran in the transaction, else null.</summary>
+		/// <summary>The command that ran in the transaction ("Change" for a change made outside one), else null.</summary>
 		ICommand Command { get; }
 	}
 

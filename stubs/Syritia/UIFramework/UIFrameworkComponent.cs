@@ -19,6 +19,8 @@ namespace Syritia.UIFramework
 		private readonly Form mainForm = new Form();
 		private readonly TabControl editorTabs = new TabControl();
 		private readonly Dictionary<string, Command> commands = new Dictionary<string, Command>();
+		/// <summary>The commands that a later component's command of the same name took over, by name.</summary>
+		private readonly Dictionary<string, Command> takenOver = new Dictionary<string, Command>();
 		private bool commandsGathered;
 		private readonly Dictionary<string, IContext> contexts = new Dictionary<string, IContext>();
 		private readonly Dictionary<string, IControlBarFrame> controlBars = new Dictionary<string, IControlBarFrame>();
@@ -140,7 +142,21 @@ namespace Syritia.UIFramework
 
 		private void AddCommand(Command command)
 		{
+			Command earlier;
+			if (commands.TryGetValue(command.OriginalName, out earlier) && !takenOver.ContainsKey(command.OriginalName))
+				takenOver[command.OriginalName] = earlier;
 			commands[command.OriginalName] = command;
+		}
+
+		/// <summary>
+		/// The command of a context menu item: where the command of its name has nothing to do here (None), the one it
+		/// took over (the view's own command, e.g. 001's Edit.Delete under 016's).
+		/// </summary>
+		private Command ContextCommand(string name)
+		{
+			Command command, earlier;
+			if (!Commands().TryGetValue(name, out command)) return null;
+			return command.GetCommandState(CommandContext) == CommandStates.None && takenOver.TryGetValue(name, out earlier) ? earlier : command;
 		}
 
 		private void OnEvent(EventHandler handler)
@@ -233,12 +249,13 @@ namespace Syritia.UIFramework
 			return top;
 		}
 
-		private ToolStripItem CreateItem(string name, bool button)
+		private ToolStripItem CreateItem(string name, bool button, bool context = false)
 		{
 			if (name == "-") return new ToolStripSeparator();
 			ToolStripItem item = button ? (ToolStripItem)new ToolStripButton(Caption(name)) : new ToolStripMenuItem(Caption(name));
 			item.Name = name;
-			item.Click += delegate { Run(name); };
+			if (context) item.Click += delegate { Command command = ContextCommand(name); if (command != null) command.Execute(CommandContext); };
+			else item.Click += delegate { Run(name); };
 			return item;
 		}
 
@@ -260,8 +277,8 @@ namespace Syritia.UIFramework
 			MenuConfiguration m = Array.Find(configuration.ContextMenus ?? new MenuConfiguration[0], c => c.Name == name);
 			if (m == null) return null;
 			var strip = new ContextMenuStrip();
-			foreach (string item in m.Items ?? new object[0]) strip.Items.Add(CreateItem(item, false));
-			strip.Opening += delegate { UpdateItems(strip.Items); };
+			foreach (string item in m.Items ?? new object[0]) strip.Items.Add(CreateItem(item, false, true));
+			strip.Opening += delegate { UpdateItems(strip.Items, true); };
 			return new ContextMenu(strip);
 		}
 
@@ -273,14 +290,16 @@ namespace Syritia.UIFramework
 		}
 
 		/// <summary>Enables, checks or hides each item by its command's state; a collection command shows its sub-commands in its place.</summary>
-		private void UpdateItems(ToolStripItemCollection items)
+		private void UpdateItems(ToolStripItemCollection items, bool context = false)
 		{
 			for (int i = items.Count - 1; i >= 0; i--)
 			{
 				ToolStripItem item = items[i];
 				if (item.Tag is CommandInfo) { items.RemoveAt(i); continue; }
-				Command command;
-				if (item is ToolStripSeparator || !Commands().TryGetValue(item.Name, out command)) { item.Enabled = item is ToolStripSeparator || item.Tag != null; continue; }
+				Command command = null;
+				if (context) command = ContextCommand(item.Name);
+				else Commands().TryGetValue(item.Name, out command);
+				if (item is ToolStripSeparator || command == null) { item.Enabled = item is ToolStripSeparator || item.Tag != null; continue; }
 				CommandStates state = command.GetCommandState(CommandContext);
 				item.Enabled = state == CommandStates.Enabled || state == CommandStates.Checked;
 				item.Visible = state != CommandStates.Invisible;

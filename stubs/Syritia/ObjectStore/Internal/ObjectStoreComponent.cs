@@ -233,6 +233,14 @@ namespace Syritia.Internal.ObjectStore
 			public ICommand Command { get; set; }
 		}
 
+		/// <summary>The command of a change made outside any transaction (a rename in a tree): named "Change", it runs nothing.</summary>
+		private class ChangeCommand : ICommand
+		{
+			public string CommandName { get { return "Change"; } }
+			public string CommandDescription { get { return string.Empty; } }
+			public void Execute() { }
+		}
+
 		private readonly ObjectStoreComponent store;
 		/// <summary>The undo and redo lists, the last entry undone or redone first.</summary>
 		private readonly List<ITransaction> undo = new List<ITransaction>(), redo = new List<ITransaction>();
@@ -308,7 +316,7 @@ namespace Syritia.Internal.ObjectStore
 
 		internal void Record(Action undoAction, Action redoAction)
 		{
-			Transaction t = active ?? new Transaction(this, "Change");
+			Transaction t = active ?? new Transaction(this, "Change") { Command = new ChangeCommand() };
 			t.Undo.Add(undoAction);
 			t.Redo.Add(redoAction);
 			if (active == null) End(t);
