@@ -73,7 +73,9 @@ namespace Draviria.DeviceContainer
             // Invoke IDs are compared lower-cased, so the keys stored in ActiveApplication,
             // ActiveAxControl and the channel controls must be lower-case for a match.
             string invId = invokeId.ToLowerInvariant();
-            foreach (DtmProxy dtm in this.nwTopology.DtmCollection.Values)
+            // A DTM's page calls this from a worker thread while the main window's thread may be
+            // releasing DTMs, so copies of the collections are walked.
+            foreach (DtmProxy dtm in new List<DtmProxy>(this.nwTopology.DtmCollection.Values))
             {
                 // DTM Application アプリケーションコントロールの終了
                 foreach (string key in dtm.ActiveApplication.Keys)
@@ -106,7 +108,7 @@ namespace Draviria.DeviceContainer
                 }
 
                 // DTM ActiveX コントロールの終了
-                foreach (ChannelProxy chan in dtm.DtmChannels.Values)
+                foreach (ChannelProxy chan in new List<ChannelProxy>(dtm.DtmChannels.Values))
                 {
                     foreach (string key in chan.ActiveChAxControl.Keys)
                     {

@@ -681,7 +681,7 @@ namespace Draviria.Mediator {
 			}
 
 			//最適化プロセスを起動
-			string optimizeApp = Application.StartupPath + @"\OptimizationBatch.exe";
+			string optimizeApp = Path.Combine(Application.StartupPath, "OptimizationBatch.exe");
 			// Runs only when the batch exists beside the application and the path remembered in
 			// SolutionClosing names an existing file. File.Exists returns false for null, so
 			// nothing starts if no closing was recorded.

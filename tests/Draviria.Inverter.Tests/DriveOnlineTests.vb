@@ -17,7 +17,7 @@ Public Class DriveOnlineTests
     Const A001 As String = "FDT/DtmDevice/ExportedVariables/fdt:DtmVariables[@name='A']/fdt:DtmVariable[@name='A001']"
 
     ''' <summary>The Modbus DTM with its channel for protocol, opened; a serial one on portName.</summary>
-    Private Shared Function NewModbusDtm(frame As FakeFrame, protocol As String, Optional portName As String = Nothing) As Object
+    Friend Shared Function NewModbusDtm(frame As FakeFrame, protocol As String, Optional portName As String = Nothing) As Object
         Dim dtm As Object = CreateObject("Draviria.ModbusComm.CommMainImpl")
         DirectCast(dtm, UCOMIPersistStreamInit).InitNew()
         Assert.True(DirectCast(dtm, IDtm).Environment("comm", frame))
@@ -36,7 +36,7 @@ Public Class DriveOnlineTests
     ''' The WJ200 DTM as the scan's AUTO adding makes it (type, region, capacity and voltage from the variants the scan
     ''' read, so no type dialog), its bus address set to the stand-in on this machine.
     ''' </summary>
-    Private Shared Function NewDriveDtm(frame As FakeFrame, protocol As String, port As Integer) As Object
+    Friend Shared Function NewDriveDtm(frame As FakeFrame, protocol As String, port As Integer) As Object
         Dim dtm As Object = CreateObject("Draviria.Inverter.FdtInterfaceImpl")
         DirectCast(dtm, UCOMIPersistStreamInit).InitNew()
         Assert.True(DirectCast(dtm, IDtm).Environment("drive", frame))

@@ -90,4 +90,18 @@ Public Class InverterTests
         Assert.IsAssignableFrom(Of Draviria.DtmCustomInterface.IUserTemplate)(dtm)
         Assert.IsAssignableFrom(Of Draviria.MotorProgrammingInfo.IMotorProgrammingInfo)(dtm)
     End Sub
+
+    <Fact>
+    Public Sub AValueIsShownWithTheDecimalsOfItsDefault()
+        ' F002 (two decimal places) of a drive added offline under Modbus-TCP, at its default: its value's format and
+        ' its default text match, so Compare to default value finds no difference.
+        Dim frame As New FakeFrame()
+        DriveOnlineTests.NewModbusDtm(frame, "59629a41-285f-11db-a98b-0800200c9a66")
+        Dim drive As Object = DriveOnlineTests.NewDriveDtm(frame, "59629a41-285f-11db-a98b-0800200c9a66", 502)
+        Dim parameters As New Draviria.DeviceSchema.DTMParameterSchema()
+        parameters.Deserialize(DirectCast(drive, Jigfdt.Fdt100.IDtmParameter).GetParameters("FDT"))
+        Dim f002 = parameters.VariableList("F002")
+        Assert.Equal("%12.2lf", DirectCast(f002.Value.GroupInValue, Draviria.DeviceSchema.Fdt_Variant).displayFormat)
+        Assert.EndsWith("[default=10.00]", f002.descriptor)
+    End Sub
 End Class

@@ -67,7 +67,9 @@ namespace Syritia.Components
 		{
 			component.Site = new ComponentSite(this, component);
 			components.Add(component);
-			component.Initialize();
+			// A component that could not be started is not kept: its commands and services would fail later.
+			try { component.Initialize(); }
+			catch { components.Remove(component); throw; }
 		}
 
 		/// <summary>
