@@ -52,7 +52,10 @@ Partial Public Class INVInfoClass
             Return ValueText(UserValue, CultureInfo.CurrentCulture)
         End Function
 
+        ''' <summary>The default's text; a "Menu" parameter's entries are named by ValueStrings, and so is its default.</summary>
         Public Function GetDefaultValueStringCulture() As String
+            Dim idx As Integer = GetValueIndex(CInt(DefaultValue))
+            If DisplayKind = "Menu" AndAlso ValueStrings IsNot Nothing AndAlso idx >= 0 AndAlso idx < ValueStrings.Length Then Return ValueStrings(idx)
             Return ValueText(DefaultValue, CultureInfo.CurrentCulture)
         End Function
 

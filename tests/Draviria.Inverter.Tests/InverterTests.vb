@@ -92,9 +92,9 @@ Public Class InverterTests
     End Sub
 
     <Fact>
-    Public Sub AValueIsShownWithTheDecimalsOfItsDefault()
-        ' F002 (two decimal places) of a drive added offline under Modbus-TCP, at its default: its value's format and
-        ' its default text match, so Compare to default value finds no difference.
+    Public Sub AValueIsShownAsItsDefault()
+        ' Parameters of a drive added offline under Modbus-TCP, at their defaults: the value's text and the default's
+        ' match, so Compare to default value finds no difference. F002 has two decimal places.
         Dim frame As New FakeFrame()
         DriveOnlineTests.NewModbusDtm(frame, "59629a41-285f-11db-a98b-0800200c9a66")
         Dim drive As Object = DriveOnlineTests.NewDriveDtm(frame, "59629a41-285f-11db-a98b-0800200c9a66", 502)
@@ -103,5 +103,9 @@ Public Class InverterTests
         Dim f002 = parameters.VariableList("F002")
         Assert.Equal("%12.2lf", DirectCast(f002.Value.GroupInValue, Draviria.DeviceSchema.Fdt_Variant).displayFormat)
         Assert.EndsWith("[default=10.00]", f002.descriptor)
+        ' A001 (a menu, at its default): its entry and its default text have the same name.
+        Dim a001 = parameters.VariableList("A001")
+        Dim entry = DirectCast(DirectCast(a001.Value.GroupInValue, Draviria.DeviceSchema.Fdt_Variant).GroupInVariant, Draviria.DeviceSchema.Fdt_EnumeratorVariable).Variable.EnumeratorEntry
+        Assert.EndsWith("[default=" & entry.name & "]", a001.descriptor)
     End Sub
 End Class
