@@ -32,15 +32,15 @@ namespace Draviria.Integration
         Fieldbus,
         /// <summary>ホスト</summary>
         Host,
-        /// <summary>モータ</summary>
-        Motor,
-        /// <summary>シミュレーションモータ</summary>
-        SimuMotor,
         /// <summary>コントローラ</summary>
         Controller,
         /// <summary>インデクサ</summary>
         Indexer,
         /// <summary>通信(HAB)</summary>
-        CommunicationHAB
+        CommunicationHAB,
+        /// <summary>モータ(通信の別名)</summary>
+        Motor = Communication,
+        /// <summary>シミュレーションモータ(ゲートウェイの別名)</summary>
+        SimuMotor = Gateway
     }
 }

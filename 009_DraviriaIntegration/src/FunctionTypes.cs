@@ -36,8 +36,6 @@ namespace Draviria.Integration
         StandardFunction,
         /// <summary>標準機能(別名)</summary>
         Standard = StandardFunction,
-        /// <summary>接続</summary>
-        Connection,
         /// <summary>診断</summary>
         Diagnosis,
         /// <summary>モニタ</summary>
@@ -56,5 +54,7 @@ namespace Draviria.Integration
         Config,
         /// <summary>コマンド: a function of the DTM (013 gives it a button and a menu entry that runs it)</summary>
         Command = Function,
+        /// <summary>接続: a function of the DTM as the configuration window's function submenu reads it</summary>
+        Connection = Function,
     }
 }

@@ -132,8 +132,10 @@ namespace Draviria.IntegrationUI
         /// <param name="index">カーソルから取得するインデックス</param>
         /// <param name="p">位置が返る Point</param>
         /// <returns>次の文字へのカーソルの位置</returns>
+        // LVM_SETITEMPOSITION32 moves nothing: Mono's ListView has no free item positions, and its
+        // Position setter moves an item to another grid cell, which left items undrawn.
         internal static int SendMessage(IntPtr hWnd, uint message, int index, ref Point p)
-        { ListView view = Control.FromHandle(hWnd) as ListView; if (message == LVM_SETITEMPOSITION32 && view != null && index < view.Items.Count) view.Items[index].Position = p; return 0; }
+        { return 0; }
 
         /// <summary>
         /// Win32APIを直接呼び出してテキストボックスのキャレットを目的の位置までスクロールさせる

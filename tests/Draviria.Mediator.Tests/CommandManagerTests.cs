@@ -211,4 +211,31 @@ public class CommandManagerTests
 		File.Delete(file);
 		ui.MainForm.Dispose();
 	}
+	/// <summary>The configuration diagram with the host, the blank item, a communication and its drive as ConfigurationDisp adds them.</summary>
+	static ConfigurationListview Diagram(Form form)
+	{
+		var images = new ImageList { ImageSize = new System.Drawing.Size(32, 32) };
+		images.Images.Add(new System.Drawing.Bitmap(32, 32));
+		var list = new ConfigurationListview { Dock = DockStyle.Fill, View = View.LargeIcon, AutoArrange = false, LargeImageList = images };
+		form.ClientSize = new System.Drawing.Size(528, 500);
+		form.Controls.Add(list);
+		form.Show();
+		list.AddItem("PC", DeviceTypes.Host, 0, 0, 0, (IList<IDevice>)null);
+		list.AddItem("", DeviceTypes.None, 0, 420, 0, (IList<IDevice>)null);
+		list.AddItem("Modbus-TCP", DeviceTypes.Communication, 0, 66, 70, (IList<IDevice>)null);
+		list.AddItem("WJ200(Ver.3.x,3.xE)", DeviceTypes.Device, 0, 166, 70, (IList<IDevice>)null);
+		return list;
+	}
+
+	[Fact]
+	public void ADriveFromTheToolboxLandsOnACommunicationOnly()
+	{
+		using (var form = new Form())
+		{
+			ConfigurationListview list = Diagram(form);
+			System.Drawing.Rectangle communication = list.Items[2].Bounds, host = list.Items[0].Bounds;
+			Assert.Equal(2, list.CheckItemOver(new System.Drawing.Point(communication.Left + 5, communication.Top + 5), DeviceTypes.Device));
+			Assert.Equal(-1, list.CheckItemOver(new System.Drawing.Point(host.Left + 5, host.Top + 5), DeviceTypes.Device));
+		}
+	}
 }
