@@ -15,7 +15,8 @@ namespace Draviria.DeviceContainer
     {
         /// <summary>
         /// Gives a new DTM its device type (IDtm.InitNew; a loaded DTM has it from its private
-        /// data), then reads its parameters, channels and functions.
+        /// data), then reads its parameters, channels, functions and the list of its online items
+        /// (the monitors choose from it; a DTM tells only its later changes).
         /// </summary>
         internal void Init(string initXml)
         {
@@ -34,6 +35,7 @@ namespace Draviria.DeviceContainer
             this.stateMachine = "running";
             this.GetChannels();
             this.GetFunctions();
+            this.GetOnlineParamsList();
         }
 
         /// <summary>

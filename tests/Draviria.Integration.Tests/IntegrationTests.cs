@@ -125,6 +125,19 @@ public class IntegrationTests : IDisposable
 	}
 
 	[Fact]
+	public void MonitorSettingsOfferTheParameterGroupsOfADriveOfAnOpenedProject()
+	{
+		AddDriveUnderTcp();
+		store.Solution.SaveAs(file);
+		store.Solution.Close();
+		store.Solution.Open(file);
+		IDevice reopened = configuration.Devices.Single();
+		// What MonitorSelect lists: the groups of the drive's online item list, which a loaded DTM never announces.
+		using (var control = new Control())
+			Assert.Contains("A", monitors.GetProcessObserver(control).GetGroupList(reopened.SystemTag));
+	}
+
+	[Fact]
 	public void ValueThatIsNoNumberAndDuplicateNameAreRefused()
 	{
 		IDevice drive = AddDrive();
