@@ -138,6 +138,19 @@ public class IntegrationTests : IDisposable
 	}
 
 	[Fact]
+	public void MonitorSettingsListTheDrivesMonitorsUnderTheirOwnBox()
+	{
+		IDevice drive = AddDriveUnderTcp();
+		using (var control = new Control())
+		{
+			IProcessObserver observer = monitors.GetProcessObserver(control);
+			// MonitorSelect's first box ("Monitor") lists the items outside the groups; each group is a box of its own.
+			Assert.Contains("d003", observer.GetItemListInGroup(drive.SystemTag, null).Keys);
+			Assert.DoesNotContain("Monitor", observer.GetGroupList(drive.SystemTag));
+		}
+	}
+
+	[Fact]
 	public void ValueThatIsNoNumberAndDuplicateNameAreRefused()
 	{
 		IDevice drive = AddDrive();
