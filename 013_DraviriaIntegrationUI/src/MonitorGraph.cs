@@ -189,13 +189,16 @@ namespace Draviria.IntegrationUI
 
         private void cycleTimer_Tick(object sender, EventArgs e)
         {
+            // The measurement records hold each value as a number (a menu value as its index); LastValues holds
+            // the display form (a menu value as its text).
+            IDictionary<string, IList<IMeasurementRecord>> records = mProcessObserver.Records;
             for (int i = 0; i < mMonitor.Items.Count; i++)
             {
-                IDictionary<string, object> values;
+                IList<IMeasurementRecord> values;
                 object value;
                 double number;
                 IMonitorItem item = mMonitor.Items[i];
-                if (mProcessObserver.LastValues.TryGetValue(itemDeviceTags[i], out values) && values.TryGetValue(item.ParameterId, out value)
+                if (records.TryGetValue(itemDeviceTags[i], out values) && values.Count > 0 && values[values.Count - 1].ProcessValue.TryGetValue(item.ParameterId, out value)
                     && value != null && double.TryParse(value.ToString(), out number))
                 {
                     graph.Plots[i].PlotYAppend(number * (double)item.TransformCoefficient + (double)item.Offset, graph.Plots[i].DefaultIncrement);
