@@ -167,6 +167,7 @@ namespace Draviria.IntegrationUI
             }
             mProcessObserver = monitorManager.GetProcessObserver(this);
             graph.ClearData();
+            SetRanges();
             if (mProcessObserver.StartObserving(request, mMonitor.Interval))
             {
                 cycleTimer.Interval = Math.Max(1, mMonitor.Interval);
@@ -203,6 +204,18 @@ namespace Draviria.IntegrationUI
                 {
                     graph.Plots[i].PlotYAppend(number * (double)item.TransformCoefficient + (double)item.Offset, graph.Plots[i].DefaultIncrement);
                 }
+            }
+            // The time axis follows the newest value with its span (the display time), as a strip chart does.
+            Range range = graph.XAxes[0].Range;
+            double newest = 0;
+            foreach (WaveformPlot plot in graph.Plots)
+            {
+                double[] xs = plot.GetXData();
+                newest = xs.Length > 0 ? Math.Max(newest, xs[xs.Length - 1]) : newest;
+            }
+            if (newest > range.Maximum)
+            {
+                graph.XAxes[0].Range = new Range(newest - (range.Maximum - range.Minimum), newest);
             }
         }
 

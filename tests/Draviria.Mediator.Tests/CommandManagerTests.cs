@@ -15,7 +15,7 @@ using Syritia.UIFramework;
 using Xunit;
 
 // The command manager as the program joins it: the host framework over a test configuration, commands run by name.
-public class CommandManagerTests
+public partial class CommandManagerTests
 {
 	static IUIFramework Start(out SyritiaComponentFramework framework)
 	{
