@@ -106,11 +106,12 @@ Friend Class DeviceConnection
         mFdtCommunicationEvents.OnTransactionResponse(invokeId, rsp)
     End Sub
 
-    ''' <summary>A private request (args is its raw bytes), sent as the channel's data request.</summary>
+    ''' <summary>A private request (args is its raw bytes): a trace request goes to the channel's trace, others are sent as the channel's data request.</summary>
     Friend Sub TransactionPrivate(ByVal invokeId As String, ByVal args As Object)
-        Dim rsp As String = Nothing
+        Dim rsp As String = TraceRequest(invokeId, DirectCast(args, Byte()))
         Dim data As Byte() = Nothing
-        If Not mTransResourceLock.WaitOne(3000, False) Then
+        If rsp IsNot Nothing Then
+        ElseIf Not mTransResourceLock.WaitOne(3000, False) Then
             rsp = mChannel.MakeCommErrResponse(Me, CommunicationErrorArgs.BusyError)
         Else
             Try
@@ -125,6 +126,48 @@ Friend Class DeviceConnection
         End If
         mFdtCommunicationEvents.OnTransactionResponse(invokeId, rsp)
     End Sub
+
+    ''' <summary>The fixed prefixes of the device DTM's private trace requests StartiTrcA, StartiTrcB, StopiTrc, GetiTrcB, ReadiTrcSt.</summary>
+    Private Shared ReadOnly cTracePrefixes As String() = { _
+        "486974616368692E537461727469547263412020", "486974616368692E537461727469547263422020", _
+        "486974616368692E53746F706954726320202020", "486974616368692E476574695472634220202020", _
+        "486974616368692E526561646954726353742020"}
+
+    ''' <summary>
+    ''' A private trace request (its prefix compared byte for byte, then its numbers, two bytes each) done by the
+    ''' channel's background trace; Nothing when the frame is no trace request. The answer is the unit, 0, the data's
+    ''' length (low byte first) and the data: GetiTrcB's control field, byte count and samples; ReadiTrcSt's state,
+    ''' readable size, pack count and control field.
+    ''' </summary>
+    Private Function TraceRequest(ByVal invokeId As String, ByVal req As Byte()) As String
+        Dim kind As Integer = Array.FindIndex(cTracePrefixes, Function(p) (New PduData() + p).Compare(req, 0, p.Length \ 2))
+        If kind < 0 OrElse mTraceChannel Is Nothing Then Return Nothing
+        Dim n As Integer = cTracePrefixes(kind).Length \ 2
+        Dim arg As Func(Of Integer, UShort) = Function(i) CUShort(req(n + 2 * i) * 256 + req(n + 2 * i + 1))
+        Dim ok As Boolean
+        Dim answer As New PduData
+        Select Case kind
+            Case 0
+                ok = mTraceChannel.StatTraceA(Me, invokeId, arg(0), arg(1), arg(2), CByte(arg(3)), 0)
+            Case 1
+                ok = mTraceChannel.StatTraceB(Me, invokeId, arg(0), arg(1), arg(2), CByte(arg(3)), 0)
+            Case 2
+                ok = mTraceChannel.StopTrace(Me, invokeId)
+            Case 3
+                Dim samples As Byte() = Nothing, len As Integer = arg(0), more, endOfTrace As Boolean
+                ok = mTraceChannel.GetTraceData(Me, invokeId, samples, len, more, endOfTrace)
+                answer = answer + If(endOfTrace, 4US, 0US) + CUShort(len)
+                If len > 0 Then answer = answer + BitConverter.ToString(samples, 0, len).Replace("-", "")
+            Case Else
+                Dim state As UShort, size, packs As Integer, control As Byte
+                ok = mTraceChannel.ReadTraceState(Me, invokeId, state, size, packs, control)
+                answer = answer + state + CUShort(size) + CUShort(packs) + control
+        End Select
+        If Not ok Then Return mChannel.MakeCommErrResponse(Me, CommunicationErrorArgs.CommunicationFailed)
+        Dim body As Byte() = answer.ToArray()
+        Dim frame As Byte() = (New PduData() + UnitId() + CByte(0) + CByte(body.Length And &HFF) + CByte(body.Length >> 8)).ToArray()
+        Return mChannel.MakeCommResponsePrivate(Me, frame.Concat(body).ToArray())
+    End Function
 
     ''' <summary>
     ''' Connects, sends each request and disconnects; gives one response document per request, or
