@@ -25,7 +25,15 @@ namespace DriveSim
         private byte[] mProgramEeprom = new byte[0];
         private int mUploadFrame;
         private byte[] mPassword = new byte[0];
-        private int mTraceSample;
+        /// <summary>The trace: when its last sample was taken and how many bytes it has given since its start.</summary>
+        private DateTime mTraceTaken;
+        private int mTraceGiven;
+        /// <summary>The drive's trace memory in bytes (Size_TraceBuff of Data/Trace/&lt;model&gt;_TraceConfig.ini).</summary>
+        private const int TraceMemory = 4096;
+        /// <summary>Sampling cycles in ms by the value of the cycle register Ud-04.</summary>
+        private static readonly int[] TraceCycles = { 1, 1, 2, 5, 10, 50, 100 };
+        /// <summary>Register sizes in bytes, by register.</summary>
+        private readonly Dictionary<int, int> mSizes = new Dictionary<int, int>();
         private System.Threading.Timer mTuning;
         /// <summary>Register of each parameter identifier of the .isf (d001, d003, F001, d081 ...).</summary>
         private readonly Dictionary<string, int> mIds = new Dictionary<string, int>();
@@ -65,6 +73,7 @@ namespace DriveSim
             int reg = Convert.ToInt32(address.TrimStart('$'), 16);
             if (p.TryGetValue("Identifier", out text)) mIds[text] = reg;
             int size = p.TryGetValue("Size", out text) ? int.Parse(text, CultureInfo.InvariantCulture) : 2;
+            mSizes[reg] = size;
             int decimals = p.TryGetValue("DecimalPlaces", out text) ? int.Parse(text, CultureInfo.InvariantCulture) : 0;
             double value = p.TryGetValue("DefaultValue", out text) ? double.Parse(text, CultureInfo.InvariantCulture) : 0;
             long raw = (long)Math.Round(value * Math.Pow(10, decimals));
@@ -243,15 +252,11 @@ namespace DriveSim
                     r.Add(0); r.Add((byte)(mPassword.Length > 0 ? 1 : 0)); r.Add(0);
                     return r.ToArray();
                 }
-                case 0x69: // trace data: length, reserve, flags, then samples (2 bytes each) taken since the last read
+                case 0x69: // trace data: length, reserve, flags (bit 0: the trace memory is full), then the samples taken since the last read
                 {
-                    var data = new List<byte>();
-                    for (int i = 0; i < 8; i++, mTraceSample++)
-                    {
-                        var v = (short)(1000 * Math.Sin(mTraceSample / 10.0));
-                        data.Add((byte)(v >> 8)); data.Add((byte)v);
-                    }
-                    r.Add((byte)(data.Count + 2)); r.Add(0); r.Add(0); r.AddRange(data);
+                    bool full;
+                    List<byte> data = TraceSamples(out full);
+                    r.Add((byte)(data.Count + 2)); r.Add(0); r.Add((byte)(full ? 1 : 0)); r.AddRange(data);
                     return r.ToArray();
                 }
                 case 0x6A: // delete trace data read
@@ -260,6 +265,51 @@ namespace DriveSim
                 default:
                     return Exception(q[0], 1);
             }
+        }
+
+        /// <summary>
+        /// The samples due since the last read while the trace runs (Ud-01 and bit 0 of Ud-02 set), one every cycle of
+        /// Ud-04, at most 240 bytes: each sample holds, for each channel whose switch Ud-2n is 1, the register its source
+        /// Ud-1n names, in its size, high byte first. The trace memory is full after TraceMemory bytes: a single trace
+        /// (Ud-03 0) then stops (Ud-02 goes to 0), the others go on.
+        /// </summary>
+        private List<byte> TraceSamples(out bool full)
+        {
+            var data = new List<byte>();
+            var sample = new List<byte>();
+            int enable, start, mode, cycle, source, on;
+            full = false;
+            if (!mIds.TryGetValue("Ud-01", out enable) || !mIds.TryGetValue("Ud-02", out start) || !mIds.TryGetValue("Ud-03", out mode)
+                || !mIds.TryGetValue("Ud-04", out cycle) || mRegisters[enable] == 0 || (mRegisters[start] & 1) == 0) return data;
+            for (int ch = 0; mIds.TryGetValue("Ud-1" + ch, out source) && mIds.TryGetValue("Ud-2" + ch, out on); ch++)
+            {
+                if (mRegisters[on] != 1) continue;
+                int reg = mRegisters[source], size;
+                if (!mSizes.TryGetValue(reg, out size)) size = 2;
+                for (int i = 0; i < Math.Max(1, size / 2); i++)
+                {
+                    ushort v;
+                    mRegisters.TryGetValue(reg + i, out v);
+                    sample.Add((byte)(v >> 8)); sample.Add((byte)v);
+                }
+            }
+            if (sample.Count == 0) return data;
+            TimeSpan every = TimeSpan.FromMilliseconds(TraceCycles[Math.Min(mRegisters[cycle], (ushort)(TraceCycles.Length - 1))]);
+            if (DateTime.Now - mTraceTaken > TimeSpan.FromSeconds(1)) mTraceTaken = DateTime.Now - every;
+            int memory = TraceMemory - TraceMemory % sample.Count;
+            while (mTraceTaken + every <= DateTime.Now && data.Count + sample.Count <= 240 && !full)
+            {
+                data.AddRange(sample);
+                mTraceTaken += every;
+                mTraceGiven += sample.Count;
+                full = mTraceGiven >= memory;
+            }
+            if (full)
+            {
+                mTraceGiven = 0;
+                if (mRegisters[mode] == 0) mRegisters[start] = 0;
+            }
+            return data;
         }
 
         private static bool Equal(byte[] a, byte[] b)
@@ -314,6 +364,8 @@ namespace DriveSim
                 return true;
             }
             if (!mRegisters.ContainsKey(reg)) return false;
+            int start;
+            if (mIds.TryGetValue("Ud-02", out start) && reg == start) { mTraceGiven = 0; mTraceTaken = DateTime.Now; }
             mRegisters[reg] = value;
             UpdateRunStatus();
             return true;
