@@ -269,21 +269,20 @@ namespace DriveSim
 
         /// <summary>
         /// The samples due since the last read while the trace runs (Ud-01 and bit 0 of Ud-02 set), one every cycle of
-        /// Ud-04, at most 240 bytes: each sample holds, for each channel whose switch Ud-2n is 1, the register its source
-        /// Ud-1n names, in its size, high byte first. The trace memory is full after TraceMemory bytes: a single trace
-        /// (Ud-03 0) then stops (Ud-02 goes to 0), the others go on.
+        /// Ud-04, at most 240 bytes: each sample holds, for each channel n, the register its source Ud-1n names, in its
+        /// size, high byte first. The trace memory is full after TraceMemory bytes: a single trace (Ud-03 0) then stops
+        /// (Ud-02 goes to 0), the others go on.
         /// </summary>
         private List<byte> TraceSamples(out bool full)
         {
             var data = new List<byte>();
             var sample = new List<byte>();
-            int enable, start, mode, cycle, source, on;
+            int enable, start, mode, cycle, source;
             full = false;
             if (!mIds.TryGetValue("Ud-01", out enable) || !mIds.TryGetValue("Ud-02", out start) || !mIds.TryGetValue("Ud-03", out mode)
                 || !mIds.TryGetValue("Ud-04", out cycle) || mRegisters[enable] == 0 || (mRegisters[start] & 1) == 0) return data;
-            for (int ch = 0; mIds.TryGetValue("Ud-1" + ch, out source) && mIds.TryGetValue("Ud-2" + ch, out on); ch++)
+            for (int ch = 0; mIds.TryGetValue("Ud-1" + ch, out source); ch++)
             {
-                if (mRegisters[on] != 1) continue;
                 int reg = mRegisters[source], size;
                 if (!mSizes.TryGetValue(reg, out size)) size = 2;
                 for (int i = 0; i < Math.Max(1, size / 2); i++)
