@@ -112,13 +112,20 @@ namespace NationalInstruments.UI
         public double[] GetYData() => ys.ToArray();
     }
 
-    /// <summary>Equally spaced y values: each appended value is DefaultIncrement (or the given increment) after the last.</summary>
+    /// <summary>
+    /// Equally spaced y values: each appended value is DefaultIncrement (or the given increment) after the last. An x
+    /// axis in StripChart mode follows the newest value, keeping its span.
+    /// </summary>
     public class WaveformPlot : XYPlot
     {
         public double DefaultIncrement { get; set; } = 1.0;
         public void PlotYAppend(double[] yData, double increment)
         {
             foreach (double y in yData) Append(xs.Count == 0 ? 0 : xs[xs.Count - 1] + increment, y);
+            Scale x = XAxisBase;
+            double last = xs.Count > 0 ? xs[xs.Count - 1] : 0;
+            if (x != null && x.Mode == AxisMode.StripChart && last > x.Range.Maximum)
+                x.Range = new Range(last - (x.Range.Maximum - x.Range.Minimum), last);
             OnChanged();
         }
         public void PlotYAppend(double[] yData) => PlotYAppend(yData, DefaultIncrement);
