@@ -111,6 +111,7 @@ Friend Class DeviceConnection
         Dim rsp As String = TraceRequest(invokeId, DirectCast(args, Byte()))
         Dim data As Byte() = Nothing
         If rsp IsNot Nothing Then
+            ' answered by the channel's trace
         ElseIf Not mTransResourceLock.WaitOne(3000, False) Then
             rsp = mChannel.MakeCommErrResponse(Me, CommunicationErrorArgs.BusyError)
         Else

@@ -1,0 +1,35 @@
+Imports Draviria.Inverter.Trace
+Imports Jigfdt.Fdt100
+
+''' <summary>The trace tool (function 7) over Modbus TCP against the stand-in drive, through the trace window's DataAccess.</summary>
+Public Class TraceTests
+    Const TcpUuid As String = "59629a41-285f-11db-a98b-0800200c9a66"
+
+    <Fact>
+    Public Sub TraceOfTheRunningDriveGivesItsFrequency()
+        Dim port As Integer = DriveSimProcess.FreePort()
+        Using sim As New DriveSimProcess("--tcp", "127.0.0.1:" & port)
+            sim.Command("set 0002 1234")
+            sim.Command("run 1")
+            Dim frame As New FakeFrame()
+            Dim drive As Object = Nothing
+            Assert.True(DriveOnlineTests.Connect(frame, port, drive))
+            ' Data/Trace/WJ200_TraceConfig.ini enables the function.
+            Assert.Matches("fdt:name=""InvTrace""[^>]*>\s*<Status[^>]*enabled=""1""", DirectCast(drive, IDtm).GetFunctions(""))
+
+            Dim access As New DataAccess(DirectCast(drive, Draviria.Inverter.FdtInterfaceImpl))
+            Dim setting As New Data.Setting(access)
+            Dim errorText As String = Nothing
+            Assert.True(access.StartTrace(setting, errorText))
+            ' Channel 1 traces d001, which follows F001 (12.34 Hz) while the drive runs; channel 2 traces F001.
+            Dim data As New List(Of Double()), signals As New List(Of Byte()), control As Byte
+            Dim deadline As Date = Now.AddSeconds(10)
+            Do While data.Count = 0 AndAlso Now < deadline
+                Threading.Thread.Sleep(100)
+                Assert.True(access.GetTraceData(setting, control, data, signals))
+            Loop
+            Assert.Equal(New Double() {12.34, 12.34}, data(0))
+            Assert.True(access.StopTrace(errorText))
+        End Using
+    End Sub
+End Class
