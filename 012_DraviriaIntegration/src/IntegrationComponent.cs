@@ -3,6 +3,7 @@ namespace Draviria.Integration
     using System;
     using System.ComponentModel;
     using Syritia.Components;
+    using Syritia.UIFramework;
     using Draviria.DeviceContainer;
 
     /// <summary>
@@ -24,6 +25,9 @@ namespace Draviria.Integration
             mDeviceManager = new NetworkTopology(string.Empty);
             mOutput = new DeviceContainerOutput(Site);
             mDeviceManager.IOutput = mOutput;
+            // The DTMs' user dialogs (007's UserDialog) open over the main window, on its thread.
+            IUIFramework uiFramework = (IUIFramework)GetService(typeof(IUIFramework));
+            if (uiFramework != null) mDeviceManager.AppMainForm = uiFramework.MainForm;
             mDeviceContainerConfiguration = new DeviceContainerConfiguration(mDeviceManager, Site);
             mDeviceContainerCatalog = new DeviceContainerCatalog(mDeviceManager);
             mConfiguration = new Configuration(Site, mDeviceContainerConfiguration);
