@@ -1826,6 +1826,7 @@ namespace Draviria.Integration {
             this.mDownloadId = null;
             this.mUploadId = null;
 			this.mUploadParameters.Clear();
+			this.mDownloadParameters.Clear();
 			this.mProgressTitle = string.Empty;
             this.mProgressCurrentPercent = 0;
             this.mProgressVisible = false;

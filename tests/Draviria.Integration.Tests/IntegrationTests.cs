@@ -20,7 +20,7 @@ using Xunit;
 // Parts 009-012 as the program joins them: the host framework started over a test configuration with the object store
 // and the integration component, the real DTMs registered by the DTM setup, driven through IConfiguration and the
 // commands as the UI and the mediator (016) do.
-public class IntegrationTests : IDisposable
+public partial class IntegrationTests : IDisposable
 {
 	private static readonly ResourceManager Messages = new ResourceManager("Draviria.Integration.Properties.Messages", typeof(Configuration).Assembly);
 	private readonly string file = Path.Combine(Path.GetTempPath(), "IntegrationTests" + Guid.NewGuid().ToString("N") + ".xprj");
