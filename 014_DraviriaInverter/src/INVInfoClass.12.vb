@@ -4,7 +4,7 @@ Partial Public Class INVInfoClass
 
     ''' <summary>
     ''' The text forms of a parameter for lists, templates and the wizards: numbers with the
-    ''' parameter's decimal places, menu labels (Strings, parallel to Values), ranges with unit,
+    ''' parameter's decimal places, menu labels (parallel to Values), ranges with unit,
     ''' and the check of a value against the range and the permitted values.
     ''' </summary>
     Partial Public Structure ParamInfoTbl
@@ -22,14 +22,21 @@ Partial Public Class INVInfoClass
             End Get
         End Property
 
+        ''' <summary>The menu's labels as DtmParameter names its entries: ValueStrings ("1:Terminal") for a "Menu", Strings for a "MenuOnly".</summary>
+        Private ReadOnly Property MenuLabels() As String()
+            Get
+                Return If(DisplayKind = "Menu" AndAlso ValueStrings IsNot Nothing, ValueStrings, Strings)
+            End Get
+        End Property
+
         Public Function MenuLabel(ByVal index As Integer) As String
-            If Strings Is Nothing OrElse index < 0 OrElse index >= Strings.Length Then Return String.Empty
-            Return Strings(index)
+            If MenuLabels Is Nothing OrElse index < 0 OrElse index >= MenuLabels.Length Then Return String.Empty
+            Return MenuLabels(index)
         End Function
 
         Public Function GetMenuLabelList() As String()
-            If Strings Is Nothing Then Return New String() {}
-            Return CType(Strings.Clone(), String())
+            If MenuLabels Is Nothing Then Return New String() {}
+            Return CType(MenuLabels.Clone(), String())
         End Function
 
         Public Function GetCurrentMenuString() As String
@@ -52,10 +59,7 @@ Partial Public Class INVInfoClass
             Return ValueText(UserValue, CultureInfo.CurrentCulture)
         End Function
 
-        ''' <summary>The default's text; a "Menu" parameter's entries are named by ValueStrings, and so is its default.</summary>
         Public Function GetDefaultValueStringCulture() As String
-            Dim idx As Integer = GetValueIndex(CInt(DefaultValue))
-            If DisplayKind = "Menu" AndAlso ValueStrings IsNot Nothing AndAlso idx >= 0 AndAlso idx < ValueStrings.Length Then Return ValueStrings(idx)
             Return ValueText(DefaultValue, CultureInfo.CurrentCulture)
         End Function
 

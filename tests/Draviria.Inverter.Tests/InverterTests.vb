@@ -20,7 +20,7 @@ Public Class InverterTests
         Assert.Equal(400.0, a004.MaxValue)
         Assert.Equal("002LF", inv.GetInvType(1, 2))
         Dim c001 As INVInfoClass.ParamInfoTbl = inv.INVInfo.ParamInfo(inv.GetParamInfoIndex("C001"))
-        Assert.Equal("FW", c001.GetUserValueStringCulture())
+        Assert.Equal("0:FW", c001.GetUserValueStringCulture())
         Assert.Equal(-1, inv.GetParamInfoIndex("X999"))
     End Sub
 

@@ -7,7 +7,7 @@ Imports Jigfdt.Fdt100
 ''' stand-in drive; the wizard's windows are worked step by step as they open.
 ''' </summary>
 <Collection("Drive windows")>
-Public Class WizardTests
+Partial Public Class WizardTests
 
     ''' <summary>
     ''' Runs function functionId of the drive; each step waits for its window and then acts on it. Windows still open
