@@ -9,7 +9,7 @@ using Syritia.UIFramework;
 using Xunit;
 
 // The start as Draviria.exe makes it: the host framework over the program's own configuration file.
-public class StartTests
+public partial class StartTests
 {
 	static SyritiaComponentFramework Start(out IUIFramework ui)
 	{

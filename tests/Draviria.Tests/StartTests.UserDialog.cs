@@ -10,14 +10,13 @@ using Xunit;
 
 // A DTM's user dialog asked from a transfer's worker thread (as the drive DTM's "Save check" is) opens on the main
 // window's thread, which the started program hands to the device container.
-public class UserDialogTests
+public partial class StartTests
 {
 	[Fact]
 	public void ADtmsUserDialogFromAWorkerThreadIsShownOnTheMainWindowsThread()
 	{
-		var framework = new SyritiaComponentFramework("Draviria.Configuration.xml");
-		framework.Startup();
-		var ui = (IUIFramework)framework.GetService(typeof(IUIFramework));
+		IUIFramework ui;
+		SyritiaComponentFramework framework = Start(out ui);
 		object manager = ((IDeviceContainerConfiguration)framework.GetService(typeof(IDeviceContainerConfiguration))).DeviceManager;
 		var dialog = (IFdtDialog)manager.GetType().GetField("fdtContainer", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(manager);
 		ui.MainForm.Show();
