@@ -281,8 +281,9 @@ namespace Draviria.MotorProgrammingCommon
         /// enabled and all others disabled. Column 2 lists the instructions that fit here (pair
         /// members only after their open opener, in rising order, as sub_Check requires) and the
         /// variables an assignment may write. Columns 3 to 8 list the names that the row's
-        /// instruction (by its name in column 2, or any assignment) accepts in that slot. Other
-        /// columns give an empty list.
+        /// instruction (by its name in column 2, or any assignment) accepts in that slot; a "sub"
+        /// line's name slot also offers "SUB" and the subroutine's number, as upload names it.
+        /// Other columns give an empty list.
         /// </summary>
         public List<string> setCombListAndButton(int colIdx)
         {
@@ -331,6 +332,16 @@ namespace Draviria.MotorProgrammingCommon
                     {
                         string fmt = prg.FormatID.FmtID[colIdx - 2];
                         addFormatList(items, fmt == "P" ? "M" : fmt);
+                        if (fmt == "R" && name == "sub")
+                        {
+                            // a "sub" line names a new subroutine: offer the name that an upload gives it
+                            int subNo = 1;
+                            for (short r = 0; r < row; r++)
+                            {
+                                if (getGridViewToString(2, r) == "sub" && Left(getGridViewToString(1, r), 1) != ";") subNo++;
+                            }
+                            if (!items.Contains("SUB" + subNo)) items.Add("SUB" + subNo);
+                        }
                     }
                 }
             }

@@ -131,6 +131,16 @@ public class ProgrammingCommonTests
 		Assert.Equal(3, pc.errorPoint);
 	}
 
+	[Fact]
+	public void ASubLineOffersTheNameOfItsSubroutine()
+	{
+		// a second "sub" with no name yet: its name cell lists SUB2, as an upload names it
+		var pc = Editor(new[] { "", "start" }, new[] { "", "end" }, new[] { "", "sub", "S1" }, new[] { "", "return" }, new[] { "", "sub" });
+		pc.setSubName();
+		pc.gridView.CurrentCell = pc.gridView[3, 4];
+		Assert.Contains("SUB2", pc.setCombListAndButton(3));
+	}
+
 	static List<byte> Download(ProgrammingCommon pc)
 	{
 		pc.PrgCodeInfo.PrgName = "P1";
