@@ -13,7 +13,7 @@ Partial Public Class WizardTests
     ''' Runs function functionId of the drive; each step waits for its window and then acts on it. Windows still open
     ''' after a minute are closed, so that a step that never comes fails the test instead of holding it.
     ''' </summary>
-    Private Shared Sub RunFunction(drive As Object, functionId As Integer, ParamArray steps() As Func(Of Boolean))
+    Friend Shared Sub RunFunction(drive As Object, functionId As Integer, ParamArray steps() As Func(Of Boolean))
         Dim todo As New Queue(Of Func(Of Boolean))(steps)
         Dim limit As DateTime = DateTime.Now.AddMinutes(1)
         Using timer As New Timer() With {.Interval = 300}
@@ -34,7 +34,7 @@ Partial Public Class WizardTests
     End Sub
 
     ''' <summary>A step: the enabled control name of the open window of type T (a message box when T is Form) is clicked.</summary>
-    Private Shared Function Click(Of T As Form)(name As String) As Func(Of Boolean)
+    Friend Shared Function Click(Of T As Form)(name As String) As Func(Of Boolean)
         Return Function()
                    Dim window As Form = Application.OpenForms.OfType(Of T)().LastOrDefault(Function(f) f.Visible AndAlso (GetType(T) IsNot GetType(Form) OrElse f.GetType().Name.Contains("MessageBox")))
                    Dim target As Control = If(window Is Nothing, Nothing, window.Controls.Find(name, True).FirstOrDefault(Function(c) c.Enabled))
@@ -45,7 +45,7 @@ Partial Public Class WizardTests
     End Function
 
     ''' <summary>A step: the OK (or Yes) button of the open message box.</summary>
-    Private Shared Function AnswerOk() As Func(Of Boolean)
+    Friend Shared Function AnswerOk() As Func(Of Boolean)
         Return Function()
                    Dim box As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Visible AndAlso f.GetType().Name.Contains("MessageBox"))
                    Dim ok As Button = If(box Is Nothing, Nothing, box.Controls.OfType(Of Button)().FirstOrDefault(Function(b) b.Text = "OK" OrElse b.Text = "Yes"))
