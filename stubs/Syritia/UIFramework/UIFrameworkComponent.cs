@@ -190,6 +190,7 @@ namespace Syritia.UIFramework
 				var control = (Control)Activator.CreateInstance(Type.GetType(bar.Type, true));
 				control.Site = CreateSite(control);
 				var frame = new ControlBarFrame(this, control, Caption(bar.Name), bar.Dock);
+				frame.Panel.Name = bar.Name;
 				controlBars[bar.Name] = frame;
 				mainForm.Controls.Add(frame.Splitter);
 				mainForm.Controls.Add(frame.Panel);
