@@ -2,6 +2,7 @@ namespace Draviria.Integration
 {
     using System;
     using System.Collections.Generic;
+    using System.Linq;
     using Syritia.UIFramework;
     using Draviria.DeviceSchema;
     using Draviria.DeviceContainer;
@@ -238,6 +239,9 @@ namespace Draviria.Integration
         private void DeviceManager_ScanedEvent(object sender, FdtEventArgs e)
         {
             IDeviceContainerCatalog catalog = (IDeviceContainerCatalog)mServiceProvider.GetService(typeof(IDeviceContainerCatalog));
+            IConfiguration configuration = (IConfiguration)mServiceProvider.GetService(typeof(IConfiguration));
+            string[] path = e.Id.Split('/');
+            IDevice parent = configuration == null ? null : configuration.GetDeviceBySystemTag(path[0]);
             List<ScanedDevice> devices = new List<ScanedDevice>();
             if (e.ScanResult != null)
             {
@@ -245,7 +249,12 @@ namespace Draviria.Integration
                 {
                     IDeviceInformation information = catalog == null ? null
                         : catalog.Catalog.GetDevice(info.Clsid, info.DeviceTypeId.ToString(), info.SubDeviceType);
-                    devices.Add(new ScanedDevice(e.Id, information, info.BusAddress, info.BusInformation));
+                    ScanedDevice device = new ScanedDevice(e.Id, information, info.BusAddress, info.BusInformation);
+                    // Added already: a device of the scanned channel has its bus address; addable: as the container allows.
+                    device.Registered = parent != null && parent.Channels.Any(c => c.ChannelTag == path[path.Length - 1]
+                        && c.Devices.Any(d => d.SlaveAddress == info.BusAddress));
+                    device.CanRegister = information != null && mDeviceManager.isAddDtm(e.Id, information.Uuid, DeviceType(information));
+                    devices.Add(device);
                 }
             }
             Raise(ScanFinished, new ScanFinishedEventArgs(devices));
