@@ -175,7 +175,7 @@ public class ObjectStoreUITests : IDisposable
 		service.OpenSolution(file);
 
 		Assert.False(Solution.IsOpen);
-		Assert.Equal(new[] { "Failed to open existing solution." }, messages.Errors);
+		Assert.Equal(new[] { "Failed to open existing solution " + file + "." }, messages.Errors);
 	}
 
 	[Fact]
