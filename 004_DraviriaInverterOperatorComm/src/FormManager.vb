@@ -1,6 +1,8 @@
 ''' <summary>
-''' Runs a DTM's window (About box) in a message loop of its own, on an STA thread, so that the
-''' frame's call returns at once; MessageLoopExit is raised when the window has closed.
+''' Shows a DTM's window (About box) modeless on the frame's thread, so that the frame's call returns
+''' at once; MessageLoopExit is raised when the window has closed. Under Mono, GDI+ and the window
+''' system take one UI thread: a window run in a message loop of a thread of its own drew beside the
+''' main window and broke both.
 ''' </summary>
 <Runtime.InteropServices.ComVisible(False)> _
 Public Class FormManager
@@ -10,14 +12,11 @@ Public Class FormManager
 
     Public Sub New(ByVal frm As Form)
         mForm = frm
-        Dim worker As New Threading.Thread(AddressOf MessageLoop)
-        worker.SetApartmentState(Threading.ApartmentState.STA)
-        worker.IsBackground = True
-        worker.Start()
+        AddHandler mForm.FormClosed, AddressOf OnFormClosed
+        mForm.Show()
     End Sub
 
-    Private Sub MessageLoop()
-        Application.Run(mForm)
+    Private Sub OnFormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs)
         RaiseEvent MessageLoopExit(Me)
     End Sub
 End Class
