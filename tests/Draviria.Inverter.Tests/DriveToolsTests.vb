@@ -101,7 +101,7 @@ Public Class DriveToolsTests
                 Sub()
                     For Each dialog As ProgressDialog In Application.OpenForms.OfType(Of ProgressDialog)().ToList()
                         Dim button As Button = dialog.Controls.Find("CancelBtn", True).OfType(Of Button)().Single()
-                        If button.Text = "Str end" Then
+                        If button.Text = "Close" Then
                             text = dialog.Controls.Find("messageStr", True).Single().Text
                             button.PerformClick()
                         End If
@@ -123,7 +123,7 @@ Public Class DriveToolsTests
             Dim page As Object = OpenPage(drive, 12)
             ' Data/WJ200_Converter_WJ200.csv: A001, A002, A003, F002, F003.
             Assert.Equal(5, Find(Of DataGridView)(page, "GridValues").Rows.Count)
-            Assert.Equal("Download end", Download(page))
+            Assert.Equal("The download is complete.", Download(page))
             Assert.StartsWith("50 ", sim.Command("get 1203"))
         End Using
     End Sub
@@ -137,7 +137,7 @@ Public Class DriveToolsTests
             Assert.True(DriveOnlineTests.Connect(frame, port, drive))
             sim.Command("run 1")
             Dim page As Object = OpenPage(drive, 12)
-            Assert.Equal("Download error", Download(page))
+            Assert.Equal("The download to the drive failed.", Download(page))
             Assert.StartsWith("60 ", sim.Command("get 1203"))
         End Using
     End Sub
