@@ -235,8 +235,8 @@ Partial Public Class DtmParameter
             Return modbusTCP
         End Get
         Set(ByVal value As DeviceSchema.HITModbusAddressSchemaModbusTCP)
-            ' Unlike the USB setter, only the TCP group is replaced here, and the plain
-            ' SlaveAddress entry keeps its value.
+            ' Replaces the TCP group; for a drive under Modbus-TCP its slave address is also
+            ' mirrored into the plain SlaveAddress entry, which the frame reads.
             For Each o In mParameter.Items
                 If TypeOf (o) Is DeviceSchema.DTMParameterSchemaFDT Then
                     For Each b In DirectCast(o, DeviceSchema.DTMParameterSchemaFDT).DtmDevice.BusInformation
@@ -254,6 +254,11 @@ Partial Public Class DtmParameter
                                 End If
                             End If
                         Next
+                        If (slaveAddress IsNot Nothing) AndAlso (Me.UserDefinedBusTCP IsNot Nothing) _
+                            AndAlso String.Compare(mFdtInterfaceImpl.ProtocolId, "59629a41-285f-11db-a98b-0800200c9a66", StringComparison.InvariantCultureIgnoreCase) = 0 Then
+                            slaveAddress.slaveAddress = Me.UserDefinedBusTCP.slaveAddress
+                            slaveAddress.slaveAddressSpecified = Me.UserDefinedBusTCP.slaveAddressSpecified
+                        End If
                     Next
                 End If
             Next

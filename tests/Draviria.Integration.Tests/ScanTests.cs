@@ -32,6 +32,12 @@ public partial class IntegrationTests
 		configuration.LastDevice.BusInformationXml = scanned.BusInformation;
 		Scan(communication.SystemTag + "/" + channel.ChannelTag, string.Format(ScanAnswer, type.manufacturerId, type.deviceTypeId, type.subDeviceType));
 		Assert.True(scanned.Registered);
+
+		// The drive keeps its bus address through save and open.
+		store.Solution.SaveAs(file);
+		store.Solution.Close();
+		store.Solution.Open(file);
+		Assert.Equal("255", configuration.Devices.Single().SlaveAddress);
 	}
 
 	/// <summary>A scan's answer on the channel, handed to the device container as the communication DTM hands it.</summary>

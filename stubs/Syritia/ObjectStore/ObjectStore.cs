@@ -348,8 +348,8 @@ namespace Syritia.ObjectStore
 		public static void SetValue(object obj, string value)
 		{
 			PropertyInfo info = Find(obj);
-			if (info == null || !info.CanWrite) throw new InvalidOperationException(obj.GetType().Name + " has no name to set.");
-			info.SetValue(obj, value, null);
+			// An object whose name member is missing or read-only keeps its name.
+			if (info != null && info.CanWrite) info.SetValue(obj, value, null);
 		}
 
 		private static PropertyInfo Find(object obj)
