@@ -111,7 +111,8 @@ namespace Draviria.IntegrationUI
             }
             double min = (double)low, max = high > low ? (double)high : (double)low + 10;
             graph.YAxes[0].Range = new Range(min, max);
-            graph.YAxes[0].MajorDivisions.Interval = (max - min) / 10;
+            // Scale divisions (1 to 10 in Graph Settings); a new monitor's 0 keeps ten.
+            graph.YAxes[0].MajorDivisions.Interval = (max - min) / (mMonitor.ScalePartitionNumber > 0 ? mMonitor.ScalePartitionNumber : 10);
             double span = Math.Max(1, mMonitor.DisplayTimeSpan);
             graph.XAxes[0].Range = new Range(0, span);
             graph.XAxes[0].MajorDivisions.Interval = span / 10;
@@ -205,6 +206,11 @@ namespace Draviria.IntegrationUI
                     graph.Plots[i].PlotYAppend(number * (double)item.TransformCoefficient + (double)item.Offset, graph.Plots[i].DefaultIncrement);
                 }
             }
+            FollowNewest();
+        }
+
+        private void FollowNewest()
+        {
             // The time axis follows the newest value with its span (the display time), as a strip chart does.
             Range range = graph.XAxes[0].Range;
             double newest = 0;
@@ -270,7 +276,7 @@ namespace Draviria.IntegrationUI
 
         CommandStates IMonitorGraphSettingsCommand.GetCommandState()
         {
-            return monitorStatus ? CommandStates.Disabled : CommandStates.Enabled;
+            return CommandStates.Enabled;
         }
 
         void IMonitorGraphSettingsCommand.Execute()
@@ -284,6 +290,7 @@ namespace Draviria.IntegrationUI
                         graph.Plots[i].LineColor = mMonitor.Items[i].DisplayColor;
                     }
                     SetRanges();
+                    FollowNewest();
                 }
             }
         }

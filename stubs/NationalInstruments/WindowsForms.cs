@@ -60,7 +60,9 @@ namespace NationalInstruments.UI.WindowsForms
             TY ya = YAxes.FirstOrDefault(y => y.Visible) ?? YAxes.FirstOrDefault();
             if (xa != null) DrawGrid(g, pa, xa, true);
             if (ya != null) DrawGrid(g, pa, ya, false);
-            g.SetClip(pa);
+            if (Border != Border.None) g.DrawRectangle(Pens.Gray, pa);
+            // The area's right and bottom edges (an axis' maximum and minimum) are drawn on too.
+            g.SetClip(new Rectangle(pa.X, pa.Y, pa.Width + 1, pa.Height + 1));
             foreach (TPlot p in Plots.Where(p => p.Visible && p.X.Count > 1))
             {
                 Scale px = p.XAxisBase ?? xa, py = p.YAxisBase ?? ya;
@@ -69,7 +71,6 @@ namespace NationalInstruments.UI.WindowsForms
             }
             PaintCursors(g, pa);
             g.ResetClip();
-            if (Border != Border.None) g.DrawRectangle(Pens.Gray, pa);
         }
 
         void DrawGrid(Graphics g, Rectangle pa, Scale a, bool isX)

@@ -22,7 +22,8 @@ public partial class CommandManagerTests
 {
 	/// <summary>
 	/// A graph monitor of d003 (rotation direction, a menu value) on a drive connected to the stand-in drive, running in
-	/// reverse: the line plots the menu entry's index, and the time axis keeps the newest value in view.
+	/// reverse: the line plots the menu entry's index, the time axis keeps the newest value in view, and the value axis has
+	/// the monitor's scale divisions.
 	/// </summary>
 	[Fact]
 	public void AGraphMonitorPlotsAMenuValueAsItsIndexAndFollowsTheNewestValue()
@@ -57,6 +58,7 @@ public partial class CommandManagerTests
 			command.Parameters.Add(new MonitorParameterInfo(drive, observer.GetItemList(drive.SystemTag)["d003"], 1, string.Empty));
 			observer.Release();
 			command.Execute();
+			command.CreatedMonitor.ScalePartitionNumber = 4;
 			var monitor = new MonitorGraph(command.CreatedMonitor, null);
 			monitor.EditorFrame = ui.OpenEditorWindow("MonitorGraph#" + drive.DisplayName, monitor);
 			((IMonitorStartCommand)monitor).Execute();
@@ -66,6 +68,7 @@ public partial class CommandManagerTests
 
 			Assert.Equal(2, graph.Plots[0].GetYData().Last());
 			Assert.Equal(graph.Plots[0].GetXData().Last(), graph.XAxes[0].Range.Maximum);
+			Assert.Equal((graph.YAxes[0].Range.Maximum - graph.YAxes[0].Range.Minimum) / 4, graph.YAxes[0].MajorDivisions.Interval);
 			configuration.Disconnect(drive);
 			configuration.Disconnect(drive.Parent.Parent);
 			ui.MainForm.Dispose();
