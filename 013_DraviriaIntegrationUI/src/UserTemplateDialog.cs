@@ -212,7 +212,11 @@ namespace Draviria.IntegrationUI
             lblModelCode.Text = mInfo.ModelCode;
             foreach (IParameter parameter in mDevice.AllParameters)
             {
-                cmbParameter.Items.Add(parameter.Name);
+                // Only writable parameters: the DTM writes a template's values back when it opens it.
+                if (parameter.ValueWriteAccess)
+                {
+                    cmbParameter.Items.Add(parameter.Name);
+                }
             }
             FillGrid();
         }

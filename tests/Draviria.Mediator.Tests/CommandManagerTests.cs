@@ -136,6 +136,28 @@ public partial class CommandManagerTests
 	}
 
 	[Fact]
+	public void ANewUserTemplateOffersOnlyTheParametersThatTheDtmCanWriteBackOnOpening()
+	{
+		SyritiaComponentFramework framework;
+		IUIFramework ui = Start(out framework);
+		ui.MainForm.Show();
+		IDevice drive = AddDrive(framework);
+		string[] offered = null;
+		using (var dialog = new UserTemplateDialog((IObjectStore)framework.GetService(typeof(IObjectStore)), drive, null))
+		using (Answer(form =>
+		{
+			offered = Descendants(form).OfType<ComboBox>().SelectMany(c => c.Items.Cast<object>()).Select(Convert.ToString).ToArray();
+			return (Control)form.CancelButton;
+		}))
+		{
+			dialog.ShowDialog(ui.MainForm);
+		}
+		Assert.Contains("F002", offered);
+		Assert.DoesNotContain("d001", offered);
+		ui.MainForm.Dispose();
+	}
+
+	[Fact]
 	public void AParameterJumpOpensTheParameterSheetAtTheParameter()
 	{
 		SyritiaComponentFramework framework;
