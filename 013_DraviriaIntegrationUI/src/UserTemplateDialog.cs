@@ -187,7 +187,7 @@ namespace Draviria.IntegrationUI
             }
             if (result != UserTmplResult.OK && result != UserTmplResult.CONVERT_FAILED)
             {
-                MessageBox.Show(result.ToString(), Text);
+                MessageBox.Show(ResultText(result), Text);
                 DialogResult = DialogResult.Cancel;
                 return;
             }
@@ -287,8 +287,13 @@ namespace Draviria.IntegrationUI
         {
             if (result != UserTmplResult.OK)
             {
-                MessageBox.Show(result.ToString(), Text, MessageBoxButtons.OK, MessageBoxIcon.Warning);
+                MessageBox.Show(ResultText(result), Text, MessageBoxButtons.OK, MessageBoxIcon.Warning);
             }
+        }
+
+        private static string ResultText(UserTmplResult result)
+        {
+            return Properties.Messages.ResourceManager.GetString("TemplateResult" + result) ?? result.ToString();
         }
 
         private void Save()
