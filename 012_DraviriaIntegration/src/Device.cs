@@ -1630,8 +1630,8 @@ namespace Draviria.Integration {
             // called at finishing uploading
             if (this.mUploadParameters.Count <= 0) {
                 this.mProgressCurrentPercent = 100;
-                // Dropping the whole cache makes the next ParameterList access reload every
-                // current value from the list.
+                // The whole cache is dropped and, once the list has been rebuilt, reloaded with
+                // every current value from it.
                 if (success) {
 					// clear current value from cache
 					this.mParameterCurrentValues = null;
@@ -1642,6 +1642,11 @@ namespace Draviria.Integration {
 				// The upload id was cleared above and the queue is empty, so this notification is
 				// not suppressed.
 				this.NotifyParameterChanged();
+				// Reloaded now, with no sheet open as well: at a later first access the tool may hold
+				// values that a wizard set and that are not the device's.
+				if (success && this.mParameterCurrentValues == null) {
+					this.mParameterCurrentValues = this.ParameterList.GetCurrentValues();
+				}
             } else {
                 if (this.mDeviceTool.IsDownloadMultiSelectable) {
                     // 複数選択できる時は、すべてを書き込み済みにする

@@ -249,6 +249,23 @@ public partial class IntegrationTests : IDisposable
 	}
 
 	/// <summary>
+	/// A whole upload with no parameter sheet open (the add-device window's ONLINE-READ), then a wizard that sets the
+	/// drive DTM's values anew: the drive's values stay the uploaded ones, so Download Changed finds the change.
+	/// </summary>
+	[Fact]
+	public void ValueThatAWizardSetsAfterAWholeUploadDiffersFromTheDrivesValue()
+	{
+		IDevice drive = AddDriveUnderTcp();
+		drive.NotifyUploadStart("upload");
+		drive.NotifyUploadFinished(true);
+		var dtm = (IDtmParameter)drive.ComIDtm;
+		Assert.True(dtm.SetParameters("FDT", new Regex("(name=\"F002\"[\\s\\S]*?number=)\"10\"").Replace(dtm.GetParameters("FDT"), "$1\"11.5\"", 1)));
+		drive.NotifyParameterChanged();
+		IParameter f002 = drive.AllParameters.First(p => p.Name == "F002");
+		Assert.Equal(new[] { "11.50", "10.00" }, new[] { f002.ValueString.Trim(), f002.CurrentValueString.Trim() });
+	}
+
+	/// <summary>
 	/// Configuration > Connect of a drive under Modbus-TCP whose bus address is the stand-in drive's: the drive is
 	/// online and offers the functions it offers online only (EEPROM store, reset).
 	/// </summary>
