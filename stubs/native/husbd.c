@@ -49,19 +49,28 @@ uint32_t UsbSend(intptr_t h, const unsigned char *buffer, int length, uint32_t t
 	return write((int)h, buffer, length) == length ? (uint32_t)length : 0;
 }
 
+/* Waits up to timeout ms for bytes from the drive. A signal does not end the wait: Mono stops every thread with one
+ * for its garbage collector, and a wait cut short took the reply for lost, so that the next request got it. */
+static int wait_in(struct pollfd *p, int timeout)
+{
+	int r;
+	while ((r = poll(p, 1, timeout)) < 0 && errno == EINTR) ;
+	return r;
+}
+
 /* Reads what the drive sent within timeout ms (at least one whole transfer when one comes) into the pending bytes. */
 static void fill(int fd, int timeout)
 {
 	struct pollfd p = { fd, POLLIN, 0 };
 	unsigned char head[2];
 	int want, got, n;
-	while (poll(&p, 1, timeout) > 0) {
+	while (wait_in(&p, timeout) > 0) {
 		if (read(fd, head, 2) != 2) return;
 		want = head[0] | (head[1] << 8);
 		if (in[fd].len + want > (int)sizeof in[fd].data) in[fd].len = 0;
 		for (got = 0; got < want; got += n) {
 			p.revents = 0;
-			if (poll(&p, 1, 1000) <= 0 || (n = read(fd, in[fd].data + in[fd].len + got, want - got)) <= 0) return;
+			if (wait_in(&p, 1000) <= 0 || (n = read(fd, in[fd].data + in[fd].len + got, want - got)) <= 0) return;
 		}
 		in[fd].len += want;
 		timeout = 0;
