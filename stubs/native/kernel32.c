@@ -84,6 +84,7 @@ int GetPrivateProfileStringW(const wchar16 *app, const wchar16 *key, const wchar
  * (stubs/DriveSim) links there. A handle is the file descriptor; the timeouts are kept per handle as SetCommTimeouts
  * gives them and ReadFile waits as Windows does: multiplier * bytes + constant in all, the interval between bytes. */
 #include <fcntl.h>
+#include <errno.h>
 #include <poll.h>
 #include <stdlib.h>
 #include <termios.h>
@@ -224,7 +225,10 @@ int ReadFile(intptr_t h, uint8_t *buffer, uint32_t count, uint32_t *read_count, 
 		if (got > 0 && t.ReadIntervalTimeout > 0 && last + t.ReadIntervalTimeout - now < wait)
 			wait = last + t.ReadIntervalTimeout - now;
 		if (!endless && wait <= 0) break;
-		if (poll(&p, 1, endless ? -1 : (int)wait) <= 0) break;
+		int r = poll(&p, 1, endless ? -1 : (int)wait);
+		/* A signal (Mono's garbage collector stops threads with one) does not end the wait. */
+		if (r < 0 && errno == EINTR) continue;
+		if (r <= 0) break;
 		n = read((int)h, buffer + got, count - got);
 		if (n <= 0) break;
 		got += (uint32_t)n;
