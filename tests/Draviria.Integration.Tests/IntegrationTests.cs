@@ -1,10 +1,7 @@
 using System;
 using System.Collections.Generic;
 using System.IO;
-using System.Diagnostics;
 using System.Linq;
-using System.Net;
-using System.Net.Sockets;
 using System.Text.RegularExpressions;
 using System.Resources;
 using System.Windows.Forms;
@@ -272,16 +269,9 @@ public partial class IntegrationTests : IDisposable
 	[Fact]
 	public void ConnectedDriveIsOnlineAndOffersItsOnlineFunctions()
 	{
-		var listener = new TcpListener(IPAddress.Loopback, 0);
-		listener.Start();
-		int port = ((IPEndPoint)listener.LocalEndpoint).Port;
-		listener.Stop();
-		string root = Path.GetFullPath(Path.Combine(AppContext.BaseDirectory, "..", "..", "..", ".."));
-		var start = new ProcessStartInfo("mono", "\"" + Path.Combine(root, "bin", "DriveSim.exe") + "\" --data \"" +
-			Path.Combine(root, "014_DraviriaInverter", "src", "Data") + "\" --tcp 127.0.0.1:" + port) { UseShellExecute = false, RedirectStandardInput = true, RedirectStandardOutput = true };
-		using (Process sim = Process.Start(start))
+		int port = DriveSimProcess.FreePort();
+		using (new DriveSimProcess("--tcp", "127.0.0.1:" + port))
 		{
-			Assert.StartsWith("ready", sim.StandardOutput.ReadLine());
 			IDevice drive = AddDriveUnderTcp();
 			var parameters = (IDtmParameter)drive.ComIDtm;
 			string bus = parameters.GetParameters("FDT");
@@ -298,8 +288,6 @@ public partial class IntegrationTests : IDisposable
 			Assert.True(eeprom());
 			configuration.Disconnect(drive);
 			configuration.Disconnect(drive.Parent.Parent);
-			sim.StandardInput.WriteLine("quit");
-			sim.WaitForExit(5000);
 		}
 	}
 }

@@ -1,9 +1,5 @@
 using System;
-using System.Diagnostics;
-using System.IO;
 using System.Linq;
-using System.Net;
-using System.Net.Sockets;
 using System.Text.RegularExpressions;
 using System.Windows.Forms;
 using Draviria.Integration;
@@ -28,16 +24,9 @@ public partial class CommandManagerTests
 	[Fact]
 	public void AGraphMonitorPlotsAMenuValueAsItsIndexAndFollowsTheNewestValue()
 	{
-		var listener = new TcpListener(IPAddress.Loopback, 0);
-		listener.Start();
-		int port = ((IPEndPoint)listener.LocalEndpoint).Port;
-		listener.Stop();
-		string root = Path.GetFullPath(Path.Combine(AppContext.BaseDirectory, "..", "..", "..", ".."));
-		var start = new ProcessStartInfo("mono", "\"" + Path.Combine(root, "bin", "DriveSim.exe") + "\" --data \"" +
-			Path.Combine(root, "014_DraviriaInverter", "src", "Data") + "\" --tcp 127.0.0.1:" + port) { UseShellExecute = false, RedirectStandardInput = true, RedirectStandardOutput = true };
-		using (Process sim = Process.Start(start))
+		int port = DriveSimProcess.FreePort();
+		using (var sim = new DriveSimProcess("--tcp", "127.0.0.1:" + port))
 		{
-			Assert.StartsWith("ready", sim.StandardOutput.ReadLine());
 			SyritiaComponentFramework framework;
 			IUIFramework ui = Start(out framework);
 			ui.MainForm.Show();
@@ -51,7 +40,7 @@ public partial class CommandManagerTests
 			var monitors = (IMonitorManager)framework.GetService(typeof(IMonitorManager));
 			configuration.Connect(drive.Parent.Parent);
 			configuration.Connect(drive);
-			sim.StandardInput.WriteLine("run 2");
+			sim.Send("run 2");
 
 			IProcessObserver observer = monitors.GetProcessObserver(ui.MainForm);
 			var command = new CreateNewMonitorCommand((IObjectStore)framework.GetService(typeof(IObjectStore)), monitors) { MonitorType = MonitorTypes.PlotGraph, Interval = 100, DisplayTimeSpan = 1000 };
@@ -72,8 +61,6 @@ public partial class CommandManagerTests
 			configuration.Disconnect(drive);
 			configuration.Disconnect(drive.Parent.Parent);
 			ui.MainForm.Dispose();
-			sim.StandardInput.WriteLine("quit");
-			sim.WaitForExit(5000);
 		}
 	}
 }

@@ -1,11 +1,7 @@
 using System;
 using System.Collections.Generic;
-using System.Diagnostics;
 using System.Drawing;
-using System.IO;
 using System.Linq;
-using System.Net;
-using System.Net.Sockets;
 using System.Reflection;
 using System.Text.RegularExpressions;
 using System.Windows.Forms;
@@ -225,56 +221,5 @@ public sealed class Bench : IDisposable
 		public void Message(string text, Uri jump, MessageSeverity severity) { Message(text, null, jump, null, severity); }
 		public void Message(string text, object tag, Uri jump, MessageSeverity severity) { Message(text, tag, jump, null, severity); }
 		public void Message(string text, object tag, Uri jump, Uri help, MessageSeverity severity) { Lines.Add(new KeyValuePair<string, Uri>(text, jump)); }
-	}
-}
-
-/// <summary>The stand-in drive (bin/DriveSim.exe) for one test, started as the Modbus tests start it; Dispose ends it.</summary>
-public sealed class DriveSimProcess : IDisposable
-{
-	private readonly Process process;
-
-	public static string RepoRoot
-	{
-		get { return Path.GetFullPath(Path.Combine(AppContext.BaseDirectory, "..", "..", "..", "..")); }
-	}
-
-	public DriveSimProcess(params string[] options)
-	{
-		string exe = Path.Combine(RepoRoot, "bin", "DriveSim.exe");
-		string data = Path.Combine(RepoRoot, "014_DraviriaInverter", "src", "Data");
-		var start = new ProcessStartInfo("mono", "\"" + exe + "\" --data \"" + data + "\" " + string.Join(" ", options))
-		{
-			UseShellExecute = false, RedirectStandardInput = true, RedirectStandardOutput = true
-		};
-		process = Process.Start(start);
-		string line = process.StandardOutput.ReadLine();
-		if (line == null || !line.StartsWith("ready"))
-		{
-			Dispose();
-			throw new InvalidOperationException("DriveSim did not start: " + line);
-		}
-	}
-
-	public static int FreePort()
-	{
-		var listener = new TcpListener(IPAddress.Loopback, 0);
-		listener.Start();
-		int port = ((IPEndPoint)listener.LocalEndpoint).Port;
-		listener.Stop();
-		return port;
-	}
-
-	public void Dispose()
-	{
-		try
-		{
-			process.StandardInput.WriteLine("quit");
-			process.StandardInput.Flush();
-		}
-		catch (IOException)
-		{
-		}
-		if (!process.WaitForExit(5000)) process.Kill();
-		process.Dispose();
 	}
 }
