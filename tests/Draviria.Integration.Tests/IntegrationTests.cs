@@ -2,6 +2,7 @@ using System;
 using System.Collections.Generic;
 using System.IO;
 using System.Linq;
+using System.Reflection;
 using System.Text.RegularExpressions;
 using System.Resources;
 using System.Windows.Forms;
@@ -288,6 +289,16 @@ public partial class IntegrationTests : IDisposable
 			Assert.True(eeprom());
 			configuration.Disconnect(drive);
 			configuration.Disconnect(drive.Parent.Parent);
+			// The channel DTM answers the disconnects on threads of its own and aborts those still running when the
+			// solution closes; an abort at the wrong moment stops Mono, so the test lets them end first.
+			const BindingFlags Own = BindingFlags.NonPublic | BindingFlags.Instance;
+			object manager = drive.Parent.Parent.ComIDtm.GetType().GetField("mThreadManager", Own).GetValue(drive.Parent.Parent.ComIDtm);
+			var queue = (System.Collections.IDictionary)manager.GetType().GetField("mThreadQueue", Own).GetValue(manager);
+			List<object> tasks;
+			lock (queue)
+				tasks = queue.Values.Cast<object>().ToList();
+			foreach (object task in tasks)
+				((System.Threading.Thread)task.GetType().GetField("mWorker", Own).GetValue(task)).Join(10000);
 		}
 	}
 }
