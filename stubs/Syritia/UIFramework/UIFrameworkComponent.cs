@@ -45,7 +45,9 @@ namespace Syritia.UIFramework
 				captions = new ResourceManager(parts[0].Trim(), Assembly.Load(parts[1].Trim()));
 			}
 			mainForm.Text = configuration.Title;
-			mainForm.Size = new System.Drawing.Size(1024, 720);
+			// The whole screen, as a maximized frame: the editor area between the docked bars holds the drive's screens.
+			mainForm.StartPosition = FormStartPosition.Manual;
+			mainForm.Bounds = Screen.PrimaryScreen.WorkingArea;
 			editorTabs.Dock = DockStyle.Fill;
 			editorTabs.SelectedIndexChanged += delegate { OnEvent(CurrentEditorChanged); SetFocusedWindow(CurrentEditor); };
 			// A middle click on an editor's tab closes that editor (its Closing may keep it open).
