@@ -2,6 +2,7 @@ using System;
 using System.Collections.Generic;
 using System.Drawing;
 using System.Globalization;
+using System.Linq;
 using System.Windows.Forms;
 using Draviria.DtmCustomInterface;
 using Draviria.Integration;
@@ -252,12 +253,13 @@ namespace Draviria.IntegrationUI
             }
         }
 
+        /// <summary>Deletes the checked rows and those with a selected cell (a click selects a cell, not its row).</summary>
         private void DeleteItems()
         {
             List<string> ids = new List<string>();
             foreach (DataGridViewRow row in grid.Rows)
             {
-                if (true.Equals(row.Cells[(int)EnumGridCol.CheckBox].Value) || row.Selected)
+                if (true.Equals(row.Cells[(int)EnumGridCol.CheckBox].Value) || row.Cells.Cast<DataGridViewCell>().Any(cell => cell.Selected))
                 {
                     ids.Add(Convert.ToString(row.Cells[(int)EnumGridCol.DataId].Value));
                 }

@@ -158,6 +158,41 @@ public partial class CommandManagerTests
 	}
 
 	[Fact]
+	public void DeleteInAUserTemplateRemovesTheRowOfTheClickedCell()
+	{
+		SyritiaComponentFramework framework;
+		IUIFramework ui = Start(out framework);
+		ui.MainForm.Show();
+		IDevice drive = AddDrive(framework);
+		var left = new List<string[]>();
+		using (var dialog = new UserTemplateDialog((IObjectStore)framework.GetService(typeof(IObjectStore)), drive, null))
+		using (Answer(form =>
+		{
+			Button[] buttons = Descendants(form).OfType<Button>().ToArray();
+			ComboBox parameters = Descendants(form).OfType<ComboBox>().Single(c => c.Items.Contains("F002"));
+			DataGridView grid = Descendants(form).OfType<DataGridView>().Single();
+			foreach (string id in new[] { "F002", "F003", "A001" })
+			{
+				parameters.SelectedItem = id;
+				buttons.Single(b => b.Text == "Add").PerformClick();
+			}
+			foreach (string id in new[] { "A001", "F002" })
+			{
+				grid.CurrentCell = grid.Rows.Cast<DataGridViewRow>().Single(r => id.Equals(r.Cells[1].Value)).Cells[2];
+				buttons.Single(b => b.Text == "Delete").PerformClick();
+				left.Add(grid.Rows.Cast<DataGridViewRow>().Select(r => Convert.ToString(r.Cells[1].Value)).ToArray());
+			}
+			return buttons.Single(b => b.Text == "OK");
+		}))
+		{
+			dialog.ShowDialog(ui.MainForm);
+		}
+		Assert.Equal(new[] { "F002", "F003" }, left[0]);
+		Assert.Equal(new[] { "F003" }, left[1]);
+		ui.MainForm.Dispose();
+	}
+
+	[Fact]
 	public void AParameterJumpOpensTheParameterSheetAtTheParameter()
 	{
 		SyritiaComponentFramework framework;
