@@ -80,6 +80,8 @@ namespace NationalInstruments.UI.WindowsForms
             using (var pen = new Pen(a.MajorDivisions.GridColor) { DashStyle = Dash(a.MajorDivisions.GridLineStyle) })
             using (var tb = new SolidBrush(ForeColor))
             {
+                // A label that would overlap the one before it is left out (the grid line stays).
+                float last = float.NaN;
                 for (double v = Math.Ceiling(min / iv) * iv; v <= max + iv * 1e-9; v += iv)
                 {
                     string label = v.ToString("0.##");
@@ -87,13 +89,13 @@ namespace NationalInstruments.UI.WindowsForms
                     {
                         float x = Map(v, a, pa.Left, pa.Width, false);
                         if (a.MajorDivisions.GridVisible) g.DrawLine(pen, x, pa.Top, x, pa.Bottom);
-                        g.DrawString(label, Font, tb, x - 8, pa.Bottom + 2);
+                        if (float.IsNaN(last) || x - last >= g.MeasureString(label, Font).Width + 2) { g.DrawString(label, Font, tb, x - 8, pa.Bottom + 2); last = x; }
                     }
                     else
                     {
                         float y = Map(v, a, pa.Top, pa.Height, true);
                         if (a.MajorDivisions.GridVisible) g.DrawLine(pen, pa.Left, y, pa.Right, y);
-                        g.DrawString(label, Font, tb, 2, y - 6);
+                        if (float.IsNaN(last) || last - y >= Font.Height) { g.DrawString(label, Font, tb, 2, y - 6); last = y; }
                     }
                 }
             }
