@@ -136,38 +136,18 @@ public partial class CommandManagerTests
 	}
 
 	[Fact]
-	public void ANewUserTemplateOffersOnlyTheParametersThatTheDtmCanWriteBackOnOpening()
+	public void ANewUserTemplateOffersOnlyTheParametersThatTheDtmCanWriteBackOnOpeningAndDeleteRemovesTheClickedRow()
 	{
 		SyritiaComponentFramework framework;
 		IUIFramework ui = Start(out framework);
 		ui.MainForm.Show();
 		IDevice drive = AddDrive(framework);
 		string[] offered = null;
-		using (var dialog = new UserTemplateDialog((IObjectStore)framework.GetService(typeof(IObjectStore)), drive, null))
-		using (Answer(form =>
-		{
-			offered = Descendants(form).OfType<ComboBox>().SelectMany(c => c.Items.Cast<object>()).Select(Convert.ToString).ToArray();
-			return (Control)form.CancelButton;
-		}))
-		{
-			dialog.ShowDialog(ui.MainForm);
-		}
-		Assert.Contains("F002", offered);
-		Assert.DoesNotContain("d001", offered);
-		ui.MainForm.Dispose();
-	}
-
-	[Fact]
-	public void DeleteInAUserTemplateRemovesTheRowOfTheClickedCell()
-	{
-		SyritiaComponentFramework framework;
-		IUIFramework ui = Start(out framework);
-		ui.MainForm.Show();
-		IDevice drive = AddDrive(framework);
 		var left = new List<string[]>();
 		using (var dialog = new UserTemplateDialog((IObjectStore)framework.GetService(typeof(IObjectStore)), drive, null))
 		using (Answer(form =>
 		{
+			offered = Descendants(form).OfType<ComboBox>().SelectMany(c => c.Items.Cast<object>()).Select(Convert.ToString).ToArray();
 			Button[] buttons = Descendants(form).OfType<Button>().ToArray();
 			ComboBox parameters = Descendants(form).OfType<ComboBox>().Single(c => c.Items.Contains("F002"));
 			DataGridView grid = Descendants(form).OfType<DataGridView>().Single();
@@ -176,6 +156,7 @@ public partial class CommandManagerTests
 				parameters.SelectedItem = id;
 				buttons.Single(b => b.Text == "Add").PerformClick();
 			}
+			// A click on a row selects one of its cells.
 			foreach (string id in new[] { "A001", "F002" })
 			{
 				grid.CurrentCell = grid.Rows.Cast<DataGridViewRow>().Single(r => id.Equals(r.Cells[1].Value)).Cells[2];
@@ -187,6 +168,8 @@ public partial class CommandManagerTests
 		{
 			dialog.ShowDialog(ui.MainForm);
 		}
+		Assert.Contains("F002", offered);
+		Assert.DoesNotContain("d001", offered);
 		Assert.Equal(new[] { "F002", "F003" }, left[0]);
 		Assert.Equal(new[] { "F003" }, left[1]);
 		ui.MainForm.Dispose();
