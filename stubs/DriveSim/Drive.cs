@@ -28,6 +28,8 @@ namespace DriveSim
         /// <summary>The trace: when its last sample was taken and how many bytes it has given since its start.</summary>
         private DateTime mTraceTaken;
         private int mTraceGiven;
+        /// <summary>The samples of a single trace that ended unread, kept in the drive's memory until they are read.</summary>
+        private readonly List<byte> mTraceMemory = new List<byte>();
         /// <summary>The drive's trace memory in bytes (Size_TraceBuff of Data/Trace/&lt;model&gt;_TraceConfig.ini).</summary>
         private const int TraceMemory = 4096;
         /// <summary>Sampling cycles in ms by the value of the cycle register Ud-04.</summary>
@@ -159,6 +161,7 @@ namespace DriveSim
                 }
                 case 0x03: // read holding registers: only registers the model has
                 {
+                    EndUnreadTrace();
                     int start = Word(q, 1) + 1, count = Word(q, 3);
                     if (count < 1 || count > 125) return Exception(q[0], 3);
                     r.Add((byte)(count * 2));
@@ -268,32 +271,25 @@ namespace DriveSim
         }
 
         /// <summary>
-        /// The samples due since the last read while the trace runs (Ud-01 and bit 0 of Ud-02 set), one every cycle of
-        /// Ud-04, at most 240 bytes: each sample holds, for each channel n, the register its source Ud-1n names, in its
-        /// size, high byte first. The trace memory is full after TraceMemory bytes: a single trace (Ud-03 0) then stops
-        /// (Ud-02 goes to 0), the others go on.
+        /// The samples due since the last read while the trace runs (bit 0 of Ud-02 set), one every cycle of Ud-04, at
+        /// most 240 bytes. The trace memory is full after TraceMemory bytes: a single trace (Ud-03 0) then stops (Ud-02
+        /// goes to 0), the others go on. A stopped trace gives what its memory still holds, full with the last of it.
         /// </summary>
         private List<byte> TraceSamples(out bool full)
         {
             var data = new List<byte>();
-            var sample = new List<byte>();
-            int enable, start, mode, cycle, source;
+            TimeSpan every;
+            List<byte> sample = TraceSample(out every);
             full = false;
-            if (!mIds.TryGetValue("Ud-01", out enable) || !mIds.TryGetValue("Ud-02", out start) || !mIds.TryGetValue("Ud-03", out mode)
-                || !mIds.TryGetValue("Ud-04", out cycle) || mRegisters[enable] == 0 || (mRegisters[start] & 1) == 0) return data;
-            for (int ch = 0; mIds.TryGetValue("Ud-1" + ch, out source); ch++)
-            {
-                int reg = mRegisters[source], size;
-                if (!mSizes.TryGetValue(reg, out size)) size = 2;
-                for (int i = 0; i < Math.Max(1, size / 2); i++)
-                {
-                    ushort v;
-                    mRegisters.TryGetValue(reg + i, out v);
-                    sample.Add((byte)(v >> 8)); sample.Add((byte)v);
-                }
-            }
             if (sample.Count == 0) return data;
-            TimeSpan every = TimeSpan.FromMilliseconds(TraceCycles[Math.Min(mRegisters[cycle], (ushort)(TraceCycles.Length - 1))]);
+            if ((mRegisters[mIds["Ud-02"]] & 1) == 0)
+            {
+                int count = Math.Min(mTraceMemory.Count, 240 - 240 % sample.Count);
+                data.AddRange(mTraceMemory.GetRange(0, count));
+                mTraceMemory.RemoveRange(0, count);
+                full = count > 0 && mTraceMemory.Count == 0;
+                return data;
+            }
             if (DateTime.Now - mTraceTaken > TimeSpan.FromSeconds(1)) mTraceTaken = DateTime.Now - every;
             int memory = TraceMemory - TraceMemory % sample.Count;
             while (mTraceTaken + every <= DateTime.Now && data.Count + sample.Count <= 240 && !full)
@@ -306,9 +302,50 @@ namespace DriveSim
             if (full)
             {
                 mTraceGiven = 0;
-                if (mRegisters[mode] == 0) mRegisters[start] = 0;
+                if (mRegisters[mIds["Ud-03"]] == 0) mRegisters[mIds["Ud-02"]] = 0;
             }
             return data;
+        }
+
+        /// <summary>
+        /// One sample of the trace (none while Ud-01 is 0) and its cycle: for each channel n, the register its source Ud-1n
+        /// names, in its size, high byte first.
+        /// </summary>
+        private List<byte> TraceSample(out TimeSpan every)
+        {
+            var sample = new List<byte>();
+            int enable, start, mode, cycle, source;
+            every = TimeSpan.Zero;
+            if (!mIds.TryGetValue("Ud-01", out enable) || !mIds.TryGetValue("Ud-02", out start) || !mIds.TryGetValue("Ud-03", out mode)
+                || !mIds.TryGetValue("Ud-04", out cycle) || mRegisters[enable] == 0) return sample;
+            for (int ch = 0; mIds.TryGetValue("Ud-1" + ch, out source); ch++)
+            {
+                int reg = mRegisters[source], size;
+                if (!mSizes.TryGetValue(reg, out size)) size = 2;
+                for (int i = 0; i < Math.Max(1, size / 2); i++)
+                {
+                    ushort v;
+                    mRegisters.TryGetValue(reg + i, out v);
+                    sample.Add((byte)(v >> 8)); sample.Add((byte)v);
+                }
+            }
+            every = TimeSpan.FromMilliseconds(TraceCycles[Math.Min(mRegisters[cycle], (ushort)(TraceCycles.Length - 1))]);
+            return sample;
+        }
+
+        /// <summary>
+        /// A single trace that nothing reads (014's second Start only polls Ud-02) ends, Ud-02 going to 0, once its
+        /// memory's time has passed: a sample every cycle until TraceMemory is full. Its memory then holds those samples
+        /// (the values of now) for a later read (014's Read data).
+        /// </summary>
+        private void EndUnreadTrace()
+        {
+            TimeSpan every;
+            List<byte> sample = TraceSample(out every);
+            if (sample.Count == 0 || (mRegisters[mIds["Ud-02"]] & 1) == 0 || mTraceGiven > 0 || mRegisters[mIds["Ud-03"]] != 0
+                || DateTime.Now - mTraceTaken < TimeSpan.FromTicks(every.Ticks * (TraceMemory / sample.Count))) return;
+            mRegisters[mIds["Ud-02"]] = 0;
+            for (int i = 0; i < TraceMemory / sample.Count; i++) mTraceMemory.AddRange(sample);
         }
 
         private static bool Equal(byte[] a, byte[] b)
@@ -364,7 +401,7 @@ namespace DriveSim
             }
             if (!mRegisters.ContainsKey(reg)) return false;
             int start;
-            if (mIds.TryGetValue("Ud-02", out start) && reg == start) { mTraceGiven = 0; mTraceTaken = DateTime.Now; }
+            if (mIds.TryGetValue("Ud-02", out start) && reg == start) { mTraceGiven = 0; mTraceTaken = DateTime.Now; mTraceMemory.Clear(); }
             mRegisters[reg] = value;
             UpdateRunStatus();
             return true;

@@ -133,4 +133,20 @@ Partial Public Class WizardTests
             Assert.Equal("1500 1500", sim.Command("get 20A3"))
         End Using
     End Sub
+
+    <Fact>
+    Public Sub PermanentMagnetTuningCompleteSetsH102OnTheDrive()
+        Dim port As Integer = DriveSimProcess.FreePort()
+        Using sim As New DriveSimProcess("--tcp", "127.0.0.1:" & port)
+            ' C198 3 (register 208Fh): the permanent-magnet pages.
+            sim.Command("set 208F 3")
+            Dim frame As New FakeFrame()
+            Dim drive As Object = Nothing
+            Assert.True(DriveOnlineTests.Connect(frame, port, drive))
+            RunFunction(drive, 42, Click(Of AutoTuning.AutoTuningWizard)("btnNext"), Click(Of AutoTuning.AutoTuningWizard)("btnStart"),
+                        Click(Of AutoTuning.AutoTuningWizard)("btnComplete"), AnswerOk())
+            ' Yes to the tuned constants: H102 (20ADh) 1 on the drive and in its EEPROM.
+            Assert.Equal("1 1", sim.Command("get 20AD"))
+        End Using
+    End Sub
 End Class

@@ -305,8 +305,8 @@ Namespace Wizard.Forms.AutoTuning
 
         Protected Overrides Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
             Dim control As IAutoTuningControl = DirectCast(Me.CurrentControl, IAutoTuningControl)
-            ' The page can veto the close.
-            If Not control.Cancel Then
+            ' The page can veto the close. After a failed read there is no page.
+            If control IsNot Nothing AndAlso Not control.Cancel Then
                 Return
             End If
 

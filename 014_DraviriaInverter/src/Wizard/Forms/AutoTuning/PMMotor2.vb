@@ -406,7 +406,7 @@ Public Class PMMotor2
 
         ' H102 is written only after H109 and H110 were written successfully.
         bRet = Me.UpdateParam()
-        If bRet Then bRet = Me.WriteOnline("H102", EnumValueKind.EditValue, Nothing)
+        If bRet Then bRet = Me.WriteOnline("H102", EnumValueKind.UserValue, Nothing)
 
         Return bRet
     End Function
