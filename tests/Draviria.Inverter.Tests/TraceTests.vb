@@ -6,7 +6,7 @@ Public Class TraceTests
     Const TcpUuid As String = "59629a41-285f-11db-a98b-0800200c9a66"
 
     <Fact>
-    Public Sub TraceOfTheRunningDriveGivesItsFrequency()
+    Public Sub TraceOfTheRunningDriveGivesItsFrequencyAndTheSecondStartEndsByItselfForReadData()
         Dim port As Integer = DriveSimProcess.FreePort()
         Using sim As New DriveSimProcess("--tcp", "127.0.0.1:" & port)
             sim.Command("set 0002 1234")
@@ -30,31 +30,17 @@ Public Class TraceTests
             Loop
             Assert.Equal(New Double() {12.34, 12.34}, data(0))
             Assert.True(access.StopTrace(errorText))
-        End Using
-    End Sub
 
-    <Fact>
-    Public Sub SecondStartEndsByItselfAndReadDataGivesItsTrace()
-        Dim port As Integer = DriveSimProcess.FreePort()
-        Using sim As New DriveSimProcess("--tcp", "127.0.0.1:" & port)
-            sim.Command("set 0002 1234")
-            sim.Command("run 1")
-            Dim frame As New FakeFrame()
-            Dim drive As Object = Nothing
-            Assert.True(DriveOnlineTests.Connect(frame, port, drive))
-            Dim access As New DataAccess(DirectCast(drive, Draviria.Inverter.FdtInterfaceImpl))
-            Dim setting As New Data.Setting(access)
-            Dim errorText As String = Nothing
             ' The trace runs in the drive, nothing reads it: it ends once its memory is full (the start value 1 goes).
             Assert.True(access.StartTrace2nd(setting, errorText))
             Dim state As ULong = 1
-            Dim deadline As Date = Now.AddSeconds(20)
+            deadline = Now.AddSeconds(20)
             Do While state = 1 AndAlso Now < deadline
                 Threading.Thread.Sleep(200)
                 Assert.True(access.GetTraceState(state))
             Loop
             Assert.Equal(0UL, state)
-            Dim data As New List(Of Double()), signals As New List(Of Byte()), control As Byte
+            data.Clear()
             Assert.True(access.StartReadData(setting, errorText))
             Do While data.Count = 0 AndAlso Now < deadline
                 Threading.Thread.Sleep(100)
