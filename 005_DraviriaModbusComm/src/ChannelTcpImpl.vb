@@ -3111,7 +3111,7 @@ LB_UNSPECIFIED_IP:
                                 recvError = True
                             Else
                                 readLen = CUShort(recvFrm.pdu.Length - 4)
-                                If readLen > 0 Then
+                                If readLen > 0 OrElse (recvFrm.pdu(3) And &H1) <> 0 Then
                                     Dim wrapFlag As Boolean
                                     wrapFlag = False
                                     ' Bit 0 of byte 3 is the wrap flag passed to RegTraceInfo.

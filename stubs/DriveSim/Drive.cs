@@ -148,6 +148,7 @@ namespace DriveSim
         private byte[] AnswerLocked(byte[] q)
         {
             var r = new List<byte> { q[0] };
+            TakeUnreadTrace();
             switch (q[0])
             {
                 case 0x01: // read coils
@@ -161,7 +162,6 @@ namespace DriveSim
                 }
                 case 0x03: // read holding registers: only registers the model has
                 {
-                    EndUnreadTrace();
                     int start = Word(q, 1) + 1, count = Word(q, 3);
                     if (count < 1 || count > 125) return Exception(q[0], 3);
                     r.Add((byte)(count * 2));
@@ -273,7 +273,8 @@ namespace DriveSim
         /// <summary>
         /// The samples due since the last read while the trace runs (bit 0 of Ud-02 set), one every cycle of Ud-04, at
         /// most 240 bytes. The trace memory is full after TraceMemory bytes: a single trace (Ud-03 0) then stops (Ud-02
-        /// goes to 0), the others go on. A stopped trace gives what its memory still holds, full with the last of it.
+        /// goes to 0), the others go on. What the memory holds (a stopped trace's, or one taken before the first read) is
+        /// given first; a stopped trace's read is full when its memory is empty after it.
         /// </summary>
         private List<byte> TraceSamples(out bool full)
         {
@@ -282,12 +283,14 @@ namespace DriveSim
             List<byte> sample = TraceSample(out every);
             full = false;
             if (sample.Count == 0) return data;
-            if ((mRegisters[mIds["Ud-02"]] & 1) == 0)
+            bool running = (mRegisters[mIds["Ud-02"]] & 1) != 0;
+            if (!running || mTraceMemory.Count > 0)
             {
                 int count = Math.Min(mTraceMemory.Count, 240 - 240 % sample.Count);
                 data.AddRange(mTraceMemory.GetRange(0, count));
                 mTraceMemory.RemoveRange(0, count);
-                full = count > 0 && mTraceMemory.Count == 0;
+                mTraceGiven += count;
+                full = !running && mTraceMemory.Count == 0;
                 return data;
             }
             if (DateTime.Now - mTraceTaken > TimeSpan.FromSeconds(1)) mTraceTaken = DateTime.Now - every;
@@ -334,18 +337,18 @@ namespace DriveSim
         }
 
         /// <summary>
-        /// A single trace that nothing reads (014's second Start only polls Ud-02) ends, Ud-02 going to 0, once its
-        /// memory's time has passed: a sample every cycle until TraceMemory is full. Its memory then holds those samples
-        /// (the values of now) for a later read (014's Read data).
+        /// A single trace that nothing has read yet (014's second Start only polls Ud-02) takes its samples into its memory
+        /// at each request: one for every cycle of Ud-04 since the last, with the values of now. It ends, Ud-02 going to 0,
+        /// when TraceMemory is full; the memory keeps them until they are read (014's Read data) or a trace starts.
         /// </summary>
-        private void EndUnreadTrace()
+        private void TakeUnreadTrace()
         {
             TimeSpan every;
             List<byte> sample = TraceSample(out every);
-            if (sample.Count == 0 || (mRegisters[mIds["Ud-02"]] & 1) == 0 || mTraceGiven > 0 || mRegisters[mIds["Ud-03"]] != 0
-                || DateTime.Now - mTraceTaken < TimeSpan.FromTicks(every.Ticks * (TraceMemory / sample.Count))) return;
-            mRegisters[mIds["Ud-02"]] = 0;
-            for (int i = 0; i < TraceMemory / sample.Count; i++) mTraceMemory.AddRange(sample);
+            if (sample.Count == 0 || (mRegisters[mIds["Ud-02"]] & 1) == 0 || mTraceGiven > 0 || mRegisters[mIds["Ud-03"]] != 0) return;
+            int memory = TraceMemory - TraceMemory % sample.Count;
+            for (; mTraceTaken + every <= DateTime.Now && mTraceMemory.Count < memory; mTraceTaken += every) mTraceMemory.AddRange(sample);
+            if (mTraceMemory.Count >= memory) mRegisters[mIds["Ud-02"]] = 0;
         }
 
         private static bool Equal(byte[] a, byte[] b)

@@ -31,9 +31,13 @@ Public Class TraceTests
             Assert.Equal(New Double() {12.34, 12.34}, data(0))
             Assert.True(access.StopTrace(errorText))
 
-            ' The trace runs in the drive, nothing reads it: it ends once its memory is full (the start value 1 goes).
+            ' The trace runs in the drive, nothing reads it: it keeps a sample a cycle and ends once its memory is full (the
+            ' start value 1 goes); the drive stops part-way.
             Assert.True(access.StartTrace2nd(setting, errorText))
+            Threading.Thread.Sleep(2000)
             Dim state As ULong = 1
+            Assert.True(access.GetTraceState(state))
+            sim.Command("run 0")
             deadline = Now.AddSeconds(20)
             Do While state = 1 AndAlso Now < deadline
                 Threading.Thread.Sleep(200)
@@ -41,12 +45,26 @@ Public Class TraceTests
             Loop
             Assert.Equal(0UL, state)
             data.Clear()
+            control = 0
             Assert.True(access.StartReadData(setting, errorText))
-            Do While data.Count = 0 AndAlso Now < deadline
+            Do While (control And 4) = 0 AndAlso Now < deadline
                 Threading.Thread.Sleep(100)
                 Assert.True(access.GetTraceData(setting, control, data, signals))
             Loop
             Assert.Equal(New Double() {12.34, 12.34}, data(0))
+            Assert.Equal(New Double() {0, 12.34}, data(data.Count - 1))
+            Assert.True(access.StopReadData(errorText))
+            ' Read data again finds the memory read: the end of the trace comes with no data.
+            data.Clear()
+            control = 0
+            Assert.True(access.StartReadData(setting, errorText))
+            deadline = Now.AddSeconds(5)
+            Do While (control And 4) = 0 AndAlso Now < deadline
+                Threading.Thread.Sleep(100)
+                Assert.True(access.GetTraceData(setting, control, data, signals))
+            Loop
+            Assert.Equal(0, data.Count)
+            Assert.NotEqual(0, control And 4)
             Assert.True(access.StopReadData(errorText))
         End Using
     End Sub
