@@ -28,7 +28,7 @@ namespace DriveSim
         /// <summary>The trace: when its last sample was taken and how many bytes it has given since its start.</summary>
         private DateTime mTraceTaken;
         private int mTraceGiven;
-        /// <summary>The samples of a single trace that ended unread, kept in the drive's memory until they are read.</summary>
+        /// <summary>The samples of a single trace taken while nothing read it, kept in the drive's memory until they are read.</summary>
         private readonly List<byte> mTraceMemory = new List<byte>();
         /// <summary>The drive's trace memory in bytes (Size_TraceBuff of Data/Trace/&lt;model&gt;_TraceConfig.ini).</summary>
         private const int TraceMemory = 4096;
