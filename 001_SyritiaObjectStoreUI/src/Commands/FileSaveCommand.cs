@@ -57,6 +57,7 @@ public class FileSaveCommand : ObjectStoreUICommand, IFileSaveCommand
         catch ( Exception )
         {
             WriteError( Properties.Resources.SaveSolutionFailed, ObjectStore.Solution.DisplayName );
+            return false;
         }
         finally
         {
@@ -64,8 +65,8 @@ public class FileSaveCommand : ObjectStoreUICommand, IFileSaveCommand
             Cursor.Current = Cursors.Default;
         }
 
-        // Always true once past the unnamed check; a failed save is only reported, so callers such
-        // as the open command go on as if the save succeeded.
+        // Reached only when the save succeeded; a failed save is reported and returns false, so callers
+        // such as the open command can stop.
         return true;
     }
 
