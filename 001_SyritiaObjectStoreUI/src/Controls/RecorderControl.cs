@@ -34,6 +34,7 @@ namespace Syritia.ObjectStoreUI.Controls
 		public RecorderControl()
 		{
 			InitializeComponent();
+			backgroundWorker.RunWorkerCompleted += new RunWorkerCompletedEventHandler(backgroundWorker_RunWorkerCompleted);
 		}
 		#endregion
 
@@ -118,8 +119,8 @@ namespace Syritia.ObjectStoreUI.Controls
 		public void Initialize()
 		{
 			// GetService returns null when the control is not sited or the service is missing. A
-			// null recorder is tolerated, and a null progress turns off progress reporting and
-			// cancellation for Play.
+			// null recorder is tolerated, and a null progress turns off progress reporting for
+			// Play.
 			this.Recorder = this.GetService(typeof(IRecorder)) as IRecorder;
 			this.progress = this.GetService(typeof(IProgress)) as IProgress;
 		}
@@ -294,7 +295,8 @@ namespace Syritia.ObjectStoreUI.Controls
 		/// <param name="e"></param>
 		private void toolStripButtonRecord_Click(object sender, EventArgs e)
 		{
-			this.recorder.Start();
+			if (this.recorder != null)
+				this.recorder.Start();
 		}
 
 		/// <summary>
@@ -304,6 +306,9 @@ namespace Syritia.ObjectStoreUI.Controls
 		/// <param name="e"></param>
 		private void toolStripButtonStop_Click(object sender, EventArgs e)
 		{
+			if (recorder == null)
+				return;
+
 			if (recorder.State == RecorderStates.Recording)
 			{
 				this.recorder.Stop();
@@ -330,17 +335,21 @@ namespace Syritia.ObjectStoreUI.Controls
 			{
 				if (saveFileDialog.ShowDialog(this) == DialogResult.OK)
 				{
-					// An existing file is deleted before Save writes to that name. A failure in
-					// either step is only traced, and the user sees no message.
+					// The recording is written to a temporary name first; an existing file is
+					// replaced only after Save succeeds. A failure is traced and shown to the user.
+					string tempFileName = saveFileDialog.FileName + ".tmp";
+					this.recorder.Save(tempFileName);
+
 					if (File.Exists(saveFileDialog.FileName))
 						File.Delete(saveFileDialog.FileName);
 
-					this.recorder.Save(saveFileDialog.FileName);
+					File.Move(tempFileName, saveFileDialog.FileName);
 				}
 			}
 			catch
 			{
 				Tracing.TraceError("Saving the recording {0} failed.", this.saveFileDialog.FileName);
+				MessageBox.Show(this, string.Format("Saving the recording {0} failed.", this.saveFileDialog.FileName));
 			}
 			finally
 			{
@@ -362,9 +371,8 @@ namespace Syritia.ObjectStoreUI.Controls
 				if (this.progress != null)
 					progress.Begin("Play", 100);
 
-				// Without a progress service, the worker is set to neither report progress nor
-				// support cancellation.
-				backgroundWorker.WorkerSupportsCancellation = (this.progress != null);
+				// Without a progress service, the worker is set not to report progress.
+				backgroundWorker.WorkerSupportsCancellation = true;
 				backgroundWorker.WorkerReportsProgress = (this.progress != null);
 				// RunWorkerAsync throws if the worker is still busy; that exception lands in the
 				// catch below and is only traced.
@@ -372,13 +380,13 @@ namespace Syritia.ObjectStoreUI.Controls
 			}
 			catch
 			{
+				if (this.progress!=null)
+					progress.End();
+
 				Tracing.TraceError("Playing failed.");
 			}
 			finally
 			{
-				if (this.progress!=null)
-					progress.End();
-
 				this.Cursor = Cursors.Default;
 			}
 		}
@@ -430,6 +438,17 @@ namespace Syritia.ObjectStoreUI.Controls
 			// thread.
 			if (this.progress != null)
 				this.progress.Progress(e.ProgressPercentage);
+		}
+
+		/// <summary>
+		/// Called when the play operation as a background worker has finished.
+		/// </summary>
+		/// <param name="sender"></param>
+		/// <param name="e"></param>
+		private void backgroundWorker_RunWorkerCompleted(object sender, RunWorkerCompletedEventArgs e)
+		{
+			if (this.progress != null)
+				this.progress.End();
 		}
 		#endregion
 	}
