@@ -591,12 +591,14 @@ namespace Syritia.ObjectStoreUI.StructureProvider
 
 			protected override void OnAssignedToTag()
 			{
-				domList.ListChanged += new ListChangedEventHandler(domList_ListChanged);
+				if (domList != null)
+					domList.ListChanged += new ListChangedEventHandler(domList_ListChanged);
 			}
 
 			protected override void OnUnassignedFromTag()
 			{
-				domList.ListChanged -= new ListChangedEventHandler(domList_ListChanged);
+				if (domList != null)
+					domList.ListChanged -= new ListChangedEventHandler(domList_ListChanged);
 			}
 
 			protected override void UpdateInnerList()
@@ -604,8 +606,9 @@ namespace Syritia.ObjectStoreUI.StructureProvider
 				innerList.Clear();
 				// One AssociationRoleObject wraps each supplier in list order. Index n here
 				// corresponds to index n in domList.
-				foreach (IDomainObject domObj in domList)
-					innerList.Add(new AssociationRoleObject(domObj, DomainObject, Info, Association));
+				if (domList != null)
+					foreach (IDomainObject domObj in domList)
+						innerList.Add(new AssociationRoleObject(domObj, DomainObject, Info, Association));
 			}
 
 			private void domList_ListChanged(object sender, ListChangedEventArgs e)
@@ -702,9 +705,9 @@ namespace Syritia.ObjectStoreUI.StructureProvider
 
 				foreach (ObjectDescriptor descriptor in descriptors)
 				{
-					// The per-type check is applied only when the list exists and the count plus
-					// one is below its upper multiplicity.
-					if (innerList != null && innerList.UpperMultiplicity > innerList.Count + 1 && !innerList.CanAdd(descriptor.InterfaceType, index))
+					// When the list exists, the drop is refused if the list is at its upper
+					// multiplicity or the list rejects the type.
+					if (innerList != null && (innerList.UpperMultiplicity < innerList.Count + 1 || !innerList.CanAdd(descriptor.InterfaceType, index)))
 						return false;
 				}
 
@@ -782,12 +785,14 @@ namespace Syritia.ObjectStoreUI.StructureProvider
 
 			protected override void OnAssignedToTag()
 			{
-				innerList.ListChanged += new ListChangedEventHandler(innerList_ListChanged);
+				if (innerList != null)
+					innerList.ListChanged += new ListChangedEventHandler(innerList_ListChanged);
 			}
 
 			protected override void OnUnassignedFromTag()
 			{
-				innerList.ListChanged -= new ListChangedEventHandler(innerList_ListChanged);
+				if (innerList != null)
+					innerList.ListChanged -= new ListChangedEventHandler(innerList_ListChanged);
 			}
 
 			private void innerList_ListChanged(object sender, ListChangedEventArgs e)
@@ -1107,7 +1112,7 @@ namespace Syritia.ObjectStoreUI.StructureProvider
 			{
 				// An occupied slot accepts neither add nor move. The existing child must be
 				// removed first.
-				if (dataObject == null || Value != null)
+				if (dataObject == null || Value != null || DomainObjectsHelper.GetRoot(DomainObject).ReadOnly)
 					return false;
 
 				IClipboardManager clipboard = Provider.ObjectStore.ClipboardManager;
@@ -1137,7 +1142,7 @@ namespace Syritia.ObjectStoreUI.StructureProvider
 
 			public override bool CanMove(IDataObject dataObject, int index)
 			{
-				if (dataObject == null || Value != null)
+				if (dataObject == null || Value != null || DomainObjectsHelper.GetRoot(DomainObject).ReadOnly)
 					return false;
 
 				IClipboardManager clipboard = Provider.ObjectStore.ClipboardManager;
