@@ -154,6 +154,7 @@ namespace Syritia.ObjectStoreUI.StructureProvider
             }
 
             IClipboardManager clipboardManager = ObjectStore.ClipboardManager;
+            int position = index;
             // Each object leaves whichever list or single reference currently holds it, found via
             // its parent property.
             foreach (ObjectDescriptor descriptor in Descriptors)
@@ -170,8 +171,12 @@ namespace Syritia.ObjectStoreUI.StructureProvider
                 {
                     if (destinationList != null)
                     {
-                        // The same index is passed for every descriptor and is not advanced here.
-                        list.Move(obj, destinationList, index);
+                        // A non-negative position is advanced after each move to keep the group's order.
+                        list.Move(obj, destinationList, position);
+                        if (position >= 0)
+                        {
+                            position++;
+                        }
                     }
                     else
                     {
@@ -184,7 +189,11 @@ namespace Syritia.ObjectStoreUI.StructureProvider
                     {
                         // The object's current holder is not a list, so the object manager
                         // performs the move.
-                        ObjectStore.DomainObjectManager.Move(obj, destinationList, index);
+                        ObjectStore.DomainObjectManager.Move(obj, destinationList, position);
+                        if (position >= 0)
+                        {
+                            position++;
+                        }
                     }
                     else
                     {
