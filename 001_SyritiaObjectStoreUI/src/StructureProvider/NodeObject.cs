@@ -259,9 +259,11 @@ namespace Syritia.ObjectStoreUI.StructureProvider
 					int index = GetNewIndex(list, obj);
 					// The child is removed and reinserted at its visible position; the event
 					// reports both the new and old index.
-					InnerList.RemoveAt(oldIndex);
-					InnerList.Insert(index, obj);
-					OnListChanged(this, new ListChangedEventArgs(ListChangedType.ItemMoved, index, oldIndex));
+					if(oldIndex >= 0 && index >= 0) {
+						InnerList.RemoveAt(oldIndex);
+						InnerList.Insert(index, obj);
+						OnListChanged(this, new ListChangedEventArgs(ListChangedType.ItemMoved, index, oldIndex));
+					}
 					return;
 				}
 			}
