@@ -234,9 +234,9 @@ namespace Syritia.ObjectStoreUI.StructureProvider
                     if (mode == InsertMode.AboveSibling)
                     {
                         command.Parent = target.Parent;
-                        // IndexOf gives the target's position, so +1 places the moved items after
+                        // IndexOf gives the target's position, so the moved items are placed before
                         // it.
-                        command.Index = target.Parent.IndexOf(target) + 1;
+                        command.Index = target.Parent.IndexOf(target);
                     }
                     else
                     {
@@ -317,7 +317,6 @@ namespace Syritia.ObjectStoreUI.StructureProvider
                 RemoveCommand command = new RemoveCommand(ObjectStore);
                 command.Object = nodeObj;
                 command.Execute();
-                nodeObj.Remove();
 
                 return true;
             }
