@@ -198,9 +198,10 @@ namespace Syritia.ObjectStoreUI.Views
         {
             // A null object is never reported as a root. Non-null objects are matched with
             // Array.IndexOf, which compares with Equals.
-            if(rootObject == null)
+            object[] rootObjects = innerTreeView.RootObjects;
+            if(rootObject == null || rootObjects == null)
                 return false;
-            int index = Array.IndexOf(innerTreeView.RootObjects, rootObject);
+            int index = Array.IndexOf(rootObjects, rootObject);
             return index >= 0;
         }
 
