@@ -1743,27 +1743,17 @@ namespace Syritia.ObjectStoreUI.Views
                         else
                         {
                             // A same-object change is routed through the property-change handler.
-                            this.bindingObject_PropertyChanged(sender, new PropertyChangedEventArgs(e.PropertyDescriptor.Name));
+                            this.bindingObject_PropertyChanged(newItem, new PropertyChangedEventArgs(e.PropertyDescriptor != null ? e.PropertyDescriptor.Name : null));
                         }
                     }
                     else if (e.ListChangedType == ListChangedType.ItemMoved)
                     {
-                        // For a move, the node is taken out first, so every later index drops by
-                        // one. When moving down, the target is reduced to match. For example,
-                        // OldIndex 1 and NewIndex 4 put the node back at position 3.
+                        // For a move, the node is taken out first and then inserted at NewIndex,
+                        // which is already its final position. For example, OldIndex 1 and
+                        // NewIndex 4 put the node back at position 4.
                         TreeNode temp = node.Nodes[e.OldIndex];
                         node.Nodes.RemoveAt(e.OldIndex);
-                        if (e.OldIndex < e.NewIndex)
-                        {
-                            // The target index is reduced because removing the node shifted later
-                            // entries down.
-                            node.Nodes.Insert(e.NewIndex - 1, temp);
-                        }
-                        else
-                        {
-                            // When moving up, the index needs no adjustment.
-                            node.Nodes.Insert(e.NewIndex, temp);
-                        }
+                        node.Nodes.Insert(e.NewIndex, temp);
                     }
                     else
                     {
@@ -1845,6 +1835,8 @@ namespace Syritia.ObjectStoreUI.Views
                     this.internalGraphics = Graphics.FromImage(this.internalBitmap);
                 }
             }
+
+            base.OnResize(e);
         }
 
         protected override void OnGiveFeedback(GiveFeedbackEventArgs e)
