@@ -36,11 +36,16 @@ namespace OptimizationBatch
 						);
 					File.Copy( path1, path0, true );
 				}
-				catch( Exception ) {
+				catch( Exception ex ) {
 					// A partial copy left by a failed attempt would make the next CompactDatabase
 					// call fail, so it is deleted first.
 					if( File.Exists( path1 ) ) {
 						File.Delete( path1 );
+					}
+					if( i == COUNT - 1 ) {
+						Console.Error.WriteLine( ex.Message );
+						Environment.ExitCode = 1;
+						break;
 					}
 					Thread.Sleep( INTERVAL );
 					continue;
