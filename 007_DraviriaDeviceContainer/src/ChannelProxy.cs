@@ -181,10 +181,11 @@ namespace Draviria.DeviceContainer
             if (comIFdtChannel is IFdtChannelActiveXInformation)
             {
                 IFdtChannelActiveXInformation actx = (IFdtChannelActiveXInformation)comIFdtChannel;
-                actx.GetChannelFunctions("<?xml version=\"1.0\"?><FDT xmlns=\"x-schema:FDTOperationPhaseSchema.xml\" operationPhase=\"notSupported\"/>");
+                string functionsXml = actx.GetChannelFunctions("<?xml version=\"1.0\"?><FDT xmlns=\"x-schema:FDTOperationPhaseSchema.xml\" operationPhase=\"notSupported\"/>");
                 // functions is assigned only here, so CreateActiveXControl needs this method to
                 // have run first.
                 functions = new DTMChannelFunctionsSchema();
+                functions.Deserialize(functionsXml);
             }
         }
 
