@@ -791,9 +791,10 @@ namespace Draviria.DeviceContainer
                     {
                         if (devType1.Equals(devType2))
                         {
-                            // There is no break, so every equal pair calls AddDtm. The tag
-                            // returned is the one from the last call.
+                            // The first equal pair creates the child DTM, and its tag is
+                            // returned at once.
                             deviceSystemTag = this.nwTopology.AddDtm(channelPath, dtmName, devType1, null);
+                            return deviceSystemTag;
                         }
                     }
                 }
