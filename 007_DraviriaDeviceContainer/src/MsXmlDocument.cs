@@ -145,7 +145,7 @@ namespace Draviria.DeviceContainer
             IXMLDOMNode node = domDocument.selectSingleNode(xPath);
             node.text = eValue;
 
-            return node.ToString();
+            return domDocument.xml;
         }
 
         public string AddXmlAttribute(string xPath, string attrName, string eValue)
