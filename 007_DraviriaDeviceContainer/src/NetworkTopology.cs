@@ -1106,7 +1106,8 @@ namespace Draviria.DeviceContainer
 
             bool rnt = false;
             // A DTM is terminated only while its reference count is 0; otherwise this returns
-            // false without terminating. An unregistered tag throws KeyNotFoundException.
+            // false without terminating. An unregistered tag counts as already closed.
+            if (!this.dtmReferenceCount.ContainsKey(systemTag)) { return true; }
             if (this.dtmReferenceCount[systemTag] == 0)
             {
                 rnt = this.dtmCollection[systemTag].Terminate();
@@ -1835,10 +1836,10 @@ namespace Draviria.DeviceContainer
                     }
 
                     //Variants情報を生成する
-                    if (!String.IsNullOrEmpty(variants))
+                    if (!String.IsNullOrEmpty(variants) && targetType != null)
                     {
-                        // If no catalog entry matched, targetType is still null here. Variants on
-                        // an unmatched device then end in the catch and empty the whole result.
+                        // If no catalog entry matched, targetType is still null here, and the
+                        // variants of that device are not applied.
                         Fdt_DeviceTypeVariants tempDtv = new Fdt_DeviceTypeVariants();
                         tempDtv.Load(variants);
                         targetType.GroupInDtmDeviceType = new object[] { tempDtv };
@@ -2173,13 +2174,21 @@ namespace Draviria.DeviceContainer
         /// 非同期に呼び出したイベントハンドラの完了を受け取ります。
         /// </summary>
         /// <param name="ar">ar</param>
+        [SuppressMessage("Microsoft.Design", "CA1031:DoNotCatchGeneralExceptionTypes", Justification = "Error should be catched in certain case.")]
         internal void EventCallback(IAsyncResult ar)
         {
             EventHandler<FdtEventArgs> val = ar.AsyncState as EventHandler<FdtEventArgs>;
             // EndInvoke rethrows whatever the handler threw, on the pool thread that runs this
-            // callback. AsyncState is the single-target delegate given to BeginInvoke, so the cast
-            // matches.
-            val.EndInvoke(ar);
+            // callback; it is traced here. AsyncState is the single-target delegate given to
+            // BeginInvoke, so the cast matches.
+            try
+            {
+                val.EndInvoke(ar);
+            }
+            catch (Exception e)
+            {
+                Trace.TraceEvent(TraceEventType.Error, 0, "Event Handler, " + e.Message + "\n" + e.StackTrace);
+            }
         }
 
         /// <summary>
