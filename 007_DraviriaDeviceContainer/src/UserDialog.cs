@@ -50,6 +50,7 @@ namespace Draviria.DeviceContainer
             dif = new Dictionary<string, MessageBoxDefaultButton>();
             dif.Add("buttonOk", MessageBoxDefaultButton.Button1);
             this.mbDefaultTable.Add("buttonsOk", dif);
+            this.mbDefaultTable.Add("default", dif);
             dif = new Dictionary<string, MessageBoxDefaultButton>();
             dif.Add("buttonOk", MessageBoxDefaultButton.Button1);
             dif.Add("buttonCancel", MessageBoxDefaultButton.Button2);
