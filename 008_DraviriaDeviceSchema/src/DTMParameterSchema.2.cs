@@ -162,10 +162,10 @@ namespace Draviria.DeviceSchema
             destination.fdt_dataSetStateField = this.fdt_dataSetStateField;
             destination.fdt_modifiedInDeviceField = this.fdt_modifiedInDeviceField;
             destination.fdt_modifiedInDeviceFieldSpecified = this.fdt_modifiedInDeviceFieldSpecified;
-            destination.fdt_DtmDeviceTypeField = new Fdt_DtmDeviceType();
-            this.fdt_DtmDeviceTypeField.CopyTo(destination.fdt_DtmDeviceTypeField);
-            destination.dtmDeviceField = new DTMParameterSchemaDtmDevice();
-            this.dtmDeviceField.CopyTo(destination.dtmDeviceField);
+            destination.fdt_DtmDeviceTypeField = this.fdt_DtmDeviceTypeField == null ? null : new Fdt_DtmDeviceType();
+            if (this.fdt_DtmDeviceTypeField != null) this.fdt_DtmDeviceTypeField.CopyTo(destination.fdt_DtmDeviceTypeField);
+            destination.dtmDeviceField = this.dtmDeviceField == null ? null : new DTMParameterSchemaDtmDevice();
+            if (this.dtmDeviceField != null) this.dtmDeviceField.CopyTo(destination.dtmDeviceField);
         }
     }
 
