@@ -89,8 +89,8 @@ namespace Draviria.DeviceSchema
 
         public void CopyTo(Fdt_EnumeratorVariable destination) {
             destination.fdt_nodeIdField=this.fdt_nodeIdField;
-            destination.fdt_VariableField=new Fdt_Variable();
-            this.fdt_VariableField.CopyTo(destination.fdt_VariableField);
+            destination.fdt_VariableField=this.fdt_VariableField==null ? null : new Fdt_Variable();
+            if(this.fdt_VariableField!=null) this.fdt_VariableField.CopyTo(destination.fdt_VariableField);
             foreach(Fdt_EnumeratorEntries iter in this.fdt_EnumeratorEntriesField) {
                 Fdt_EnumeratorEntries temp=new Fdt_EnumeratorEntries();
                 iter.CopyTo(temp);
@@ -281,8 +281,8 @@ namespace Draviria.DeviceSchema
 
         public void CopyTo(Fdt_Variable destination) {
             destination.fdt_nodeIdField=this.fdt_nodeIdField;
-            destination.fdt_EnumeratorEntryField=new Fdt_EnumeratorEntry();
-            this.fdt_EnumeratorEntryField.CopyTo(destination.fdt_EnumeratorEntryField);
+            destination.fdt_EnumeratorEntryField=this.fdt_EnumeratorEntryField==null ? null : new Fdt_EnumeratorEntry();
+            if(this.fdt_EnumeratorEntryField!=null) this.fdt_EnumeratorEntryField.CopyTo(destination.fdt_EnumeratorEntryField);
         }
     }
 
@@ -455,6 +455,7 @@ namespace Draviria.DeviceSchema
             if(typeVal==typeof(TimeSpan)) retVal=WriteToVariant((TimeSpan)value);
             if(typeVal==typeof(byte[])) retVal=WriteToVariant((byte[])value);
             if(typeVal==typeof(ulong[])) retVal=WriteToVariant((ulong[])value);
+            if(typeVal==typeof(decimal)) retVal=WriteToVariant((decimal)value);
 
             return retVal;
         }
@@ -804,10 +805,10 @@ namespace Draviria.DeviceSchema
         public void CopyTo(Fdt_StructuredVariable destination) {
             destination.fdt_nodeIdField=this.fdt_nodeIdField;
             destination.fdt_dataTypeDescriptorField=this.fdt_dataTypeDescriptorField;
-            destination.fdt_BinaryVariableField=new Fdt_BinaryVariable();
-            this.fdt_BinaryVariableField.CopyTo(destination.fdt_BinaryVariableField);
-            destination.fdt_StructuredElementsField=new Fdt_StructuredElements();
-            this.fdt_StructuredElementsField.CopyTo(destination.fdt_StructuredElementsField);
+            destination.fdt_BinaryVariableField=this.fdt_BinaryVariableField==null ? null : new Fdt_BinaryVariable();
+            if(this.fdt_BinaryVariableField!=null) this.fdt_BinaryVariableField.CopyTo(destination.fdt_BinaryVariableField);
+            destination.fdt_StructuredElementsField=this.fdt_StructuredElementsField==null ? null : new Fdt_StructuredElements();
+            if(this.fdt_StructuredElementsField!=null) this.fdt_StructuredElementsField.CopyTo(destination.fdt_StructuredElementsField);
         }
 
         public bool SetValue(object value) {
