@@ -269,7 +269,7 @@ namespace Draviria.DeviceSchema {
             object retVal = null;
 
             // エンディアンの入れ替えに備える
-            byte[] tmp = new byte[value.Length];
+            byte[] tmp = new byte[Math.Max(value.Length, 8)];
             tmp.Initialize();
             value.CopyTo(tmp, 0);
             switch(this.fdt_byteLengthField)
@@ -337,7 +337,7 @@ namespace Draviria.DeviceSchema {
             object retVal = null;
 
             // エンディアンの入れ替えに備える
-            byte[] tmp = new byte[value.Length];
+            byte[] tmp = new byte[Math.Max(value.Length, 8)];
             tmp.Initialize();
             value.CopyTo(tmp, 0);
             switch (this.fdt_byteLengthField)
@@ -691,7 +691,7 @@ namespace Draviria.DeviceSchema {
                     string bitString = string.Empty;
                     for (int i = 0; i < value.Length; i++)
                     {
-                        bitString += Convert.ToString(value[i], 2);
+                        bitString += Convert.ToString(value[i], 2).PadLeft(8, '0');
                     }
                     retVal = bitString;
                     break;
@@ -699,7 +699,7 @@ namespace Draviria.DeviceSchema {
                     string hexString = string.Empty;
                     for (int i = 0; i < value.Length; i++)
                     {
-                        hexString += Convert.ToString(value[i], 16);
+                        hexString += Convert.ToString(value[i], 16).PadLeft(2, '0');
                     }
                     retVal = hexString;
                     break;
@@ -949,6 +949,8 @@ namespace Draviria.DeviceSchema {
             bool retVal = false;
 
             obj = this.ToValue();
+            if (obj == null)
+                return false;
             type = obj.GetType();
 
             if (value == null || value.GetType() != type)
