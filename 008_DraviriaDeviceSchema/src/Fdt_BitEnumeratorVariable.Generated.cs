@@ -95,8 +95,9 @@ namespace Draviria.DeviceSchema {
         public void CopyTo(Fdt_BitEnumeratorVariable destination)
         {
             destination.fdt_nodeIdField = fdt_nodeIdField;
-            destination.fdt_BitVariableField = new Fdt_BitVariable();
-            fdt_BitVariableField.CopyTo(destination.fdt_BitVariableField);
+            destination.fdt_BitVariableField = fdt_BitVariableField == null ? null : new Fdt_BitVariable();
+            if (fdt_BitVariableField != null)
+                fdt_BitVariableField.CopyTo(destination.fdt_BitVariableField);
 
             foreach (Fdt_BitEnumeratorEntries sourceFdt_BitEnumeratorEntriesField in this.fdt_BitEnumeratorEntriesField)
             {
