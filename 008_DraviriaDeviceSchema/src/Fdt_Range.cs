@@ -143,11 +143,11 @@ namespace Draviria.DeviceSchema {
         public void CopyTo(Fdt_Range destination) {
             destination.fdt_nodeIdField = this.fdt_nodeIdField;
 
-            destination.fdt_LowerRangeField = new Fdt_LowerRange();
-            this.fdt_LowerRangeField.CopyTo(destination.fdt_LowerRangeField);
+            destination.fdt_LowerRangeField = (this.fdt_LowerRangeField == null) ? null : new Fdt_LowerRange();
+            if (this.fdt_LowerRangeField != null) this.fdt_LowerRangeField.CopyTo(destination.fdt_LowerRangeField);
 
-            destination.fdt_UpperRangeField = new Fdt_UpperRange();
-            this.fdt_UpperRangeField.CopyTo(destination.fdt_UpperRangeField);
+            destination.fdt_UpperRangeField = (this.fdt_UpperRangeField == null) ? null : new Fdt_UpperRange();
+            if (this.fdt_UpperRangeField != null) this.fdt_UpperRangeField.CopyTo(destination.fdt_UpperRangeField);
 
             foreach (Fdt_Unit element in this.fdt_UnitField) {
                 var newItem = new Fdt_Unit();
