@@ -21,8 +21,7 @@ namespace Draviria.IntegrationDomain
         : DomainObject, IChannelData
     {
         /// <summary>
-        /// ChannelTag is saved and read back but is not copied by SetState, so a clone starts with
-        /// an empty tag.
+        /// ChannelTag is saved, read back and copied by SetState.
         /// </summary>
         private string mChannelTag = String.Empty;
 
@@ -201,8 +200,9 @@ namespace Draviria.IntegrationDomain
         /// <param name="original"></param>
         private void SetState(ChannelData original)
         {
-            // Only DisplayName and Description are copied here. The tag and the devices are left
+            // The tag, DisplayName and Description are copied here. The devices are left
             // to the base copy or not copied at all.
+            this.mChannelTag = original.mChannelTag;
             if (this.mDisplayName != original.mDisplayName)
             {
                 this.mDisplayName = original.mDisplayName;
@@ -377,7 +377,11 @@ namespace Draviria.IntegrationDomain
         /// <param name="context"></param>
         public ChannelData(SerializationInfo info, StreamingContext context)
             : base(info, context)
-        { }
+        {
+            this.mChannelTag = info.GetString(PropertyNameChannelTag);
+            this.mDisplayName = info.GetString(PropertyNameDisplayName);
+            this.mDescription = info.GetString(PropertyNameDescription);
+        }
 
         /// <summary>
         /// デフォルトコンストラクタの終わり
