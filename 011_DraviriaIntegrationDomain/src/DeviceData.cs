@@ -86,6 +86,12 @@ namespace Draviria.IntegrationDomain
         public DeviceData(SerializationInfo info, StreamingContext context)
             : base(info, context)
         {
+            mUuid = info.GetString(PropertyNameUuid);
+            mDeviceTypeId = info.GetString(PropertyNameDeviceTypeId);
+            mSubDeviceType = info.GetString(PropertyNameSubDeviceType);
+            mDisplayName = info.GetString(PropertyNameDisplayName);
+            mDescription = info.GetString(PropertyNameDescription);
+            DtmPrivateDataStreamString = info.GetString(PropertyNameDtmPrivateDataStream);
         }
 
         [Persistent]
@@ -343,8 +349,8 @@ namespace Draviria.IntegrationDomain
                 this.mDescription = original.mDescription;
                 OnPropertyChanged(PropertyNameDescription);
             }
-            // The private bytes are compared, not copied: a notification is raised but
-            // this.mDtmPrivateDataStream keeps its old content.
+            // The private bytes are compared and, when they differ, copied from the original
+            // with a notification.
             Byte[] dtmPrivateDataStream = this.mDtmPrivateDataStream;
             bool isEqual;
             if (dtmPrivateDataStream.Length == original.mDtmPrivateDataStream.Length)
@@ -366,6 +372,7 @@ namespace Draviria.IntegrationDomain
             }
             if (!isEqual)
             {
+                this.mDtmPrivateDataStream = (Byte[])original.mDtmPrivateDataStream.Clone();
                 OnPropertyChanged(PropertyNameDtmPrivateDataStream);
             }
         }
