@@ -115,6 +115,12 @@ namespace Draviria.IntegrationDomain
         public MonitorData(SerializationInfo info, StreamingContext context)
             : base(info, context)
         {
+            this.mDisplayName = info.GetString(PropertyNameDisplayName);
+            this.mDescription = info.GetString(PropertyNameDescription);
+            this.mMonitorType = (MonitorTypes)info.GetValue(PropertyNameMonitorType, typeof(MonitorTypes));
+            this.mInterval = info.GetInt32(PropertyNameInterval);
+            this.mScalePartitionNumber = info.GetInt32(PropertyNameScalePartitionNumber);
+            this.mDisplayTimeSpan = info.GetInt32(PropertyNameDisplayTimeSpan);
         }
 
         #region Property
