@@ -123,6 +123,14 @@ namespace Draviria.IntegrationDomain
         public MonitorItemData(SerializationInfo info, StreamingContext context)
             : base(info, context)
         {
+            this.mDeviceName = info.GetString(PropertyNameDeviceName);
+            this.mParameterId = info.GetString(PropertyNameParameterId);
+            this.mTransformCoefficient = info.GetDecimal(PropertyNameTransformCoefficient);
+            this.mDisplayUnit = info.GetString(PropertyNameDisplayUnit);
+            this.mDisplayColor = (Color)info.GetValue(PropertyNameDisplayColor, typeof(Color));
+            this.mMinValue = info.GetDecimal(PropertyNameMinValue);
+            this.mMaxValue = info.GetDecimal(PropertyNameMaxValue);
+            this.mOffset = info.GetDecimal(PropertyNameOffset);
         }
 
         #region Property
