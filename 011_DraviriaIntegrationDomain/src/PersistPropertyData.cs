@@ -419,7 +419,11 @@ namespace Draviria.IntegrationDomain
 
             // The comparison uses the short name only, so a type from another namespace with the
             // same short name would take this branch.
-            if (sValueType == typeof(string).Name)
+            if (sValueType == null)
+            {
+                this.mValue = null;
+            }
+            else if (sValueType == typeof(string).Name)
             {
                 this.mValue = reader.ReadValue<string>(PropertyNameValue);
             }
@@ -481,8 +485,7 @@ namespace Draviria.IntegrationDomain
             }
             else
             {
-                // An unknown type name stops the load. A missing name also lands here, because a
-                // null value was written with no type name.
+                // An unknown type name stops the load. A missing name is read as a null value.
                 throw new ArgumentException();
             }
         }
@@ -496,8 +499,7 @@ namespace Draviria.IntegrationDomain
             base.OnWriting(writer);
 
             writer.Write(PropertyNameKey, this.mKey);
-            // A null Value writes neither a type nor a value, and the reader then cannot load that
-            // record.
+            // A null Value writes neither a type nor a value, and the reader then loads it as null.
             if (this.mValue != null)
             {
                 Type valueType = this.mValue.GetType();
@@ -584,7 +586,10 @@ namespace Draviria.IntegrationDomain
         /// <param name="context"></param>
         public PersistPropertyData(SerializationInfo info, StreamingContext context)
             : base(info, context)
-        { }
+        {
+            this.mKey = info.GetString(PropertyNameKey);
+            this.mValue = info.GetValue(PropertyNameValue, typeof(object));
+        }
 
         /// <summary>
         /// デフォルトコンストラクタの終わり
