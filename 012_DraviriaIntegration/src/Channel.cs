@@ -165,8 +165,12 @@ namespace Draviria.Integration
         {
             get
             {
-                // Throws when the channel proxy could not be resolved in the constructor, because
-                // mChannelProxy is then null.
+                // Returns an empty list when the channel proxy could not be resolved in the
+                // constructor, because mChannelProxy is then null.
+                if (mChannelProxy == null)
+                {
+                    return new List<string>();
+                }
                 IDictionary<string, string> protocolNameDictionary = mChannelProxy.SupportProtocols;
                 IList<string> protocolNameList = new List<string>(protocolNameDictionary.Values);
                 return protocolNameList;
