@@ -983,7 +983,7 @@ namespace Draviria.Integration {
                         ///--------------------------------
                         ///パラメータ退避処理
                         ///--------------------------------
-                        this.mDeviceData.DtmPrivateData = new MemoryStream();
+                        this.SaveDtmPrivateData();
                     }
                 }
                 // Cleared whether or not the write worked, so the next ParameterList access
@@ -1167,7 +1167,7 @@ namespace Draviria.Integration {
                         ///--------------------------------
                         ///パラメータ退避処理
                         ///--------------------------------
-                        this.mDeviceData.DtmPrivateData = new MemoryStream();
+                        this.SaveDtmPrivateData();
                     }
                 }
                 this.mParameterList = null;
@@ -1300,7 +1300,7 @@ namespace Draviria.Integration {
                         ///--------------------------------
                         ///パラメータ退避処理
                         ///--------------------------------
-                        this.mDeviceData.DtmPrivateData = new MemoryStream();
+                        this.SaveDtmPrivateData();
                     }
                 }
                 this.mParameterList = null;
