@@ -307,7 +307,7 @@ namespace Draviria.Integration
                 {
                     deviceIcon = null;
                 }
-                else if (element.DeviceIcon.Length == 1)
+                else if (element.DeviceIcon != null && element.DeviceIcon.Length == 1)
                 {
                     deviceIcon = element.DeviceIcon[0];
                 }
