@@ -416,13 +416,15 @@ namespace Draviria.Integration
 						// 計測値
 						lock (this.records) {
 							IMeasurementRecord record = new MeasurementRecord(System.DateTime.Now, newNumberValues);
-							// Keeps at most 2000 records per tag by dropping the oldest one.
-							if (this.records[systemTag].Count >= 2000) {
-								this.records[systemTag].RemoveAt(0);
-							}
 							// records[systemTag] only exists for tags that had an item list when
 							// observing started.
-							this.records[systemTag].Add(record);
+							if (this.records.ContainsKey(systemTag)) {
+								// Keeps at most 2000 records per tag by dropping the oldest one.
+								if (this.records[systemTag].Count >= 2000) {
+									this.records[systemTag].RemoveAt(0);
+								}
+								this.records[systemTag].Add(record);
+							}
 						}
 
 					}
