@@ -485,6 +485,12 @@ namespace Draviria.IntegrationUI
             // has the same parent channel and the same grandparent device, or -1.
             int ret = -1;
 
+            // A group or stop item has no Device and is not moved.
+            if (itemInfo[index].Device == null)
+            {
+                return ret;
+            }
+
             // move source parent object
             IChannel srcChn = itemInfo[index].Device.Parent;
             IDevice srcDev;
