@@ -3047,7 +3047,7 @@ namespace Draviria.IntegrationUI
             {
                 IProgramEditorControl set = editor_.Control as IProgramEditorControl;
                 // Editors are matched by ProgramData reference.
-                if ((set != null ? set.ProgramData : null) == prg)
+                if (set != null && set.ProgramData == prg)
                 {
                     editor = editor_;
                     break;
