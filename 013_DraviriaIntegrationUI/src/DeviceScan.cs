@@ -524,6 +524,7 @@ namespace Draviria.IntegrationUI
 					DeviceListGrd[2, i].Value = scandev[i].DeviceInformation.SubDeviceType;
 					DeviceListGrd[3, i].Value = scandev[i].DeviceInformation.VenderName;
 					DeviceListGrd[4, i].Value = scandev[i].Address;
+					DeviceListGrd[0, i].ErrorText = string.Empty;
 
 					if (scandev[i].Registered == true)
 					{
