@@ -591,14 +591,15 @@ namespace Draviria.IntegrationUI {
                             // error.
                             Channel channel = (Channel)ch;      // IからDに変換
                             foreach (IDevice dev in channel.Devices) {
-                                if (dev.IsConnected) {
+                                if (dev != mDevice && dev.IsConnected) {
                                     onlinedevicecount++;
                                 }
                             }
                         }
-                        // The count is taken after Disconnect(mDevice). A count of 2 keeps the
-                        // communication device connected; 0 or 1 disconnects it.
-                        if (onlinedevicecount > 1) {
+                        // The count leaves out mDevice, whose disconnect is answered on another
+                        // thread. A count of 1 or more keeps the communication device connected;
+                        // 0 disconnects it.
+                        if (onlinedevicecount > 0) {
                             ChannelOpenClose = false;
                         }
                     }
