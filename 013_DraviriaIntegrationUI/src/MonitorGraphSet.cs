@@ -239,6 +239,10 @@ namespace Draviria.IntegrationUI
                         {
                             TargetSelectCmb.Items.Add(param.Descriptor);
                         }
+                        else
+                        {
+                            TargetSelectCmb.Items.Add(mMonitor.Items[i].ParameterId);
+                        }
                     }
 
                     // Shows the first item. This is reached only when at least one item exists.
@@ -350,7 +354,10 @@ namespace Draviria.IntegrationUI
                 ColorImg.BackColor = cdialog.Color;
                 // The colour is stored per item at the selected index, alongside the preview
                 // label, so switching items keeps each item's choice.
-                BackColors[TargetSelectCmb.SelectedIndex] = cdialog.Color;
+                if (0 <= TargetSelectCmb.SelectedIndex)
+                {
+                    BackColors[TargetSelectCmb.SelectedIndex] = cdialog.Color;
+                }
             }
             cdialog.Dispose();        //cdialogは不要になったところで破棄する
         }
@@ -472,7 +479,10 @@ namespace Draviria.IntegrationUI
             // Edits are kept per item in MinimumValueStrs, keyed by the selected combo index, and
             // nothing reaches mMonitor until SetValue. When TargetSelectSet refills the box after
             // setting the index, this writes the item's own value back unchanged.
-            MinimumValueStrs[TargetSelectCmb.SelectedIndex] = MinimumValueTxt.Text;
+            if (0 <= TargetSelectCmb.SelectedIndex)
+            {
+                MinimumValueStrs[TargetSelectCmb.SelectedIndex] = MinimumValueTxt.Text;
+            }
         }
         #endregion
 
@@ -483,7 +493,10 @@ namespace Draviria.IntegrationUI
         private void MaximumValueTxt_TextChanged(object sender, EventArgs e)
         {
             // Same per-item buffering as the minimum value, keyed by the selected combo index.
-            MaximumValueStrs[TargetSelectCmb.SelectedIndex] = MaximumValueTxt.Text;
+            if (0 <= TargetSelectCmb.SelectedIndex)
+            {
+                MaximumValueStrs[TargetSelectCmb.SelectedIndex] = MaximumValueTxt.Text;
+            }
         }
         #endregion
 
@@ -494,7 +507,10 @@ namespace Draviria.IntegrationUI
         private void ValueOffsetTxt_TextChanged(object sender, EventArgs e)
         {
             // Same per-item buffering as the minimum value, keyed by the selected combo index.
-            ValueOffsetStrs[TargetSelectCmb.SelectedIndex] = ValueOffsetTxt.Text;
+            if (0 <= TargetSelectCmb.SelectedIndex)
+            {
+                ValueOffsetStrs[TargetSelectCmb.SelectedIndex] = ValueOffsetTxt.Text;
+            }
         }
         #endregion
 
