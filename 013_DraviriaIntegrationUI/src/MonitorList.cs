@@ -197,6 +197,12 @@ namespace Draviria.IntegrationUI
 
             Monitor.PropertyChanged -= new EventHandler<System.ComponentModel.PropertyChangedEventArgs>(mMonitor_PropertyChanged);
 
+            for (int i = 0; i < ListDevicePropertyChanged.Count; i++)
+            {
+                ListDevicePropertyChanged[i].PropertyChanged -= new EventHandler<System.ComponentModel.PropertyChangedEventArgs>(idev_PropertyChanged);
+            }
+            ListDevicePropertyChanged.Clear();
+
             for (int i = 0; i < ParameterChangedList.Count; i++)
             {
                 ParameterChangedList[i].ParameterChanged -= new EventHandler<ParameterChangedEventArgs>(idev_ParameterChanged);
@@ -260,6 +266,10 @@ namespace Draviria.IntegrationUI
 
                 // Any redisplay, including one caused by an Items or device change, leaves the
                 // monitor stopped.
+                if (CycleTimer.Enabled)
+                {
+                    mProcessObserver.StopObseving();
+                }
                 CycleTimer.Stop();
                 monitorStatus = false;
                 monitorStartToolStripMenuItem.Enabled = true;
@@ -646,7 +656,7 @@ namespace Draviria.IntegrationUI
                     // left null are never updated by the tick.
                     mMonitor.Items[i].ParameterItemInfo = ParameterGet(Configuration.GetDeviceByName(mMonitor.Items[i].DeviceName), mMonitor.Items[i].ParameterId);
                 }
-                if (mProcessObserver.StartObserving(idParam, mMonitorManager.Monitors[0].Interval))
+                if (mProcessObserver.StartObserving(idParam, mMonitor.Interval))
                 {
                     // The timer only reads LastValues, and only starts if observing started.
                     CycleTimer.Start();
