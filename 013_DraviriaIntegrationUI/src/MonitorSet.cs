@@ -139,9 +139,8 @@ namespace Draviria.IntegrationUI
                         monitorSetInfo setInfo;
                         setInfo.device = this.Configuration.GetDeviceByName(mMonitor.Items[i].DeviceName);
                         setInfo.DeviceName = mMonitor.Items[i].DeviceName;
-                        // The initial unit comes from the device's parameter definition, not from
-                        // the stored monitor item.
-                        setInfo.DisplayUnit = setInfo.device.ParameterList.GetParameter(mMonitor.Items[i].ParameterId).UnitString;
+                        // The initial unit comes from the stored monitor item.
+                        setInfo.DisplayUnit = mMonitor.Items[i].DisplayUnit;
                         setInfo.TransformCoefficient = mMonitor.Items[i].TransformCoefficient;
                         // May be null; the row is still added so that it stays visible with an
                         // error mark.
