@@ -3177,6 +3177,7 @@ namespace Draviria.IntegrationUI
 
                     groups.Clear();
                     GetParameterGroups(mDevice.ParameterList, groups);
+                    CreateAllGroups();
                 }
             }
             catch (Exception ex)
@@ -3247,6 +3248,8 @@ namespace Draviria.IntegrationUI
                     }
                     groups.Clear();
                     GetParameterGroups(mDevice.ParameterList, groups);//Getgroup
+                    CreateAllGroups();
+                    ParameterListDisplayCmpSearch();
                 }
             }
             catch (Exception ex)
