@@ -344,13 +344,14 @@ namespace Draviria.IntegrationUI
             this.SelectGrpClm.FillWeight = 60F;
             resources.ApplyResources(this.SelectGrpClm, "SelectGrpClm");
             this.SelectGrpClm.Name = "SelectGrpClm";
-            this.SelectGrpClm.SortMode = DataGridViewColumnSortMode.Automatic;
+            this.SelectGrpClm.SortMode = DataGridViewColumnSortMode.NotSortable;
             // 
             // GrpNameClm
             // 
             this.GrpNameClm.FillWeight = 250F;
             resources.ApplyResources(this.GrpNameClm, "GrpNameClm");
             this.GrpNameClm.Name = "GrpNameClm";
+            this.GrpNameClm.SortMode = DataGridViewColumnSortMode.NotSortable;
             // 
             // OK_Btn
             // 
