@@ -459,7 +459,7 @@ namespace Draviria.IntegrationUI.UserTemplate
 			{
 				this.comboBox.Select();
 			}
-			else if (!base[3, base.CurrentCellAddress.Y].ReadOnly)
+			else if (base.CurrentCellAddress.Y >= 0 && !base[3, base.CurrentCellAddress.Y].ReadOnly)
 			{
 				if (base.EditingControl == null)
 				{
@@ -496,7 +496,7 @@ namespace Draviria.IntegrationUI.UserTemplate
 			{
 				this.comboBox.Select();
 			}
-			else if (!base[3, base.CurrentCellAddress.Y].ReadOnly)
+			else if (base.CurrentCellAddress.Y >= 0 && !base[3, base.CurrentCellAddress.Y].ReadOnly)
 			{
 				if (base.EditingControl == null)
 				{
