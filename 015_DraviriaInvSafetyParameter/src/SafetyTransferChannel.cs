@@ -202,10 +202,15 @@ namespace Draviria.InvSafetyParameter
 
             //パスワードが入力されている場合
             byte[] passworddata = Encoding.UTF8.GetBytes(password);
-            // The copy length is password.Length in characters, not the UTF-8 byte count. Only
-            // single-byte characters give matching sizes, and more than 24 would overrun cmdData1,
-            // which throws ArgumentException. Bytes that are not overwritten stay 0xFF.
-            Buffer.BlockCopy(passworddata, 0, cmdData1, 1, password.Length );
+            // The copy length is the UTF-8 byte count. More than 24 bytes do not fit cmdData1, so
+            // such a password is refused without sending. Bytes that are not overwritten stay 0xFF.
+            if ( passworddata.Length > FieldSizeStatus1 )
+            {
+                result = false;
+                err = 0x00;
+                return sequenceEnd;
+            }
+            Buffer.BlockCopy(passworddata, 0, cmdData1, 1, passworddata.Length );
 
             //ビット入れ替え
             const byte transStart = (byte)1;
@@ -904,9 +909,14 @@ namespace Draviria.InvSafetyParameter
             };
             //パスワードが入力されている場合
             byte[] passworddata = Encoding.UTF8.GetBytes(password);
-            // Same character-count copy as the login password, with the same limit of 24
-            // single-byte characters.
-            Buffer.BlockCopy(passworddata, 0, cmdData1, 1, password.Length );
+            // Same byte-count copy as the login password, with the same limit of 24 bytes.
+            if ( passworddata.Length > FieldSizeStatus1 )
+            {
+                result = false;
+                err = 0x00;
+                return sequenceEnd;
+            }
+            Buffer.BlockCopy(passworddata, 0, cmdData1, 1, passworddata.Length );
 
             //ビット入れ替え
             const byte transStart = (byte)1;
