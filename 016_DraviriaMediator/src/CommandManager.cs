@@ -425,6 +425,7 @@ namespace Draviria.Mediator {
 				bool Allow = this.IsAllowedSolutionClose();
 				if (!Allow) {
 					e.Cancel = true;
+					return;
 				}
 
 				// While mTemplateSaveFlag is set, exit asks whether to save. Yes goes through Save
@@ -1957,7 +1958,7 @@ namespace Draviria.Mediator {
 			}
 			finally {
 				// Restored only when it was actually switched above.
-				if (ObjectStore != null && ObjectStore.CurrentTransactionDomain != OldTransactionDomain) {
+				if (ObjectStore != null && TransactionDomain != null && ObjectStore.CurrentTransactionDomain != OldTransactionDomain) {
 					ObjectStore.CurrentTransactionDomain = OldTransactionDomain;
 				}
 			}
