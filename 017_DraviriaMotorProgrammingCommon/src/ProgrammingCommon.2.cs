@@ -627,7 +627,7 @@ namespace Draviria.MotorProgrammingCommon
         /// <summary>
         /// Reads argument fmtNum from grid column 2 + fmtNum. It returns 1 for a variable, where
         /// oNum is the table index minus baseCode. It returns 2 for a number, where oNum is the
-        /// value times scl, cut toward zero. It returns -1 when the text is not valid or has more
+        /// value times scl, rounded. It returns -1 when the text is not valid or has more
         /// decimal places than scl allows.
         /// </summary>
         private short getVariable(short rowNum, short fmtNum, out long oNum, int scl)
@@ -673,11 +673,11 @@ namespace Draviria.MotorProgrammingCommon
                     if (isNumber)
                     {
                         // With scl 100, the text 1.25 gives oNum 125 and passes. The text 1.255
-                        // gives 125.5, which is cut to 125, and then fails the round-trip
-                        // comparison.
+                        // gives 125.5, which is rounded to a whole number, and then fails the
+                        // round-trip comparison.
                         scaled = value * scl;
-                        oNum = (long)scaled;
-                        scaled = scaled / scl;
+                        oNum = Convert.ToInt64(scaled);
+                        scaled = (double)oNum / scl;
                         if (!(scaled == value))
                         {
                             functionReturnValue = -1;
