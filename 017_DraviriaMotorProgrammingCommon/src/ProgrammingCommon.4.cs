@@ -952,13 +952,14 @@ namespace Draviria.MotorProgrammingCommon
 
                 PrgCodeInfo.ToolVer = kk.GetString(prgcode.ToolVerB).Trim();
                 ULPrgCodeInfo.ToolVer = PrgCodeInfo.ToolVer;
+                b = true;
             }
             catch (Exception ex)
             {
                 OutputString(ex.Message);
             }
 
-            // This always returns false, even when every field is copied.
+            // This returns true only when every field is copied.
             return b;
         }
 
