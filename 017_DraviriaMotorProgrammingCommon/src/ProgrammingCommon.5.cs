@@ -573,17 +573,21 @@ namespace Draviria.MotorProgrammingCommon
                             string Istr = getGridViewToString((2 + iCnt2), nLineTarget);
                             // The text is padded with spaces to exactly 5 characters so all
                             // Substring calls below stay in range.
-                            Istr = Left(Istr + "    ", 5);
+                            Istr = Left(Istr + "     ", 5);
                             for (location = 0; location <= 3; location++)
                             {
                                 if (location == 0)
                                 {
                                     // Byte 0 is the number in characters 4 and 5. Byte 1 is the
                                     // digit in character 3, with "-" meaning 0. Bytes 2 and 3 are
-                                    // the character codes of characters 2 and 1. Convert.ToByte
-                                    // throws FormatException on non-digits, and nothing here
-                                    // catches it.
-                                    switch_tlb1.b[location] = Convert.ToByte(Istr.Substring(3, 2));
+                                    // the character codes of characters 2 and 1. Text in
+                                    // characters 4 and 5 that is not a number marks the argument
+                                    // as an error.
+                                    if (!byte.TryParse(Istr.Substring(3, 2), out switch_tlb1.b[location]))
+                                    {
+                                        errorPoint = (short)(iCnt2 + 2);
+                                        return false;
+                                    }
                                 }
                                 else if (location == 1)
                                 {
@@ -882,9 +886,9 @@ namespace Draviria.MotorProgrammingCommon
                     // value out of the Int64 range throws and ends up as -1 in the catch.
                     dValueWork = dValue * iScale;
                     lVariableID = Convert.ToInt64(dValueWork);
-                    dValueWork = dValueWork / iScale;
-                    // Dividing back compares the unrounded product, so this rejects the value only
-                    // when the scaling does not round-trip in double arithmetic.
+                    dValueWork = (double)lVariableID / iScale;
+                    // Dividing the rounded value back rejects a number with more decimal places
+                    // than the scale allows.
                     if (!(dValueWork == dValue))
                     {
                         return -1;
