@@ -151,16 +151,14 @@ namespace Draviria.MotorProgrammingCommon {
                                                     case "i":
                                                         val = getMaskToValue(Offset, prgSize, programmingTbl.ProgramTbl[PrgID - 1].mask.mask[j], programmingTbl.ProgramTbl[run_i - 1].FormatID.FmtID[j], false);
                                                         bytes = BitConverter.GetBytes(val);
-                                                        // Only three of the four bytes are copied here,
-                                                        // while the top-level path copies four; b keeps its
-                                                        // byte from earlier use at index 3.
-                                                        for (k = 0; k < 3; k++) {
+                                                        // All four bytes are copied, as in the top-level
+                                                        // path.
+                                                        for (k = 0; k <= 3; k++) {
                                                             b[k] = bytes[3 - k];
                                                         }
-                                                        // BitConverter.ToString gives hyphen-separated hex
-                                                        // such as "00-41-42-43", never empty, so the error
-                                                        // branch here is not reached.
-                                                        bs = BitConverter.ToString(b, 0);
+                                                        // The four bytes are decoded as text with
+                                                        // EncodingInv, as in the top-level path.
+                                                        bs = EncodingInv.GetString(b);
                                                         if (bs != "") {
                                                             this.gridView[2 + j, lineNo].Value = bs;
                                                         } else {
@@ -899,7 +897,7 @@ namespace Draviria.MotorProgrammingCommon {
         public int BinToDec(string Bin, int sz) {
             int result = 0;
             double shtFullBit = 0;
-            byte spbyte = 0;
+            sbyte spbyte = 0;
             short spword = 0;
 
             for (short i = 0; i <= sz * 8 - 1; i++) {
@@ -915,9 +913,9 @@ namespace Draviria.MotorProgrammingCommon {
                     // the lowest byte only when Bin is 32 characters long; a byte value of 200
                     // with that bit set becomes 200 - 256 = -56.
                     if (Mid(Bin, 25, 1) == "0") {
-                        spbyte = (byte)shtFullBit;
+                        spbyte = (sbyte)shtFullBit;
                     } else {
-                        spbyte = (byte)(shtFullBit - Math.Pow(2, 8));
+                        spbyte = (sbyte)(shtFullBit - Math.Pow(2, 8));
                     }
                     result = spbyte;
                     break;
