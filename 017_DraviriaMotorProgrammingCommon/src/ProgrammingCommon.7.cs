@@ -456,12 +456,13 @@ namespace Draviria.MotorProgrammingCommon
             {
                 // Each code block is reversed in 4-byte units for the device. A length that is not
                 // a multiple of 4 makes this fail, and the method then returns an empty list.
-                if (!CheckReverseEndian(ref cd.dt, 4))
+                List<Byte> codeBytes = new List<Byte>(cd.dt);
+                if (!CheckReverseEndian(ref codeBytes, 4))
                 {
                     rtnList.Clear();
                     return rtnList;
                 }
-                rtnList.AddRange(cd.dt);
+                rtnList.AddRange(codeBytes);
             }
 
             // Word index of the data checksum: 96 header + 156 data + 2 reserved = 254 bytes,
@@ -1019,7 +1020,7 @@ namespace Draviria.MotorProgrammingCommon
             }
 
             // パスワード
-            if (dataMaxSize < sizeC + programmingTbl.ProgramSettingTbl.programTask.PassWord.size &&
+            if (!(dataMaxSize < sizeC + programmingTbl.ProgramSettingTbl.programTask.PassWord.size) &&
                 start + sizeC + (int)programmingTbl.ProgramSettingTbl.programTask.PassWord.size <= target.Count)
             {
                 Byte[] wb = target.GetRange(start + sizeC, (int)programmingTbl.ProgramSettingTbl.programTask.PassWord.size).ToArray();
@@ -1320,7 +1321,7 @@ namespace Draviria.MotorProgrammingCommon
                         outString = ULPrgCodeData.UDatas[i].name;
                         // "()" in a group name becomes a two-digit index, so "A()" turns into
                         // "A(03)".
-                        outString = outString.Replace("()", "(" + j.ToString("D2") + ")");
+                        outString = "\"" + ChangeExportCsvString(outString.Replace("()", "(" + j.ToString("D2") + ")")) + "\",";
                         // The raw value is written both as the definition and as the result; the
                         // comment column is left empty.
                         outString += "\"" + ULPrgCodeData.UDatas[i].dt[j].ToString() + "\"" + "," + "\"" + ULPrgCodeData.UDatas[i].dt[j].ToString() + "\"" + "," + "\"\"";
