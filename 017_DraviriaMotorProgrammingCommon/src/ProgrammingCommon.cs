@@ -413,7 +413,7 @@ namespace Draviria.MotorProgrammingCommon
                             // In 7-field rows, the code must equal the current table count. Rows
                             // out of sequence are skipped, so the list index always equals Code
                             // for these rows. short.Parse throws on a non-numeric code, which ends
-                            // the load with a null table.
+                            // the load with an empty table.
                             if (short.Parse(st[0]) != programmingTbl.VariableTbl.Count)
                             {
                                 continue;
@@ -483,9 +483,8 @@ namespace Draviria.MotorProgrammingCommon
             }
             catch (System.Exception ex)
             {
-                // On failure the table is set to null, not left empty. Callers such as getDataInfo
-                // and setVarBtn would then throw on Count.
-                programmingTbl.VariableTbl = null;
+                // On failure the table is left empty, so a later load can fill it again.
+                programmingTbl.VariableTbl.Clear();
                 return false;
             }
             return true;
@@ -711,6 +710,7 @@ namespace Draviria.MotorProgrammingCommon
 
                 //実行データが入っているテーブルをクリア
                 programmingTbl.ProgramTbl.Clear();
+                programmingTbl.LabelTbl.Disp.Clear();
                 while (!parser.EndOfData)
                 {
                     //パーサで１行ずつ読んでいく
@@ -884,10 +884,10 @@ namespace Draviria.MotorProgrammingCommon
             }
             catch (System.Exception ex)
             {
-                // On any parse error, both ProgramTbl and LabelTbl are set to null. Later calls
-                // that use them without a null check will then throw.
-                programmingTbl.ProgramTbl = null;
-                programmingTbl.LabelTbl = null;
+                // On any parse error, ProgramTbl and the LabelTbl display rows are left empty.
+                programmingTbl.ProgramTbl.Clear();
+                programmingTbl.LabelTbl.Disp.Clear();
+                programmingTbl.LabelTbl.DispCount = 0;
                 return false;
             }
             return true;
