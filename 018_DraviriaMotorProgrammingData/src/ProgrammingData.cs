@@ -51,6 +51,9 @@ namespace Draviria.MotorProgrammingData
         public ProgrammingData(SerializationInfo info, StreamingContext context)
             : base(info, context)
         {
+            mDescription = info.GetString(PropertyNameDescription);
+            mDataString = info.GetString(PropertyNameDataString);
+            mDataBool = info.GetBoolean(PropertyNameDataBool);
         }
 
     //*************************************
@@ -249,7 +252,7 @@ namespace Draviria.MotorProgrammingData
         
         /// <summary>
         /// Only Description, DataString and DataBool go into serialization info, and the
-        /// serialization constructor reads none of them back.
+        /// serialization constructor reads them back.
         /// </summary>
         public override void GetObjectData(SerializationInfo info, StreamingContext context)
         {
