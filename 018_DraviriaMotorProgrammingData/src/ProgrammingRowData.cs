@@ -48,6 +48,7 @@ namespace Draviria.MotorProgrammingData
         public ProgrammingRowData(SerializationInfo info, StreamingContext context)
             : base(info, context)
         {
+            mUserData = info.GetString(PropertyNameUserData);
         }
 
 
@@ -114,7 +115,7 @@ namespace Draviria.MotorProgrammingData
         }
 
         /// <summary>
-        /// The serialization constructor does not read UserData back from the info.
+        /// The serialization constructor reads UserData back from the info.
         /// </summary>
         public override void GetObjectData(SerializationInfo info, StreamingContext context)
         {
