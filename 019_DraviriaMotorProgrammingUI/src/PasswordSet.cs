@@ -191,10 +191,10 @@ namespace Draviria.MotorProgrammingUI
                 passwd = passwd.Substring(0, 8);
             }
 
-            short stats;
+            short stats = 0;
 
             // パスワード設定
-            result = this.mProgrammingEditor.IMotorProgrammingInfo.SetPassword(1, passwd, out stats);
+            result = (this.mProgrammingEditor != null) && this.mProgrammingEditor.IMotorProgrammingInfo.SetPassword(1, passwd, out stats);
             // Mode 1 sets the password. On success the status the drive returns in stats decides
             // the new layout.
             if (!result)
@@ -236,10 +236,10 @@ namespace Draviria.MotorProgrammingUI
                 passwd = passwd.Substring(0, 8);
             }
 
-            short stats;
+            short stats = 0;
 
             // パスワード解除
-            result = this.mProgrammingEditor.IMotorProgrammingInfo.SetPassword((short)2, passwd, out stats);
+            result = (this.mProgrammingEditor != null) && this.mProgrammingEditor.IMotorProgrammingInfo.SetPassword((short)2, passwd, out stats);
             // Mode 2 releases the password. Release needs no confirmation entry, only the current
             // password.
             if (!result)
