@@ -471,9 +471,9 @@ namespace Draviria.MotorProgrammingUI
       {
         ProgramInfo prgTbl = prgCommon.getProgramTbl(prgitm.PrgID);
         if (null == prgTbl) return;
-        // The inserted block needs Disp.Count free rows after the current end line; if they do not
-        // fit, nothing is inserted or shifted.
-        if (endLine + prgTbl.Disp.Count > programGridView.RowCount)
+        // The inserted block needs Disp.Count free rows after the current end line or the cursor
+        // row, whichever is further down; if they do not fit, nothing is inserted or shifted.
+        if (Math.Max(endLine, ir) + prgTbl.Disp.Count > programGridView.RowCount)
           return;
         if (ic == 2)
         {
@@ -572,6 +572,8 @@ namespace Draviria.MotorProgrammingUI
       if (ic == 2)
       {//２列目は追加
         int dlycunt = 1;
+        if (endLine + dlycunt > programGridView.RowCount)
+          return;
 
         // Variables dropped on column 2 open a new line: the rows below shift down one, and the
         // cell gets the variable name followed by "=".
