@@ -706,7 +706,12 @@ namespace Draviria.MotorProgrammingUI
                 {
                     chModel[0] = dataGridView[0, j].Value.ToString();
                     string[] functionVal = chkStr.Split(chModel, System.StringSplitOptions.None);
-                    if (functionVal != null && functionVal.Length > 1)
+                    bool matched = false;
+                    for (int fi = 1; fi < functionVal.Length; fi++)
+                    {
+                        if (isVariableBoundary(functionVal, fi)) matched = true;
+                    }
+                    if (functionVal != null && functionVal.Length > 1 && matched)
                     {
                         // A formula that is being substituted for a variable may not itself refer
                         // to a variable. Only one level of reference is allowed, which also stops
@@ -722,7 +727,15 @@ namespace Draviria.MotorProgrammingUI
                         {
                             // The referenced formula is worked out with referenceFlag true, so a
                             // nested reference inside it fails instead of recursing.
-                            stc = eval(dataGridView[1, j].Value.ToString(), true);
+                            string refSrc = dataGridView[1, j].Value.ToString().Trim();
+                            string refStr;
+                            short refErr;
+                            Hex2DEC(refSrc, out refStr, out refErr, 4);
+                            if (refErr == 0)
+                            {
+                                Bin2DEC(refStr, out refStr, out refErr, 4);
+                            }
+                            stc = eval(refErr == 0 ? refStr : refSrc, true);
                         }
                         else
                         {
@@ -734,7 +747,11 @@ namespace Draviria.MotorProgrammingUI
                         {
                             // Negative values are wrapped in parentheses. Example: "10-x" with x =
                             // -2 becomes "10-(-2)".
-                            if (0 <= stc)
+                            if (!isVariableBoundary(functionVal, fi))
+                            {
+                                chkStr += chModel[0] + functionVal[fi];
+                            }
+                            else if (0 <= stc)
                             {
                                 chkStr += stc.ToString() + functionVal[fi];
                             }
@@ -747,6 +764,16 @@ namespace Draviria.MotorProgrammingUI
                 }
             }
             return true;
+        }
+
+        private bool isVariableBoundary(string[] pieces, int fi)
+        {
+            const string delimiters = "+-*/^()";
+            string before = pieces[fi - 1];
+            string after = pieces[fi];
+            bool left = before.Length > 0 ? delimiters.IndexOf(before[before.Length - 1]) != -1 : fi == 1;
+            bool right = after.Length > 0 ? delimiters.IndexOf(after[0]) != -1 : fi == pieces.Length - 1;
+            return left && right;
         }
 
         /// <summary>
@@ -789,7 +816,7 @@ namespace Draviria.MotorProgrammingUI
                     
                     char[] chAtoCheck = {'*','/','^',')'};
                     chCheck = s.Substring(index + 1).ToCharArray()[0];
-                    if(Array.IndexOf(chAtoCheck,chCheck) == 1)
+                    if(Array.IndexOf(chAtoCheck,chCheck) != -1)
                     {
                         MessageBox.Show(Strings.InvalidComputationFormula, Strings.DataTitle);
                         return false;
@@ -807,7 +834,7 @@ namespace Draviria.MotorProgrammingUI
                     }
                     char[] chMaeCheck = {'+','-','*','/','^','('};
                     chCheck = s.Substring( index -1, 1).ToCharArray()[0];
-                    if(Array.IndexOf(chMaeCheck,chCheck) == 1)
+                    if(Array.IndexOf(chMaeCheck,chCheck) != -1)
                     {
                         MessageBox.Show(Strings.InvalidComputationFormula, Strings.DataTitle);
                         return false;
@@ -848,7 +875,7 @@ namespace Draviria.MotorProgrammingUI
                     
                     char[] chAtoCheck = { '*', '/', '^' ,')'};
                     chCheck = s.Substring(index + 1).ToCharArray()[0];
-                    if(Array.IndexOf(chAtoCheck, chCheck) == 1)
+                    if(Array.IndexOf(chAtoCheck, chCheck) != -1)
                     {
                         MessageBox.Show(Strings.InvalidComputationFormula, Strings.DataTitle);
                         return false;
@@ -863,7 +890,7 @@ namespace Draviria.MotorProgrammingUI
                     }
                     char[] chMaeCheck = { '+', '-', '*', '/', '^','(' };
                     chCheck = s.Substring(index - 1, 1).ToCharArray()[0];
-                    if (Array.IndexOf(chMaeCheck, chCheck) == 1)
+                    if (Array.IndexOf(chMaeCheck, chCheck) != -1)
                     {
                         MessageBox.Show(Strings.InvalidComputationFormula, Strings.DataTitle);
                         return false;
@@ -876,7 +903,7 @@ namespace Draviria.MotorProgrammingUI
                     }
                     char[] chAtoCheck = { '*', '/', '^', ')' };
                     chCheck = s.Substring(index + 1).ToCharArray()[0];
-                    if (Array.IndexOf(chAtoCheck, chCheck) == 1)
+                    if (Array.IndexOf(chAtoCheck, chCheck) != -1)
                     {
                         MessageBox.Show(Strings.InvalidComputationFormula, Strings.DataTitle);
                         return false;
