@@ -449,7 +449,7 @@ namespace Draviria.MotorProgrammingUI
                 retByte++;            // プログラムタスク情報のタスク数エラー
             }
             // The file must hold exactly one data group per data tab; a mismatch adds 2 to the
-            // result but the loop below still indexes tab pages by group number.
+            // result and the loop below compares only the groups that have a tab page.
             if (import.impData.Count != DataTabControl.TabCount)
             {
                 // エラー時の情報を格納
@@ -457,7 +457,7 @@ namespace Draviria.MotorProgrammingUI
             }
 
             //データ編集情報読込
-            for (i = 0; i < import.impData.Count; i++)
+            for (i = 0; i < import.impData.Count && i < DataTabControl.TabCount; i++)
             {
                 DataGridView vGridObj = GetDataGridView(DataTabControl.TabPages[i]);
                 // The first group whose row count differs adds 4 and stops the whole check, so
