@@ -199,7 +199,6 @@ namespace Draviria.MotorProgrammingUI
                 }
                 //保存日付、都合により無視する。
                 //また、比較チェックに利用したいのであれば、使ってかまわない。
-                parserReadLine(txtFieldPsr);
                 if (prgCommon.programmingTbl.ProgramSettingTbl.saveDate.csvFlag == true)
                 {
                     parserReadLine(txtFieldPsr);
@@ -514,7 +513,10 @@ namespace Draviria.MotorProgrammingUI
 
                 x = (short)programGridView.CurrentCell.ColumnIndex;
                 y = (short)programGridView.CurrentCell.RowIndex;
-                programGridView.CurrentCell = programGridView[x, y + 1];
+                if (y + 1 < programGridView.RowCount)
+                {
+                    programGridView.CurrentCell = programGridView[x, y + 1];
+                }
             }
         }
         #endregion
