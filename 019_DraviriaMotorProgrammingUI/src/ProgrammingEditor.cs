@@ -194,12 +194,15 @@ namespace Draviria.MotorProgrammingUI
                 prgCommon.DeviceName = Device.Information.DisplayName;
                 //定義ファイルから、コードの情報を取得する
                 prgCommon.programmingTbl =  mIMotorProgrammingInfo.GetProgrammingInfo();
-                //コードファイル出力パスを設定する
-                prgCommon.SpecDataPath = prgCommon.programmingTbl.path;
-                //出力用のパスを設定する
-                prgCommon.OutputPath = Application.LocalUserAppDataPath + @"\";
-                //コードファイルの出力に使用する定数
-                prgCommon.changeMaxSize();
+                if (prgCommon.programmingTbl != null)
+                {
+                    //コードファイル出力パスを設定する
+                    prgCommon.SpecDataPath = prgCommon.programmingTbl.path;
+                    //出力用のパスを設定する
+                    prgCommon.OutputPath = Application.LocalUserAppDataPath + @"\";
+                    //コードファイルの出力に使用する定数
+                    prgCommon.changeMaxSize();
+                }
                 // A definition only counts as supported when its task table declares at least one
                 // task. TaskMax of 0 or below gives false, and so does a null table.
                 mCheckSupport = false;
@@ -426,12 +429,15 @@ namespace Draviria.MotorProgrammingUI
             //定義ファイルから、コードの情報を取得する
             prgCommon.programmingTbl = mIMotorProgrammingInfo.GetProgrammingInfo();
 
-            //コードファイル出力パスを設定する
-            prgCommon.SpecDataPath = prgCommon.programmingTbl.path;
-            //出力用のパスを設定する
-            prgCommon.OutputPath = Application.LocalUserAppDataPath + @"\";
-            //コードファイルの出力に使用する定数
-            prgCommon.changeMaxSize();
+            if (prgCommon.programmingTbl != null)
+            {
+                //コードファイル出力パスを設定する
+                prgCommon.SpecDataPath = prgCommon.programmingTbl.path;
+                //出力用のパスを設定する
+                prgCommon.OutputPath = Application.LocalUserAppDataPath + @"\";
+                //コードファイルの出力に使用する定数
+                prgCommon.changeMaxSize();
+            }
 
             // These are the result codes: 0 means show the editor, 1 means the drive has no
             // program tasks, and 2 means the definition could not be read or declares more than
