@@ -112,6 +112,7 @@ public class FileSaveAsCommand : ObjectStoreUICommand, IFileSaveAsCommand
             {
                 WriteError( Properties.Resources.SaveSolutionFailed,
                             ObjectStore.Solution.DisplayName );
+                return false;
             }
             finally
             {
@@ -119,8 +120,8 @@ public class FileSaveAsCommand : ObjectStoreUICommand, IFileSaveAsCommand
                 Cursor.Current = Cursors.Default;
             }
 
-            // True means the dialog was confirmed, even when saving failed and only an error was
-            // reported.
+            // True means the dialog was confirmed and the solution saved; a failed save is reported
+            // and returns false.
             return true;
         }
 
