@@ -170,6 +170,10 @@ namespace Syritia.ObjectStoreUI.StructureProvider
                     if (destinationList != null)
                     {
                         list.Move(obj.Supplier, destinationList, index);
+                        if (index >= 0)
+                        {
+                            index++;
+                        }
                     }
                     else
                     {
