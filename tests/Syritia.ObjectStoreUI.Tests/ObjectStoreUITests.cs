@@ -212,4 +212,37 @@ public class ObjectStoreUITests : IDisposable
 
 		Assert.Equal(new[] { "prjcat" }, Solution.Catalogs.Keys);
 	}
+
+	[Fact]
+	public void AFailedSaveReturnsFalse()
+	{
+		Start();
+		string file = SavedSolution();
+		service.OpenSolution(file);
+		((IDomainProject)Solution.WorkingProject).DisplayName = "Plant A";
+		File.Delete(file);
+		Directory.CreateDirectory(file);
+
+		Assert.False(service.SaveSolution(false));
+		Assert.Single(messages.Errors);
+	}
+
+	[Fact]
+	public void ObjectsMovedIntoAListKeepTheirOrder()
+	{
+		Start();
+		Run("File.New");
+		var folders = new IDomainObject[3];
+		for (int i = 0; i < folders.Length; i++)
+		{
+			folders[i] = (IDomainObject)service.ObjectStore.DomainObjectManager.CreateDomainObject(typeof(IDomainCatalogFolder));
+			((IDomainProject)Solution.WorkingProject).Contents.Add(folders[i]);
+		}
+		var target = ((IDomainCatalogFolder)folders[2]).Contents;
+		IClipboardManager clipboard = service.ObjectStore.ClipboardManager;
+
+		new MoveChildrenCommand(service.ObjectStore, clipboard.GetDropData(clipboard.GetDragData(new object[] { folders[0], folders[1] })), target, 0).Execute();
+
+		Assert.Equal(new[] { folders[0], folders[1] }, target);
+	}
 }
