@@ -245,4 +245,16 @@ public class ObjectStoreUITests : IDisposable
 
 		Assert.Equal(new[] { folders[0], folders[1] }, target);
 	}
+
+	[Fact]
+	public void ResizingTheTreeRaisesItsResizeEvent()
+	{
+		using (var tree = new StructureTreeView())
+		{
+			bool resized = false;
+			tree.Controls[0].Resize += delegate { resized = true; };
+			tree.Controls[0].Size = new System.Drawing.Size(120, 90);
+			Assert.True(resized);
+		}
+	}
 }
