@@ -149,6 +149,17 @@ public partial class IntegrationTests : IDisposable
 	}
 
 	[Fact]
+	public void ParameterSetKeepsTheDrivesPrivateDataInTheProject()
+	{
+		IDevice drive = AddDrive();
+		IParameter parameter = Numeric(drive);
+		var command = new SetParameterValueCommand(store, drive);
+		command.AddParameterSettingValue(parameter, parameter.Ranges[0].UpperRangeString.Trim());
+		command.Execute();
+		Assert.NotEmpty(((IDeviceData)drive.DeviceData).DtmPrivateDataStream);
+	}
+
+	[Fact]
 	public void ValueThatIsNoNumberAndDuplicateNameAreRefused()
 	{
 		IDevice drive = AddDrive();
