@@ -22,6 +22,7 @@ public partial class IntegrationTests : IDisposable
 {
 	private static readonly ResourceManager Messages = new ResourceManager("Draviria.Integration.Properties.Messages", typeof(Configuration).Assembly);
 	private readonly string file = Path.Combine(Path.GetTempPath(), "IntegrationTests" + Guid.NewGuid().ToString("N") + ".xprj");
+	private readonly SyritiaComponentFramework framework;
 	private readonly IObjectStore store;
 	private readonly IConfiguration configuration;
 	private readonly IMonitorManager monitors;
@@ -31,7 +32,7 @@ public partial class IntegrationTests : IDisposable
 	public IntegrationTests()
 	{
 		DtmSetup.Program.Main(new string[0]);
-		var framework = new SyritiaComponentFramework("Integration.Configuration.xml");
+		framework = new SyritiaComponentFramework("Integration.Configuration.xml");
 		framework.Startup();
 		store = (IObjectStore)framework.GetService(typeof(IObjectStore));
 		configuration = (IConfiguration)framework.GetService(typeof(IConfiguration));
@@ -244,6 +245,21 @@ public partial class IntegrationTests : IDisposable
 		new DeleteUserTemplateCommand(store, templates) { Template = first }.Execute();
 		Assert.Single(templates.Items);
 		Assert.Single(((IDeviceData)reopened.DeviceData).DtmPrivateDataPersist);
+	}
+
+	[Fact]
+	public void MonitorSettingsShowTheUnitGivenToAnItem()
+	{
+		IDevice drive = AddDriveUnderTcp();
+		var create = new CreateNewMonitorCommand(store, monitors) { MonitorType = MonitorTypes.TimeChart, Interval = 100 };
+		using (var control = new Control())
+			create.Parameters.Add(new MonitorParameterInfo(drive, monitors.GetProcessObserver(control).GetItemList(drive.SystemTag)["d003"], 1.0M, "rpm"));
+		create.Execute();
+		using (var dialog = new Draviria.IntegrationUI.MonitorSet(framework, create.CreatedMonitor))
+		{
+			dialog.Show();
+			Assert.Equal("rpm", ((DataGridView)dialog.Controls.Find("ChannelListGrd", true)[0])[4, 0].Value);
+		}
 	}
 
 	[Fact]
