@@ -262,6 +262,21 @@ public partial class IntegrationTests : IDisposable
 		}
 	}
 
+	private class TemplateGrid : Draviria.IntegrationUI.UserTemplate.UserTemplateGridView
+	{
+		public bool Enter() { return ProcessDialogKey(Keys.Return); }
+	}
+
+	[Fact]
+	public void EnterInAUserTemplateGridWithNoRowsIsTakenByTheGrid()
+	{
+		using (var grid = new TemplateGrid())
+		{
+			grid.Init(System.Drawing.Point.Empty, new ComboBox { Visible = false }, true);
+			Assert.True(grid.Enter());
+		}
+	}
+
 	[Fact]
 	public void GraphChosenInTheMonitorSettingsOpensAsAGraph()
 	{
