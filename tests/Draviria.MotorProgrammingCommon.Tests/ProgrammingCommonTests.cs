@@ -107,6 +107,16 @@ public class ProgrammingCommonTests
 	}
 
 	[Fact]
+	public void ANumberWithTheDecimalsOfItsScaleCompilesToItsScaledValue()
+	{
+		// 1.15 * 100 is 114.99999999999999 in double arithmetic
+		var pc = Editor(new[] { "", "start" }, new[] { "", "U(00)=", "1.15" }, new[] { "", "end" });
+		pc.programmingTbl.FormatTbl[4].dataScale = 100;
+		Assert.True(pc.Compile(0));
+		Assert.Equal(new byte[] { 6, 1, 0, 115 }, pc.PrgCodeData.CDatas[0].dt.GetRange(4, 4));
+	}
+
+	[Fact]
 	public void CodeOutsideTheMainBlockIsRejected()
 	{
 		var pc = Editor(new[] { "", "start" }, new[] { "", "end" }, new[] { "", "U(00)=", "5" });
@@ -168,6 +178,14 @@ public class ProgrammingCommonTests
 		Assert.Equal(1, back.TaskNum);
 		Assert.Equal(24, back.CDatas[0].dt.Count);
 		Assert.Equal(24, BitConverter.ToInt32(back.prgSizeB, 0));
+	}
+
+	[Fact]
+	public void BuildingTheDownloadTwiceGivesTheSameBytes()
+	{
+		var pc = Editor(Program);
+		Assert.True(pc.Compile(0));
+		Assert.Equal(Download(pc), pc.PrgCodeDataToByteList(pc.PrgCodeData));
 	}
 
 	[Fact]
