@@ -240,6 +240,60 @@ public class ProgramEditorTests
 	}
 
 	[Fact]
+	public void AFileWithAnExtraDataTableImportsTheTablesThatFit()
+	{
+		using (var bench = new Bench())
+		{
+			ProgrammingEditor editor = bench.Editor;
+			string file = Path.Combine(Path.GetTempPath(), "ProgramEditorTests" + Guid.NewGuid().ToString("N") + ".csv");
+			try
+			{
+				Write(editor, Program);
+				Call(editor, "ExportProgrammingCode", file);
+				File.AppendAllText(file, "1,4\r\n\"Variable\",\"Definition\",\"Result\",\"Comment\"\r\n\"UX(00)\",\"1\",\"\",\"\"\r\n");
+				Assert.True((bool)Call(editor, "ImportProgrammingCode", file), string.Join("\n", bench.Dialogs));
+				Assert.Contains(bench.Dialogs, d => d.Contains("The data tables of the file do not match this device."));
+				Assert.Equal(Written, Rows(editor, 6));
+			}
+			finally
+			{
+				File.Delete(file);
+			}
+		}
+	}
+
+	[Fact]
+	public void DataFormulaTakesAHexRowAndRefusesAMissingOperand()
+	{
+		using (var bench = new Bench())
+		{
+			ProgrammingEditor editor = bench.Editor;
+			DataGridView data = Bench.AllControls(Field<TabControl>(editor, "DataTabControl").TabPages[0]).OfType<DataGridView>().First();
+			data[1, 0].Value = "U(01)+1";
+			data[1, 1].Value = "&H10";
+			bench.Run(() => editor.CalculationRun());
+			Assert.Equal("17", data[2, 0].Value);
+			// "(3+)" lacks an operand: refused, not worked out as 3.
+			data[1, 0].Value = "2*(3+)";
+			bench.Run(() => editor.CalculationRun());
+			Assert.Contains(bench.Dialogs, d => d.Contains("Invalid formula"));
+		}
+	}
+
+	[Fact]
+	public void EnterInTheSelectorOnTheLastRowStaysThere()
+	{
+		using (var bench = new Bench())
+		{
+			ProgrammingEditor editor = bench.Editor;
+			DataGridView grid = Grid(editor);
+			grid.CurrentCell = grid[2, grid.RowCount - 1];
+			Call(editor, "comboBox1_KeyDown", null, new KeyEventArgs(Keys.Enter));
+			Assert.Equal(grid.RowCount - 1, grid.CurrentCell.RowIndex);
+		}
+	}
+
+	[Fact]
 	public void PrintDrawsTheSelectedProgram()
 	{
 		using (var bench = new Bench())
