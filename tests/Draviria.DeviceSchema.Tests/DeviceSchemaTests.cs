@@ -189,4 +189,30 @@ public class DeviceSchemaTests
         Assert.Throws<XmlException>(() => new DTMInitSchema().Deserialize("<FDT xmlns=\"x-schema:DTMInitSchema.xml\">"));
         Assert.ThrowsAny<IOException>(() => new XdrSchemaXmlDocument(new[,] { { "", "NoSuchSchema.xml" } }));
     }
+
+    [Fact]
+    public void BinaryDataReadsAsHexWithTwoDigitsAByte()
+    {
+        Fdt_Variant value = new Fdt_Variant { dataType = "hexString" };
+        value.GroupInVariant = new Fdt_BinaryVariable { binData = new byte[] { 0x0a, 0x05, 0xff } };
+        Assert.Equal("0a05ff", value.ToValue());
+    }
+
+    [Fact]
+    public void SixByteUnsignedBinaryDataReadsAsItsNumber()
+    {
+        Fdt_Variant value = new Fdt_Variant { dataType = "unsigned", byteLength = 6, byteLengthSpecified = true };
+        value.GroupInVariant = new Fdt_BinaryVariable { binData = new byte[] { 1, 0, 0, 0, 0, 1 } };
+        Assert.Equal(0x010000000001UL, value.ToValue());
+    }
+
+    [Fact]
+    public void RangeWithoutLowerOrUpperRangeCopies()
+    {
+        Fdt_Range range = new Fdt_Range { nodeId = "r1" };
+        Fdt_Range copy = new Fdt_Range();
+        range.CopyTo(copy);
+        Assert.Equal("r1", copy.nodeId);
+        Assert.Null(copy.LowerRange);
+    }
 }
