@@ -106,4 +106,17 @@ public class DeviceContainerTests : IDisposable
     {
         Assert.Throws<ArgumentException>(() => new NetworkTopology(Path.Combine(Root, "x"), Path.Combine(Root, "none")));
     }
+
+    [Fact]
+    public void ScanKeepsAFoundDeviceWithVariantsThatNoDtmSupports()
+    {
+        TestDtm dtm = (TestDtm)container.GetDtmInstance(container.AddDtm(null, Clsid, commType, null)).ComIDtm;
+        FdtEventArgs scanned = null;
+        container.ScanedEvent += (s, e) => scanned = e;
+        ((Jigfdt.Fdt100.IDtmEvents)dtm.Container).OnScanResponse("scan", "<TopologyScan xmlns=\"x-schema:HITTopologyScanSchema.xml\" xmlns:hitdevice=\"x-schema:HITDeviceSchema.xml\" xmlns:fdt=\"x-schema:FDTDataTypesSchema.xml\">"
+            + "<hitdevice:HitDevice fdt:manufacturerId=\"9\" fdt:deviceTypeId=\"9\" fdt:subDeviceType=\"X\" busAddress=\"3\"><fdt:DeviceTypeVariants><fdt:DeviceTypeVariant orderCode=\"A\" deviceTypeVariant=\"1\"/></fdt:DeviceTypeVariants></hitdevice:HitDevice></TopologyScan>");
+        ScanInfo found = Assert.Single(scanned.ScanResult);
+        Assert.Equal("3", found.BusAddress);
+        Assert.Null(found.DeviceType);
+    }
 }
