@@ -29,4 +29,16 @@ public class ProgramTests
 			File.Delete(path);
 		}
 	}
+
+	[Fact]
+	public void AFileThatCannotBeCompactedEndsWithAFailingExitCode()
+	{
+		try {
+			RunMain(Path.Combine(Path.GetTempPath(), "no-such-solution.mdb"));
+			Assert.Equal(1, System.Environment.ExitCode);
+		}
+		finally {
+			System.Environment.ExitCode = 0;
+		}
+	}
 }
