@@ -173,17 +173,17 @@ End Class
     Friend Sub Transaction(ByVal invokeId As String, ByVal args As Object)
         'Communicate with the device and send a transaction response
         Dim rsp As String = Nothing
-        Dim txd As Byte() = Nothing
-        Dim rxd As Byte()
+        Dim hedData As Byte() = Nothing
+        Dim hedRecv As Byte()
         Dim textArgs As String()
-        Dim h As Byte()
-        Dim rxh As Byte() = Nothing
-        Dim rxdStr As String = Nothing
-        Dim txdStr As String = Nothing
-        h = Nothing
-        rxd = Nothing
+        Dim txtData As Byte()
+        Dim txtRecv As Byte() = Nothing
+        Dim hedStr As String = Nothing
+        Dim txtStr As String = Nothing
+        txtData = Nothing
+        hedRecv = Nothing
         textArgs = CType(args, String())
-        ' args must be a String() of exactly two hex strings, data first and header second.
+        ' args must be a String() of exactly two hex strings, header first and text second.
         ' Any other count answers error 1001 without touching the channel.
         If textArgs.Length <> 2 Then
             rsp = DocTemplate.ReadXmlTextFile("InverterOpeCommunicationError.xml")
@@ -196,8 +196,8 @@ End Class
         End If
 
         ' A null or odd-length string leaves the array Nothing rather than raising.
-        HexStringToByte(textArgs(0), txd)
-        HexStringToByte(textArgs(1), h)
+        HexStringToByte(textArgs(0), hedData)
+        HexStringToByte(textArgs(1), txtData)
 
         Dim errstatus As Short
         Dim rc As Boolean
@@ -208,26 +208,26 @@ End Class
         ' At most three attempts (retry 0, 1 and 2), and a success ends the loop at once.
         Do
             ' Only retries of a command whose second data byte is &H43 get special handling.
-            ' The length check keeps txd(1) from being read on a null or one-byte array.
-            If retry <> 0 And Not IsNothing(txd) AndAlso 1 < txd.Length AndAlso txd(1) = &H43 Then
+            ' The length check keeps hedData(1) from being read on a null or one-byte array.
+            If retry <> 0 And Not IsNothing(hedData) AndAlso 1 < hedData.Length AndAlso hedData(1) = &H43 Then
                 SharedResource.trace.TraceEvent(TraceEventType.Warning, 0, "Program upload Command Retry.")
-                ' After a 206 status, a four-byte header is overwritten with 02 01 00 01
-                ' before it is sent again. Headers of any other length go out unchanged.
-                If errstatus = 206 And 4 = h.Length Then
+                ' After a 206 status, a four-byte text is overwritten with 02 01 00 01
+                ' before it is sent again. Texts of any other length go out unchanged.
+                If errstatus = 206 And 4 = txtData.Length Then
                     SharedResource.trace.TraceEvent(TraceEventType.Warning, 0, "errstatus = " + errstatus.ToString())
-                    h(0) = &H2
-                    h(1) = &H1
-                    h(2) = &H0
-                    h(3) = &H1
+                    txtData(0) = &H2
+                    txtData(1) = &H1
+                    txtData(2) = &H0
+                    txtData(3) = &H1
                 End If
             End If
 
-            rc = mIChannel.Command(txd, h, rxd, rxh, errstatus)
+            rc = mIChannel.Command(hedData, txtData, hedRecv, txtRecv, errstatus)
 
             If rc Then
-                ' rxd fills @headerByte@ and rxh fills @textByte@, by way of txdStr.
-                ByteToString(rxd, rxdStr)
-                ByteToString(rxh, txdStr)
+                ' hedRecv fills @headerByte@ and txtRecv fills @textByte@.
+                ByteToString(hedRecv, hedStr)
+                ByteToString(txtRecv, txtStr)
                 Exit Do
             End If
             ' Statuses 0, 101 and 201 end the loop without a retry. Every other failure status
@@ -255,12 +255,12 @@ End Class
             'Send a successful transaction response
             rsp = DocTemplate.ReadXmlTextFile("InverterOpeTransactionResponse.xml")
             rsp = rsp.Replace("@communicationReference@", mCommunicationReference)
-            rsp = rsp.Replace("@headerByte@", rxdStr)
-            rsp = rsp.Replace("@textByte@", txdStr)
+            rsp = rsp.Replace("@headerByte@", hedStr)
+            rsp = rsp.Replace("@textByte@", txtStr)
         Else
             ' Upload commands report their own codes and return here: status 206 gives
             ' "timeout" with code 01, and any other status gives "dtmSpecific" with code 00.
-            If Not IsNothing(txd) AndAlso 1 < txd.Length AndAlso txd(1) = &H43 Then
+            If Not IsNothing(hedData) AndAlso 1 < hedData.Length AndAlso hedData(1) = &H43 Then
                 SharedResource.trace.TraceEvent(TraceEventType.Error, 0, "Program upload Command error.")
                 If errstatus = 206 Then
                     rsp = DocTemplate.ReadXmlTextFile("InverterOpeCommunicationError.xml")
@@ -335,15 +335,15 @@ End Class
     End Function
 
     ''' <summary>
-    ''' Each key maps to a list whose item 0 is the data and item 1 the header. The result maps
+    ''' Each key maps to a list whose item 0 is the header and item 1 the text. The result maps
     ''' the same keys to response XML.
     ''' </summary>
-    Friend Function TransactionForScan(ByVal invokeId As String, ByVal txd As Dictionary(Of String, List(Of Byte()))) As Dictionary(Of String, String)
-        Dim rd As Byte()
-        Dim h As Byte()
+    Friend Function TransactionForScan(ByVal invokeId As String, ByVal requests As Dictionary(Of String, List(Of Byte()))) As Dictionary(Of String, String)
+        Dim hedRecv As Byte()
+        Dim txtRecv As Byte()
         Dim rc As Boolean
-        Dim rdStr As String
-        Dim hStr As String
+        Dim hedStr As String
+        Dim txtStr As String
         Dim errstatus As Short
 
 
@@ -365,20 +365,20 @@ End Class
                 Return Nothing
             End If
 
-            For Each k As String In txd.Keys
-                rd = Nothing
-                rdStr = Nothing
-                h = Nothing
-                hStr = Nothing
+            For Each k As String In requests.Keys
+                hedRecv = Nothing
+                hedStr = Nothing
+                txtRecv = Nothing
+                txtStr = Nothing
                 errstatus = 0
-                ' Byte 1 of the sent header sets how many bytes of received text are reported.
-                Dim rxsize As Integer = CInt(txd(k)(1)(1))
+                ' Byte 1 of the sent text sets how many bytes of received text are reported.
+                Dim rxsize As Integer = CInt(requests(k)(1)(1))
 
                 rc = False
                 ' Up to three attempts per key, with no early stop on any status and no
                 ' channel reopen.
                 For ri As Integer = 0 To 2 '3 times retry
-                    rc = mIChannel.Command(txd(k)(0), txd(k)(1), rd, h, errstatus)
+                    rc = mIChannel.Command(requests(k)(0), requests(k)(1), hedRecv, txtRecv, errstatus)
                     If rc Then
                         Exit For
                     End If
@@ -390,18 +390,18 @@ End Class
                     GoTo L_DoneCommunication
                 End If
 
-                Call ByteToString(rd, rdStr)
-                Call ByteToString(h, hStr)
+                Call ByteToString(hedRecv, hedStr)
+                Call ByteToString(txtRecv, txtStr)
 
                 If rc Then
                     'Send a successful transaction response
                     rsp = DocTemplate.ReadXmlTextFile("InverterOpeTransactionResponse.xml")
                     rsp = rsp.Replace("@communicationReference@", mCommunicationReference)
-                    rsp = rsp.Replace("@headerByte@", rdStr)
+                    rsp = rsp.Replace("@headerByte@", hedStr)
                     ' Skips the first received byte (two hex digits) and keeps rxsize bytes.
-                    ' With rxsize 3 and hStr "01AABBCCDD" this gives "AABBCC". A shorter reply
+                    ' With rxsize 3 and txtStr "01AABBCCDD" this gives "AABBCC". A shorter reply
                     ' throws, and the Catch then returns the results gathered so far.
-                    rsp = rsp.Replace("@textByte@", hStr.Substring(2, rxsize * 2))
+                    rsp = rsp.Replace("@textByte@", txtStr.Substring(2, rxsize * 2))
                 Else
                     'Send a failed transaction response
                     rsp = DocTemplate.ReadXmlTextFile("InverterOpeCommunicationError.xml")
