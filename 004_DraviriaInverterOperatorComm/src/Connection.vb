@@ -107,10 +107,6 @@ Public Class Connection
     Public Const SETBREAK As Integer = 8
     Public Const CLRBREAK As Integer = 9
 
-    ''' <summary>
-    ''' SubSend and SubRecv use the literals 200, 1200 and 2200 rather than these constants, so
-    ''' editing the constants alone changes no wait.
-    ''' </summary>
     Public Const TIME_OUT1 As Integer = 200  'Code2 Wait
     Public Const TIME_OUT2 As Integer = 1200 'Sync Wait + Code2
     Public Const TIME_OUT3 As Integer = 2200 '2 Ack Wait + Ack + Sync Wait + Code2
@@ -600,7 +596,7 @@ Public Class Connection
             Else
                 gtBufferTime2 = gtBufferTime2 - gtBufferTime1
             End If
-            If gtBufferTime2 > 200 Then
+            If gtBufferTime2 > TIME_OUT1 Then
                 Threading.Thread.Sleep(10)
                 ' A byte arriving after the timeout is read here only for the trace. It is
                 ' consumed, so it cannot become the first byte of the next reply.
@@ -708,7 +704,7 @@ Public Class Connection
             ' If the buffered bytes plus these reach 5 and the first is ACK, the header is
             ' accepted late and reception goes on to the text. Otherwise the result is
             ' RxHedTimeout or RxHedUnknown.
-            If gtBufferTime2a > 1200 Then
+            If gtBufferTime2a > TIME_OUT2 Then
                 Threading.Thread.Sleep(10)
                 gtBufferTime2b = timeGetTime()
                 rtn = ReadFile(hSerialPort, data, 17, rcvSize, lpOverRead)
@@ -755,7 +751,7 @@ Public Class Connection
         ' The text wait is the 2200 ms base plus the line time of the expected text at 11 bits
         ' per character and 4800 baud. For dataSize 2004 that is 2004 * 11 / 4800 * 1000 =
         ' 4592.5, which CLng rounds to 4592, giving 6792 ms in all.
-        timeOver = 2200 + CLng(dataSize * 11.0 / 4800 * 1000)
+        timeOver = TIME_OUT3 + CLng(dataSize * 11.0 / 4800 * 1000)
         ' rData starts with 257 bytes and is enlarged so the whole text frame fits, STX and
         ' BCC included.
         If dataSize > rData.Length Then

@@ -207,9 +207,9 @@ End Class
         retry = 0
         ' At most three attempts (retry 0, 1 and 2), and a success ends the loop at once.
         Do
-            ' Only retries of a command whose second data byte is &H43 get special handling.
+            ' Only retries of an upload request (CMD_UL_REQ) get special handling.
             ' The length check keeps hedData(1) from being read on a null or one-byte array.
-            If retry <> 0 And Not IsNothing(hedData) AndAlso 1 < hedData.Length AndAlso hedData(1) = &H43 Then
+            If retry <> 0 And Not IsNothing(hedData) AndAlso 1 < hedData.Length AndAlso hedData(1) = Connection.CMD_UL_REQ Then
                 SharedResource.trace.TraceEvent(TraceEventType.Warning, 0, "Program upload Command Retry.")
                 ' After a 206 status, a four-byte text is overwritten with 02 01 00 01
                 ' before it is sent again. Texts of any other length go out unchanged.
@@ -260,7 +260,7 @@ End Class
         Else
             ' Upload commands report their own codes and return here: status 206 gives
             ' "timeout" with code 01, and any other status gives "dtmSpecific" with code 00.
-            If Not IsNothing(hedData) AndAlso 1 < hedData.Length AndAlso hedData(1) = &H43 Then
+            If Not IsNothing(hedData) AndAlso 1 < hedData.Length AndAlso hedData(1) = Connection.CMD_UL_REQ Then
                 SharedResource.trace.TraceEvent(TraceEventType.Error, 0, "Program upload Command error.")
                 If errstatus = 206 Then
                     rsp = DocTemplate.ReadXmlTextFile("InverterOpeCommunicationError.xml")
