@@ -247,9 +247,7 @@ Public Class CommMainImpl
     ''' <remarks></remarks>
     Public Sub GetSizeMax(ByRef pcbSize As Long) Implements UCOMIPersistStreamInit.GetSizeMax
         SharedResource.trace.TraceEvent(TraceEventType.Information, 0, "IPersistStreamInit::GetSizeMax")
-        Dim tmp1 As String = "test"
-        Dim tmp2 As Byte() = Convert.FromBase64String(tmp1)
-        pcbSize = tmp2.Length
+        pcbSize = Convert.FromBase64String("test").Length
     End Sub
 
     ''' <summary>初期化処理を行います。</summary>
@@ -360,7 +358,7 @@ Public Class CommMainImpl
         SharedResource.trace.TraceEvent(TraceEventType.Information, 0, "IPersistStreamInit::Save")
         If pStm Is Nothing Then Exit Sub
         '値退避用バイトバッファの定義
-        Dim truck As Stream = New MemoryStream()
+        Dim strm As Stream = New MemoryStream()
 
         Try
             Dim ser As New BinaryFormatter()
@@ -380,13 +378,13 @@ Public Class CommMainImpl
             table.Add("mFunction", mFunction)
             table.Add("mComNo", mComNo)
 
-            ser.Serialize(truck, table)
+            ser.Serialize(strm, table)
 
-            truck.Seek(0, SeekOrigin.Begin)
+            strm.Seek(0, SeekOrigin.Begin)
 
-            Dim cbRead As Long = truck.Length
+            Dim cbRead As Long = strm.Length
             Dim pBuf(0 To (CInt(cbRead))) As Byte
-            Dim cbActual As Integer = truck.Read(pBuf, 0, CInt(cbRead))
+            Dim cbActual As Integer = strm.Read(pBuf, 0, CInt(cbRead))
             Dim pcbWritten As IntPtr
             pStm.Write(pBuf, CInt(cbRead), pcbWritten)
 
@@ -394,7 +392,7 @@ Public Class CommMainImpl
             MsgBox(exp.Message & vbLf & exp.StackTrace, MsgBoxStyle.Critical, exp.Source)
             Throw ' reThrow
         Finally
-            truck.Close()
+            strm.Close()
         End Try
 
     End Sub
