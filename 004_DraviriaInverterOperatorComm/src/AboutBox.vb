@@ -72,9 +72,9 @@ Public NotInheritable Class AboutBox
         ' parent's language.
         My.Application.ChangeUICulture(mFdtInterfaceImpl.Culture.IetfLanguageTag)
 
-        Dim ass As AssemblyTitleAttribute
-        ass = TryCast(Attribute.GetCustomAttribute(asm, GetType(AssemblyTitleAttribute)), AssemblyTitleAttribute)
-        Me.Text = String.Format(My.Resources.Strings.VersionTitle, ass.Title)
+        Dim AssemblyTitle As AssemblyTitleAttribute
+        AssemblyTitle = TryCast(Attribute.GetCustomAttribute(asm, GetType(AssemblyTitleAttribute)), AssemblyTitleAttribute)
+        Me.Text = String.Format(My.Resources.Strings.VersionTitle, AssemblyTitle.Title)
 
         ' The file name is appended directly, so installPath must end with a path separator.
         Dim ico As New System.Drawing.Icon(SharedResource.installPath + "InverterOperatorComm.ico")
