@@ -809,7 +809,7 @@ Public Class CommMainImpl
     ''' <remarks></remarks>
     Public Function GetChannels() As IFdtChannelCollection Implements IDtmChannel.GetChannels
 
-        GetChannels = CType(mChannelList, IFdtChannelCollection)
+        GetChannels = mChannelList
     End Function
 #End Region
 

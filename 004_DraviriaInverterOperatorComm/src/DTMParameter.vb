@@ -74,13 +74,13 @@ Public Class DtmParameter
     ' デバイスタイプ情報を設定する。
     Friend Sub SetDeviceType(ByVal devType As Fdt_DtmDeviceType)
         ' 0 番目のコレクションアイテムは常に Fdt_DtmProfileInfo 型
-        If ((CType(mParameter.Items, Object())).Length >= 1 AndAlso _
-         (TypeOf (CType(mParameter.Items, Object())(0)) Is DTMParameterSchemaFDT)) Then
+        If (mParameter.Items.Length >= 1 AndAlso _
+         (TypeOf (mParameter.Items(0)) Is DTMParameterSchemaFDT)) Then
 
             ' Item 0 and CurrentDeviceType are both updated so the serialized document and the
             ' DeviceTypeInformation property report the same device type. If Items is empty or
             ' item 0 is another type, neither changes.
-            Dim ptiFDT As DTMParameterSchemaFDT = CType(CType(mParameter.Items, Object())(0), DTMParameterSchemaFDT)
+            Dim ptiFDT As DTMParameterSchemaFDT = CType(mParameter.Items(0), DTMParameterSchemaFDT)
             ptiFDT.DtmDeviceType = devType
 
             mParameter.CurrentDeviceType = devType
