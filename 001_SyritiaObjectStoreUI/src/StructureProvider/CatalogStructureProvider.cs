@@ -29,7 +29,7 @@ namespace Syritia.ObjectStoreUI.StructureProvider
 			}
 		}
 
-		#region NodeObjectStracureProvider implementation
+		#region NodeObjectStructureProvider implementation
 		/// <summary>
 		/// Only role wrappers, meaning assigned items, get overlay 0. Every other node, or no node
 		/// at all, gets -1 for no overlay.
