@@ -339,7 +339,7 @@ namespace Syritia.ObjectStoreUI.StructureProvider
         /// </summary>
         public override void NodeAdded(IObject nodeObj, PropertyChangedEventHandler propertyChangedEventHandler, ListChangedEventHandler listChangedEventHandler)
         {
-            ((IObject)nodeObj).PropertyChanged += propertyChangedEventHandler;
+            nodeObj.PropertyChanged += propertyChangedEventHandler;
 
             IComposite composite = nodeObj as IComposite;
             if (composite != null)
@@ -353,7 +353,7 @@ namespace Syritia.ObjectStoreUI.StructureProvider
         /// </summary>
         public override void NodeRemoved(IObject nodeObj, PropertyChangedEventHandler propertyChangedEventHandler, ListChangedEventHandler listChangedEventHandler)
         {
-            ((IObject)nodeObj).PropertyChanged -= propertyChangedEventHandler;
+            nodeObj.PropertyChanged -= propertyChangedEventHandler;
 
             IComposite composite = nodeObj as IComposite;
             if (composite != null)

@@ -1945,7 +1945,7 @@ namespace Syritia.ObjectStoreUI.Views
                                 // WM_PRINTCLIENT makes the native tree draw itself into the
                                 // bitmap's device context. The HDC must be released before the
                                 // same Graphics is used by OnPaint.
-                                Message message2 = Message.Create(this.Handle, (int)Win32.WM_PRINTCLIENT, graphicsInternal, IntPtr.Zero);
+                                Message message2 = Message.Create(this.Handle, Win32.WM_PRINTCLIENT, graphicsInternal, IntPtr.Zero);
 
                                 // The default handler draws into the bitmap.
                                 this.DefWndProc(ref message2);
