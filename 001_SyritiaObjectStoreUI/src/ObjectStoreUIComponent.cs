@@ -74,10 +74,10 @@ namespace Syritia.ObjectStoreUI
             configuration = ObjectStoreUIConfiguration.
                 Read(ConfigurationService);
 
-            RecentFileConfigurationItem[] rfilez = ConfigurationService.ReadConfiguration(RECENTFILE_CONFIG) as RecentFileConfigurationItem[];
+            RecentFileConfigurationItem[] storedRecentFiles = ConfigurationService.ReadConfiguration(RECENTFILE_CONFIG) as RecentFileConfigurationItem[];
             recentFiles = new List<RecentFileConfigurationItem>();
-            if (rfilez != null && rfilez.Length > 0)
-                recentFiles.AddRange(rfilez);
+            if (storedRecentFiles != null && storedRecentFiles.Length > 0)
+                recentFiles.AddRange(storedRecentFiles);
  
             this.ComponentFramework.StartupCompleted += new EventHandler(ComponentFramework_StartupCompleted);
             this.ComponentFramework.Terminating += new System.ComponentModel.CancelEventHandler(ComponentFramework_Terminating);
