@@ -207,18 +207,18 @@ namespace Syritia.ObjectStoreUI.StructureProvider
 				if (objectDescriptors == null)
 					return false;
 
-				// n counts association-role items and m counts all other items. A drop that mixes
+				// roles counts association-role items and others counts all other items. A drop that mixes
 				// both kinds is refused, because it would have to go to two different lists.
-				int n = 0, m = 0;
+				int roles = 0, others = 0;
 				foreach (ObjectDescriptor objectDescriptor in objectDescriptors)
 				{
 					if (objectDescriptor.InterfaceType == typeof(IAssociationRoleObject))
-						n++;
+						roles++;
 					else
-						m++;
+						others++;
 				}
 
-				if (n > 0 && m > 0)
+				if (roles > 0 && others > 0)
 					return false;
 
 				IClipboardManager cm = Provider.ObjectStore.ClipboardManager;
@@ -294,26 +294,26 @@ namespace Syritia.ObjectStoreUI.StructureProvider
 				// accepted this data.
 				ObjectDescriptor[] objectDescriptors = cm.GetDropData(dataObject);
 
-				int n = 0, m = 0;
+				int roles = 0, others = 0;
 				foreach (ObjectDescriptor objectDescriptor in objectDescriptors)
 				{
 					if (objectDescriptor.InterfaceType == typeof(IAssociationRoleObject))
-						n++;
+						roles++;
 					else
-						m++;
+						others++;
 				}
 
-				if (n > 0 && m > 0)
+				if (roles > 0 && others > 0)
 					throw new ArgumentException("Invalid items.", "dataObject");
 
 				// Only one branch can run, since the mixed case was rejected above. If the data
 				// holds no items, nothing is done.
-				if (n > 0)
+				if (roles > 0)
 				{
 					MoveSuppliersCommand cmd = new MoveSuppliersCommand(Provider.ObjectStore, objectDescriptors, assignedContents, index);
 					cmd.Execute();
 				}
-				else if (m > 0)
+				else if (others > 0)
 				{
 					MoveChildrenCommand cmd = new MoveChildrenCommand(Provider.ObjectStore, objectDescriptors, contents, index);
 					cmd.Execute();
@@ -659,16 +659,16 @@ namespace Syritia.ObjectStoreUI.StructureProvider
 				if (objectDescriptors == null)
 					return false;
 
-				int n = 0, m = 0;
+				int roles = 0, others = 0;
 				foreach (ObjectDescriptor objectDescriptor in objectDescriptors)
 				{
 					if (objectDescriptor.InterfaceType == typeof(IAssociationRoleObject))
-						n++;
+						roles++;
 					else
-						m++;
+						others++;
 				}
 
-				if (n > 0 && m > 0)
+				if (roles > 0 && others > 0)
 					return false;
 
 				foreach (ObjectDescriptor objectDescriptor in objectDescriptors)
@@ -734,24 +734,24 @@ namespace Syritia.ObjectStoreUI.StructureProvider
 				IClipboardManager cm = Provider.ObjectStore.ClipboardManager;
 				ObjectDescriptor[] objectDescriptors = cm.GetDropData(dataObject);
 
-				int n = 0, m = 0;
+				int roles = 0, others = 0;
 				foreach (ObjectDescriptor objectDescriptor in objectDescriptors)
 				{
 					if (objectDescriptor.InterfaceType == typeof(IAssociationRoleObject))
-						n++;
+						roles++;
 					else
-						m++;
+						others++;
 				}
 
-				if (n > 0 && m > 0)
+				if (roles > 0 && others > 0)
 					throw new ArgumentException("Invalid items.", "dataObject");
 
-				if (n > 0)
+				if (roles > 0)
 				{
 					MoveSuppliersCommand cmd = new MoveSuppliersCommand(Provider.ObjectStore, objectDescriptors, assignedContents, index);
 					cmd.Execute();
 				}
-				else if (m > 0)
+				else if (others > 0)
 				{
 					MoveChildrenCommand cmd = new MoveChildrenCommand(Provider.ObjectStore, objectDescriptors, contents, index);
 					cmd.Execute();
