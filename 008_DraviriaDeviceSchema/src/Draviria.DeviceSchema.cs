@@ -277,8 +277,8 @@ namespace Draviria.DeviceSchema
             {
                 if (reader.NodeType == XmlNodeType.Element)
                 {
-                    string str2 = reader.LocalName;
-                    if ((str2 != null) && (str2 == "FDTUserInformation"))
+                    string localName = reader.LocalName;
+                    if ((localName != null) && (localName == "FDTUserInformation"))
                     {
                         FDTUserInformationSchemaFDTUserInformation item = new FDTUserInformationSchemaFDTUserInformation();
                         item.Deserialize(ref reader);

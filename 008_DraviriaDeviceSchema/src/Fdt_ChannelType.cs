@@ -72,10 +72,10 @@ namespace Draviria.DeviceSchema
                 if (reader.NodeType == System.Xml.XmlNodeType.Element) {
                     switch (reader.LocalName) {
                         case "ChannelInformation":
-                            Fdt_ChannelInformation obj1 = new Fdt_ChannelInformation();
-                            obj1.Deserialize(ref reader);
+                            Fdt_ChannelInformation channelInformation = new Fdt_ChannelInformation();
+                            channelInformation.Deserialize(ref reader);
                             Array.Resize<Fdt_ChannelInformation>(ref this.fdt_ChannelInformationField, this.fdt_ChannelInformationField.Length + 1);
-                            this.fdt_ChannelInformationField[this.fdt_ChannelInformationField.Length - 1] = obj1;
+                            this.fdt_ChannelInformationField[this.fdt_ChannelInformationField.Length - 1] = channelInformation;
                             break;
                     }
                 }
@@ -89,12 +89,12 @@ namespace Draviria.DeviceSchema
             destination.fdt_nodeIdField = this.fdt_nodeIdField;
             destination.fdt_idrefField = this.fdt_idrefField;
 
-            foreach (Fdt_ChannelInformation obj in this.fdt_ChannelInformationField) {
-                Fdt_ChannelInformation obj0 = new Fdt_ChannelInformation();
-                obj.CopyTo(obj0);
+            foreach (Fdt_ChannelInformation item in this.fdt_ChannelInformationField) {
+                Fdt_ChannelInformation copy = new Fdt_ChannelInformation();
+                item.CopyTo(copy);
                 int destinations = destination.fdt_ChannelInformationField.Length;
                 Array.Resize<Fdt_ChannelInformation>(ref destination.fdt_ChannelInformationField, destinations + 1);
-                destination.fdt_ChannelInformationField[destinations] = obj0;
+                destination.fdt_ChannelInformationField[destinations] = copy;
             }
         }
         
@@ -165,16 +165,16 @@ namespace Draviria.DeviceSchema
                 if (reader.NodeType == System.Xml.XmlNodeType.Element) {
                     switch (reader.LocalName) {
                         case "BusCategories":
-                            Fdt_BusCategories obj2 = new Fdt_BusCategories();
-                            obj2.Deserialize(ref reader);
+                            Fdt_BusCategories busCategories = new Fdt_BusCategories();
+                            busCategories.Deserialize(ref reader);
                             Array.Resize<Fdt_BusCategories>(ref this.fdt_BusCategoriesField, this.fdt_BusCategoriesField.Length + 1);
-                            this.fdt_BusCategoriesField[this.fdt_BusCategoriesField.Length - 1] = obj2;
+                            this.fdt_BusCategoriesField[this.fdt_BusCategoriesField.Length - 1] = busCategories;
                             break;
                         case "ChannelModes":
-                            Fdt_ChannelModes obj3 = new Fdt_ChannelModes();
-                            obj3.Deserialize(ref reader);
+                            Fdt_ChannelModes channelModes = new Fdt_ChannelModes();
+                            channelModes.Deserialize(ref reader);
                             Array.Resize<Fdt_ChannelModes>(ref this.fdt_ChannelModesField, this.fdt_ChannelModesField.Length + 1);
-                            this.fdt_ChannelModesField[this.fdt_ChannelModesField.Length - 1] = obj3;
+                            this.fdt_ChannelModesField[this.fdt_ChannelModesField.Length - 1] = channelModes;
                             break;
                     }
                 }
@@ -187,20 +187,20 @@ namespace Draviria.DeviceSchema
         public void CopyTo(Fdt_ChannelInformation destination) {
             destination.fdt_nodeIdField = this.fdt_nodeIdField;
 
-            foreach (Fdt_BusCategories obj in this.fdt_BusCategoriesField) {
-                Fdt_BusCategories obj0 = new Fdt_BusCategories();
-                obj.CopyTo(obj0);
+            foreach (Fdt_BusCategories item in this.fdt_BusCategoriesField) {
+                Fdt_BusCategories copy = new Fdt_BusCategories();
+                item.CopyTo(copy);
                 int destinations = destination.fdt_BusCategoriesField.Length;
                 Array.Resize<Fdt_BusCategories>(ref destination.fdt_BusCategoriesField, destinations + 1);
-                destination.fdt_BusCategoriesField[destinations] = obj0;
+                destination.fdt_BusCategoriesField[destinations] = copy;
             }
 
-            foreach (Fdt_ChannelModes obj1 in this.fdt_ChannelModesField) {
-                Fdt_ChannelModes obj2 = new Fdt_ChannelModes();
-                obj1.CopyTo(obj2);
+            foreach (Fdt_ChannelModes item in this.fdt_ChannelModesField) {
+                Fdt_ChannelModes copy = new Fdt_ChannelModes();
+                item.CopyTo(copy);
                 int destinations = destination.fdt_ChannelModesField.Length;
                 Array.Resize<Fdt_ChannelModes>(ref destination.fdt_ChannelModesField, destinations + 1);
-                destination.fdt_ChannelModesField[destinations] = obj2;
+                destination.fdt_ChannelModesField[destinations] = copy;
             }
         }
         
@@ -259,10 +259,10 @@ namespace Draviria.DeviceSchema
                 if (reader.NodeType == System.Xml.XmlNodeType.Element) {
                     switch (reader.LocalName) {
                         case "ChannelMode":
-                            Fdt_ChannelMode obj4 = new Fdt_ChannelMode();
-                            obj4.Deserialize(ref reader);
+                            Fdt_ChannelMode channelMode = new Fdt_ChannelMode();
+                            channelMode.Deserialize(ref reader);
                             Array.Resize<Fdt_ChannelMode>(ref this.fdt_ChannelModeField, this.fdt_ChannelModeField.Length + 1);
-                            this.fdt_ChannelModeField[this.fdt_ChannelModeField.Length - 1] = obj4;
+                            this.fdt_ChannelModeField[this.fdt_ChannelModeField.Length - 1] = channelMode;
                             break;
                     }
                 }
@@ -275,12 +275,12 @@ namespace Draviria.DeviceSchema
         public void CopyTo(Fdt_ChannelModes destination) {
             destination.fdt_nodeIdField = this.fdt_nodeIdField;
             
-            foreach (Fdt_ChannelMode obj in this.fdt_ChannelModeField) {
-                Fdt_ChannelMode obj0 = new Fdt_ChannelMode();
-                obj.CopyTo(obj0);
+            foreach (Fdt_ChannelMode item in this.fdt_ChannelModeField) {
+                Fdt_ChannelMode copy = new Fdt_ChannelMode();
+                item.CopyTo(copy);
                 int destinations = destination.fdt_ChannelModeField.Length;
                 Array.Resize<Fdt_ChannelMode>(ref destination.fdt_ChannelModeField, destinations + 1);
-                destination.fdt_ChannelModeField[destinations] = obj0;
+                destination.fdt_ChannelModeField[destinations] = copy;
             }
         }
         

@@ -92,28 +92,28 @@ namespace Draviria.DeviceSchema
                 if (reader.NodeType == System.Xml.XmlNodeType.Element) {
                     switch (reader.LocalName) {
                         case "BusRedundancy":
-                            Fdt_BusRedundancy obj4 = new Fdt_BusRedundancy();
-                            obj4.Deserialize(ref reader);
+                            Fdt_BusRedundancy busRedundancy = new Fdt_BusRedundancy();
+                            busRedundancy.Deserialize(ref reader);
                             Array.Resize<Fdt_BusRedundancy>(ref this.fdt_BusRedundancyField, this.fdt_BusRedundancyField.Length + 1);
-                            this.fdt_BusRedundancyField[this.fdt_BusRedundancyField.Length - 1] = obj4;
+                            this.fdt_BusRedundancyField[this.fdt_BusRedundancyField.Length - 1] = busRedundancy;
                             break;
                         case "SlaveAddress":
-                            DTMParameterSchemaSlaveAddress obj5 = new DTMParameterSchemaSlaveAddress();
-                            obj5.Deserialize(ref reader);
+                            DTMParameterSchemaSlaveAddress slaveAddress = new DTMParameterSchemaSlaveAddress();
+                            slaveAddress.Deserialize(ref reader);
                             Array.Resize<object>(ref this.groupInBusInformation, this.groupInBusInformation.Length + 1);
-                            this.groupInBusInformation[this.groupInBusInformation.Length - 1] = obj5;
+                            this.groupInBusInformation[this.groupInBusInformation.Length - 1] = slaveAddress;
                             break;
                         case "MasterSlaveBus":
-                            DTMParameterSchemaMasterSlaveBus obj6 = new DTMParameterSchemaMasterSlaveBus();
-                            obj6.Deserialize(ref reader);
+                            DTMParameterSchemaMasterSlaveBus masterSlaveBus = new DTMParameterSchemaMasterSlaveBus();
+                            masterSlaveBus.Deserialize(ref reader);
                             Array.Resize<object>(ref this.groupInBusInformation, this.groupInBusInformation.Length + 1);
-                            this.groupInBusInformation[this.groupInBusInformation.Length - 1] = obj6;
+                            this.groupInBusInformation[this.groupInBusInformation.Length - 1] = masterSlaveBus;
                             break;
                         case "UserDefinedBus":
-                            DTMParameterSchemaUserDefinedBus obj7 = new DTMParameterSchemaUserDefinedBus();
-                            obj7.Deserialize(ref reader);
+                            DTMParameterSchemaUserDefinedBus userDefinedBus = new DTMParameterSchemaUserDefinedBus();
+                            userDefinedBus.Deserialize(ref reader);
                             Array.Resize<object>(ref this.groupInBusInformation, this.groupInBusInformation.Length + 1);
-                            this.groupInBusInformation[this.groupInBusInformation.Length - 1] = obj7;
+                            this.groupInBusInformation[this.groupInBusInformation.Length - 1] = userDefinedBus;
                             break;
                     }
                 }
@@ -127,34 +127,34 @@ namespace Draviria.DeviceSchema
             destination.fdt_nodeIdField = this.fdt_nodeIdField;
             destination.fdt_busCategoryField = this.fdt_busCategoryField;
 
-            foreach (Fdt_BusRedundancy obj in this.fdt_BusRedundancyField) {
-                Fdt_BusRedundancy obj0 = new Fdt_BusRedundancy();
-                obj.CopyTo(obj0);
+            foreach (Fdt_BusRedundancy item in this.fdt_BusRedundancyField) {
+                Fdt_BusRedundancy copy = new Fdt_BusRedundancy();
+                item.CopyTo(copy);
                 int destinations = destination.fdt_BusRedundancyField.Length;
                 Array.Resize<Fdt_BusRedundancy>(ref destination.fdt_BusRedundancyField, destinations + 1);
-                destination.fdt_BusRedundancyField[destinations] = obj0;
+                destination.fdt_BusRedundancyField[destinations] = copy;
             }
             
-            foreach (object obj in this.groupInBusInformation) {
-                object obj0 = null;
-                if (obj is DTMParameterSchemaSlaveAddress) {
-                    obj0 = new DTMParameterSchemaSlaveAddress();
-                    ((DTMParameterSchemaSlaveAddress) obj).CopyTo((DTMParameterSchemaSlaveAddress) obj0);
+            foreach (object item in this.groupInBusInformation) {
+                object copy = null;
+                if (item is DTMParameterSchemaSlaveAddress) {
+                    copy = new DTMParameterSchemaSlaveAddress();
+                    ((DTMParameterSchemaSlaveAddress) item).CopyTo((DTMParameterSchemaSlaveAddress) copy);
                 }
                 
-                if (obj is DTMParameterSchemaMasterSlaveBus) {
-                    obj0 = new DTMParameterSchemaMasterSlaveBus();
-                    ((DTMParameterSchemaMasterSlaveBus) obj).CopyTo((DTMParameterSchemaMasterSlaveBus) obj0);
+                if (item is DTMParameterSchemaMasterSlaveBus) {
+                    copy = new DTMParameterSchemaMasterSlaveBus();
+                    ((DTMParameterSchemaMasterSlaveBus) item).CopyTo((DTMParameterSchemaMasterSlaveBus) copy);
                 }
                 
-                if (obj is DTMParameterSchemaUserDefinedBus) {
-                    obj0 = new DTMParameterSchemaUserDefinedBus();
-                    ((DTMParameterSchemaUserDefinedBus) obj).CopyTo((DTMParameterSchemaUserDefinedBus) obj0);
+                if (item is DTMParameterSchemaUserDefinedBus) {
+                    copy = new DTMParameterSchemaUserDefinedBus();
+                    ((DTMParameterSchemaUserDefinedBus) item).CopyTo((DTMParameterSchemaUserDefinedBus) copy);
                 }
                 
                 int destinations = destination.groupInBusInformation.Length;
                 Array.Resize<object>(ref destination.groupInBusInformation, destinations + 1);
-                destination.groupInBusInformation[destinations] = obj0;
+                destination.groupInBusInformation[destinations] = copy;
             }
         }
 

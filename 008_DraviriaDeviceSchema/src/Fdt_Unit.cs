@@ -121,16 +121,16 @@ namespace Draviria.DeviceSchema
                 if (reader.NodeType == System.Xml.XmlNodeType.Element) {
                     switch (reader.LocalName) {
                         case "EnumeratorVariable":
-                            Fdt_EnumeratorVariable obj9 = new Fdt_EnumeratorVariable();
-                            obj9.Deserialize(ref reader);
+                            Fdt_EnumeratorVariable enumeratorVariable = new Fdt_EnumeratorVariable();
+                            enumeratorVariable.Deserialize(ref reader);
                             Array.Resize<object>(ref this.fdt_GroupInUnit, this.fdt_GroupInUnit.Length + 1);
-                            this.fdt_GroupInUnit[this.fdt_GroupInUnit.Length - 1] = obj9;
+                            this.fdt_GroupInUnit[this.fdt_GroupInUnit.Length - 1] = enumeratorVariable;
                             break;
                         case "ChannelReference":
-                            Fdt_ChannelReference obj10 = new Fdt_ChannelReference();
-                            obj10.Deserialize(ref reader);
+                            Fdt_ChannelReference channelReference = new Fdt_ChannelReference();
+                            channelReference.Deserialize(ref reader);
                             Array.Resize<object>(ref this.fdt_GroupInUnit, this.fdt_GroupInUnit.Length + 1);
-                            this.fdt_GroupInUnit[this.fdt_GroupInUnit.Length - 1] = obj10;
+                            this.fdt_GroupInUnit[this.fdt_GroupInUnit.Length - 1] = channelReference;
                             break;
                     }
                 }
@@ -147,21 +147,21 @@ namespace Draviria.DeviceSchema
             destination.fdt_writeAccessField = this.fdt_writeAccessField;
             destination.fdt_writeAccessFieldSpecified = this.fdt_writeAccessFieldSpecified;
             
-            foreach (object obj in this.fdt_GroupInUnit) {
-                object obj0 = null;
-                if (obj is Fdt_EnumeratorVariable) {
-                    obj0 = new Fdt_EnumeratorVariable();
-                    ((Fdt_EnumeratorVariable) obj).CopyTo((Fdt_EnumeratorVariable) obj0);
+            foreach (object item in this.fdt_GroupInUnit) {
+                object copy = null;
+                if (item is Fdt_EnumeratorVariable) {
+                    copy = new Fdt_EnumeratorVariable();
+                    ((Fdt_EnumeratorVariable) item).CopyTo((Fdt_EnumeratorVariable) copy);
                 }
                 
-                if (obj is Fdt_ChannelReference) {
-                    obj0 = new Fdt_ChannelReference();
-                    ((Fdt_ChannelReference) obj).CopyTo((Fdt_ChannelReference) obj0);
+                if (item is Fdt_ChannelReference) {
+                    copy = new Fdt_ChannelReference();
+                    ((Fdt_ChannelReference) item).CopyTo((Fdt_ChannelReference) copy);
                 }
                 
                 int destinations = destination.fdt_GroupInUnit.Length;
                 Array.Resize<object>(ref destination.fdt_GroupInUnit, destinations + 1);
-                destination.fdt_GroupInUnit[destinations] = obj0;
+                destination.fdt_GroupInUnit[destinations] = copy;
             }
         }
         

@@ -58,10 +58,10 @@ namespace Draviria.DeviceSchema
                 if (reader.NodeType == System.Xml.XmlNodeType.Element) {
                     switch (reader.LocalName) {
                         case "ChannelReference":
-                            Fdt_ChannelReference obj5 = new Fdt_ChannelReference();
-                            obj5.Deserialize(ref reader);
+                            Fdt_ChannelReference channelReference = new Fdt_ChannelReference();
+                            channelReference.Deserialize(ref reader);
                             Array.Resize<Fdt_ChannelReference>(ref this.fdt_ChannelReferenceField, this.fdt_ChannelReferenceField.Length + 1);
-                            this.fdt_ChannelReferenceField[this.fdt_ChannelReferenceField.Length - 1] = obj5;
+                            this.fdt_ChannelReferenceField[this.fdt_ChannelReferenceField.Length - 1] = channelReference;
                             break;
                     }
                 }
@@ -74,12 +74,12 @@ namespace Draviria.DeviceSchema
         public void CopyTo(fdt_ChannelReferences destination) {
             destination.fdt_nodeIdField = this.fdt_nodeIdField;
  
-            foreach (Fdt_ChannelReference obj in this.fdt_ChannelReferenceField) {
-                Fdt_ChannelReference obj0 = new Fdt_ChannelReference();
-                obj.CopyTo(obj0);
+            foreach (Fdt_ChannelReference item in this.fdt_ChannelReferenceField) {
+                Fdt_ChannelReference copy = new Fdt_ChannelReference();
+                item.CopyTo(copy);
                 int destinations = destination.fdt_ChannelReferenceField.Length;
                 Array.Resize<Fdt_ChannelReference>(ref destination.fdt_ChannelReferenceField, destinations + 1);
-                destination.fdt_ChannelReferenceField[destinations] = obj0;
+                destination.fdt_ChannelReferenceField[destinations] = copy;
             }
         }
         
