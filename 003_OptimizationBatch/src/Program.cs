@@ -16,31 +16,31 @@ namespace OptimizationBatch
 			JetEngine jetEngine = new JetEngineClass();
 
 			string head = "Provider=Microsoft.Jet.OLEDB.4.0;";
-			string path0 = "";
+			string solutionPath = "";
 
-			string path1 = Path.GetTempFileName();
+			string compactedPath = Path.GetTempFileName();
 			// CompactDatabase needs a target that does not exist yet, so the empty file
 			// GetTempFileName creates is removed.
-			File.Delete( path1 );
+			File.Delete( compactedPath );
 
 			// Up to 10 attempts 1000 ms apart, so about ten seconds of waiting for a lock to
 			// clear.
 			for( int i = 0 ; i < COUNT ; i++ ) {
 				try {
 					if( 1 <= args.Length ) {
-						path0 = args[0];
+						solutionPath = args[0];
 					}
 					jetEngine.CompactDatabase(
-						head + "Data Source=" + path0,
-						head + "Data Source=" + path1
+						head + "Data Source=" + solutionPath,
+						head + "Data Source=" + compactedPath
 						);
-					File.Copy( path1, path0, true );
+					File.Copy( compactedPath, solutionPath, true );
 				}
 				catch( Exception ex ) {
 					// A partial copy left by a failed attempt would make the next CompactDatabase
 					// call fail, so it is deleted first.
-					if( File.Exists( path1 ) ) {
-						File.Delete( path1 );
+					if( File.Exists( compactedPath ) ) {
+						File.Delete( compactedPath );
 					}
 					if( i == COUNT - 1 ) {
 						Console.Error.WriteLine( ex.Message );
