@@ -36,19 +36,19 @@ namespace Draviria.DeviceContainer
         {
             nwTopology = ntp;
             string path = Path.Combine(Application.CommonAppDataPath, CATALOG_FILE);
-            DateTime date1 = new DateTime();
+            DateTime commonDate = new DateTime();
             bool commonAccepted = File.Exists(path) && HasAcceptedOwner(path);
             if (commonAccepted)
             {
-                date1 = File.GetLastWriteTime(path);
+                commonDate = File.GetLastWriteTime(path);
             }
             string userPath = Path.Combine(Application.LocalUserAppDataPath, CATALOG_FILE);
-            DateTime date2 = new DateTime();
+            DateTime userDate = new DateTime();
             if (File.Exists(userPath))
             {
-                date2 = File.GetLastWriteTime(userPath);
+                userDate = File.GetLastWriteTime(userPath);
             }
-            if (date2.CompareTo(date1) > 0 || !commonAccepted)
+            if (userDate.CompareTo(commonDate) > 0 || !commonAccepted)
             {
                 path = userPath;
             }

@@ -241,15 +241,15 @@ namespace Draviria.DeviceContainer
             // This form copies the schema files from the application base directory.
             newNetworkTopology(outputFolder, AppDomain.CurrentDomain.SetupInformation.ApplicationBase);
         }
-        public NetworkTopology(string outputFolder,string outputFolder2)
+        public NetworkTopology(string outputFolder,string applicationBase)
         {
-            newNetworkTopology(outputFolder, outputFolder2);
+            newNetworkTopology(outputFolder, applicationBase);
         }
         /// <summary>
         /// コンストラクタのメイン部分
         /// </summary>
         /// <param name="outputFolder">一時ファイル出力先</param>
-        private void newNetworkTopology(string outputFolder, string outputFolder2)
+        private void newNetworkTopology(string outputFolder, string applicationBase)
         {
             //一時ファイル出力先初期化
             if (string.IsNullOrEmpty(outputFolder))
@@ -270,7 +270,7 @@ namespace Draviria.DeviceContainer
             // all instances and for both XML document types.
             MsXmlDocument.SchemaPath = schemaPath;
             XdrSchemaXmlDocument.SchemaPath = schemaPath;
-            string tempSchemasFolder = Path.Combine(outputFolder2, "Schemas\\");
+            string tempSchemasFolder = Path.Combine(applicationBase, "Schemas\\");
             // Schemas are copied before the communication stack and catalog are created. A missing
             // source Schemas folder throws ArgumentException, and the constructor fails.
             CopyDirectoryOnlyNewerFile(tempSchemasFolder, schemaPath);
