@@ -43,10 +43,10 @@ namespace Draviria.DeviceSchema {
                     switch (reader.LocalName)
                     {
                         case "FDT":
-                            DTMChannelFunctionsSchemaFDT arrayfdt_DeviceFunction = new DTMChannelFunctionsSchemaFDT();
-                            arrayfdt_DeviceFunction.Deserialize(ref reader);
+                            DTMChannelFunctionsSchemaFDT fdt = new DTMChannelFunctionsSchemaFDT();
+                            fdt.Deserialize(ref reader);
                             System.Array.Resize(ref this.itemsField, this.itemsField.Length + 1);
-                            this.itemsField[this.itemsField.Length - 1] = arrayfdt_DeviceFunction;
+                            this.itemsField[this.itemsField.Length - 1] = fdt;
                             break;
                     }
 

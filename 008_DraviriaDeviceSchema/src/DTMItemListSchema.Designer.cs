@@ -124,16 +124,16 @@ namespace Draviria.DeviceSchema
                     switch (reader.LocalName)
                     {
                         case "DtmItemInfo":
-                            DTMItemListSchemaDtmItemInfo item0 = new DTMItemListSchemaDtmItemInfo();
-                            item0.Deserialize(ref reader);
+                            DTMItemListSchemaDtmItemInfo dtmItemInfo = new DTMItemListSchemaDtmItemInfo();
+                            dtmItemInfo.Deserialize(ref reader);
                             Array.Resize<DTMItemListSchemaDtmItemInfo>(ref this.dtmItemInfoField, this.dtmItemInfoField.Length + 1);
-                            this.dtmItemInfoField[this.dtmItemInfoField.Length - 1] = item0;
+                            this.dtmItemInfoField[this.dtmItemInfoField.Length - 1] = dtmItemInfo;
                             break;
                         case "DtmItemInfoGroup":
-                            DTMItemListSchemaDtmItemInfoGroup item1 = new DTMItemListSchemaDtmItemInfoGroup();
-                            item1.Deserialize(ref reader);
+                            DTMItemListSchemaDtmItemInfoGroup dtmItemInfoGroup = new DTMItemListSchemaDtmItemInfoGroup();
+                            dtmItemInfoGroup.Deserialize(ref reader);
                             Array.Resize<DTMItemListSchemaDtmItemInfoGroup>(ref this.dtmItemInfoGroupField, this.dtmItemInfoGroupField.Length + 1);
-                            this.dtmItemInfoGroupField[this.dtmItemInfoGroupField.Length - 1] = item1;
+                            this.dtmItemInfoGroupField[this.dtmItemInfoGroupField.Length - 1] = dtmItemInfoGroup;
                             break;
 
                     }
@@ -407,30 +407,30 @@ namespace Draviria.DeviceSchema
                     switch (reader.LocalName)
                     {
                         case "SemanticInformation":
-                            Fdt_SemanticInformation item0 = new Fdt_SemanticInformation();
-                            item0.Deserialize(ref reader);
+                            Fdt_SemanticInformation semanticInformation = new Fdt_SemanticInformation();
+                            semanticInformation.Deserialize(ref reader);
                             Array.Resize<Fdt_SemanticInformation>(ref this.fdt_SemanticInformationField, this.fdt_SemanticInformationField.Length + 1);
-                            this.fdt_SemanticInformationField[this.fdt_SemanticInformationField.Length - 1] = item0;
+                            this.fdt_SemanticInformationField[this.fdt_SemanticInformationField.Length - 1] = semanticInformation;
                             break;
                         case "ItemKind":
-                            DTMItemListSchemaItemKind item1 = new DTMItemListSchemaItemKind();
-                            item1.Deserialize(ref reader);
+                            DTMItemListSchemaItemKind itemKind = new DTMItemListSchemaItemKind();
+                            itemKind.Deserialize(ref reader);
                             Array.Resize<DTMItemListSchemaItemKind>(ref this.itemKindField, this.itemKindField.Length + 1);
-                            this.itemKindField[this.itemKindField.Length - 1] = item1;
+                            this.itemKindField[this.itemKindField.Length - 1] = itemKind;
                             break;
                         case "UnitDescription":
                             this.unitDescriptionField = new DTMItemListSchemaUnitDescription();
                             this.unitDescriptionField.Deserialize(ref reader);
                             break;
                         case "RangeDescriptions":
-                            DTMItemListSchemaRangeDescriptions item2 = new DTMItemListSchemaRangeDescriptions();
-                            item2.Deserialize(ref reader);
-                            this.groupInDtmItemInfoField = item2;
+                            DTMItemListSchemaRangeDescriptions rangeDescriptions = new DTMItemListSchemaRangeDescriptions();
+                            rangeDescriptions.Deserialize(ref reader);
+                            this.groupInDtmItemInfoField = rangeDescriptions;
                             break;
                         case "ValueDescription":
-                            DTMItemListSchemaValueDescription item3 = new DTMItemListSchemaValueDescription();
-                            item3.Deserialize(ref reader);
-                            this.groupInDtmItemInfoField = item3;
+                            DTMItemListSchemaValueDescription valueDescription = new DTMItemListSchemaValueDescription();
+                            valueDescription.Deserialize(ref reader);
+                            this.groupInDtmItemInfoField = valueDescription;
                             break;
 
                     }
@@ -557,22 +557,22 @@ namespace Draviria.DeviceSchema
                     switch (reader.LocalName)
                     {
                         case "SemanticInformation":
-                            Fdt_SemanticInformation item0 = new Fdt_SemanticInformation();
-                            item0.Deserialize(ref reader);
+                            Fdt_SemanticInformation semanticInformation = new Fdt_SemanticInformation();
+                            semanticInformation.Deserialize(ref reader);
                             Array.Resize<Fdt_SemanticInformation>(ref this.fdt_SemanticInformationField, this.fdt_SemanticInformationField.Length + 1);
-                            this.fdt_SemanticInformationField[this.fdt_SemanticInformationField.Length - 1] = item0;
+                            this.fdt_SemanticInformationField[this.fdt_SemanticInformationField.Length - 1] = semanticInformation;
                             break;
                         case "DtmItemInfo":
-                            DTMItemListSchemaDtmItemInfo item1 = new DTMItemListSchemaDtmItemInfo();
-                            item1.Deserialize(ref reader);
+                            DTMItemListSchemaDtmItemInfo dtmItemInfo = new DTMItemListSchemaDtmItemInfo();
+                            dtmItemInfo.Deserialize(ref reader);
                             Array.Resize<DTMItemListSchemaDtmItemInfo>(ref this.dtmItemInfoField, this.dtmItemInfoField.Length + 1);
-                            this.dtmItemInfoField[this.dtmItemInfoField.Length - 1] = item1;
+                            this.dtmItemInfoField[this.dtmItemInfoField.Length - 1] = dtmItemInfo;
                             break;
                         case "DtmItemInfoGroup":
-                            DTMItemListSchemaDtmItemInfoGroup item2 = new DTMItemListSchemaDtmItemInfoGroup();
-                            item2.Deserialize(ref reader);
+                            DTMItemListSchemaDtmItemInfoGroup dtmItemInfoGroup = new DTMItemListSchemaDtmItemInfoGroup();
+                            dtmItemInfoGroup.Deserialize(ref reader);
                             Array.Resize<DTMItemListSchemaDtmItemInfoGroup>(ref this.dtmItemInfoGroupField, this.dtmItemInfoGroupField.Length + 1);
-                            this.dtmItemInfoGroupField[this.dtmItemInfoGroupField.Length - 1] = item2;
+                            this.dtmItemInfoGroupField[this.dtmItemInfoGroupField.Length - 1] = dtmItemInfoGroup;
                             break;
 
                     }
@@ -679,24 +679,24 @@ namespace Draviria.DeviceSchema
                     switch (reader.LocalName)
                     {
                         case "TimeStamp":
-                            DTMItemListSchemaTimeStamp item0 = new DTMItemListSchemaTimeStamp();
-                            item0.Deserialize(ref reader);
-                            this.timeStampField = item0;
+                            DTMItemListSchemaTimeStamp timeStamp = new DTMItemListSchemaTimeStamp();
+                            timeStamp.Deserialize(ref reader);
+                            this.timeStampField = timeStamp;
                             break;
                         case "Quality":
-                            DTMItemListSchemaQuality item1 = new DTMItemListSchemaQuality();
-                            item1.Deserialize(ref reader);
-                            this.qualityField = item1;
+                            DTMItemListSchemaQuality quality = new DTMItemListSchemaQuality();
+                            quality.Deserialize(ref reader);
+                            this.qualityField = quality;
                             break;
                         case "Variant":
-                            Fdt_Variant item2 = new Fdt_Variant();
-                            item2.Deserialize(ref reader);
-                            this.groupInDtmItemField = item2;
+                            Fdt_Variant variant = new Fdt_Variant();
+                            variant.Deserialize(ref reader);
+                            this.groupInDtmItemField = variant;
                             break;
                         case "ItemError":
-                            DTMItemListSchemaItemError item3 = new DTMItemListSchemaItemError();
-                            item3.Deserialize(ref reader);
-                            this.groupInDtmItemField = item3;
+                            DTMItemListSchemaItemError itemError = new DTMItemListSchemaItemError();
+                            itemError.Deserialize(ref reader);
+                            this.groupInDtmItemField = itemError;
                             break;
 
                     }
@@ -900,16 +900,16 @@ namespace Draviria.DeviceSchema
                     switch (reader.LocalName)
                     {
                         case "ItemReference":
-                            DTMItemListSchemaItemReference item0 = new DTMItemListSchemaItemReference();
-                            item0.Deserialize(ref reader);
+                            DTMItemListSchemaItemReference itemReference = new DTMItemListSchemaItemReference();
+                            itemReference.Deserialize(ref reader);
                             Array.Resize<object>(ref this.groupInUnitDescriptionField, this.groupInUnitDescriptionField.Length + 1);
-                            this.groupInUnitDescriptionField[this.groupInUnitDescriptionField.Length - 1] = item0;
+                            this.groupInUnitDescriptionField[this.groupInUnitDescriptionField.Length - 1] = itemReference;
                             break;
                         case "EnumeratorEntry":
-                            Fdt_EnumeratorEntry item1 = new Fdt_EnumeratorEntry();
-                            item1.Deserialize(ref reader);
+                            Fdt_EnumeratorEntry enumeratorEntry = new Fdt_EnumeratorEntry();
+                            enumeratorEntry.Deserialize(ref reader);
                             Array.Resize<object>(ref this.groupInUnitDescriptionField, this.groupInUnitDescriptionField.Length + 1);
-                            this.groupInUnitDescriptionField[this.groupInUnitDescriptionField.Length - 1] = item1;
+                            this.groupInUnitDescriptionField[this.groupInUnitDescriptionField.Length - 1] = enumeratorEntry;
                             break;
 
                     }

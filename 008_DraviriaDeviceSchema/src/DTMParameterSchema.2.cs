@@ -391,22 +391,22 @@ namespace Draviria.DeviceSchema
                             this.fdt_ChannelReferencesField[this.fdt_ChannelReferencesField.Length - 1] = assign;
                             break;
                         case "BusInformation":
-                            DTMParameterSchemaBusInformation assign1 = new DTMParameterSchemaBusInformation();
-                            assign1.Deserialize(ref reader);
+                            DTMParameterSchemaBusInformation busInformation = new DTMParameterSchemaBusInformation();
+                            busInformation.Deserialize(ref reader);
                             System.Array.Resize<DTMParameterSchemaBusInformation>(ref this.busInformationField, this.busInformationField.Length + 1);
-                            this.busInformationField[this.busInformationField.Length - 1] = assign1;
+                            this.busInformationField[this.busInformationField.Length - 1] = busInformation;
                             break;
                         case "InternalTopology":
-                            DTMParameterSchemaInternalTopology assign2 = new DTMParameterSchemaInternalTopology();
-                            assign2.Deserialize(ref reader);
+                            DTMParameterSchemaInternalTopology internalTopology = new DTMParameterSchemaInternalTopology();
+                            internalTopology.Deserialize(ref reader);
                             System.Array.Resize<DTMParameterSchemaInternalTopology>(ref this.internalTopologyField, this.internalTopologyField.Length + 1);
-                            this.internalTopologyField[this.internalTopologyField.Length - 1] = assign2;
+                            this.internalTopologyField[this.internalTopologyField.Length - 1] = internalTopology;
                             break;
                         case "ExportedVariables":
-                            DTMParameterSchemaExportedVariables assign3 = new DTMParameterSchemaExportedVariables();
-                            assign3.Deserialize(ref reader);
+                            DTMParameterSchemaExportedVariables exportedVariables = new DTMParameterSchemaExportedVariables();
+                            exportedVariables.Deserialize(ref reader);
                             System.Array.Resize<DTMParameterSchemaExportedVariables>(ref this.exportedVariablesField, this.exportedVariablesField.Length + 1);
-                            this.exportedVariablesField[this.exportedVariablesField.Length - 1] = assign3;
+                            this.exportedVariablesField[this.exportedVariablesField.Length - 1] = exportedVariables;
                             break;
                     }
                 }
@@ -609,10 +609,10 @@ namespace Draviria.DeviceSchema
                             this.busInformationField[this.busInformationField.Length - 1] = assign;
                             break;
                         case "InternalChannel":
-                            DTMParameterSchemaInternalChannel assign1 = new DTMParameterSchemaInternalChannel();
-                            assign1.Deserialize(ref reader);
+                            DTMParameterSchemaInternalChannel internalChannel = new DTMParameterSchemaInternalChannel();
+                            internalChannel.Deserialize(ref reader);
                             System.Array.Resize<DTMParameterSchemaInternalChannel>(ref this.internalChannelField, this.internalChannelField.Length + 1);
-                            this.internalChannelField[this.internalChannelField.Length - 1] = assign1;
+                            this.internalChannelField[this.internalChannelField.Length - 1] = internalChannel;
                             break;
                     }
                 }

@@ -130,22 +130,22 @@ namespace Draviria.DeviceSchema
 				switch (reader.LocalName)
 				{
 				case "SemanticInformation":
-					Fdt_SemanticInformation temp_0 = new Fdt_SemanticInformation();
-					temp_0.Deserialize(ref reader);
+					Fdt_SemanticInformation semanticInformation = new Fdt_SemanticInformation();
+					semanticInformation.Deserialize(ref reader);
 					System.Array.Resize<Fdt_SemanticInformation>(ref this.fdt_SemanticInformationField, this.fdt_SemanticInformationField.Length + 1);
-					this.fdt_SemanticInformationField[this.fdt_SemanticInformationField.Length - 1] = temp_0;
+					this.fdt_SemanticInformationField[this.fdt_SemanticInformationField.Length - 1] = semanticInformation;
 					break;
 				case "DtmVariables":
-					Fdt_DtmVariables temp_1 = new Fdt_DtmVariables();
-					temp_1.Deserialize(ref reader);
+					Fdt_DtmVariables dtmVariables = new Fdt_DtmVariables();
+					dtmVariables.Deserialize(ref reader);
 					System.Array.Resize<object>(ref this.fdt_GroupInDtmVariables, this.fdt_GroupInDtmVariables.Length + 1);
-					this.fdt_GroupInDtmVariables[this.fdt_GroupInDtmVariables.Length - 1] = temp_1;
+					this.fdt_GroupInDtmVariables[this.fdt_GroupInDtmVariables.Length - 1] = dtmVariables;
 					break;
 				case "DtmVariable":
-					Fdt_DtmVariable temp_2 = new Fdt_DtmVariable();
-					temp_2.Deserialize(ref reader);
+					Fdt_DtmVariable dtmVariable = new Fdt_DtmVariable();
+					dtmVariable.Deserialize(ref reader);
 					System.Array.Resize<object>(ref this.fdt_GroupInDtmVariables, this.fdt_GroupInDtmVariables.Length + 1);
-					this.fdt_GroupInDtmVariables[this.fdt_GroupInDtmVariables.Length - 1] = temp_2;
+					this.fdt_GroupInDtmVariables[this.fdt_GroupInDtmVariables.Length - 1] = dtmVariable;
 					break;
 				}
 			}
@@ -342,14 +342,14 @@ namespace Draviria.DeviceSchema
 				switch (reader.LocalName)
 				{
 				case "CompareResult":
-					DTMOnlineCompareSchemaCompareResult temp_0 = new DTMOnlineCompareSchemaCompareResult();
-					temp_0.Deserialize(ref reader);
-					this.groupInFDTField = temp_0;
+					DTMOnlineCompareSchemaCompareResult compareResult = new DTMOnlineCompareSchemaCompareResult();
+					compareResult.Deserialize(ref reader);
+					this.groupInFDTField = compareResult;
 					break;
 				case "CommunicationError":
-					Fdt_CommunicationError temp_1 = new Fdt_CommunicationError();
-					temp_1.Deserialize(ref reader);
-					this.groupInFDTField = temp_1;
+					Fdt_CommunicationError communicationError = new Fdt_CommunicationError();
+					communicationError.Deserialize(ref reader);
+					this.groupInFDTField = communicationError;
 					break;
 				}
 			}
@@ -701,19 +701,19 @@ namespace Draviria.DeviceSchema
 				switch (reader.LocalName)
 				{
 				case "DtmItemInfoList":
-					DTMItemListSchemaDtmItemInfoList temp_0 = new DTMItemListSchemaDtmItemInfoList();
-					temp_0.Deserialize(ref reader);
-					this.groupInFDTField = temp_0;
+					DTMItemListSchemaDtmItemInfoList dtmItemInfoList = new DTMItemListSchemaDtmItemInfoList();
+					dtmItemInfoList.Deserialize(ref reader);
+					this.groupInFDTField = dtmItemInfoList;
 					break;
 				case "DtmItemList":
-					DTMItemListSchemaDtmItemList temp_1 = new DTMItemListSchemaDtmItemList();
-					temp_1.Deserialize(ref reader);
-					this.groupInFDTField = temp_1;
+					DTMItemListSchemaDtmItemList dtmItemList = new DTMItemListSchemaDtmItemList();
+					dtmItemList.Deserialize(ref reader);
+					this.groupInFDTField = dtmItemList;
 					break;
 				case "DtmItemSelectionList":
-					DTMItemListSchemaDtmItemSelectionList temp_2 = new DTMItemListSchemaDtmItemSelectionList();
-					temp_2.Deserialize(ref reader);
-					this.groupInFDTField = temp_2;
+					DTMItemListSchemaDtmItemSelectionList dtmItemSelectionList = new DTMItemListSchemaDtmItemSelectionList();
+					dtmItemSelectionList.Deserialize(ref reader);
+					this.groupInFDTField = dtmItemSelectionList;
 					break;
 				}
 			}
@@ -799,10 +799,10 @@ namespace Draviria.DeviceSchema
 				switch (reader.LocalName)
 				{
 				case "DtmItemSelection":
-					DTMItemListSchemaDtmItemSelection temp_0 = new DTMItemListSchemaDtmItemSelection();
-					temp_0.Deserialize(ref reader);
+					DTMItemListSchemaDtmItemSelection dtmItemSelection = new DTMItemListSchemaDtmItemSelection();
+					dtmItemSelection.Deserialize(ref reader);
 					System.Array.Resize<DTMItemListSchemaDtmItemSelection>(ref this.dtmItemSelectionField, this.dtmItemSelectionField.Length + 1);
-					this.dtmItemSelectionField[this.dtmItemSelectionField.Length - 1] = temp_0;
+					this.dtmItemSelectionField[this.dtmItemSelectionField.Length - 1] = dtmItemSelection;
 					break;
 				}
 			}
@@ -854,10 +854,10 @@ namespace Draviria.DeviceSchema
 				switch (reader.LocalName)
 				{
 				case "DtmItem":
-					DTMItemListSchemaDtmItem temp_0 = new DTMItemListSchemaDtmItem();
-					temp_0.Deserialize(ref reader);
+					DTMItemListSchemaDtmItem dtmItem = new DTMItemListSchemaDtmItem();
+					dtmItem.Deserialize(ref reader);
 					System.Array.Resize<DTMItemListSchemaDtmItem>(ref this.dtmItemField, this.dtmItemField.Length + 1);
-					this.dtmItemField[this.dtmItemField.Length - 1] = temp_0;
+					this.dtmItemField[this.dtmItemField.Length - 1] = dtmItem;
 					break;
 				}
 			}

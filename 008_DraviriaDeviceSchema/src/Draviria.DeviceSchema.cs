@@ -115,12 +115,12 @@ namespace Draviria.DeviceSchema
             // Each row is {prefix, schema file name}, and the namespace is "x-schema:" plus the
             // file name. The empty prefix on the second row makes that schema the default
             // namespace.
-            string[,] textArray1 = new string[2, 2];
-            textArray1[0, 0] = "fdt";
-            textArray1[0, 1] = "FDTDataTypesSchema.xml";
-            textArray1[1, 0] = "";
-            textArray1[1, 1] = "FDTUserInformationSchema.xml";
-            this.schemasName = textArray1;
+            string[,] schemas = new string[2, 2];
+            schemas[0, 0] = "fdt";
+            schemas[0, 1] = "FDTDataTypesSchema.xml";
+            schemas[1, 0] = "";
+            schemas[1, 1] = "FDTUserInformationSchema.xml";
+            this.schemasName = schemas;
             this.itemsField = new FDTUserInformationSchemaFDT[0];
         }
 

@@ -63,10 +63,10 @@ namespace Draviria.DeviceSchema {
                 if (reader.NodeType == System.Xml.XmlNodeType.Element)
                     switch (reader.LocalName) {
                     case "DeviceTypeVariant":
-                        Fdt_DeviceTypeVariant arrayfdt_DeviceTypeVariant = new Fdt_DeviceTypeVariant();
-                        arrayfdt_DeviceTypeVariant.Deserialize(ref reader);
+                        Fdt_DeviceTypeVariant deviceTypeVariant = new Fdt_DeviceTypeVariant();
+                        deviceTypeVariant.Deserialize(ref reader);
                         System.Array.Resize(ref this.fdt_DeviceTypeVariantField, this.fdt_DeviceTypeVariantField.Length + 1);
-                        this.fdt_DeviceTypeVariantField[this.fdt_DeviceTypeVariantField.Length - 1] = arrayfdt_DeviceTypeVariant;
+                        this.fdt_DeviceTypeVariantField[this.fdt_DeviceTypeVariantField.Length - 1] = deviceTypeVariant;
                         break;
                     }
         
@@ -475,22 +475,22 @@ namespace Draviria.DeviceSchema {
                 if (reader.NodeType == System.Xml.XmlNodeType.Element)
                     switch (reader.LocalName) {
                     case "DocumentFile":
-                        Fdt_DocumentFile arrayfdt_DocumentFile = new Fdt_DocumentFile();
-                        arrayfdt_DocumentFile.Deserialize(ref reader);
+                        Fdt_DocumentFile documentFile = new Fdt_DocumentFile();
+                        documentFile.Deserialize(ref reader);
                         System.Array.Resize(ref this.fdt_GroupInDtmDocument, this.fdt_GroupInDtmDocument.Length + 1);
-                        this.fdt_GroupInDtmDocument[this.fdt_GroupInDtmDocument.Length - 1] = arrayfdt_DocumentFile;
+                        this.fdt_GroupInDtmDocument[this.fdt_GroupInDtmDocument.Length - 1] = documentFile;
                         break;
                     case "DocumentUrl":
-                        Fdt_DocumentUrl arrayfdt_DocumentUrl = new Fdt_DocumentUrl();
-                        arrayfdt_DocumentUrl.Deserialize(ref reader);
+                        Fdt_DocumentUrl documentUrl = new Fdt_DocumentUrl();
+                        documentUrl.Deserialize(ref reader);
                         System.Array.Resize(ref this.fdt_GroupInDtmDocument, this.fdt_GroupInDtmDocument.Length + 1);
-                        this.fdt_GroupInDtmDocument[this.fdt_GroupInDtmDocument.Length - 1] = arrayfdt_DocumentUrl;
+                        this.fdt_GroupInDtmDocument[this.fdt_GroupInDtmDocument.Length - 1] = documentUrl;
                         break;
                     case "DocumentExe":
-                        Fdt_DocumentExe arrayfdt_DocumentExe = new Fdt_DocumentExe();
-                        arrayfdt_DocumentExe.Deserialize(ref reader);
+                        Fdt_DocumentExe documentExe = new Fdt_DocumentExe();
+                        documentExe.Deserialize(ref reader);
                         System.Array.Resize(ref this.fdt_GroupInDtmDocument, this.fdt_GroupInDtmDocument.Length + 1);
-                        this.fdt_GroupInDtmDocument[this.fdt_GroupInDtmDocument.Length - 1] = arrayfdt_DocumentExe;
+                        this.fdt_GroupInDtmDocument[this.fdt_GroupInDtmDocument.Length - 1] = documentExe;
                         break;
                     }
         

@@ -183,34 +183,34 @@ namespace Draviria.DeviceSchema
                             statusField[statusField.Length - 1] = p;
                             break;
                         case "Function":
-                            DTMChannelFunctionsSchemaFunction p1 = new DTMChannelFunctionsSchemaFunction();
-                            p1.Deserialize(ref reader);
+                            DTMChannelFunctionsSchemaFunction function = new DTMChannelFunctionsSchemaFunction();
+                            function.Deserialize(ref reader);
                             System.Array.Resize(ref this.groupSingleInFunctions, this.groupSingleInFunctions.Length + 1);
-                            groupSingleInFunctions[groupSingleInFunctions.Length - 1] = p1;
+                            groupSingleInFunctions[groupSingleInFunctions.Length - 1] = function;
                             break;
                         case "Document":
-                            DTMChannelFunctionsSchemaDocument p2 = new DTMChannelFunctionsSchemaDocument();
-                            p2.Deserialize(ref reader);
+                            DTMChannelFunctionsSchemaDocument document = new DTMChannelFunctionsSchemaDocument();
+                            document.Deserialize(ref reader);
                             System.Array.Resize(ref this.groupSingleInFunctions, this.groupSingleInFunctions.Length + 1);
-                            groupSingleInFunctions[groupSingleInFunctions.Length - 1] = p2;
+                            groupSingleInFunctions[groupSingleInFunctions.Length - 1] = document;
                             break;
                         case "StandardFunction":
-                            DTMChannelFunctionsSchemaStandardFunction p3 = new DTMChannelFunctionsSchemaStandardFunction();
-                            p3.Deserialize(ref reader);
+                            DTMChannelFunctionsSchemaStandardFunction standardFunction = new DTMChannelFunctionsSchemaStandardFunction();
+                            standardFunction.Deserialize(ref reader);
                             System.Array.Resize(ref this.groupSingleInFunctions, this.groupSingleInFunctions.Length + 1);
-                            groupSingleInFunctions[groupSingleInFunctions.Length - 1] = p3;
+                            groupSingleInFunctions[groupSingleInFunctions.Length - 1] = standardFunction;
                             break;
                         case "Functions":
-                            DTMChannelFunctionsSchemaFunctions p4 = new DTMChannelFunctionsSchemaFunctions();
-                            p4.Deserialize(ref reader);
+                            DTMChannelFunctionsSchemaFunctions functions = new DTMChannelFunctionsSchemaFunctions();
+                            functions.Deserialize(ref reader);
                             System.Array.Resize(ref this.groupCollectionInFunctions, this.groupCollectionInFunctions.Length + 1);
-                            groupCollectionInFunctions[groupCollectionInFunctions.Length - 1] = p4;
+                            groupCollectionInFunctions[groupCollectionInFunctions.Length - 1] = functions;
                             break;
                         case "StandardFunctions":
-                            DTMChannelFunctionsSchemaStandardFunctions p5 = new DTMChannelFunctionsSchemaStandardFunctions();
-                            p5.Deserialize(ref reader);
+                            DTMChannelFunctionsSchemaStandardFunctions standardFunctions = new DTMChannelFunctionsSchemaStandardFunctions();
+                            standardFunctions.Deserialize(ref reader);
                             System.Array.Resize(ref this.groupCollectionInFunctions, this.groupCollectionInFunctions.Length + 1);
-                            groupCollectionInFunctions[groupCollectionInFunctions.Length - 1] = p5;
+                            groupCollectionInFunctions[groupCollectionInFunctions.Length - 1] = standardFunctions;
                             break;
                     }
                 }
@@ -379,16 +379,16 @@ namespace Draviria.DeviceSchema
                             iconField[iconField.Length - 1] = p;
                             break;
                         case "MimeType":
-                            DTMChannelFunctionsSchemaMimeType p1 = new DTMChannelFunctionsSchemaMimeType();
-                            p1.Deserialize(ref reader);
+                            DTMChannelFunctionsSchemaMimeType mimeType = new DTMChannelFunctionsSchemaMimeType();
+                            mimeType.Deserialize(ref reader);
                             System.Array.Resize(ref this.groupInDocument, this.groupInDocument.Length + 1);
-                            groupInDocument[groupInDocument.Length - 1] = p1;
+                            groupInDocument[groupInDocument.Length - 1] = mimeType;
                             break;
                         case "OpenWith":
-                            DTMChannelFunctionsSchemaOpenWith p2 = new DTMChannelFunctionsSchemaOpenWith();
-                            p2.Deserialize(ref reader);
+                            DTMChannelFunctionsSchemaOpenWith openWith = new DTMChannelFunctionsSchemaOpenWith();
+                            openWith.Deserialize(ref reader);
                             System.Array.Resize(ref this.groupInDocument, this.groupInDocument.Length + 1);
-                            groupInDocument[groupInDocument.Length - 1] = p2;
+                            groupInDocument[groupInDocument.Length - 1] = openWith;
                             break;
                     }
                 }
@@ -703,16 +703,16 @@ namespace Draviria.DeviceSchema
                             iconField[iconField.Length - 1] = p;
                             break;
                         case "Status":
-                            DTMChannelFunctionsSchemaStatus p1 = new DTMChannelFunctionsSchemaStatus();
-                            p1.Deserialize(ref reader);
+                            DTMChannelFunctionsSchemaStatus status = new DTMChannelFunctionsSchemaStatus();
+                            status.Deserialize(ref reader);
                             System.Array.Resize(ref this.statusField, this.statusField.Length + 1);
-                            statusField[statusField.Length - 1] = p1;
+                            statusField[statusField.Length - 1] = status;
                             break;
                         case "FDTApplicationIds":
-                            AppId_FDTApplicationIds p2 = new AppId_FDTApplicationIds();
-                            p2.Deserialize(ref reader);
+                            AppId_FDTApplicationIds fdtApplicationIds = new AppId_FDTApplicationIds();
+                            fdtApplicationIds.Deserialize(ref reader);
                             System.Array.Resize(ref this.fDTApplicationIdsField, this.fDTApplicationIdsField.Length + 1);
-                            fDTApplicationIdsField[fDTApplicationIdsField.Length - 1] = p2;
+                            fDTApplicationIdsField[fDTApplicationIdsField.Length - 1] = fdtApplicationIds;
                             break;
                     }
                 }
@@ -1023,16 +1023,16 @@ namespace Draviria.DeviceSchema
                             iconField[iconField.Length - 1] = p;
                             break;
                         case "Status":
-                            DTMChannelFunctionsSchemaStatus p1 = new DTMChannelFunctionsSchemaStatus();
-                            p1.Deserialize(ref reader);
+                            DTMChannelFunctionsSchemaStatus status = new DTMChannelFunctionsSchemaStatus();
+                            status.Deserialize(ref reader);
                             System.Array.Resize(ref this.statusField, this.statusField.Length + 1);
-                            statusField[statusField.Length - 1] = p1;
+                            statusField[statusField.Length - 1] = status;
                             break;
                         case "ApplicationId":
-                            AppId_ApplicationId p2 = new AppId_ApplicationId();
-                            p2.Deserialize(ref reader);
+                            AppId_ApplicationId applicationId = new AppId_ApplicationId();
+                            applicationId.Deserialize(ref reader);
                             System.Array.Resize(ref this.applicationIdField, this.applicationIdField.Length + 1);
-                            applicationIdField[applicationIdField.Length - 1] = p2;
+                            applicationIdField[applicationIdField.Length - 1] = applicationId;
                             break;
 
                     }
@@ -1208,22 +1208,22 @@ namespace Draviria.DeviceSchema
                             appId_ApplicationIdField[appId_ApplicationIdField.Length - 1] = p;
                             break;
                         case "Status":
-                            DTMChannelFunctionsSchemaStatus p1 = new DTMChannelFunctionsSchemaStatus();
-                            p1.Deserialize(ref reader);
+                            DTMChannelFunctionsSchemaStatus status = new DTMChannelFunctionsSchemaStatus();
+                            status.Deserialize(ref reader);
                             System.Array.Resize(ref this.statusField, this.statusField.Length + 1);
-                            statusField[statusField.Length - 1] = p1;
+                            statusField[statusField.Length - 1] = status;
                             break;
                         case "Function":
-                            DTMChannelFunctionsSchemaFunction p2 = new DTMChannelFunctionsSchemaFunction();
-                            p2.Deserialize(ref reader);
+                            DTMChannelFunctionsSchemaFunction function = new DTMChannelFunctionsSchemaFunction();
+                            function.Deserialize(ref reader);
                             System.Array.Resize(ref this.groupInDTMChannelFunctionsSchemaStandardFunctions, this.groupInDTMChannelFunctionsSchemaStandardFunctions.Length + 1);
-                            groupInDTMChannelFunctionsSchemaStandardFunctions[groupInDTMChannelFunctionsSchemaStandardFunctions.Length - 1] = p2;
+                            groupInDTMChannelFunctionsSchemaStandardFunctions[groupInDTMChannelFunctionsSchemaStandardFunctions.Length - 1] = function;
                             break;
                         case "Functions":
-                            DTMChannelFunctionsSchemaFunctions p3 = new DTMChannelFunctionsSchemaFunctions();
-                            p3.Deserialize(ref reader);
+                            DTMChannelFunctionsSchemaFunctions functions = new DTMChannelFunctionsSchemaFunctions();
+                            functions.Deserialize(ref reader);
                             System.Array.Resize(ref this.groupInDTMChannelFunctionsSchemaStandardFunctions, this.groupInDTMChannelFunctionsSchemaStandardFunctions.Length + 1);
-                            groupInDTMChannelFunctionsSchemaStandardFunctions[groupInDTMChannelFunctionsSchemaStandardFunctions.Length - 1] = p3;
+                            groupInDTMChannelFunctionsSchemaStandardFunctions[groupInDTMChannelFunctionsSchemaStandardFunctions.Length - 1] = functions;
                             break;
 
                     }
