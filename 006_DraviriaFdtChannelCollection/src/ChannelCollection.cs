@@ -11,7 +11,7 @@ namespace Draviria.FdtChannelCollection
 
         public new System.Collections.IEnumerator GetEnumerator()
         {
-            return ((System.Collections.IEnumerator)base.GetEnumerator());
+            return base.GetEnumerator();
         }
 
         public FDT.IFdtChannel get_Item(ref object pvarIndex)
