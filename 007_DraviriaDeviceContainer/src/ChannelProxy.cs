@@ -92,7 +92,7 @@ namespace Draviria.DeviceContainer
                 string protocolTypeNames = comIFdtCommunication.GetSupportedProtocols();
                 MsXmlDocument document = new MsXmlDocument(schemasName);
                 document.LoadXmlDoc(protocolTypeNames);
-                IDictionary<string, string> protocols = document.GetElmentsAttrValue("//FDT/fdt:BusCategories/fdt:BusCategory",
+                IDictionary<string, string> protocols = document.GetElementsAttrValue("//FDT/fdt:BusCategories/fdt:BusCategory",
                     "busCategory", "busCategoryName"); //To get all the support protocol's name and uuid.
                 supportProtocols.Clear();
                 foreach (string uuid in protocols.Keys)

@@ -68,38 +68,38 @@ namespace Draviria.DeviceContainer
         }
 
         /// <summary>
-        /// Maps the attr1 value to the attr2 value for each node found. Nodes without attr1 are
-        /// skipped, a missing attr2 gives an empty string, and for a repeated attr1 value the first
+        /// Maps the keyAttribute value to the valueAttribute value for each node found. Nodes without keyAttribute are
+        /// skipped, a missing valueAttribute gives an empty string, and for a repeated keyAttribute value the first
         /// node wins.
         /// </summary>
-        public IDictionary<string, string> GetElmentsAttrValue(string xPath, string attr1, string attr2)
+        public IDictionary<string, string> GetElementsAttrValue(string xPath, string keyAttribute, string valueAttribute)
         {
             IDictionary<string, string> elementsValue = new Dictionary<string, string>();
             IXMLDOMNodeList nodeList = domDocument.selectNodes(xPath);
 
             foreach (IXMLDOMNode node in nodeList)
             {
-                string value1 = string.Empty;
-                string value2 = string.Empty;
+                string key = string.Empty;
+                string value = string.Empty;
 
                 foreach (IXMLDOMNode attribute in node.attributes)
                 {
-                    if (attribute.nodeName == attr1)
+                    if (attribute.nodeName == keyAttribute)
                     {
-                        value1 = attribute.text;
+                        key = attribute.text;
                     }
 
-                    if (attribute.nodeName == attr2)
+                    if (attribute.nodeName == valueAttribute)
                     {
-                        value2 = attribute.text;
+                        value = attribute.text;
                     }
                 }
 
-                if (value1 != string.Empty)
+                if (key != string.Empty)
                 {
-                    if (!elementsValue.ContainsKey(value1))
+                    if (!elementsValue.ContainsKey(key))
                     {
-                        elementsValue.Add(value1, value2);
+                        elementsValue.Add(key, value);
                     }
                 }
             }

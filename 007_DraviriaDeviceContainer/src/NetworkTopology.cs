@@ -2053,51 +2053,51 @@ namespace Draviria.DeviceContainer
         /// <param name="arg">送信元</param>
         internal void FireEvent(string name, object sender, FdtEventArgs arg)
         {
-            EventHandler<FdtEventArgs> hEvent = null;
-            EventHandler<FdtEventArgs> hEvent2 = null;
-            // The name decides the mode. Events stored in hEvent run synchronously on the calling
-            // thread, and those in hEvent2 are started asynchronously. "DtmProgressEvent" goes
+            EventHandler<FdtEventArgs> syncHandler = null;
+            EventHandler<FdtEventArgs> asyncHandler = null;
+            // The name decides the mode. Events stored in syncHandler run synchronously on the calling
+            // thread, and those in asyncHandler are started asynchronously. "DtmProgressEvent" goes
             // asynchronous while "DtmProgressEventSync" raises the same event synchronously. An
             // unknown name raises nothing. "ReleaseDtmCallback" is asynchronous here, so
             // ReleaseDtm runs on a pool thread, which is why it takes the writer lock.
             switch (name)
             {
-                case "DtmApplicationClosedEvent": hEvent = this.DtmApplicationClosedEvent; break;
-                case "DtmDownloadFinishedEvent": hEvent2 = this.DtmDownloadFinishedEvent; break;
-                case "DtmUploadFinishedEvent": hEvent2 = this.DtmUploadFinishedEvent; break;
-                case "DtmErrorEvent": hEvent2 = this.DtmErrorEvent; break;
-                case "DtmFunctionFinishedEvent": hEvent2 = this.DtmFunctionFinishedEvent; break;
-                case "DtmPrepareToReleaseEvent": hEvent = this.DtmPrepareToReleaseEvent; break;
-                case "DtmPrepareToReleaseCommunicationEvent": hEvent = this.DtmPrepareToReleaseCommunicationEvent; break;
-                case "DtmProgressEvent": hEvent2 = this.DtmProgressEvent; break;
-                case "DtmProgressEventSync": hEvent = this.DtmProgressEvent; break;
-                case "DtmFunctionChangedEvent": hEvent2 = this.DtmFunctionChangedEvent; break;
-                case "ChannelFunctionChangedEvent": hEvent2 = this.ChannelFunctionChangedEvent; break;
-                case "DtmOnlineStateChangedEvent": hEvent = this.DtmOnlineStateChangedEvent; break;
-                case "DtmCommStateChangedEvent": hEvent = this.DtmCommStateChangedEvent; break;
-                case "DtmParameterChangedEvent": hEvent2 = this.DtmParameterChangedEvent; break;
-                case "OnlineDeviceItemListChanging": hEvent = this.OnlineDeviceItemListChanging; break;
-                case "OnlineDeviceItemListChanged": hEvent2 = this.OnlineDeviceItemListChanged; break;
-                case "OnlineReadResponsed": hEvent = this.OnlineReadResponsed; break;
-                case "OnlineWriteResponsed": hEvent = this.OnlineWriteResponsed; break;
-                case "OfflineDeviceItemListChanged": hEvent2 = this.OfflineDeviceItemListChanged; break;
-                case "ScanedEvent": hEvent2 = this.ScanedEvent; break;
-                case "ReleaseDtmCallback": hEvent2 = this.ReleaseDtmCallback; break;
-                case "ReleaseAxControlCallback": hEvent2 = this.ReleaseAxControlCallback; break;
+                case "DtmApplicationClosedEvent": syncHandler = this.DtmApplicationClosedEvent; break;
+                case "DtmDownloadFinishedEvent": asyncHandler = this.DtmDownloadFinishedEvent; break;
+                case "DtmUploadFinishedEvent": asyncHandler = this.DtmUploadFinishedEvent; break;
+                case "DtmErrorEvent": asyncHandler = this.DtmErrorEvent; break;
+                case "DtmFunctionFinishedEvent": asyncHandler = this.DtmFunctionFinishedEvent; break;
+                case "DtmPrepareToReleaseEvent": syncHandler = this.DtmPrepareToReleaseEvent; break;
+                case "DtmPrepareToReleaseCommunicationEvent": syncHandler = this.DtmPrepareToReleaseCommunicationEvent; break;
+                case "DtmProgressEvent": asyncHandler = this.DtmProgressEvent; break;
+                case "DtmProgressEventSync": syncHandler = this.DtmProgressEvent; break;
+                case "DtmFunctionChangedEvent": asyncHandler = this.DtmFunctionChangedEvent; break;
+                case "ChannelFunctionChangedEvent": asyncHandler = this.ChannelFunctionChangedEvent; break;
+                case "DtmOnlineStateChangedEvent": syncHandler = this.DtmOnlineStateChangedEvent; break;
+                case "DtmCommStateChangedEvent": syncHandler = this.DtmCommStateChangedEvent; break;
+                case "DtmParameterChangedEvent": asyncHandler = this.DtmParameterChangedEvent; break;
+                case "OnlineDeviceItemListChanging": syncHandler = this.OnlineDeviceItemListChanging; break;
+                case "OnlineDeviceItemListChanged": asyncHandler = this.OnlineDeviceItemListChanged; break;
+                case "OnlineReadResponsed": syncHandler = this.OnlineReadResponsed; break;
+                case "OnlineWriteResponsed": syncHandler = this.OnlineWriteResponsed; break;
+                case "OfflineDeviceItemListChanged": asyncHandler = this.OfflineDeviceItemListChanged; break;
+                case "ScanedEvent": asyncHandler = this.ScanedEvent; break;
+                case "ReleaseDtmCallback": asyncHandler = this.ReleaseDtmCallback; break;
+                case "ReleaseAxControlCallback": asyncHandler = this.ReleaseAxControlCallback; break;
             }
             try
             {
                 // A synchronous handler that throws stops the rest of its invocation list. The
                 // exception is only traced and never reaches the caller.
-                if (hEvent != null) { hEvent(sender, arg); }
-                if (hEvent2 != null)
+                if (syncHandler != null) { syncHandler(sender, arg); }
+                if (asyncHandler != null)
                 {
                     // Each handler is started on its own because BeginInvoke on a delegate with
                     // more than one target throws ArgumentException. Handlers run on thread-pool
                     // threads in no set order, so a handler that touches a form must marshal to
                     // the UI thread itself. An exception from one of them does not reach this
                     // catch; it surfaces in EventCallback.
-                    foreach (Delegate d in hEvent2.GetInvocationList())
+                    foreach (Delegate d in asyncHandler.GetInvocationList())
                     {
                         EventHandler<FdtEventArgs> el = (EventHandler<FdtEventArgs>)d;
                         el.BeginInvoke(sender, arg, new AsyncCallback(EventCallback), el);
@@ -2119,45 +2119,45 @@ namespace Draviria.DeviceContainer
         /// <param name="flagAsync">非同期実行</param>
         internal void FireEventEx(string name, object sender, FdtEventArgs arg, bool flagAsync)
         {
-            EventHandler<FdtEventArgs> hEvent = null;
-            EventHandler<FdtEventArgs> hEvent2 = null;
-            EventHandler<FdtEventArgs> hEvent3 = null;
+            EventHandler<FdtEventArgs> syncHandler = null;
+            EventHandler<FdtEventArgs> asyncHandler = null;
+            EventHandler<FdtEventArgs> handler = null;
             switch (name)
             {
-                case "DtmApplicationClosedEvent": hEvent3 = this.DtmApplicationClosedEvent; break;
-                case "DtmDownloadFinishedEvent": hEvent3 = this.DtmDownloadFinishedEvent; break;
-                case "DtmUploadFinishedEvent": hEvent3 = this.DtmUploadFinishedEvent; break;
-                case "DtmErrorEvent": hEvent3 = this.DtmErrorEvent; break;
-                case "DtmFunctionFinishedEvent": hEvent3 = this.DtmFunctionFinishedEvent; break;
-                case "DtmPrepareToReleaseEvent": hEvent3 = this.DtmPrepareToReleaseEvent; break;
-                case "DtmPrepareToReleaseCommunicationEvent": hEvent3 = this.DtmPrepareToReleaseCommunicationEvent; break;
-                case "DtmProgressEvent": hEvent3 = this.DtmProgressEvent; break;
-                case "DtmProgressEventSync": hEvent3 = this.DtmProgressEvent; break;
-                case "DtmFunctionChangedEvent": hEvent3 = this.DtmFunctionChangedEvent; break;
-                case "ChannelFunctionChangedEvent": hEvent3 = this.ChannelFunctionChangedEvent; break;
-                case "DtmOnlineStateChangedEvent": hEvent3 = this.DtmOnlineStateChangedEvent; break;
-                case "DtmCommStateChangedEvent": hEvent3 = this.DtmCommStateChangedEvent; break;
-                case "DtmParameterChangedEvent": hEvent3 = this.DtmParameterChangedEvent; break;
-                case "OnlineDeviceItemListChanging": hEvent3 = this.OnlineDeviceItemListChanging; break;
-                case "OnlineDeviceItemListChanged": hEvent3 = this.OnlineDeviceItemListChanged; break;
-                case "OnlineReadResponsed": hEvent3 = this.OnlineReadResponsed; break;
-                case "OnlineWriteResponsed": hEvent3 = this.OnlineWriteResponsed; break;
-                case "OfflineDeviceItemListChanged": hEvent3 = this.OfflineDeviceItemListChanged; break;
-                case "ScanedEvent": hEvent3 = this.ScanedEvent; break;
-                case "ReleaseDtmCallback": hEvent3 = this.ReleaseDtmCallback; break;
-                case "ReleaseAxControlCallback": hEvent3 = this.ReleaseAxControlCallback; break;
+                case "DtmApplicationClosedEvent": handler = this.DtmApplicationClosedEvent; break;
+                case "DtmDownloadFinishedEvent": handler = this.DtmDownloadFinishedEvent; break;
+                case "DtmUploadFinishedEvent": handler = this.DtmUploadFinishedEvent; break;
+                case "DtmErrorEvent": handler = this.DtmErrorEvent; break;
+                case "DtmFunctionFinishedEvent": handler = this.DtmFunctionFinishedEvent; break;
+                case "DtmPrepareToReleaseEvent": handler = this.DtmPrepareToReleaseEvent; break;
+                case "DtmPrepareToReleaseCommunicationEvent": handler = this.DtmPrepareToReleaseCommunicationEvent; break;
+                case "DtmProgressEvent": handler = this.DtmProgressEvent; break;
+                case "DtmProgressEventSync": handler = this.DtmProgressEvent; break;
+                case "DtmFunctionChangedEvent": handler = this.DtmFunctionChangedEvent; break;
+                case "ChannelFunctionChangedEvent": handler = this.ChannelFunctionChangedEvent; break;
+                case "DtmOnlineStateChangedEvent": handler = this.DtmOnlineStateChangedEvent; break;
+                case "DtmCommStateChangedEvent": handler = this.DtmCommStateChangedEvent; break;
+                case "DtmParameterChangedEvent": handler = this.DtmParameterChangedEvent; break;
+                case "OnlineDeviceItemListChanging": handler = this.OnlineDeviceItemListChanging; break;
+                case "OnlineDeviceItemListChanged": handler = this.OnlineDeviceItemListChanged; break;
+                case "OnlineReadResponsed": handler = this.OnlineReadResponsed; break;
+                case "OnlineWriteResponsed": handler = this.OnlineWriteResponsed; break;
+                case "OfflineDeviceItemListChanged": handler = this.OfflineDeviceItemListChanged; break;
+                case "ScanedEvent": handler = this.ScanedEvent; break;
+                case "ReleaseDtmCallback": handler = this.ReleaseDtmCallback; break;
+                case "ReleaseAxControlCallback": handler = this.ReleaseAxControlCallback; break;
             }
             // Unlike FireEvent, the caller chooses the mode for every event name; the names map to
             // the same events.
-            if (flagAsync) { hEvent2 = hEvent3; }
-            else { hEvent = hEvent3; }
+            if (flagAsync) { asyncHandler = handler; }
+            else { syncHandler = handler; }
 
             try
             {
-                if (hEvent != null) { hEvent(sender, arg); }
-                if (hEvent2 != null)
+                if (syncHandler != null) { syncHandler(sender, arg); }
+                if (asyncHandler != null)
                 {
-                    foreach (Delegate d in hEvent2.GetInvocationList())
+                    foreach (Delegate d in asyncHandler.GetInvocationList())
                     {
                         EventHandler<FdtEventArgs> el = (EventHandler<FdtEventArgs>)d;
                         el.BeginInvoke(sender, arg, new AsyncCallback(EventCallback), el);
