@@ -249,31 +249,31 @@ namespace Draviria.IntegrationDomain
         {
             // A new list view is built on every get, keyed by the composition name; it holds no
             // state of its own.
-            get { return (IList<IPersistPropertyData>)new CompositionList<IPersistPropertyData>((AutomationComposite)this, CompositionNameDtmPrivateDataPersist); }
+            get { return new CompositionList<IPersistPropertyData>(this, CompositionNameDtmPrivateDataPersist); }
         }
         [Browsable(false)]
         [Composition(0, 1)]
         public virtual IList<IParameterListData> ParameterLists
         {
-            get { return (IList<IParameterListData>)new CompositionList<IParameterListData>((AutomationComposite)this, CompositionNameParameterLists); }
+            get { return new CompositionList<IParameterListData>(this, CompositionNameParameterLists); }
         }
         [Browsable(false)]
         [Composition(0, 1)]
         public virtual IList<IProgramCollectionData> ProgramCollection
         {
-            get { return (IList<IProgramCollectionData>)new CompositionList<IProgramCollectionData>((AutomationComposite)this, CompositionNameProgramCollection); }
+            get { return new CompositionList<IProgramCollectionData>(this, CompositionNameProgramCollection); }
         }
         [Browsable(false)]
         [Composition(0, 1)]
         public virtual IList<IProgramData> Program
         {
-            get { return (IList<IProgramData>)new CompositionList<IProgramData>((AutomationComposite)this, CompositionNameProgram); }
+            get { return new CompositionList<IProgramData>(this, CompositionNameProgram); }
         }
         [Browsable(false)]
         [Composition]
         public virtual IList<IChannelData> Channels
         {
-            get { return (IList<IChannelData>)new CompositionList<IChannelData>((AutomationComposite)this, CompositionNameChannels); }
+            get { return new CompositionList<IChannelData>(this, CompositionNameChannels); }
         }
 
         /// <summary>

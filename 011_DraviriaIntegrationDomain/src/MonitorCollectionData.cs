@@ -67,7 +67,7 @@ namespace Draviria.IntegrationDomain
         {
             // A new list view on every get, bound to this object under the "Items" composition
             // name.
-            get { return (IList<IMonitorData>)new CompositionList<IMonitorData>((AutomationComposite)this, CompositionNameItems); }
+            get { return new CompositionList<IMonitorData>(this, CompositionNameItems); }
         }
         #endregion
         #region Common
