@@ -579,7 +579,7 @@ namespace Draviria.IntegrationUI {
                 } else {
                     Configuration.Disconnect(mDevice);
                     // モードバス/USBならば、使用中かどうかを確認する
-                    bool ChannelOpenClose = true;
+                    bool DisconnectCommunication = true;
                     // Only for a Modbus/USB communication device: it stays open while other
                     // devices on it are still online. Any other communication device is always
                     // disconnected together with this one.
@@ -600,10 +600,10 @@ namespace Draviria.IntegrationUI {
                         // thread. A count of 1 or more keeps the communication device connected;
                         // 0 disconnects it.
                         if (onlinedevicecount > 0) {
-                            ChannelOpenClose = false;
+                            DisconnectCommunication = false;
                         }
                     }
-                    if (ChannelOpenClose) {
+                    if (DisconnectCommunication) {
                         Configuration.Disconnect(mDevice.Parent.Parent);
                     }
                 }
@@ -628,17 +628,17 @@ namespace Draviria.IntegrationUI {
                 // Set before deleting, so that ConfigurationChanged raised during the deletion
                 // does not drop mDevice or hide the window.
                 mystate = "Deleteing";
-                IDevice device = mDevice.Parent.Parent;
-                bool DeviceDelFlg = true;
+                IDevice commDevice = mDevice.Parent.Parent;
+                bool DeleteCommunication = true;
                 // モードバス/USBならば、デバイスが一台のみならチャネルも削除
-                if (device.Information.Uuid == modbusUsbUuid) {
+                if (commDevice.Information.Uuid == modbusUsbUuid) {
                     int devicecount = 0;
-                    foreach (IChannel ch in device.Channels) {
+                    foreach (IChannel ch in commDevice.Channels) {
                         Channel channel = (Channel)ch;      // IからDに変換
                         devicecount += channel.Devices.Count;
                     }
                     if (devicecount > 1) {
-                        DeviceDelFlg = false;
+                        DeleteCommunication = false;
                     }
                 }
                 ConfigurationHelper helper = new ConfigurationHelper(mEditorFrame);
@@ -647,7 +647,7 @@ namespace Draviria.IntegrationUI {
                 if (!success) {
                     return;
                 }
-                // Unsubscribed after the device is gone and before the communication device is
+                // Unsubscribed after the commDevice is gone and before the communication commDevice is
                 // deleted, so no events from either reach this window during the rest of the
                 // teardown.
                 Configuration.ConfigurationChanged -= (EventHandler)eventEntry["ConfigurationChanged"];
@@ -663,11 +663,11 @@ namespace Draviria.IntegrationUI {
                 }
                 eventEntry.Clear();
 
-                if (DeviceDelFlg) {
-                    // The communication device is disconnected before it is deleted, in the same
+                if (DeleteCommunication) {
+                    // The communication commDevice is disconnected before it is deleted, in the same
                     // transaction domain.
-                    Configuration.Disconnect(device);
-                    success = helper.DeleteDevice(device, TransactionDomain);
+                    Configuration.Disconnect(commDevice);
+                    success = helper.DeleteDevice(commDevice, TransactionDomain);
                 }
                 mystate = "Deleted";
                 //デバイス追加ウィンドウを開く
