@@ -330,7 +330,7 @@ namespace Draviria.IntegrationUI
                 itf.ItemType = type;
                 // This overload requires a non-null device; its Channels and SlaveAddress are read
                 // with no check.
-                itf.Channels = (IList<IChannel>)device.Channels;     // あり得ない
+                itf.Channels = device.Channels;     // あり得ない
                 itf.Devices = null;                                   // あり得ない
                 itf.Device = device;                                    // パラメータのデバイス情報
                 itf.ShowingAddress = device.SlaveAddress;               // 画面表示用のアドレス
@@ -346,7 +346,7 @@ namespace Draviria.IntegrationUI
             itf.imgIndex = idx;
             itf.ItemName = name;
             itf.ItemType = type;
-            itf.Channels = (IList<IChannel>)device.Channels;     // あり得ない
+            itf.Channels = device.Channels;     // あり得ない
             itf.Devices = null;                                   // あり得ない
             itf.Device = device;                                    // パラメータのデバイス情報
             itf.ShowingAddress = device.SlaveAddress;               // 画面表示用のアドレス
