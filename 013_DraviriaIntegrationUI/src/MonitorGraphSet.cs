@@ -15,7 +15,6 @@ using Draviria.IntegrationViews.Util;
 using Draviria.IntegrationUI.Properties;
 using Draviria.DeviceSchema;
 using Jigfdt.Fdt100;
-using Z = Draviria.IntegrationViews.Common.CommonResources;
 using Microsoft.VisualBasic.Devices;
 
 namespace Draviria.IntegrationUI

@@ -32,8 +32,3 @@ namespace Draviria.IntegrationViews
 // Imported by 013 (MonitorGraphSet) and 019 (ProgrammingEditor) with nothing taken from them.
 namespace Draviria.IntegrationViews.Util { internal class NamespaceDoc { } }
 namespace Draviria.IntegrationViews.Transactions { internal class NamespaceDoc { } }
-
-namespace Draviria.IntegrationViews.Common
-{
-    public static class CommonResources { }
-}
