@@ -10,13 +10,13 @@ namespace Draviria.MotorProgrammingCommon
         {
             bool flag = false;
             flag = false;
-            string text;
+            string addressLabel;
             int val1 = 0;
             osize = 0;
             short index = 0;
             int num = 0;
-            long num2 = 0L;
-            short num25 = 0;
+            long argValue = 0L;
+            short levelLine = 0;
             short linePrgId;
             short lineAgainstPrgId;
             byte lineAgainstType;
@@ -37,50 +37,50 @@ namespace Draviria.MotorProgrammingCommon
                 // their masks select. Each byte is two hex characters after a two-character
                 // prefix, so byte n starts at character 3 + n*2.
                 osize = programmingTbl.ProgramTbl[(int)index].CodeSize;
-                short num3 = 0;
-                while (num3 < osize)
+                short codeByte = 0;
+                while (codeByte < osize)
                 {
-                    string text2 = "&H0" + Strings.Mid(programmingTbl.ProgramTbl[(int)index].baseCode, 3 + num3 * 2, 2);
-                    oCode[(int)num3] = this.strToByte(text2);
-                    num3 = (short)(num3 + 1);
+                    string hexByte = "&H0" + Strings.Mid(programmingTbl.ProgramTbl[(int)index].baseCode, 3 + codeByte * 2, 2);
+                    oCode[(int)codeByte] = this.strToByte(hexByte);
+                    codeByte = (short)(codeByte + 1);
                 }
                 // Collects the format letter and unsigned flag for each of the seven argument
                 // columns. A "P" column names a parent instruction: the text after the first
                 // character of its Disp entry is the parent's PrgID.
-                var array = new string[8];
-                var flgArray = new bool[8];
-                short num4 = 0;
+                var fmtIds = new string[8];
+                var unsignedFlags = new bool[8];
+                short refPrgId = 0;
                 val1 = 0;
                 while (val1 <= 6)
                 {
-                    array[(int)val1] = programmingTbl.ProgramTbl[(int)index].FormatID.FmtID[(int)val1];
-                    flgArray[(int)val1] = programmingTbl.ProgramTbl[(int)index].FormatID.unsignedFlg[(int)val1];
+                    fmtIds[(int)val1] = programmingTbl.ProgramTbl[(int)index].FormatID.FmtID[(int)val1];
+                    unsignedFlags[(int)val1] = programmingTbl.ProgramTbl[(int)index].FormatID.unsignedFlg[(int)val1];
                     if (programmingTbl.ProgramTbl[(int)index].FormatID.FmtID[(int)val1] == "P")
                     {
-                        num4 = short.Parse(Strings.Right(programmingTbl.ProgramTbl[(int)index].Disp[0].Disp[(int)val1], Strings.Len(programmingTbl.ProgramTbl[(int)index].Disp[0].Disp[(int)val1]) - 1));
+                        refPrgId = short.Parse(Strings.Right(programmingTbl.ProgramTbl[(int)index].Disp[0].Disp[(int)val1], Strings.Len(programmingTbl.ProgramTbl[(int)index].Disp[0].Disp[(int)val1]) - 1));
                     }
                     val1 = (short)(val1 + 1);
                 }
                 // Copies the parent's formats into every column the parent defines, except the "P"
                 // column itself. Blank and "0" parent formats leave the entry's own format in
                 // place.
-                short num5 = 0;
-                while (num5 < (short)programmingTbl.ProgramTbl.Count)
+                short parentIndex = 0;
+                while (parentIndex < (short)programmingTbl.ProgramTbl.Count)
                 {
-                    if (programmingTbl.ProgramTbl[(int)num5].PrgID == num4)
+                    if (programmingTbl.ProgramTbl[(int)parentIndex].PrgID == refPrgId)
                     {
-                        short num6 = 0;
-                        while (num6 <= 6)
+                        short parentColumn = 0;
+                        while (parentColumn <= 6)
                         {
-                            if (programmingTbl.ProgramTbl[(int)num5].FormatID.FmtID[(int)num6] != "" && programmingTbl.ProgramTbl[(int)num5].FormatID.FmtID[(int)num6] != "0" && array[(int)num6] != "P")
+                            if (programmingTbl.ProgramTbl[(int)parentIndex].FormatID.FmtID[(int)parentColumn] != "" && programmingTbl.ProgramTbl[(int)parentIndex].FormatID.FmtID[(int)parentColumn] != "0" && fmtIds[(int)parentColumn] != "P")
                             {
-                                array[(int)num6] = programmingTbl.ProgramTbl[(int)num5].FormatID.FmtID[(int)num6];
-                                flgArray[(int)num6] = programmingTbl.ProgramTbl[(int)num5].FormatID.unsignedFlg[(int)num6];
+                                fmtIds[(int)parentColumn] = programmingTbl.ProgramTbl[(int)parentIndex].FormatID.FmtID[(int)parentColumn];
+                                unsignedFlags[(int)parentColumn] = programmingTbl.ProgramTbl[(int)parentIndex].FormatID.unsignedFlg[(int)parentColumn];
                             }
-                            num6 = (short)(num6 + 1);
+                            parentColumn = (short)(parentColumn + 1);
                         }
                     }
-                    num5 = (short)(num5 + 1);
+                    parentIndex = (short)(parentIndex + 1);
                 }
 
                 // tempVal gets one bit per value-capable argument, with the first such column
@@ -88,358 +88,358 @@ namespace Draviria.MotorProgrammingCommon
                 // Example: column 0 literal, then column 2 variable, gives 0*2+1 = 1, then 1*2+0 =
                 // 2.
                 var tempVal = 0;
-                short num120 = 0;
-                while (num120 <= 6)
+                short column = 0;
+                while (column <= 6)
                 {
                     // Columns that Argument_Check accepts are encoded as values. The other columns
                     // are handled by their format letter below. A letter not listed here leaves
                     // the column's bits as in the base code.
-                    var addrFlg = this.Argument_Check(index, num120);
+                    var addrFlg = this.Argument_Check(index, column);
                     if (addrFlg)
                     {
-                        short num7 = 0;
-                        while (num7 < osize)
+                        short maskByte = 0;
+                        while (maskByte < osize)
                         {
-                            string text3 = "&H0" + Strings.Mid(programmingTbl.ProgramTbl[(int)index].mask.mask[(int)num120], 3 + num7 * 2, 2);
-                            msk[(int)num7] = this.strToByte(text3);
-                            num7 = (short)(num7 + 1);
+                            string hexByte = "&H0" + Strings.Mid(programmingTbl.ProgramTbl[(int)index].mask.mask[(int)column], 3 + maskByte * 2, 2);
+                            msk[(int)maskByte] = this.strToByte(hexByte);
+                            maskByte = (short)(maskByte + 1);
                         }
                         // The scale defaults to 1 and is forced to at least 1. The last matching
                         // format entry wins.
-                        int num9 = 1;
-                        short num8 = 0;
-                        while ((int)num8 < programmingTbl.FormatTbl.Count)
+                        int scale = 1;
+                        short fmtIndex = 0;
+                        while ((int)fmtIndex < programmingTbl.FormatTbl.Count)
                         {
-                            if (programmingTbl.FormatTbl[(int)num8].FmtID == array[(int)num120])
+                            if (programmingTbl.FormatTbl[(int)fmtIndex].FmtID == fmtIds[(int)column])
                             {
-                                num9 = programmingTbl.FormatTbl[(int)num8].dataScale;
+                                scale = programmingTbl.FormatTbl[(int)fmtIndex].dataScale;
                             }
-                            num8 = (short)(num8 + 1);
+                            fmtIndex = (short)(fmtIndex + 1);
                         }
 
-                        if (num9 < 1)
+                        if (scale < 1)
                         {
-                            num9 = 1;
+                            scale = 1;
                         }
 
                         // getVariable returns 1 for a variable reference and 2 for a literal
                         // value. Any other result rejects the column. Every rejection sets
                         // errorPoint to the column index + 2, which is the grid column the user
                         // typed in.
-                        var num19 = this.getVariable(chkLine, num120, out num2, num9);
-                        if (num19 == 1)
+                        var argKind = this.getVariable(chkLine, column, out argValue, scale);
+                        if (argKind == 1)
                         {
                             // A variable reference is always written unsigned and adds a 0 bit to
                             // tempVal.
                             num = 0;
-                            var flag3 = this.setCode(osize, oCode, num2, msk, false);
-                            if (!flag3)
+                            var written = this.setCode(osize, oCode, argValue, msk, false);
+                            if (!written)
                             {
-                                errorPoint = (short)(num120 + 2);
+                                errorPoint = (short)(column + 2);
                                 return false;
                             }
                         }
                         else
                         {
-                            if (num19 != 2)
+                            if (argKind != 2)
                             {
-                                errorPoint = (short)(num120 + 2);
+                                errorPoint = (short)(column + 2);
                                 return false;
                             }
                             // A literal is refused in a column whose mask does not allow values.
-                            if (!programmingTbl.ProgramTbl[(int)index].mask.valflg[(int)num120])
+                            if (!programmingTbl.ProgramTbl[(int)index].mask.valflg[(int)column])
                             {
-                                errorPoint = (short)(num120 + 2);
+                                errorPoint = (short)(column + 2);
                                 return false;
                             }
                             num = 1;
                             // A "K" column refuses a literal zero.
-                            if (array[(int)num120] == "K" && num2 == 0)
+                            if (fmtIds[(int)column] == "K" && argValue == 0)
                             {
-                                errorPoint = (short)(num120 + 2);
+                                errorPoint = (short)(column + 2);
                                 return false;
                             }
                             // A literal is written signed or unsigned according to the column's
                             // unsigned flag.
-                            var flag3 = this.setCode(osize, oCode, num2, msk, flgArray[(int)num120]);
-                            if (!flag3)
+                            var written = this.setCode(osize, oCode, argValue, msk, unsignedFlags[(int)column]);
+                            if (!written)
                             {
-                                errorPoint = (short)(num120 + 2);
+                                errorPoint = (short)(column + 2);
                                 return false;
                             }
                         }
                         tempVal *= 2;
                         tempVal += num;
                     }
-                    else if (array[(int)num120] == "R")
+                    else if (fmtIds[(int)column] == "R")
                     {
                         // "R" column: the subroutine's index in subTbl goes into the masked bits.
                         // The search starts at 1, so entry 0 is never matched, and the last
                         // duplicate name wins. An unknown name writes nothing and is not rejected
                         // here.
-                        short num15 = 0;
-                        while (num15 < osize)
+                        short maskByte = 0;
+                        while (maskByte < osize)
                         {
-                            string text6 = "&H0" + Strings.Mid(programmingTbl.ProgramTbl[(int)index].mask.mask[(int)num120], 3 + num15 * 2, 2);
-                            msk[(int)num15] = this.strToByte(text6);
-                            num15 = (short)(num15 + 1);
+                            string hexByte = "&H0" + Strings.Mid(programmingTbl.ProgramTbl[(int)index].mask.mask[(int)column], 3 + maskByte * 2, 2);
+                            msk[(int)maskByte] = this.strToByte(hexByte);
+                            maskByte = (short)(maskByte + 1);
                         }
-                        string text7 = this.getGridViewToString((short)(2 + (short)num120), chkLine);
-                        var num16 = -1;
-                        short num14 = 1;
-                        while ((int)num14 < subTbl.Count)
+                        string subName = this.getGridViewToString((short)(2 + (short)column), chkLine);
+                        var foundSub = -1;
+                        short subIndex = 1;
+                        while ((int)subIndex < subTbl.Count)
                         {
-                            if (text7 == subTbl[(int)num14].SubName)
+                            if (subName == subTbl[(int)subIndex].SubName)
                             {
-                                num16 = num14;
+                                foundSub = subIndex;
                             }
-                            num14 = (short)(num14 + 1);
+                            subIndex = (short)(subIndex + 1);
                         }
-                        if (num16 > 0)
+                        if (foundSub > 0)
                         {
-                            var flag6 = this.setCode(osize, oCode, (long)num16, msk, false);
-                            if (!flag6)
+                            var written = this.setCode(osize, oCode, (long)foundSub, msk, false);
+                            if (!written)
                             {
-                                errorPoint = (short)(num120 + 2);
+                                errorPoint = (short)(column + 2);
                                 return false;
                             }
                         }
                     }
-                    else if (array[(int)num120] == "L")
+                    else if (fmtIds[(int)column] == "L")
                     {
                         // "L" column: uses two masks. The column mask receives the label's code
                         // position. LabelNestMask receives the nesting difference between this
                         // line and the label.
-                        short num17 = 0;
-                        while (num17 < osize)
+                        short maskByte = 0;
+                        while (maskByte < osize)
                         {
-                            string text8 = "&H0" + Strings.Mid(programmingTbl.ProgramTbl[(int)index].mask.mask[(int)num120], 3 + num17 * 2, 2);
-                            msk[(int)num17] = this.strToByte(text8);
-                            num17 = (short)(num17 + 1);
+                            string hexByte = "&H0" + Strings.Mid(programmingTbl.ProgramTbl[(int)index].mask.mask[(int)column], 3 + maskByte * 2, 2);
+                            msk[(int)maskByte] = this.strToByte(hexByte);
+                            maskByte = (short)(maskByte + 1);
                         }
-                        short num18 = 0;
-                        while (num18 < osize)
+                        short nestMaskByte = 0;
+                        while (nestMaskByte < osize)
                         {
-                            var text9 = "&H0" + Strings.Mid(programmingTbl.ProgramTbl[(int)index].LabelNestMask, 3 + num18 * 2, 2);
-                            bArgVal[(int)num18] = this.strToByte(text9);
-                            num18 = (short)(num18 + 1);
+                            var hexByte = "&H0" + Strings.Mid(programmingTbl.ProgramTbl[(int)index].LabelNestMask, 3 + nestMaskByte * 2, 2);
+                            bArgVal[(int)nestMaskByte] = this.strToByte(hexByte);
+                            nestMaskByte = (short)(nestMaskByte + 1);
                         }
-                        var text10 = this.getGridViewToString((short)(2 + (short)num120), (short)chkLine);
-                        var num19 = -1;
-                        short val2 = 0;
+                        var labelName = this.getGridViewToString((short)(2 + (short)column), (short)chkLine);
+                        var labelNo = -1;
+                        short labelLevel = 0;
                         num = 0;
-                        short index2 = 0;
+                        short labelIndex = 0;
                         // Only labels of subroutine subNo are searched, and a later duplicate name
-                        // overrides an earlier one. num19 is the label's index + 1, so 0 or less
+                        // overrides an earlier one. labelNo is the label's index + 1, so 0 or less
                         // means not found, and the column is then left unencoded without error.
-                        while (index2 < (short)subTbl[(int)subNo].lbls.Count)
+                        while (labelIndex < (short)subTbl[(int)subNo].lbls.Count)
                         {
-                            if (text10 == subTbl[(int)subNo].lbls[(int)index2].LblName)
+                            if (labelName == subTbl[(int)subNo].lbls[(int)labelIndex].LblName)
                             {
-                                num = subTbl[(int)subNo].lbls[(int)index2].LblPnt;
-                                val2 = PrgEditTask[0].PrgEditTbl[(int)subTbl[(int)subNo].lbls[(int)index2].LblLine].PrgChkNestInfo;
-                                num19 = index2 + 1;
+                                num = subTbl[(int)subNo].lbls[(int)labelIndex].LblPnt;
+                                labelLevel = PrgEditTask[0].PrgEditTbl[(int)subTbl[(int)subNo].lbls[(int)labelIndex].LblLine].PrgChkNestInfo;
+                                labelNo = labelIndex + 1;
                             }
-                            index2 = (short)(index2 + 1);
+                            labelIndex = (short)(labelIndex + 1);
                         }
-                        if (num19 > 0)
+                        if (labelNo > 0)
                         {
                             // A jump into a deeper nesting level than the jumping line is
                             // rejected.
-                            if (PrgEditTask[0].PrgEditTbl[(int)chkLine].PrgChkNestInfo < val2)
+                            if (PrgEditTask[0].PrgEditTbl[(int)chkLine].PrgChkNestInfo < labelLevel)
                             {
-                                errorPoint = (short)(num120 + 2);
+                                errorPoint = (short)(column + 2);
                                 return false;
                             }
-                            // Same level: val3 is +1 or -1, so the scan walks from this line
+                            // Same level: step is +1 or -1, so the scan walks from this line
                             // toward the label line, both ends included. Multiplying both sides by
-                            // val3 lets one comparison serve both directions.
-                            if (PrgEditTask[0].PrgEditTbl[(int)chkLine].PrgChkNestInfo == val2)
+                            // step lets one comparison serve both directions.
+                            if (PrgEditTask[0].PrgEditTbl[(int)chkLine].PrgChkNestInfo == labelLevel)
                             {
-                                int val3;
-                                if ((int)chkLine <= subTbl[(int)subNo].lbls[num19 - 1].LblLine)
+                                int step;
+                                if ((int)chkLine <= subTbl[(int)subNo].lbls[labelNo - 1].LblLine)
                                 {
-                                    val3 = 1;
+                                    step = 1;
                                 }
                                 else
                                 {
-                                    val3 = -1;
+                                    step = -1;
                                 }
-                                short index3 = chkLine;
-                                while ((int)index3 * val3 <= subTbl[(int)subNo].lbls[num19 - 1].LblLine * val3)
+                                short line = chkLine;
+                                while ((int)line * step <= subTbl[(int)subNo].lbls[labelNo - 1].LblLine * step)
                                 {
                                     // No line on the way may be shallower than the jumping line.
                                     // Otherwise the jump would leave its block and re-enter
                                     // another one.
-                                    if (PrgEditTask[0].PrgEditTbl[(int)index3].PrgChkNestInfo < PrgEditTask[0].PrgEditTbl[(int)chkLine].PrgChkNestInfo)
+                                    if (PrgEditTask[0].PrgEditTbl[(int)line].PrgChkNestInfo < PrgEditTask[0].PrgEditTbl[(int)chkLine].PrgChkNestInfo)
                                     {
-                                        errorPoint = (short)(num120 + 2);
+                                        errorPoint = (short)(column + 2);
                                         return false;
                                     }
-                                    index3 = (short)(index3 + val3);
+                                    line = (short)(line + step);
                                 }
-                                index3 = chkLine;
-                                while ((int)index3 * val3 <= subTbl[(int)subNo].lbls[num19 - 1].LblLine * val3)
+                                line = chkLine;
+                                while ((int)line * step <= subTbl[(int)subNo].lbls[labelNo - 1].LblLine * step)
                                 {
                                     // A line on the way at the same level is rejected if it is an
                                     // instruction whose AgainstPrg is not 0, 1 or 3, unless its
                                     // AgainstType is 1.
-                                    if (PrgEditTask[0].PrgEditTbl[(int)index3].PrgChkNestInfo == PrgEditTask[0].PrgEditTbl[(int)chkLine].PrgChkNestInfo
-                                        && this.getLineToPrgID(index3, out linePrgId, out lineAgainstPrgId, out lineAgainstType, 1, subNo, out lineContinueFlg, true) == 1
+                                    if (PrgEditTask[0].PrgEditTbl[(int)line].PrgChkNestInfo == PrgEditTask[0].PrgEditTbl[(int)chkLine].PrgChkNestInfo
+                                        && this.getLineToPrgID(line, out linePrgId, out lineAgainstPrgId, out lineAgainstType, 1, subNo, out lineContinueFlg, true) == 1
                                         && lineAgainstPrgId != 0 && lineAgainstPrgId != 1 && lineAgainstPrgId != 3 && lineAgainstType != 1)
                                     {
-                                        errorPoint = (short)(num120 + 2);
+                                        errorPoint = (short)(column + 2);
                                         return false;
                                     }
-                                    index3 = (short)(index3 + val3);
+                                    line = (short)(line + step);
                                 }
                             }
                             else
                             {
                                 // The label is shallower than this line. The scan first finds the
                                 // nearest line toward the label that is already at the label's
-                                // level (num25), then applies the same two checks from there.
-                                int val4;
-                                if ((int)chkLine <= subTbl[(int)subNo].lbls[num19 - 1].LblLine)
+                                // level (levelLine), then applies the same two checks from there.
+                                int step;
+                                if ((int)chkLine <= subTbl[(int)subNo].lbls[labelNo - 1].LblLine)
                                 {
-                                    val4 = 1;
+                                    step = 1;
                                 }
                                 else
                                 {
-                                    val4 = -1;
+                                    step = -1;
                                 }
-                                var argflgInit2 = (int)chkLine;
-                                while (argflgInit2 * (int)val4 <= subTbl[(int)subNo].lbls[num19 - 1].LblLine * (int)val4)
+                                var line = (int)chkLine;
+                                while (line * (int)step <= subTbl[(int)subNo].lbls[labelNo - 1].LblLine * (int)step)
                                 {
-                                    // If no line at the label's level is found, num25 keeps its
+                                    // If no line at the label's level is found, levelLine keeps its
                                     // earlier value, which starts at 0.
-                                    if (PrgEditTask[0].PrgEditTbl[argflgInit2].PrgChkNestInfo == PrgEditTask[0].PrgEditTbl[(int)subTbl[(int)subNo].lbls[(int)((short)(num19 - 1))].LblLine].PrgChkNestInfo)
+                                    if (PrgEditTask[0].PrgEditTbl[line].PrgChkNestInfo == PrgEditTask[0].PrgEditTbl[(int)subTbl[(int)subNo].lbls[(int)((short)(labelNo - 1))].LblLine].PrgChkNestInfo)
                                     {
-                                        num25 = (short)argflgInit2;
+                                        levelLine = (short)line;
                                         break;
                                     }
-                                    argflgInit2 = (int)((short)(argflgInit2 + (int)val4));
+                                    line = (int)((short)(line + (int)step));
                                 }
-                                argflgInit2 = (int)num25;
-                                while (argflgInit2 * (int)val4 <= subTbl[(int)subNo].lbls[num19 - 1].LblLine * (int)val4)
+                                line = (int)levelLine;
+                                while (line * (int)step <= subTbl[(int)subNo].lbls[labelNo - 1].LblLine * (int)step)
                                 {
-                                    if (PrgEditTask[0].PrgEditTbl[argflgInit2].PrgChkNestInfo < PrgEditTask[0].PrgEditTbl[(int)num25].PrgChkNestInfo)
+                                    if (PrgEditTask[0].PrgEditTbl[line].PrgChkNestInfo < PrgEditTask[0].PrgEditTbl[(int)levelLine].PrgChkNestInfo)
                                     {
-                                        errorPoint = (short)(num120 + 2);
+                                        errorPoint = (short)(column + 2);
                                         return false;
                                     }
-                                    argflgInit2 = (short)(argflgInit2 + (int)val4);
+                                    line = (short)(line + (int)step);
                                 }
-                                argflgInit2 = (int)num25;
-                                while (argflgInit2 * (int)val4 <= subTbl[(int)subNo].lbls[num19 - 1].LblLine * (int)val4)
+                                line = (int)levelLine;
+                                while (line * (int)step <= subTbl[(int)subNo].lbls[labelNo - 1].LblLine * (int)step)
                                 {
-                                    if (PrgEditTask[0].PrgEditTbl[argflgInit2].PrgChkNestInfo == PrgEditTask[0].PrgEditTbl[(int)num25].PrgChkNestInfo
-                                        && this.getLineToPrgID((short)argflgInit2, out linePrgId, out lineAgainstPrgId, out lineAgainstType, 1, subNo, out lineContinueFlg, true) == 1
+                                    if (PrgEditTask[0].PrgEditTbl[line].PrgChkNestInfo == PrgEditTask[0].PrgEditTbl[(int)levelLine].PrgChkNestInfo
+                                        && this.getLineToPrgID((short)line, out linePrgId, out lineAgainstPrgId, out lineAgainstType, 1, subNo, out lineContinueFlg, true) == 1
                                         && lineAgainstPrgId != 0 && lineAgainstPrgId != 1 && lineAgainstPrgId != 3 && lineAgainstType != 1)
                                     {
-                                        errorPoint = (short)(num120 + 2);
+                                        errorPoint = (short)(column + 2);
                                         return false;
                                     }
-                                    argflgInit2 = (short)(argflgInit2 + (int)val4);
+                                    line = (short)(line + (int)step);
                                 }
                             }
                             // The label position is written first, then the nesting difference,
                             // into separate masks. The difference uses PrgNestInfo, while the
                             // checks above use PrgChkNestInfo.
-                            var flag8 = this.setCode(osize, oCode, (long)num, msk, false);
-                            if (!flag8)
+                            var written = this.setCode(osize, oCode, (long)num, msk, false);
+                            if (!written)
                             {
-                                errorPoint = (short)(num120 + 2);
+                                errorPoint = (short)(column + 2);
                                 return false;
                             }
-                            var flag9 = this.setCode(osize, oCode, (long)(PrgEditTask[0].PrgEditTbl[(int)chkLine].PrgNestInfo - val2), bArgVal, false);
-                            if (!flag9)
+                            var nestWritten = this.setCode(osize, oCode, (long)(PrgEditTask[0].PrgEditTbl[(int)chkLine].PrgNestInfo - labelLevel), bArgVal, false);
+                            if (!nestWritten)
                             {
-                                errorPoint = (short)(num120 + 2);
+                                errorPoint = (short)(column + 2);
                                 return false;
                             }
                         }
                     }
-                    else if (array[(int)num120] == "I" | array[(int)num120] == "i")
+                    else if (fmtIds[(int)column] == "I" | fmtIds[(int)column] == "i")
                     {
                         // "I" and "i" columns: the text is cut or space-padded to exactly four
                         // characters. The first character goes into the highest byte. Example:
                         // "AB" becomes 'A','B',' ',' ', which is 0x41422020. Only bytes 0 to 3 of
                         // bArgVal are reused here.
-                        short num26 = 0;
-                        while (num26 < osize)
+                        short maskByte = 0;
+                        while (maskByte < osize)
                         {
-                            string text12 = "&H0" + Strings.Mid(programmingTbl.ProgramTbl[(int)index].mask.mask[(int)num120], 3 + num26 * 2, 2);
-                            msk[(int)num26] = this.strToByte(text12);
-                            num26 = (short)(num26 + 1);
+                            string hexByte = "&H0" + Strings.Mid(programmingTbl.ProgramTbl[(int)index].mask.mask[(int)column], 3 + maskByte * 2, 2);
+                            msk[(int)maskByte] = this.strToByte(hexByte);
+                            maskByte = (short)(maskByte + 1);
                         }
-                        var str1 = this.getGridViewToString((short)(2 + (short)num120), (short)chkLine);
-                        var str2 = Strings.Left(str1 + "    ", 4);
-                        short num27 = 0;
-                        while (num27 <= 3)
+                        var cellText = this.getGridViewToString((short)(2 + (short)column), (short)chkLine);
+                        var paddedText = Strings.Left(cellText + "    ", 4);
+                        short charNo = 0;
+                        while (charNo <= 3)
                         {
                             // char.Parse on a one-character substring gives that character's code.
                             // The cast to byte keeps only its low 8 bits.
-                            bArgVal[3 - num27] = (byte)char.Parse(str2.Substring((int)num27, 1));
-                            num27 = (short)(num27 + 1);
+                            bArgVal[3 - charNo] = (byte)char.Parse(paddedText.Substring((int)charNo, 1));
+                            charNo = (short)(charNo + 1);
                         }
-                        int num28 = BitConverter.ToInt32(bArgVal, 0);
-                        var flag11 = this.setCode(osize, oCode, (long)num28, msk, false);
-                        if (!flag11)
+                        int chars = BitConverter.ToInt32(bArgVal, 0);
+                        var written = this.setCode(osize, oCode, (long)chars, msk, false);
+                        if (!written)
                         {
-                            errorPoint = (short)(num120 + 2);
+                            errorPoint = (short)(column + 2);
                             return false;
                         }
                     }
-                    else if (array[(int)num120] == "H")
+                    else if (fmtIds[(int)column] == "H")
                     {
                         // "H" column: the value is the position of the text in the run-list names.
                         // ListTbl is indexed in step with FormatTbl, so the list used is the one
                         // at the same index as the "H" format entry.
-                        short num29 = 0;
-                        while (num29 < osize)
+                        short maskByte = 0;
+                        while (maskByte < osize)
                         {
-                            var text13 = "&H0" + Strings.Mid(programmingTbl.ProgramTbl[(int)index].mask.mask[(int)num120], 3 + num29 * 2, 2);
-                            msk[(int)num29] = this.strToByte(text13);
-                            num29 = (short)(num29 + 1);
+                            var hexByte = "&H0" + Strings.Mid(programmingTbl.ProgramTbl[(int)index].mask.mask[(int)column], 3 + maskByte * 2, 2);
+                            msk[(int)maskByte] = this.strToByte(hexByte);
+                            maskByte = (short)(maskByte + 1);
                         }
-                        var text14 = this.getGridViewToString((short)(2 + (short)num120), (short)chkLine);
-                        short num30 = 0;
+                        var listName = this.getGridViewToString((short)(2 + (short)column), (short)chkLine);
+                        short fmtIndex = 0;
                         num = 0;
-                        while ((int)num30 < programmingTbl.FormatTbl.Count)
+                        while ((int)fmtIndex < programmingTbl.FormatTbl.Count)
                         {
-                            if ("H" == programmingTbl.FormatTbl[(int)num30].FmtID)
+                            if ("H" == programmingTbl.FormatTbl[(int)fmtIndex].FmtID)
                             {
-                                var flag12 = false;
-                                short num32 = 0;
-                                while (num32 < this.ListTbl[(int)num30].runListNames.Count)
+                                var listFound = false;
+                                short listIndex = 0;
+                                while (listIndex < this.ListTbl[(int)fmtIndex].runListNames.Count)
                                 {
-                                    if (this.ListTbl[(int)num30].runListNames[(int)num32] == text14)
+                                    if (this.ListTbl[(int)fmtIndex].runListNames[(int)listIndex] == listName)
                                     {
-                                        num = num32;
-                                        flag12 = this.setCode(osize, oCode, (long)num, msk, false);
-                                        if (!flag12)
+                                        num = listIndex;
+                                        listFound = this.setCode(osize, oCode, (long)num, msk, false);
+                                        if (!listFound)
                                         {
-                                            errorPoint = (short)(num120 + 2);
+                                            errorPoint = (short)(column + 2);
                                             return false;
                                         }
                                         break;
                                     }
-                                    num32 = (short)(num32 + 1);
+                                    listIndex = (short)(listIndex + 1);
                                 }
                                 // Stops at the first "H" format whose list contains the name. If
                                 // no list contains it, nothing is written and the column is not
                                 // rejected.
-                                if (flag12)
+                                if (listFound)
                                 {
                                     break;
                                 }
                             }
-                            num30 = (short)(num30 + 1);
+                            fmtIndex = (short)(fmtIndex + 1);
                         }
                     }
 
-                    num120 = (short)(num120 + 1);
+                    column = (short)(column + 1);
                 }
                 // ValMask must hold at least osize bytes plus the two-character prefix before the
                 // literal/variable bits can be written. Without such a mask, only an all-variable
@@ -447,12 +447,12 @@ namespace Draviria.MotorProgrammingCommon
                 if (Strings.Len(programmingTbl.ProgramTbl[(int)index].ValMask) >= (short)((int)osize * 2 + 2))
                 {
                     // 可変数値にマスクを作成 & 可変番号を書き込む
-                    short val4 = 0;
-                    while ((int)val4 < (int)osize)
+                    short maskByte = 0;
+                    while ((int)maskByte < (int)osize)
                     {
-                        var text17 = "&H0" + Strings.Mid(programmingTbl.ProgramTbl[(int)index].ValMask, 3 + (int)val4 * 2, 2);
-                        msk[(int)val4] = this.strToByte(text17);
-                        val4 = (short)(val4 + 1);
+                        var hexByte = "&H0" + Strings.Mid(programmingTbl.ProgramTbl[(int)index].ValMask, 3 + (int)maskByte * 2, 2);
+                        msk[(int)maskByte] = this.strToByte(hexByte);
+                        maskByte = (short)(maskByte + 1);
                     }
                     if (!this.setCode(osize, oCode, (long)tempVal, msk, false))
                     {
@@ -468,51 +468,51 @@ namespace Draviria.MotorProgrammingCommon
                 // Up to three address fields are resolved after the arguments. Each field's
                 // AddressType is reset to "1" (absolute) on every pass, and a leading "@" switches
                 // it to "2".
-                short num35 = 0;
-                while (num35 <= 2)
+                short addressNo = 0;
+                while (addressNo <= 2)
                 {
-                    var text18 = programmingTbl.ProgramTbl[(int)index].AddressPrg[(int)num35];
-                    programmingTbl.ProgramTbl[(int)index].AddressType[(int)num35] = "1";
+                    var addressPrg = programmingTbl.ProgramTbl[(int)index].AddressPrg[(int)addressNo];
+                    programmingTbl.ProgramTbl[(int)index].AddressType[(int)addressNo] = "1";
                     // "R" address: the code position (SubPnt) of the subroutine named in the
                     // line's "R" column. If several columns are "R", the last one's text is used.
                     // A position of 0 is treated as unresolved and writes nothing.
-                    if (text18 == "R")
+                    if (addressPrg == "R")
                     {
-                        var text19 = "";
-                        short num37 = 0;
-                        while (num37 <= 6)
+                        var addressSub = "";
+                        short fmtColumn = 0;
+                        while (fmtColumn <= 6)
                         {
-                            if (array[(int)num37] == text18)
+                            if (fmtIds[(int)fmtColumn] == addressPrg)
                             {
-                                text19 = this.getGridViewToString((short)(2 + num37), (short)chkLine);
+                                addressSub = this.getGridViewToString((short)(2 + fmtColumn), (short)chkLine);
                             }
-                            num37 = (short)(num37 + 1);
+                            fmtColumn = (short)(fmtColumn + 1);
                         }
 
-                        if (text19 != "")
+                        if (addressSub != "")
                         {
                             num = 0;
-                            short num38 = 1;
-                            while ((int)num38 < subTbl.Count)
+                            short subIndex = 1;
+                            while ((int)subIndex < subTbl.Count)
                             {
-                                if (subTbl[(int)num38].SubName == text19)
+                                if (subTbl[(int)subIndex].SubName == addressSub)
                                 {
-                                    num = subTbl[(int)num38].SubPnt;
+                                    num = subTbl[(int)subIndex].SubPnt;
                                 }
-                                num38 = (short)(num38 + 1);
+                                subIndex = (short)(subIndex + 1);
                             }
                             if (num != 0)
                             {
                                 // An address mask shorter than osize bytes plus prefix means the
                                 // field has no bits, so the resolved address is silently dropped.
-                                if (Strings.Len(programmingTbl.ProgramTbl[(int)index].AddressMask[(int)num35]) >= (short)((int)osize * 2 + 2))
+                                if (Strings.Len(programmingTbl.ProgramTbl[(int)index].AddressMask[(int)addressNo]) >= (short)((int)osize * 2 + 2))
                                 {
-                                    short num39 = 0;
-                                    while ((int)num39 <= (int)osize - 1)
+                                    short maskByte = 0;
+                                    while ((int)maskByte <= (int)osize - 1)
                                     {
-                                        string text20 = "&H0" + Strings.Mid(programmingTbl.ProgramTbl[(int)index].AddressMask[(int)num35], 3 + (int)num39 * 2, 2);
-                                        msk[(int)num39] = this.strToByte(text20);
-                                        num39 = (short)(num39 + 1);
+                                        string hexByte = "&H0" + Strings.Mid(programmingTbl.ProgramTbl[(int)index].AddressMask[(int)addressNo], 3 + (int)maskByte * 2, 2);
+                                        msk[(int)maskByte] = this.strToByte(hexByte);
+                                        maskByte = (short)(maskByte + 1);
                                     }
                                     if (!this.setCode(osize, oCode, (long)num, msk, false))
                                     {
@@ -527,42 +527,42 @@ namespace Draviria.MotorProgrammingCommon
                     {
                         // "L" address: the code position of the first label with that name in
                         // subroutine subNo. Position 0 is treated as unresolved.
-                        if (text18 == "L")
+                        if (addressPrg == "L")
                         {
-                            text = "";
-                            short num37 = 0;
-                            while (num37 <= 6)
+                            addressLabel = "";
+                            short fmtColumn = 0;
+                            while (fmtColumn <= 6)
                             {
-                                if (array[(int)num37] == text18)
+                                if (fmtIds[(int)fmtColumn] == addressPrg)
                                 {
-                                    text = this.getGridViewToString((short)(2 + num37), (short)chkLine);
+                                    addressLabel = this.getGridViewToString((short)(2 + fmtColumn), (short)chkLine);
                                 }
-                                num37 = (short)(num37 + 1);
+                                fmtColumn = (short)(fmtColumn + 1);
                             }
 
-                            if (text != "")
+                            if (addressLabel != "")
                             {
                                 num = 0;
-                                short num40 = 0;
-                                while ((int)num40 < subTbl[(int)subNo].lbls.Count)
+                                short labelIndex = 0;
+                                while ((int)labelIndex < subTbl[(int)subNo].lbls.Count)
                                 {
-                                    if (subTbl[(int)subNo].lbls[(int)num40].LblName == text)
+                                    if (subTbl[(int)subNo].lbls[(int)labelIndex].LblName == addressLabel)
                                     {
-                                        num = subTbl[(int)subNo].lbls[(int)num40].LblPnt;
+                                        num = subTbl[(int)subNo].lbls[(int)labelIndex].LblPnt;
                                         break;
                                     }
-                                    num40 = (short)(num40 + 1);
+                                    labelIndex = (short)(labelIndex + 1);
                                 }
                                 if (num != 0)
                                 {
-                                    if (Strings.Len(programmingTbl.ProgramTbl[(int)index].AddressMask[(int)num35]) >= (short)((int)osize * 2 + 2))
+                                    if (Strings.Len(programmingTbl.ProgramTbl[(int)index].AddressMask[(int)addressNo]) >= (short)((int)osize * 2 + 2))
                                     {
-                                        short num41 = 0;
-                                        while ((int)num41 < (int)osize)
+                                        short maskByte = 0;
+                                        while ((int)maskByte < (int)osize)
                                         {
-                                            string text21 = "&H0" + Strings.Mid(programmingTbl.ProgramTbl[(int)index].AddressMask[(int)num35], 3 + (int)num41 * 2, 2);
-                                            msk[(int)num41] = this.strToByte(text21);
-                                            num41 = (short)(num41 + 1);
+                                            string hexByte = "&H0" + Strings.Mid(programmingTbl.ProgramTbl[(int)index].AddressMask[(int)addressNo], 3 + (int)maskByte * 2, 2);
+                                            msk[(int)maskByte] = this.strToByte(hexByte);
+                                            maskByte = (short)(maskByte + 1);
                                         }
                                         if (!this.setCode(osize, oCode, (long)num, msk, false))
                                         {
@@ -573,48 +573,48 @@ namespace Draviria.MotorProgrammingCommon
                                 }
                             }
                         }
-                        else if (text18 != "")
+                        else if (addressPrg != "")
                         {
                             // The "@" prefix marks the address as relative.
-                            if (Strings.Left(text18, 1) == "@")
+                            if (Strings.Left(addressPrg, 1) == "@")
                             {
-                                text18 = Strings.Right(text18, Strings.Len(text18) - 1);
-                                programmingTbl.ProgramTbl[(int)index].AddressType[(int)num35] = "2";
+                                addressPrg = Strings.Right(addressPrg, Strings.Len(addressPrg) - 1);
+                                programmingTbl.ProgramTbl[(int)index].AddressType[(int)addressNo] = "2";
                             }
                             val1 = 0;
                             // A numeric field is the PrgID of a later instruction to jump to. It
                             // is searched from the next line to endLine at this line's nesting
                             // level. Non-positive numbers are ignored.
-                            if (this.CheckCInt(text18, out val1))
+                            if (this.CheckCInt(addressPrg, out val1))
                             {
-                                num4 = (short)val1;
-                                if (0 < (int)num4)
+                                refPrgId = (short)val1;
+                                if (0 < (int)refPrgId)
                                 {
-                                    int num42;
-                                    if (this.getPrgIDToOffset((short)(chkLine + 1), endLine, num4, out num42, (short)subNo, PrgEditTask[0].PrgEditTbl[(int)chkLine].PrgNestInfo))
+                                    int jumpOffset;
+                                    if (this.getPrgIDToOffset((short)(chkLine + 1), endLine, refPrgId, out jumpOffset, (short)subNo, PrgEditTask[0].PrgEditTbl[(int)chkLine].PrgNestInfo))
                                     {
                                         // The found offset counts from the line after this one, so
                                         // the size of this instruction is added. This indexes
                                         // ProgramTbl by PrgID - 1, which relies on table position
                                         // matching PrgID. Absolute addresses also add CDataOffset.
-                                        if (double.Parse(programmingTbl.ProgramTbl[(int)index].AddressType[(int)num35]) == 2.0)
+                                        if (double.Parse(programmingTbl.ProgramTbl[(int)index].AddressType[(int)addressNo]) == 2.0)
                                         {
-                                            num42 = (int)programmingTbl.ProgramTbl[(int)PrgID - 1].CodeSize + num42;
+                                            jumpOffset = (int)programmingTbl.ProgramTbl[(int)PrgID - 1].CodeSize + jumpOffset;
                                         }
                                         else
                                         {
-                                            num42 = CDataOffset + (int)programmingTbl.ProgramTbl[(int)PrgID - 1].CodeSize + num42;
+                                            jumpOffset = CDataOffset + (int)programmingTbl.ProgramTbl[(int)PrgID - 1].CodeSize + jumpOffset;
                                         }
-                                        if (Strings.Len(programmingTbl.ProgramTbl[(int)index].AddressMask[(int)num35]) >= (short)((int)osize * 2 + 2))
+                                        if (Strings.Len(programmingTbl.ProgramTbl[(int)index].AddressMask[(int)addressNo]) >= (short)((int)osize * 2 + 2))
                                         {
-                                            short num43 = 0;
-                                            while ((int)num43 < (int)osize)
+                                            short maskByte = 0;
+                                            while ((int)maskByte < (int)osize)
                                             {
-                                                string text22 = "&H0" + Strings.Mid(programmingTbl.ProgramTbl[(int)index].AddressMask[(int)num35], 3 + (int)num43 * 2, 2);
-                                                msk[(int)num43] = this.strToByte(text22);
-                                                num43 = (short)(num43 + 1);
+                                                string hexByte = "&H0" + Strings.Mid(programmingTbl.ProgramTbl[(int)index].AddressMask[(int)addressNo], 3 + (int)maskByte * 2, 2);
+                                                msk[(int)maskByte] = this.strToByte(hexByte);
+                                                maskByte = (short)(maskByte + 1);
                                             }
-                                            if (!this.setCode(osize, oCode, (long)num42, msk, false))
+                                            if (!this.setCode(osize, oCode, (long)jumpOffset, msk, false))
                                             {
                                                 flag = false;
                                                 return flag;
@@ -626,7 +626,7 @@ namespace Draviria.MotorProgrammingCommon
                         }
                     }
 
-                    num35 = (short)(num35 + 1);
+                    addressNo = (short)(addressNo + 1);
                 }
                 return true;
             }
@@ -642,9 +642,9 @@ namespace Draviria.MotorProgrammingCommon
         private bool setCode(short size, byte[] bCode, long val, byte[] mskCode, bool signMode)
         {
             byte[] valCode;
-            bool flag = false;
-            long num = 0L;
-            bool value;
+            bool inRange = false;
+            long magnitude = 0L;
+            bool negative;
             // Signed mode encodes a negative value from |val| - 1 by setting each selected bit
             // where that value has a 0. Within the selected bits this gives two's complement.
             // Example: -3 gives 2 (010), so 101 is stored.
@@ -652,15 +652,15 @@ namespace Draviria.MotorProgrammingCommon
             {
                 if (val < 0L)
                 {
-                    value = true;
-                    num = Math.Abs(val) - 1L;
+                    negative = true;
+                    magnitude = Math.Abs(val) - 1L;
                 }
                 else
                 {
-                    value = false;
-                    num = Math.Abs(val);
+                    negative = false;
+                    magnitude = Math.Abs(val);
                 }
-                valCode = BitConverter.GetBytes(num);
+                valCode = BitConverter.GetBytes(magnitude);
             }
             else
             {
@@ -669,143 +669,143 @@ namespace Draviria.MotorProgrammingCommon
                 {
                     return false;
                 }
-                value = false;
+                negative = false;
                 valCode = BitConverter.GetBytes(val);
             }
             // All selected bits are written before the range check. On a false return, bCode has
             // already been changed.
-            flag = true;
+            inRange = true;
             var tempValue = 0;
             short index = (short)(size - 1);
             while (index >= 0)
             {
                 if ((mskCode[(int)index] & 1) == 1)
                 {
-                    var num2 = this.getBitData((short)tempValue, valCode);
-                    if (value)
+                    var bit = this.getBitData((short)tempValue, valCode);
+                    if (negative)
                     {
                         // For a negative value, a selected bit is only set, never cleared, here.
                         // Where the value bit is 1, the base code bit is left as it was.
-                        if (num2 == 0)
+                        if (bit == 0)
                         {
                             bCode[(int)index] = (byte)((bCode[(int)index] - (int)(bCode[(int)index] & 1)) + 1);
                         }
                     }
                     else
                     {
-                        bCode[(int)index] = (byte)((bCode[(int)index] - (int)(bCode[(int)index] & 1)) + (int)num2);
+                        bCode[(int)index] = (byte)((bCode[(int)index] - (int)(bCode[(int)index] & 1)) + (int)bit);
                     }
                     tempValue++;
                 }
                 if ((mskCode[(int)index] & 2) == 2)
                 {
-                    var num2 = this.getBitData((short)tempValue, valCode);
-                    if (value)
+                    var bit = this.getBitData((short)tempValue, valCode);
+                    if (negative)
                     {
-                        if (num2 == 0)
+                        if (bit == 0)
                         {
                             bCode[(int)index] = (byte)((bCode[(int)index] - (int)(bCode[(int)index] & 2)) + 2);
                         }
                     }
                     else
                     {
-                        bCode[(int)index] = (byte)((bCode[(int)index] - (int)(bCode[(int)index] & 2)) + (int)(2 * num2));
+                        bCode[(int)index] = (byte)((bCode[(int)index] - (int)(bCode[(int)index] & 2)) + (int)(2 * bit));
                     }
                     tempValue++;
                 }
                 if ((mskCode[(int)index] & 4) == 4)
                 {
-                    var num2 = this.getBitData((short)tempValue, valCode);
-                    if (value)
+                    var bit = this.getBitData((short)tempValue, valCode);
+                    if (negative)
                     {
-                        if (num2 == 0)
+                        if (bit == 0)
                         {
                             bCode[(int)index] = (byte)((bCode[(int)index] - (int)(bCode[(int)index] & 4)) + 4);
                         }
                     }
                     else
                     {
-                        bCode[(int)index] = (byte)((bCode[(int)index] - (int)(bCode[(int)index] & 4)) + (int)(4 * num2));
+                        bCode[(int)index] = (byte)((bCode[(int)index] - (int)(bCode[(int)index] & 4)) + (int)(4 * bit));
                     }
                     tempValue++;
                 }
                 if ((mskCode[(int)index] & 8) == 8)
                 {
-                    var num2 = this.getBitData((short)tempValue, valCode);
-                    if (value)
+                    var bit = this.getBitData((short)tempValue, valCode);
+                    if (negative)
                     {
-                        if (num2 == 0)
+                        if (bit == 0)
                         {
                             bCode[(int)index] = (byte)((bCode[(int)index] - (int)(bCode[(int)index] & 8)) + 8);
                         }
                     }
                     else
                     {
-                        bCode[(int)index] = (byte)((bCode[(int)index] - (int)(bCode[(int)index] & 8)) + (int)(8 * num2));
+                        bCode[(int)index] = (byte)((bCode[(int)index] - (int)(bCode[(int)index] & 8)) + (int)(8 * bit));
                     }
                     tempValue++;
                 }
                 if ((mskCode[(int)index] & 0x10) == 16)
                 {
-                    var num2 = this.getBitData((short)tempValue, valCode);
-                    if (value)
+                    var bit = this.getBitData((short)tempValue, valCode);
+                    if (negative)
                     {
-                        if (num2 == 0)
+                        if (bit == 0)
                         {
                             bCode[(int)index] = (byte)((bCode[(int)index] - (int)(bCode[(int)index] & 16)) + 16);
                         }
                     }
                     else
                     {
-                        bCode[(int)index] = (byte)((bCode[(int)index] - (int)(bCode[(int)index] & 16)) + (int)(16 * num2));
+                        bCode[(int)index] = (byte)((bCode[(int)index] - (int)(bCode[(int)index] & 16)) + (int)(16 * bit));
                     }
                     tempValue++;
                 }
                 if ((mskCode[(int)index] & 0x20) == 32)
                 {
-                    var num2 = this.getBitData((short)tempValue, valCode);
-                    if (value)
+                    var bit = this.getBitData((short)tempValue, valCode);
+                    if (negative)
                     {
-                        if (num2 == 0)
+                        if (bit == 0)
                         {
                             bCode[(int)index] = (byte)((bCode[(int)index] - (int)(bCode[(int)index] & 32)) + 32);
                         }
                     }
                     else
                     {
-                        bCode[(int)index] = (byte)((bCode[(int)index] - (int)(bCode[(int)index] & 32)) + (int)(32 * num2));
+                        bCode[(int)index] = (byte)((bCode[(int)index] - (int)(bCode[(int)index] & 32)) + (int)(32 * bit));
                     }
                     tempValue++;
                 }
                 if ((mskCode[(int)index] & 0x40) == 64)
                 {
-                    var num2 = this.getBitData((short)tempValue, valCode);
-                    if (value)
+                    var bit = this.getBitData((short)tempValue, valCode);
+                    if (negative)
                     {
-                        if (num2 == 0)
+                        if (bit == 0)
                         {
                             bCode[(int)index] = (byte)((bCode[(int)index] - (int)(bCode[(int)index] & 64)) + 64);
                         }
                     }
                     else
                     {
-                        bCode[(int)index] = (byte)((bCode[(int)index] - (int)(bCode[(int)index] & 64)) + (int)(64 * num2));
+                        bCode[(int)index] = (byte)((bCode[(int)index] - (int)(bCode[(int)index] & 64)) + (int)(64 * bit));
                     }
                     tempValue++;
                 }
                 if ((mskCode[(int)index] & 0x80) == 128)
                 {
-                    var num2 = this.getBitData((short)tempValue, valCode);
-                    if (value)
+                    var bit = this.getBitData((short)tempValue, valCode);
+                    if (negative)
                     {
-                        if (num2 == 0)
+                        if (bit == 0)
                         {
                             bCode[(int)index] = (byte)((bCode[(int)index] - (int)(bCode[(int)index] & 128)) + 128);
                         }
                     }
                     else
                     {
-                        bCode[(int)index] = (byte)((bCode[(int)index] - (int)(bCode[(int)index] & 128)) + (int)(128 * num2));
+                        bCode[(int)index] = (byte)((bCode[(int)index] - (int)(bCode[(int)index] & 128)) + (int)(128 * bit));
                     }
                     tempValue++;
                 }
@@ -815,38 +815,38 @@ namespace Draviria.MotorProgrammingCommon
             // with |val| for positives and |val| - 1 for negatives. Example: 4 bits allow 7 to -8.
             if (signMode)
             {
-                double num4 = 1.0;
-                var num5 = 1;
-                while (num5 < tempValue)
+                double limit = 1.0;
+                var bitNo = 1;
+                while (bitNo < tempValue)
                 {
-                    num4 *= 2.0;
-                    num5++;
+                    limit *= 2.0;
+                    bitNo++;
                 }
-                num4 -= 1.0;
+                limit -= 1.0;
                 // With one or zero selected bits the limit is 0, so no range check happens at all.
-                if (0.0 < num4 && num4 < (double)num)
+                if (0.0 < limit && limit < (double)magnitude)
                 {
-                    flag = false;
+                    inRange = false;
                 }
             }
             else
             {
                 // Unsigned range is 2^n - 1. Example: 4 bits allow up to 15. With no selected bits
                 // the check is skipped.
-                var num6 = 1.0;
-                var num7 = 1;
-                while (num7 <= tempValue)
+                var limit = 1.0;
+                var bitNo = 1;
+                while (bitNo <= tempValue)
                 {
-                    num6 *= 2.0;
-                    num7++;
+                    limit *= 2.0;
+                    bitNo++;
                 }
-                num6 -= 1.0;
-                if (0.0 < num6 && num6 < (double)val)
+                limit -= 1.0;
+                if (0.0 < limit && limit < (double)val)
                 {
-                    flag = false;
+                    inRange = false;
                 }
             }
-            return flag;
+            return inRange;
         }
 
         /// <summary>
@@ -856,63 +856,63 @@ namespace Draviria.MotorProgrammingCommon
         /// </summary>
         private short getBitData(short Offset, byte[] valtb)
         {
-            short num3 = 0;
-            short num = Convert.ToInt16(Offset % 8);
-            var num2 = (short)((Offset - num) / 8);
-            if (num == 0)
+            short bit = 0;
+            short bitNo = Convert.ToInt16(Offset % 8);
+            var byteNo = (short)((Offset - bitNo) / 8);
+            if (bitNo == 0)
             {
-                if ((valtb[(int)num2] & 1) == 1)
+                if ((valtb[(int)byteNo] & 1) == 1)
                 {
-                    num3 = 1;
+                    bit = 1;
                 }
             }
-            else if (num == 1)
+            else if (bitNo == 1)
             {
-                if ((valtb[(int)num2] & 2) == 2)
+                if ((valtb[(int)byteNo] & 2) == 2)
                 {
-                    num3 = 1;
+                    bit = 1;
                 }
             }
-            else if (num == 2)
+            else if (bitNo == 2)
             {
-                if ((valtb[(int)num2] & 4) == 4)
+                if ((valtb[(int)byteNo] & 4) == 4)
                 {
-                    num3 = 1;
+                    bit = 1;
                 }
             }
-            else if (num == 3)
+            else if (bitNo == 3)
             {
-                if ((valtb[(int)num2] & 8) == 8)
+                if ((valtb[(int)byteNo] & 8) == 8)
                 {
-                    num3 = 1;
+                    bit = 1;
                 }
             }
-            else if (num == 4)
+            else if (bitNo == 4)
             {
-                if ((valtb[(int)num2] & 16) == 16)
+                if ((valtb[(int)byteNo] & 16) == 16)
                 {
-                    num3 = 1;
+                    bit = 1;
                 }
             }
-            else if (num == 5)
+            else if (bitNo == 5)
             {
-                if ((valtb[(int)num2] & 32) == 32)
+                if ((valtb[(int)byteNo] & 32) == 32)
                 {
-                    num3 = 1;
+                    bit = 1;
                 }
             }
-            else if (num == 6)
+            else if (bitNo == 6)
             {
-                if ((valtb[(int)num2] & 64) == 64)
+                if ((valtb[(int)byteNo] & 64) == 64)
                 {
-                    num3 = 1;
+                    bit = 1;
                 }
             }
-            else if (num == 7 && (valtb[(int)num2] & 128) == 128)
+            else if (bitNo == 7 && (valtb[(int)byteNo] & 128) == 128)
             {
-                num3 = 1;
+                bit = 1;
             }
-            return num3;
+            return bit;
         }
 
         /// <summary>
@@ -924,7 +924,7 @@ namespace Draviria.MotorProgrammingCommon
         {
             bool result = false;
             result = true;
-            short num = 0;
+            short againstPrg = 0;
             short arg0 = 0;
             ooffset = 0;
             short index = 0;
@@ -934,43 +934,43 @@ namespace Draviria.MotorProgrammingCommon
                 // to that pair. The last table entry with a positive AgainstPrg decides.
                 if (programmingTbl.ProgramTbl[(int)index].PrgID == PrgID && 0 < (int)programmingTbl.ProgramTbl[(int)index].AgainstPrg)
                 {
-                    num = programmingTbl.ProgramTbl[(int)index].AgainstPrg;
+                    againstPrg = programmingTbl.ProgramTbl[(int)index].AgainstPrg;
                     arg0 = programmingTbl.ProgramTbl[(int)index].AgainstType;
                 }
                 index = (short)(index + 1);
             }
             short prgId;
-            short num2;
+            short lineAgainstPrg;
             byte flg;
             bool continueFlg;
-            if (num == 0)
+            if (againstPrg == 0)
             {
                 ooffset = 0;
-                var num3 = 0;
+                var offset = 0;
                 short index2 = chkLine;
                 while ((int)index2 <= (int)endLine)
                 {
                     // A non-blank, non-comment first column counts as a label line and adds the
                     // label code size. This is added before the instruction on the same line is
                     // tested, so the offset points past the label.
-                    string text = this.getGridViewToString(1, index2);
-                    if (text != "" && Strings.Left(text, 1) != ";")
+                    string labelCell = this.getGridViewToString(1, index2);
+                    if (labelCell != "" && Strings.Left(labelCell, 1) != ";")
                     {
-                        num3 += programmingTbl.LabelTbl.CodeSize;
+                        offset += programmingTbl.LabelTbl.CodeSize;
                     }
 
-                    var num4 = (short)this.getLineToPrgID(index2, out prgId, out num2, out flg, 1, subNo, out continueFlg, true);
-                    if (num4 == 1 & (int)PrgID == (int)prgId)
+                    var lineKind = (short)this.getLineToPrgID(index2, out prgId, out lineAgainstPrg, out flg, 1, subNo, out continueFlg, true);
+                    if (lineKind == 1 & (int)PrgID == (int)prgId)
                     {
-                        ooffset = num3;
+                        ooffset = offset;
                         return result;
                     }
-                    if (num4 != 0)
+                    if (lineKind != 0)
                     {
                         if (0 < prgId)
                         {
                             // Relies on ProgramTbl position PrgID - 1 holding that instruction.
-                            num3 += programmingTbl.ProgramTbl[(int)(prgId - 1)].CodeSize;
+                            offset += programmingTbl.ProgramTbl[(int)(prgId - 1)].CodeSize;
                         }
                         else
                         {
@@ -983,29 +983,29 @@ namespace Draviria.MotorProgrammingCommon
             else
             {
                 ooffset = 0;
-                var num3 = 0;
+                var offset = 0;
                 short index2 = chkLine;
                 while ((int)index2 <= (int)endLine)
                 {
-                    string text = this.getGridViewToString(1, index2);
-                    if (text != "" && Strings.Left(text, 1) != ";")
+                    string labelCell = this.getGridViewToString(1, index2);
+                    if (labelCell != "" && Strings.Left(labelCell, 1) != ";")
                     {
-                        num3 += programmingTbl.LabelTbl.CodeSize;
+                        offset += programmingTbl.LabelTbl.CodeSize;
                     }
-                    var num4 = (short)this.getLineToPrgID(index2, out prgId, out num2, out flg, 1, subNo, out continueFlg, true);
+                    var lineKind = (short)this.getLineToPrgID(index2, out prgId, out lineAgainstPrg, out flg, 1, subNo, out continueFlg, true);
 
                     // Paired search: the line must be at the given nesting level, have the same
                     // AgainstPrg, and have an AgainstType at least the target's.
-                    if (num4 == 1 & PrgEditTask[0].PrgEditTbl[(int)index2].PrgNestInfo == Nest && (int)num == (int)num2 & (int)arg0 <= (int)flg)
+                    if (lineKind == 1 & PrgEditTask[0].PrgEditTbl[(int)index2].PrgNestInfo == Nest && (int)againstPrg == (int)lineAgainstPrg & (int)arg0 <= (int)flg)
                     {
-                        ooffset = num3;
+                        ooffset = offset;
                         return result;
                     }
-                    if (num4 != 0)
+                    if (lineKind != 0)
                     {
                         if (0 < (int)prgId)
                         {
-                            num3 += programmingTbl.ProgramTbl[(int)(prgId - 1)].CodeSize;
+                            offset += programmingTbl.ProgramTbl[(int)(prgId - 1)].CodeSize;
                         }
                         else
                         {
@@ -1027,113 +1027,113 @@ namespace Draviria.MotorProgrammingCommon
             short ln, out short oprgID, out short oAgainstPrgID,
             out byte oAgainstType, short md, short subNo, out bool oContinueFlg, bool lblchkFlg)
         {
-            var array = new string[8];
+            var fmtIds = new string[8];
             oprgID = 0;
             oAgainstPrgID = 0;
             oAgainstType = 0;
             oContinueFlg = false;
             short result = -1;
-            bool flag2;
+            bool matches;
             if (lblchkFlg && Strings.Left(this.getGridViewToString(1, ln), 1) == ";")
             {
-                flag2 = true;
+                matches = true;
                 result = 0;
             }
             else if (this.getGridViewToString(2, ln) == "" && this.getGridViewToString(3, ln) == "" && this.getGridViewToString(4, ln) == "" && this.getGridViewToString(5, ln) == "" && this.getGridViewToString(6, ln) == "" && this.getGridViewToString(7, ln) == "" && this.getGridViewToString(8, ln) == "")
             {
-                flag2 = true;
+                matches = true;
                 result = 0;
             }
             else
             {
                 oContinueFlg = false;
-                short num = 0;
+                short prgIndex = 0;
                 var prgTblCount = programmingTbl.ProgramTbl.Count;
-                while (num < prgTblCount)
+                while (prgIndex < prgTblCount)
                 {
                     // Formats are merged with a "P" parent exactly as in getBaseCode, so both
                     // methods read the same column layout.
-                    short num2 = 0;
-                    short num3 = 0;
-                    while (num3 <= 6)
+                    short refPrgId = 0;
+                    short i = 0;
+                    while (i <= 6)
                     {
-                        array[(int)num3] = programmingTbl.ProgramTbl[(int)num].FormatID.FmtID[(int)num3];
-                        if (programmingTbl.ProgramTbl[(int)num].FormatID.FmtID[(int)num3] == "P")
+                        fmtIds[(int)i] = programmingTbl.ProgramTbl[(int)prgIndex].FormatID.FmtID[(int)i];
+                        if (programmingTbl.ProgramTbl[(int)prgIndex].FormatID.FmtID[(int)i] == "P")
                         {
-                            num2 = short.Parse(Strings.Right(programmingTbl.ProgramTbl[(int)num].Disp[0].Disp[(int)num3], Strings.Len(programmingTbl.ProgramTbl[(int)num].Disp[0].Disp[(int)num3]) - 1));
+                            refPrgId = short.Parse(Strings.Right(programmingTbl.ProgramTbl[(int)prgIndex].Disp[0].Disp[(int)i], Strings.Len(programmingTbl.ProgramTbl[(int)prgIndex].Disp[0].Disp[(int)i]) - 1));
                         }
-                        num3 = (short)(num3 + 1);
+                        i = (short)(i + 1);
                     }
-                    num3 = 0;
-                    while (num3 < programmingTbl.ProgramTbl.Count)
+                    i = 0;
+                    while (i < programmingTbl.ProgramTbl.Count)
                     {
-                        if (programmingTbl.ProgramTbl[(int)num3].PrgID == num2)
+                        if (programmingTbl.ProgramTbl[(int)i].PrgID == refPrgId)
                         {
-                            var num4 = 0;
-                            while (num4 <= 6)
+                            var parentColumn = 0;
+                            while (parentColumn <= 6)
                             {
-                                if (programmingTbl.ProgramTbl[(int)num3].FormatID.FmtID[num4] != "" && programmingTbl.ProgramTbl[(int)num3].FormatID.FmtID[num4] != "0" && array[num4] != "P")
+                                if (programmingTbl.ProgramTbl[(int)i].FormatID.FmtID[parentColumn] != "" && programmingTbl.ProgramTbl[(int)i].FormatID.FmtID[parentColumn] != "0" && fmtIds[parentColumn] != "P")
                                 {
-                                    array[(int)num4] = programmingTbl.ProgramTbl[(int)num3].FormatID.FmtID[num4];
+                                    fmtIds[(int)parentColumn] = programmingTbl.ProgramTbl[(int)i].FormatID.FmtID[parentColumn];
                                 }
-                                num4++;
+                                parentColumn++;
                             }
                         }
-                        num3 = (short)(num3 + 1);
+                        i = (short)(i + 1);
                     }
-                    flag2 = true;
-                    num3 = 0;
-                    // Only columns 0 to 5 are compared here. flag2 turning false skips the
+                    matches = true;
+                    i = 0;
+                    // Only columns 0 to 5 are compared here. matches turning false skips the
                     // remaining columns of this entry.
-                    while (num3 < 6)
+                    while (i < 6)
                     {
-                        if (flag2)
+                        if (matches)
                         {
-                            var text = array[(int)num3];
-                            var text2 = this.getGridViewToString((short)(num3 + 2), ln);
+                            var fmtId = fmtIds[(int)i];
+                            var cellText = this.getGridViewToString((short)(i + 2), ln);
                             // A trailing "=" is stripped only from texts longer than two
                             // characters.
-                            if (Strings.Len(text2) > 2)
+                            if (Strings.Len(cellText) > 2)
                             {
-                                if (Strings.Right(text2, 1) == "=")
+                                if (Strings.Right(cellText, 1) == "=")
                                 {
-                                    text2 = Strings.Left(text2, Strings.Len(text2) - 1);
+                                    cellText = Strings.Left(cellText, Strings.Len(cellText) - 1);
                                 }
                             }
                             // A column with no format must be blank or hold ":". A ":" counts as a
                             // continuation only when every later column is blank and the previous
                             // column is not; that sets oContinueFlg. A ":" in column 0 is accepted
                             // without setting it.
-                            if (text == "" || text == "0")
+                            if (fmtId == "" || fmtId == "0")
                             {
-                                if (text2 != "" && text2 != ":")
+                                if (cellText != "" && cellText != ":")
                                 {
-                                    flag2 = false;
+                                    matches = false;
                                 }
-                                else if (text2 == ":")
+                                else if (cellText == ":")
                                 {
                                     var doContinue = true;
-                                    short num5 = (short)(num3 + 1);
-                                    while (num5 <= 6)
+                                    short laterColumn = (short)(i + 1);
+                                    while (laterColumn <= 6)
                                     {
-                                        var text3 = this.getGridViewToString((short)(num5 + 2), ln);
-                                        if (text3 != "")
+                                        var otherCell = this.getGridViewToString((short)(laterColumn + 2), ln);
+                                        if (otherCell != "")
                                         {
                                             doContinue = false;
-                                            flag2 = false;
-                                            num5 = 6;
+                                            matches = false;
+                                            laterColumn = 6;
                                         }
-                                        num5 = (short)(num5 + 1);
+                                        laterColumn = (short)(laterColumn + 1);
                                     }
                                     if (doContinue)
                                     {
-                                        if (0 < (int)num3)
+                                        if (0 < (int)i)
                                         {
-                                            var text3 = this.getGridViewToString((short)(num3 + 2 - 1), ln);
-                                            if (text3 == "")
+                                            var otherCell = this.getGridViewToString((short)(i + 2 - 1), ln);
+                                            if (otherCell == "")
                                             {
                                                 doContinue = false;
-                                                flag2 = false;
+                                                matches = false;
                                             }
                                             else
                                             {
@@ -1143,55 +1143,55 @@ namespace Draviria.MotorProgrammingCommon
                                     }
                                 }
                             }
-                            else if (text == "M" && text2 != programmingTbl.ProgramTbl[(int)num].PrgName)
+                            else if (fmtId == "M" && cellText != programmingTbl.ProgramTbl[(int)prgIndex].PrgName)
                             {
-                                flag2 = false;
+                                matches = false;
                             }
                             else if (md == 1)
                             {
                                 var valflg = false;
-                                bool flag4;
+                                bool formatOk;
                                 // A "P" column is checked as an "M" name.
-                                if (text == "P")
+                                if (fmtId == "P")
                                 {
                                     valflg = false;
-                                    flag4 = this.FormatCheck("M", text2, subNo, programmingTbl.ProgramTbl[(int)num].mask.valflg[(int)num3], out valflg);
+                                    formatOk = this.FormatCheck("M", cellText, subNo, programmingTbl.ProgramTbl[(int)prgIndex].mask.valflg[(int)i], out valflg);
                                 }
                                 else
                                 {
-                                    flag4 = this.FormatCheck(text, text2, subNo, programmingTbl.ProgramTbl[(int)num].mask.valflg[(int)num3], out valflg);
+                                    formatOk = this.FormatCheck(fmtId, cellText, subNo, programmingTbl.ProgramTbl[(int)prgIndex].mask.valflg[(int)i], out valflg);
                                 }
-                                if (!flag4)
+                                if (!formatOk)
                                 {
-                                    flag2 = false;
+                                    matches = false;
                                     // errorPoint keeps the first failing column found, as a grid
                                     // column index. It is set when the entry starts with an "M"
                                     // name and the failing column is not the name, or when
                                     // FormatCheck marked the value itself invalid.
-                                    if (array[0] == "M" && 0 < (int)num3 || !valflg)
+                                    if (fmtIds[0] == "M" && 0 < (int)i || !valflg)
                                     {
                                         if ((int)errorPoint == 0)
                                         {
-                                            errorPoint = (short)(2 + (int)num3);
+                                            errorPoint = (short)(2 + (int)i);
                                         }
                                     }
                                 }
                                 else
                                 {
-                                    flag2 = true;
+                                    matches = true;
                                 }
                             }
                         }
-                        num3 = (short)(num3 + 1);
+                        i = (short)(i + 1);
                     }
-                    if (flag2)
+                    if (matches)
                     {
-                        oprgID = programmingTbl.ProgramTbl[(int)num].PrgID;
-                        oAgainstPrgID = programmingTbl.ProgramTbl[(int)num].AgainstPrg;
-                        oAgainstType = programmingTbl.ProgramTbl[(int)num].AgainstType;
+                        oprgID = programmingTbl.ProgramTbl[(int)prgIndex].PrgID;
+                        oAgainstPrgID = programmingTbl.ProgramTbl[(int)prgIndex].AgainstPrg;
+                        oAgainstType = programmingTbl.ProgramTbl[(int)prgIndex].AgainstType;
                         return 1;
                     }
-                    num = (short)(num + 1);
+                    prgIndex = (short)(prgIndex + 1);
                 }
             }
             return result;
@@ -1204,10 +1204,10 @@ namespace Draviria.MotorProgrammingCommon
         private short getCodeSize(short ln)
         {
             var result = 0;
-            var num = (short)this.getLineToPrgID(ln, out var num2, out var num3, out byte b, 1, -1, out bool continueFlg, true);
-            if (num == 1 && 0 < (int)num2)
+            var lineKind = (short)this.getLineToPrgID(ln, out var prgId, out var againstPrg, out byte b, 1, -1, out bool continueFlg, true);
+            if (lineKind == 1 && 0 < (int)prgId)
             {
-                result = (short)programmingTbl.ProgramTbl[(int)(num2 - 1)].CodeSize;
+                result = (short)programmingTbl.ProgramTbl[(int)(prgId - 1)].CodeSize;
             }
             else
             {
@@ -1224,22 +1224,22 @@ namespace Draviria.MotorProgrammingCommon
         {
             var width = false;
             eval = true;
-            short num = 0;
-            while ((int)num < this.programmingTbl.FormatTbl.Count)
+            short fmtIndex = 0;
+            while ((int)fmtIndex < this.programmingTbl.FormatTbl.Count)
             {
-                if (fID == this.programmingTbl.FormatTbl[(int)num].FmtID)
+                if (fID == this.programmingTbl.FormatTbl[(int)fmtIndex].FmtID)
                 {
                     if (fID == "R")
                     {
                         // Subroutine names are searched from index 1, so entry 0 never matches.
-                        short num2 = 1;
-                        while ((int)num2 < this.subTbl.Count)
+                        short subIndex = 1;
+                        while ((int)subIndex < this.subTbl.Count)
                         {
-                            if (setStr == this.subTbl[(int)num2].SubName)
+                            if (setStr == this.subTbl[(int)subIndex].SubName)
                             {
                                 return true;
                             }
-                            num2 = (short)(num2 + 1);
+                            subIndex = (short)(subIndex + 1);
                         }
                     }
                     else
@@ -1248,25 +1248,25 @@ namespace Draviria.MotorProgrammingCommon
                         // passes only when the column allows values (valflg).
                         if (fID != "L")
                         {
-                            short num3 = 0;
-                            while (num3 < (short)this.ListTbl[(int)num].runListNames.Count)
+                            short nameIndex = 0;
+                            while (nameIndex < (short)this.ListTbl[(int)fmtIndex].runListNames.Count)
                             {
-                                if (setStr == this.ListTbl[(int)num].runListNames[(int)num3])
+                                if (setStr == this.ListTbl[(int)fmtIndex].runListNames[(int)nameIndex])
                                 {
                                     return true;
                                 }
-                                num3 = (short)(num3 + 1);
+                                nameIndex = (short)(nameIndex + 1);
                             }
-                            num3 = 0;
-                            while (num3 < this.ListTbl[(int)num].ListNames.Count)
+                            nameIndex = 0;
+                            while (nameIndex < this.ListTbl[(int)fmtIndex].ListNames.Count)
                             {
-                                if (setStr == this.ListTbl[(int)num].ListNames[(int)num3])
+                                if (setStr == this.ListTbl[(int)fmtIndex].ListNames[(int)nameIndex])
                                 {
                                     return true;
                                 }
-                                num3 = (short)(num3 + 1);
+                                nameIndex = (short)(nameIndex + 1);
                             }
-                            var cLngResult = this.CheckCLng(setStr, this.programmingTbl.FormatTbl[(int)num].dataScale, out var num4, out var num5);
+                            var cLngResult = this.CheckCLng(setStr, this.programmingTbl.FormatTbl[(int)fmtIndex].dataScale, out var scaled, out var errno);
                             if (cLngResult)
                             {
                                 if (valflg)
@@ -1274,7 +1274,7 @@ namespace Draviria.MotorProgrammingCommon
                                     return true;
                                 }
                             }
-                            else if ((int)num5 == 6)
+                            else if ((int)errno == 6)
                             {
                                 eval = false;
                                 return false;
@@ -1287,14 +1287,14 @@ namespace Draviria.MotorProgrammingCommon
                             // subroutine.
                             if (0 <= (int)subNo && (int)subNo <= 128)
                             {
-                                short num6 = 0;
-                                while ((int)num6 < (int)this.subTbl[(int)subNo].lbls.Count)
+                                short labelIndex = 0;
+                                while ((int)labelIndex < (int)this.subTbl[(int)subNo].lbls.Count)
                                 {
-                                    if (setStr == this.subTbl[(int)subNo].lbls[(int)num6].LblName)
+                                    if (setStr == this.subTbl[(int)subNo].lbls[(int)labelIndex].LblName)
                                     {
                                         return true;
                                     }
-                                    num6 = (short)(num6 + 1);
+                                    labelIndex = (short)(labelIndex + 1);
                                 }
                             }
                             else
@@ -1303,25 +1303,25 @@ namespace Draviria.MotorProgrammingCommon
                                 {
                                     return true;
                                 }
-                                short num6 = 0;
-                                while ((int)num6 < this.subTbl.Count)
+                                short subIndex = 0;
+                                while ((int)subIndex < this.subTbl.Count)
                                 {
-                                    short num7 = 0;
-                                    while ((int)num7 < this.subTbl[(int)num6].lbls.Count)
+                                    short labelIndex = 0;
+                                    while ((int)labelIndex < this.subTbl[(int)subIndex].lbls.Count)
                                     {
-                                        if (setStr == this.subTbl[(int)num6].lbls[(int)num7].LblName)
+                                        if (setStr == this.subTbl[(int)subIndex].lbls[(int)labelIndex].LblName)
                                         {
                                             return true;
                                         }
-                                        num7 = (short)(num7 + 1);
+                                        labelIndex = (short)(labelIndex + 1);
                                     }
-                                    num6 = (short)(num6 + 1);
+                                    subIndex = (short)(subIndex + 1);
                                 }
                             }
                         }
                     }
                 }
-                num = (short)(num + 1);
+                fmtIndex = (short)(fmtIndex + 1);
             }
             return width;
         }
