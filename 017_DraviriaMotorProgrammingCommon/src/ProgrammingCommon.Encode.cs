@@ -27,7 +27,7 @@ namespace Draviria.MotorProgrammingCommon
             // when no entry matches; once one matches, the method returns from inside this loop.
             while (index < (short)programmingTbl.ProgramTbl.Count)
             {
-                if (programmingTbl.ProgramTbl[(int)index].PrgID != PrgID)
+                if (programmingTbl.ProgramTbl[index].PrgID != PrgID)
                 {
                     index = (short)(index + 1);
                     continue;
@@ -36,12 +36,12 @@ namespace Draviria.MotorProgrammingCommon
                 // oCode is filled with the entry's base code. Later steps only overwrite the bits
                 // their masks select. Each byte is two hex characters after a two-character
                 // prefix, so byte n starts at character 3 + n*2.
-                osize = programmingTbl.ProgramTbl[(int)index].CodeSize;
+                osize = programmingTbl.ProgramTbl[index].CodeSize;
                 short codeByte = 0;
                 while (codeByte < osize)
                 {
-                    string hexByte = "&H0" + Strings.Mid(programmingTbl.ProgramTbl[(int)index].baseCode, 3 + codeByte * 2, 2);
-                    oCode[(int)codeByte] = this.strToByte(hexByte);
+                    string hexByte = "&H0" + Strings.Mid(programmingTbl.ProgramTbl[index].baseCode, 3 + codeByte * 2, 2);
+                    oCode[codeByte] = this.strToByte(hexByte);
                     codeByte = (short)(codeByte + 1);
                 }
                 // Collects the format letter and unsigned flag for each of the seven argument
@@ -53,11 +53,11 @@ namespace Draviria.MotorProgrammingCommon
                 val1 = 0;
                 while (val1 <= 6)
                 {
-                    fmtIds[(int)val1] = programmingTbl.ProgramTbl[(int)index].FormatID.FmtID[(int)val1];
-                    unsignedFlags[(int)val1] = programmingTbl.ProgramTbl[(int)index].FormatID.unsignedFlg[(int)val1];
-                    if (programmingTbl.ProgramTbl[(int)index].FormatID.FmtID[(int)val1] == "P")
+                    fmtIds[val1] = programmingTbl.ProgramTbl[index].FormatID.FmtID[val1];
+                    unsignedFlags[val1] = programmingTbl.ProgramTbl[index].FormatID.unsignedFlg[val1];
+                    if (programmingTbl.ProgramTbl[index].FormatID.FmtID[val1] == "P")
                     {
-                        refPrgId = short.Parse(Strings.Right(programmingTbl.ProgramTbl[(int)index].Disp[0].Disp[(int)val1], Strings.Len(programmingTbl.ProgramTbl[(int)index].Disp[0].Disp[(int)val1]) - 1));
+                        refPrgId = short.Parse(Strings.Right(programmingTbl.ProgramTbl[index].Disp[0].Disp[val1], Strings.Len(programmingTbl.ProgramTbl[index].Disp[0].Disp[val1]) - 1));
                     }
                     val1 = (short)(val1 + 1);
                 }
@@ -67,15 +67,15 @@ namespace Draviria.MotorProgrammingCommon
                 short parentIndex = 0;
                 while (parentIndex < (short)programmingTbl.ProgramTbl.Count)
                 {
-                    if (programmingTbl.ProgramTbl[(int)parentIndex].PrgID == refPrgId)
+                    if (programmingTbl.ProgramTbl[parentIndex].PrgID == refPrgId)
                     {
                         short parentColumn = 0;
                         while (parentColumn <= 6)
                         {
-                            if (programmingTbl.ProgramTbl[(int)parentIndex].FormatID.FmtID[(int)parentColumn] != "" && programmingTbl.ProgramTbl[(int)parentIndex].FormatID.FmtID[(int)parentColumn] != "0" && fmtIds[(int)parentColumn] != "P")
+                            if (programmingTbl.ProgramTbl[parentIndex].FormatID.FmtID[parentColumn] != "" && programmingTbl.ProgramTbl[parentIndex].FormatID.FmtID[parentColumn] != "0" && fmtIds[parentColumn] != "P")
                             {
-                                fmtIds[(int)parentColumn] = programmingTbl.ProgramTbl[(int)parentIndex].FormatID.FmtID[(int)parentColumn];
-                                unsignedFlags[(int)parentColumn] = programmingTbl.ProgramTbl[(int)parentIndex].FormatID.unsignedFlg[(int)parentColumn];
+                                fmtIds[parentColumn] = programmingTbl.ProgramTbl[parentIndex].FormatID.FmtID[parentColumn];
+                                unsignedFlags[parentColumn] = programmingTbl.ProgramTbl[parentIndex].FormatID.unsignedFlg[parentColumn];
                             }
                             parentColumn = (short)(parentColumn + 1);
                         }
@@ -100,8 +100,8 @@ namespace Draviria.MotorProgrammingCommon
                         short maskByte = 0;
                         while (maskByte < osize)
                         {
-                            string hexByte = "&H0" + Strings.Mid(programmingTbl.ProgramTbl[(int)index].mask.mask[(int)column], 3 + maskByte * 2, 2);
-                            msk[(int)maskByte] = this.strToByte(hexByte);
+                            string hexByte = "&H0" + Strings.Mid(programmingTbl.ProgramTbl[index].mask.mask[column], 3 + maskByte * 2, 2);
+                            msk[maskByte] = this.strToByte(hexByte);
                             maskByte = (short)(maskByte + 1);
                         }
                         // The scale defaults to 1 and is forced to at least 1. The last matching
@@ -110,9 +110,9 @@ namespace Draviria.MotorProgrammingCommon
                         short fmtIndex = 0;
                         while ((int)fmtIndex < programmingTbl.FormatTbl.Count)
                         {
-                            if (programmingTbl.FormatTbl[(int)fmtIndex].FmtID == fmtIds[(int)column])
+                            if (programmingTbl.FormatTbl[fmtIndex].FmtID == fmtIds[column])
                             {
-                                scale = programmingTbl.FormatTbl[(int)fmtIndex].dataScale;
+                                scale = programmingTbl.FormatTbl[fmtIndex].dataScale;
                             }
                             fmtIndex = (short)(fmtIndex + 1);
                         }
@@ -147,21 +147,21 @@ namespace Draviria.MotorProgrammingCommon
                                 return false;
                             }
                             // A literal is refused in a column whose mask does not allow values.
-                            if (!programmingTbl.ProgramTbl[(int)index].mask.valflg[(int)column])
+                            if (!programmingTbl.ProgramTbl[index].mask.valflg[column])
                             {
                                 errorPoint = (short)(column + 2);
                                 return false;
                             }
                             num = 1;
                             // A "K" column refuses a literal zero.
-                            if (fmtIds[(int)column] == "K" && argValue == 0)
+                            if (fmtIds[column] == "K" && argValue == 0)
                             {
                                 errorPoint = (short)(column + 2);
                                 return false;
                             }
                             // A literal is written signed or unsigned according to the column's
                             // unsigned flag.
-                            var written = this.setCode(osize, oCode, argValue, msk, unsignedFlags[(int)column]);
+                            var written = this.setCode(osize, oCode, argValue, msk, unsignedFlags[column]);
                             if (!written)
                             {
                                 errorPoint = (short)(column + 2);
@@ -171,7 +171,7 @@ namespace Draviria.MotorProgrammingCommon
                         tempVal *= 2;
                         tempVal += num;
                     }
-                    else if (fmtIds[(int)column] == "R")
+                    else if (fmtIds[column] == "R")
                     {
                         // "R" column: the subroutine's index in subTbl goes into the masked bits.
                         // The search starts at 1, so entry 0 is never matched, and the last
@@ -180,8 +180,8 @@ namespace Draviria.MotorProgrammingCommon
                         short maskByte = 0;
                         while (maskByte < osize)
                         {
-                            string hexByte = "&H0" + Strings.Mid(programmingTbl.ProgramTbl[(int)index].mask.mask[(int)column], 3 + maskByte * 2, 2);
-                            msk[(int)maskByte] = this.strToByte(hexByte);
+                            string hexByte = "&H0" + Strings.Mid(programmingTbl.ProgramTbl[index].mask.mask[column], 3 + maskByte * 2, 2);
+                            msk[maskByte] = this.strToByte(hexByte);
                             maskByte = (short)(maskByte + 1);
                         }
                         string subName = this.getGridViewToString((short)(2 + (short)column), chkLine);
@@ -189,7 +189,7 @@ namespace Draviria.MotorProgrammingCommon
                         short subIndex = 1;
                         while ((int)subIndex < subTbl.Count)
                         {
-                            if (subName == subTbl[(int)subIndex].SubName)
+                            if (subName == subTbl[subIndex].SubName)
                             {
                                 foundSub = subIndex;
                             }
@@ -205,7 +205,7 @@ namespace Draviria.MotorProgrammingCommon
                             }
                         }
                     }
-                    else if (fmtIds[(int)column] == "L")
+                    else if (fmtIds[column] == "L")
                     {
                         // "L" column: uses two masks. The column mask receives the label's code
                         // position. LabelNestMask receives the nesting difference between this
@@ -213,15 +213,15 @@ namespace Draviria.MotorProgrammingCommon
                         short maskByte = 0;
                         while (maskByte < osize)
                         {
-                            string hexByte = "&H0" + Strings.Mid(programmingTbl.ProgramTbl[(int)index].mask.mask[(int)column], 3 + maskByte * 2, 2);
-                            msk[(int)maskByte] = this.strToByte(hexByte);
+                            string hexByte = "&H0" + Strings.Mid(programmingTbl.ProgramTbl[index].mask.mask[column], 3 + maskByte * 2, 2);
+                            msk[maskByte] = this.strToByte(hexByte);
                             maskByte = (short)(maskByte + 1);
                         }
                         short nestMaskByte = 0;
                         while (nestMaskByte < osize)
                         {
-                            var hexByte = "&H0" + Strings.Mid(programmingTbl.ProgramTbl[(int)index].LabelNestMask, 3 + nestMaskByte * 2, 2);
-                            bArgVal[(int)nestMaskByte] = this.strToByte(hexByte);
+                            var hexByte = "&H0" + Strings.Mid(programmingTbl.ProgramTbl[index].LabelNestMask, 3 + nestMaskByte * 2, 2);
+                            bArgVal[nestMaskByte] = this.strToByte(hexByte);
                             nestMaskByte = (short)(nestMaskByte + 1);
                         }
                         var labelName = this.getGridViewToString((short)(2 + (short)column), (short)chkLine);
@@ -232,12 +232,12 @@ namespace Draviria.MotorProgrammingCommon
                         // Only labels of subroutine subNo are searched, and a later duplicate name
                         // overrides an earlier one. labelNo is the label's index + 1, so 0 or less
                         // means not found, and the column is then left unencoded without error.
-                        while (labelIndex < (short)subTbl[(int)subNo].lbls.Count)
+                        while (labelIndex < (short)subTbl[subNo].lbls.Count)
                         {
-                            if (labelName == subTbl[(int)subNo].lbls[(int)labelIndex].LblName)
+                            if (labelName == subTbl[subNo].lbls[labelIndex].LblName)
                             {
-                                num = subTbl[(int)subNo].lbls[(int)labelIndex].LblPnt;
-                                labelLevel = PrgEditTask[0].PrgEditTbl[(int)subTbl[(int)subNo].lbls[(int)labelIndex].LblLine].PrgChkNestInfo;
+                                num = subTbl[subNo].lbls[labelIndex].LblPnt;
+                                labelLevel = PrgEditTask[0].PrgEditTbl[(int)subTbl[subNo].lbls[labelIndex].LblLine].PrgChkNestInfo;
                                 labelNo = labelIndex + 1;
                             }
                             labelIndex = (short)(labelIndex + 1);
@@ -246,7 +246,7 @@ namespace Draviria.MotorProgrammingCommon
                         {
                             // A jump into a deeper nesting level than the jumping line is
                             // rejected.
-                            if (PrgEditTask[0].PrgEditTbl[(int)chkLine].PrgChkNestInfo < labelLevel)
+                            if (PrgEditTask[0].PrgEditTbl[chkLine].PrgChkNestInfo < labelLevel)
                             {
                                 errorPoint = (short)(column + 2);
                                 return false;
@@ -254,10 +254,10 @@ namespace Draviria.MotorProgrammingCommon
                             // Same level: step is +1 or -1, so the scan walks from this line
                             // toward the label line, both ends included. Multiplying both sides by
                             // step lets one comparison serve both directions.
-                            if (PrgEditTask[0].PrgEditTbl[(int)chkLine].PrgChkNestInfo == labelLevel)
+                            if (PrgEditTask[0].PrgEditTbl[chkLine].PrgChkNestInfo == labelLevel)
                             {
                                 int step;
-                                if ((int)chkLine <= subTbl[(int)subNo].lbls[labelNo - 1].LblLine)
+                                if ((int)chkLine <= subTbl[subNo].lbls[labelNo - 1].LblLine)
                                 {
                                     step = 1;
                                 }
@@ -266,12 +266,12 @@ namespace Draviria.MotorProgrammingCommon
                                     step = -1;
                                 }
                                 short line = chkLine;
-                                while ((int)line * step <= subTbl[(int)subNo].lbls[labelNo - 1].LblLine * step)
+                                while ((int)line * step <= subTbl[subNo].lbls[labelNo - 1].LblLine * step)
                                 {
                                     // No line on the way may be shallower than the jumping line.
                                     // Otherwise the jump would leave its block and re-enter
                                     // another one.
-                                    if (PrgEditTask[0].PrgEditTbl[(int)line].PrgChkNestInfo < PrgEditTask[0].PrgEditTbl[(int)chkLine].PrgChkNestInfo)
+                                    if (PrgEditTask[0].PrgEditTbl[line].PrgChkNestInfo < PrgEditTask[0].PrgEditTbl[chkLine].PrgChkNestInfo)
                                     {
                                         errorPoint = (short)(column + 2);
                                         return false;
@@ -279,12 +279,12 @@ namespace Draviria.MotorProgrammingCommon
                                     line = (short)(line + step);
                                 }
                                 line = chkLine;
-                                while ((int)line * step <= subTbl[(int)subNo].lbls[labelNo - 1].LblLine * step)
+                                while ((int)line * step <= subTbl[subNo].lbls[labelNo - 1].LblLine * step)
                                 {
                                     // A line on the way at the same level is rejected if it is an
                                     // instruction whose AgainstPrg is not 0, 1 or 3, unless its
                                     // AgainstType is 1.
-                                    if (PrgEditTask[0].PrgEditTbl[(int)line].PrgChkNestInfo == PrgEditTask[0].PrgEditTbl[(int)chkLine].PrgChkNestInfo
+                                    if (PrgEditTask[0].PrgEditTbl[line].PrgChkNestInfo == PrgEditTask[0].PrgEditTbl[chkLine].PrgChkNestInfo
                                         && this.getLineToPrgID(line, out linePrgId, out lineAgainstPrgId, out lineAgainstType, 1, subNo, out lineContinueFlg, true) == 1
                                         && lineAgainstPrgId != 0 && lineAgainstPrgId != 1 && lineAgainstPrgId != 3 && lineAgainstType != 1)
                                     {
@@ -300,7 +300,7 @@ namespace Draviria.MotorProgrammingCommon
                                 // nearest line toward the label that is already at the label's
                                 // level (levelLine), then applies the same two checks from there.
                                 int step;
-                                if ((int)chkLine <= subTbl[(int)subNo].lbls[labelNo - 1].LblLine)
+                                if ((int)chkLine <= subTbl[subNo].lbls[labelNo - 1].LblLine)
                                 {
                                     step = 1;
                                 }
@@ -309,11 +309,11 @@ namespace Draviria.MotorProgrammingCommon
                                     step = -1;
                                 }
                                 var line = (int)chkLine;
-                                while (line * (int)step <= subTbl[(int)subNo].lbls[labelNo - 1].LblLine * (int)step)
+                                while (line * (int)step <= subTbl[subNo].lbls[labelNo - 1].LblLine * (int)step)
                                 {
                                     // If no line at the label's level is found, levelLine keeps its
                                     // earlier value, which starts at 0.
-                                    if (PrgEditTask[0].PrgEditTbl[line].PrgChkNestInfo == PrgEditTask[0].PrgEditTbl[(int)subTbl[(int)subNo].lbls[(int)((short)(labelNo - 1))].LblLine].PrgChkNestInfo)
+                                    if (PrgEditTask[0].PrgEditTbl[line].PrgChkNestInfo == PrgEditTask[0].PrgEditTbl[(int)subTbl[subNo].lbls[(int)((short)(labelNo - 1))].LblLine].PrgChkNestInfo)
                                     {
                                         levelLine = (short)line;
                                         break;
@@ -321,9 +321,9 @@ namespace Draviria.MotorProgrammingCommon
                                     line = (int)((short)(line + (int)step));
                                 }
                                 line = (int)levelLine;
-                                while (line * (int)step <= subTbl[(int)subNo].lbls[labelNo - 1].LblLine * (int)step)
+                                while (line * (int)step <= subTbl[subNo].lbls[labelNo - 1].LblLine * (int)step)
                                 {
-                                    if (PrgEditTask[0].PrgEditTbl[line].PrgChkNestInfo < PrgEditTask[0].PrgEditTbl[(int)levelLine].PrgChkNestInfo)
+                                    if (PrgEditTask[0].PrgEditTbl[line].PrgChkNestInfo < PrgEditTask[0].PrgEditTbl[levelLine].PrgChkNestInfo)
                                     {
                                         errorPoint = (short)(column + 2);
                                         return false;
@@ -331,9 +331,9 @@ namespace Draviria.MotorProgrammingCommon
                                     line = (short)(line + (int)step);
                                 }
                                 line = (int)levelLine;
-                                while (line * (int)step <= subTbl[(int)subNo].lbls[labelNo - 1].LblLine * (int)step)
+                                while (line * (int)step <= subTbl[subNo].lbls[labelNo - 1].LblLine * (int)step)
                                 {
-                                    if (PrgEditTask[0].PrgEditTbl[line].PrgChkNestInfo == PrgEditTask[0].PrgEditTbl[(int)levelLine].PrgChkNestInfo
+                                    if (PrgEditTask[0].PrgEditTbl[line].PrgChkNestInfo == PrgEditTask[0].PrgEditTbl[levelLine].PrgChkNestInfo
                                         && this.getLineToPrgID((short)line, out linePrgId, out lineAgainstPrgId, out lineAgainstType, 1, subNo, out lineContinueFlg, true) == 1
                                         && lineAgainstPrgId != 0 && lineAgainstPrgId != 1 && lineAgainstPrgId != 3 && lineAgainstType != 1)
                                     {
@@ -352,7 +352,7 @@ namespace Draviria.MotorProgrammingCommon
                                 errorPoint = (short)(column + 2);
                                 return false;
                             }
-                            var nestWritten = this.setCode(osize, oCode, (long)(PrgEditTask[0].PrgEditTbl[(int)chkLine].PrgNestInfo - labelLevel), bArgVal, false);
+                            var nestWritten = this.setCode(osize, oCode, (long)(PrgEditTask[0].PrgEditTbl[chkLine].PrgNestInfo - labelLevel), bArgVal, false);
                             if (!nestWritten)
                             {
                                 errorPoint = (short)(column + 2);
@@ -360,7 +360,7 @@ namespace Draviria.MotorProgrammingCommon
                             }
                         }
                     }
-                    else if (fmtIds[(int)column] == "I" | fmtIds[(int)column] == "i")
+                    else if (fmtIds[column] == "I" | fmtIds[column] == "i")
                     {
                         // "I" and "i" columns: the text is cut or space-padded to exactly four
                         // characters. The first character goes into the highest byte. Example:
@@ -369,8 +369,8 @@ namespace Draviria.MotorProgrammingCommon
                         short maskByte = 0;
                         while (maskByte < osize)
                         {
-                            string hexByte = "&H0" + Strings.Mid(programmingTbl.ProgramTbl[(int)index].mask.mask[(int)column], 3 + maskByte * 2, 2);
-                            msk[(int)maskByte] = this.strToByte(hexByte);
+                            string hexByte = "&H0" + Strings.Mid(programmingTbl.ProgramTbl[index].mask.mask[column], 3 + maskByte * 2, 2);
+                            msk[maskByte] = this.strToByte(hexByte);
                             maskByte = (short)(maskByte + 1);
                         }
                         var cellText = this.getGridViewToString((short)(2 + (short)column), (short)chkLine);
@@ -391,7 +391,7 @@ namespace Draviria.MotorProgrammingCommon
                             return false;
                         }
                     }
-                    else if (fmtIds[(int)column] == "H")
+                    else if (fmtIds[column] == "H")
                     {
                         // "H" column: the value is the position of the text in the run-list names.
                         // ListTbl is indexed in step with FormatTbl, so the list used is the one
@@ -399,8 +399,8 @@ namespace Draviria.MotorProgrammingCommon
                         short maskByte = 0;
                         while (maskByte < osize)
                         {
-                            var hexByte = "&H0" + Strings.Mid(programmingTbl.ProgramTbl[(int)index].mask.mask[(int)column], 3 + maskByte * 2, 2);
-                            msk[(int)maskByte] = this.strToByte(hexByte);
+                            var hexByte = "&H0" + Strings.Mid(programmingTbl.ProgramTbl[index].mask.mask[column], 3 + maskByte * 2, 2);
+                            msk[maskByte] = this.strToByte(hexByte);
                             maskByte = (short)(maskByte + 1);
                         }
                         var listName = this.getGridViewToString((short)(2 + (short)column), (short)chkLine);
@@ -408,13 +408,13 @@ namespace Draviria.MotorProgrammingCommon
                         num = 0;
                         while ((int)fmtIndex < programmingTbl.FormatTbl.Count)
                         {
-                            if ("H" == programmingTbl.FormatTbl[(int)fmtIndex].FmtID)
+                            if ("H" == programmingTbl.FormatTbl[fmtIndex].FmtID)
                             {
                                 var listFound = false;
                                 short listIndex = 0;
-                                while (listIndex < this.ListTbl[(int)fmtIndex].runListNames.Count)
+                                while (listIndex < this.ListTbl[fmtIndex].runListNames.Count)
                                 {
-                                    if (this.ListTbl[(int)fmtIndex].runListNames[(int)listIndex] == listName)
+                                    if (this.ListTbl[fmtIndex].runListNames[listIndex] == listName)
                                     {
                                         num = listIndex;
                                         listFound = this.setCode(osize, oCode, (long)num, msk, false);
@@ -444,14 +444,14 @@ namespace Draviria.MotorProgrammingCommon
                 // ValMask must hold at least osize bytes plus the two-character prefix before the
                 // literal/variable bits can be written. Without such a mask, only an all-variable
                 // line (tempVal 0) is allowed. These two failures leave errorPoint untouched.
-                if (Strings.Len(programmingTbl.ProgramTbl[(int)index].ValMask) >= (short)((int)osize * 2 + 2))
+                if (Strings.Len(programmingTbl.ProgramTbl[index].ValMask) >= (short)((int)osize * 2 + 2))
                 {
                     // 可変数値にマスクを作成 & 可変番号を書き込む
                     short maskByte = 0;
                     while ((int)maskByte < (int)osize)
                     {
-                        var hexByte = "&H0" + Strings.Mid(programmingTbl.ProgramTbl[(int)index].ValMask, 3 + (int)maskByte * 2, 2);
-                        msk[(int)maskByte] = this.strToByte(hexByte);
+                        var hexByte = "&H0" + Strings.Mid(programmingTbl.ProgramTbl[index].ValMask, 3 + (int)maskByte * 2, 2);
+                        msk[maskByte] = this.strToByte(hexByte);
                         maskByte = (short)(maskByte + 1);
                     }
                     if (!this.setCode(osize, oCode, (long)tempVal, msk, false))
@@ -471,8 +471,8 @@ namespace Draviria.MotorProgrammingCommon
                 short addressNo = 0;
                 while (addressNo <= 2)
                 {
-                    var addressPrg = programmingTbl.ProgramTbl[(int)index].AddressPrg[(int)addressNo];
-                    programmingTbl.ProgramTbl[(int)index].AddressType[(int)addressNo] = "1";
+                    var addressPrg = programmingTbl.ProgramTbl[index].AddressPrg[addressNo];
+                    programmingTbl.ProgramTbl[index].AddressType[addressNo] = "1";
                     // "R" address: the code position (SubPnt) of the subroutine named in the
                     // line's "R" column. If several columns are "R", the last one's text is used.
                     // A position of 0 is treated as unresolved and writes nothing.
@@ -482,7 +482,7 @@ namespace Draviria.MotorProgrammingCommon
                         short fmtColumn = 0;
                         while (fmtColumn <= 6)
                         {
-                            if (fmtIds[(int)fmtColumn] == addressPrg)
+                            if (fmtIds[fmtColumn] == addressPrg)
                             {
                                 addressSub = this.getGridViewToString((short)(2 + fmtColumn), (short)chkLine);
                             }
@@ -495,9 +495,9 @@ namespace Draviria.MotorProgrammingCommon
                             short subIndex = 1;
                             while ((int)subIndex < subTbl.Count)
                             {
-                                if (subTbl[(int)subIndex].SubName == addressSub)
+                                if (subTbl[subIndex].SubName == addressSub)
                                 {
-                                    num = subTbl[(int)subIndex].SubPnt;
+                                    num = subTbl[subIndex].SubPnt;
                                 }
                                 subIndex = (short)(subIndex + 1);
                             }
@@ -505,13 +505,13 @@ namespace Draviria.MotorProgrammingCommon
                             {
                                 // An address mask shorter than osize bytes plus prefix means the
                                 // field has no bits, so the resolved address is silently dropped.
-                                if (Strings.Len(programmingTbl.ProgramTbl[(int)index].AddressMask[(int)addressNo]) >= (short)((int)osize * 2 + 2))
+                                if (Strings.Len(programmingTbl.ProgramTbl[index].AddressMask[addressNo]) >= (short)((int)osize * 2 + 2))
                                 {
                                     short maskByte = 0;
                                     while ((int)maskByte <= (int)osize - 1)
                                     {
-                                        string hexByte = "&H0" + Strings.Mid(programmingTbl.ProgramTbl[(int)index].AddressMask[(int)addressNo], 3 + (int)maskByte * 2, 2);
-                                        msk[(int)maskByte] = this.strToByte(hexByte);
+                                        string hexByte = "&H0" + Strings.Mid(programmingTbl.ProgramTbl[index].AddressMask[addressNo], 3 + (int)maskByte * 2, 2);
+                                        msk[maskByte] = this.strToByte(hexByte);
                                         maskByte = (short)(maskByte + 1);
                                     }
                                     if (!this.setCode(osize, oCode, (long)num, msk, false))
@@ -533,7 +533,7 @@ namespace Draviria.MotorProgrammingCommon
                             short fmtColumn = 0;
                             while (fmtColumn <= 6)
                             {
-                                if (fmtIds[(int)fmtColumn] == addressPrg)
+                                if (fmtIds[fmtColumn] == addressPrg)
                                 {
                                     addressLabel = this.getGridViewToString((short)(2 + fmtColumn), (short)chkLine);
                                 }
@@ -544,24 +544,24 @@ namespace Draviria.MotorProgrammingCommon
                             {
                                 num = 0;
                                 short labelIndex = 0;
-                                while ((int)labelIndex < subTbl[(int)subNo].lbls.Count)
+                                while ((int)labelIndex < subTbl[subNo].lbls.Count)
                                 {
-                                    if (subTbl[(int)subNo].lbls[(int)labelIndex].LblName == addressLabel)
+                                    if (subTbl[subNo].lbls[labelIndex].LblName == addressLabel)
                                     {
-                                        num = subTbl[(int)subNo].lbls[(int)labelIndex].LblPnt;
+                                        num = subTbl[subNo].lbls[labelIndex].LblPnt;
                                         break;
                                     }
                                     labelIndex = (short)(labelIndex + 1);
                                 }
                                 if (num != 0)
                                 {
-                                    if (Strings.Len(programmingTbl.ProgramTbl[(int)index].AddressMask[(int)addressNo]) >= (short)((int)osize * 2 + 2))
+                                    if (Strings.Len(programmingTbl.ProgramTbl[index].AddressMask[addressNo]) >= (short)((int)osize * 2 + 2))
                                     {
                                         short maskByte = 0;
                                         while ((int)maskByte < (int)osize)
                                         {
-                                            string hexByte = "&H0" + Strings.Mid(programmingTbl.ProgramTbl[(int)index].AddressMask[(int)addressNo], 3 + (int)maskByte * 2, 2);
-                                            msk[(int)maskByte] = this.strToByte(hexByte);
+                                            string hexByte = "&H0" + Strings.Mid(programmingTbl.ProgramTbl[index].AddressMask[addressNo], 3 + (int)maskByte * 2, 2);
+                                            msk[maskByte] = this.strToByte(hexByte);
                                             maskByte = (short)(maskByte + 1);
                                         }
                                         if (!this.setCode(osize, oCode, (long)num, msk, false))
@@ -579,7 +579,7 @@ namespace Draviria.MotorProgrammingCommon
                             if (Strings.Left(addressPrg, 1) == "@")
                             {
                                 addressPrg = Strings.Right(addressPrg, Strings.Len(addressPrg) - 1);
-                                programmingTbl.ProgramTbl[(int)index].AddressType[(int)addressNo] = "2";
+                                programmingTbl.ProgramTbl[index].AddressType[addressNo] = "2";
                             }
                             val1 = 0;
                             // A numeric field is the PrgID of a later instruction to jump to. It
@@ -591,13 +591,13 @@ namespace Draviria.MotorProgrammingCommon
                                 if (0 < (int)refPrgId)
                                 {
                                     int jumpOffset;
-                                    if (this.getPrgIDToOffset((short)(chkLine + 1), endLine, refPrgId, out jumpOffset, (short)subNo, PrgEditTask[0].PrgEditTbl[(int)chkLine].PrgNestInfo))
+                                    if (this.getPrgIDToOffset((short)(chkLine + 1), endLine, refPrgId, out jumpOffset, (short)subNo, PrgEditTask[0].PrgEditTbl[chkLine].PrgNestInfo))
                                     {
                                         // The found offset counts from the line after this one, so
                                         // the size of this instruction is added. This indexes
                                         // ProgramTbl by PrgID - 1, which relies on table position
                                         // matching PrgID. Absolute addresses also add CDataOffset.
-                                        if (double.Parse(programmingTbl.ProgramTbl[(int)index].AddressType[(int)addressNo]) == 2.0)
+                                        if (double.Parse(programmingTbl.ProgramTbl[index].AddressType[addressNo]) == 2.0)
                                         {
                                             jumpOffset = (int)programmingTbl.ProgramTbl[(int)PrgID - 1].CodeSize + jumpOffset;
                                         }
@@ -605,13 +605,13 @@ namespace Draviria.MotorProgrammingCommon
                                         {
                                             jumpOffset = CDataOffset + (int)programmingTbl.ProgramTbl[(int)PrgID - 1].CodeSize + jumpOffset;
                                         }
-                                        if (Strings.Len(programmingTbl.ProgramTbl[(int)index].AddressMask[(int)addressNo]) >= (short)((int)osize * 2 + 2))
+                                        if (Strings.Len(programmingTbl.ProgramTbl[index].AddressMask[addressNo]) >= (short)((int)osize * 2 + 2))
                                         {
                                             short maskByte = 0;
                                             while ((int)maskByte < (int)osize)
                                             {
-                                                string hexByte = "&H0" + Strings.Mid(programmingTbl.ProgramTbl[(int)index].AddressMask[(int)addressNo], 3 + (int)maskByte * 2, 2);
-                                                msk[(int)maskByte] = this.strToByte(hexByte);
+                                                string hexByte = "&H0" + Strings.Mid(programmingTbl.ProgramTbl[index].AddressMask[addressNo], 3 + (int)maskByte * 2, 2);
+                                                msk[maskByte] = this.strToByte(hexByte);
                                                 maskByte = (short)(maskByte + 1);
                                             }
                                             if (!this.setCode(osize, oCode, (long)jumpOffset, msk, false))
@@ -679,7 +679,7 @@ namespace Draviria.MotorProgrammingCommon
             short index = (short)(size - 1);
             while (index >= 0)
             {
-                if ((mskCode[(int)index] & 1) == 1)
+                if ((mskCode[index] & 1) == 1)
                 {
                     var bit = this.getBitData((short)tempValue, valCode);
                     if (negative)
@@ -688,124 +688,124 @@ namespace Draviria.MotorProgrammingCommon
                         // Where the value bit is 1, the base code bit is left as it was.
                         if (bit == 0)
                         {
-                            bCode[(int)index] = (byte)((bCode[(int)index] - (int)(bCode[(int)index] & 1)) + 1);
+                            bCode[index] = (byte)((bCode[index] - (int)(bCode[index] & 1)) + 1);
                         }
                     }
                     else
                     {
-                        bCode[(int)index] = (byte)((bCode[(int)index] - (int)(bCode[(int)index] & 1)) + (int)bit);
+                        bCode[index] = (byte)((bCode[index] - (int)(bCode[index] & 1)) + (int)bit);
                     }
                     tempValue++;
                 }
-                if ((mskCode[(int)index] & 2) == 2)
+                if ((mskCode[index] & 2) == 2)
                 {
                     var bit = this.getBitData((short)tempValue, valCode);
                     if (negative)
                     {
                         if (bit == 0)
                         {
-                            bCode[(int)index] = (byte)((bCode[(int)index] - (int)(bCode[(int)index] & 2)) + 2);
+                            bCode[index] = (byte)((bCode[index] - (int)(bCode[index] & 2)) + 2);
                         }
                     }
                     else
                     {
-                        bCode[(int)index] = (byte)((bCode[(int)index] - (int)(bCode[(int)index] & 2)) + (int)(2 * bit));
+                        bCode[index] = (byte)((bCode[index] - (int)(bCode[index] & 2)) + (int)(2 * bit));
                     }
                     tempValue++;
                 }
-                if ((mskCode[(int)index] & 4) == 4)
+                if ((mskCode[index] & 4) == 4)
                 {
                     var bit = this.getBitData((short)tempValue, valCode);
                     if (negative)
                     {
                         if (bit == 0)
                         {
-                            bCode[(int)index] = (byte)((bCode[(int)index] - (int)(bCode[(int)index] & 4)) + 4);
+                            bCode[index] = (byte)((bCode[index] - (int)(bCode[index] & 4)) + 4);
                         }
                     }
                     else
                     {
-                        bCode[(int)index] = (byte)((bCode[(int)index] - (int)(bCode[(int)index] & 4)) + (int)(4 * bit));
+                        bCode[index] = (byte)((bCode[index] - (int)(bCode[index] & 4)) + (int)(4 * bit));
                     }
                     tempValue++;
                 }
-                if ((mskCode[(int)index] & 8) == 8)
+                if ((mskCode[index] & 8) == 8)
                 {
                     var bit = this.getBitData((short)tempValue, valCode);
                     if (negative)
                     {
                         if (bit == 0)
                         {
-                            bCode[(int)index] = (byte)((bCode[(int)index] - (int)(bCode[(int)index] & 8)) + 8);
+                            bCode[index] = (byte)((bCode[index] - (int)(bCode[index] & 8)) + 8);
                         }
                     }
                     else
                     {
-                        bCode[(int)index] = (byte)((bCode[(int)index] - (int)(bCode[(int)index] & 8)) + (int)(8 * bit));
+                        bCode[index] = (byte)((bCode[index] - (int)(bCode[index] & 8)) + (int)(8 * bit));
                     }
                     tempValue++;
                 }
-                if ((mskCode[(int)index] & 0x10) == 16)
+                if ((mskCode[index] & 0x10) == 16)
                 {
                     var bit = this.getBitData((short)tempValue, valCode);
                     if (negative)
                     {
                         if (bit == 0)
                         {
-                            bCode[(int)index] = (byte)((bCode[(int)index] - (int)(bCode[(int)index] & 16)) + 16);
+                            bCode[index] = (byte)((bCode[index] - (int)(bCode[index] & 16)) + 16);
                         }
                     }
                     else
                     {
-                        bCode[(int)index] = (byte)((bCode[(int)index] - (int)(bCode[(int)index] & 16)) + (int)(16 * bit));
+                        bCode[index] = (byte)((bCode[index] - (int)(bCode[index] & 16)) + (int)(16 * bit));
                     }
                     tempValue++;
                 }
-                if ((mskCode[(int)index] & 0x20) == 32)
+                if ((mskCode[index] & 0x20) == 32)
                 {
                     var bit = this.getBitData((short)tempValue, valCode);
                     if (negative)
                     {
                         if (bit == 0)
                         {
-                            bCode[(int)index] = (byte)((bCode[(int)index] - (int)(bCode[(int)index] & 32)) + 32);
+                            bCode[index] = (byte)((bCode[index] - (int)(bCode[index] & 32)) + 32);
                         }
                     }
                     else
                     {
-                        bCode[(int)index] = (byte)((bCode[(int)index] - (int)(bCode[(int)index] & 32)) + (int)(32 * bit));
+                        bCode[index] = (byte)((bCode[index] - (int)(bCode[index] & 32)) + (int)(32 * bit));
                     }
                     tempValue++;
                 }
-                if ((mskCode[(int)index] & 0x40) == 64)
+                if ((mskCode[index] & 0x40) == 64)
                 {
                     var bit = this.getBitData((short)tempValue, valCode);
                     if (negative)
                     {
                         if (bit == 0)
                         {
-                            bCode[(int)index] = (byte)((bCode[(int)index] - (int)(bCode[(int)index] & 64)) + 64);
+                            bCode[index] = (byte)((bCode[index] - (int)(bCode[index] & 64)) + 64);
                         }
                     }
                     else
                     {
-                        bCode[(int)index] = (byte)((bCode[(int)index] - (int)(bCode[(int)index] & 64)) + (int)(64 * bit));
+                        bCode[index] = (byte)((bCode[index] - (int)(bCode[index] & 64)) + (int)(64 * bit));
                     }
                     tempValue++;
                 }
-                if ((mskCode[(int)index] & 0x80) == 128)
+                if ((mskCode[index] & 0x80) == 128)
                 {
                     var bit = this.getBitData((short)tempValue, valCode);
                     if (negative)
                     {
                         if (bit == 0)
                         {
-                            bCode[(int)index] = (byte)((bCode[(int)index] - (int)(bCode[(int)index] & 128)) + 128);
+                            bCode[index] = (byte)((bCode[index] - (int)(bCode[index] & 128)) + 128);
                         }
                     }
                     else
                     {
-                        bCode[(int)index] = (byte)((bCode[(int)index] - (int)(bCode[(int)index] & 128)) + (int)(128 * bit));
+                        bCode[index] = (byte)((bCode[index] - (int)(bCode[index] & 128)) + (int)(128 * bit));
                     }
                     tempValue++;
                 }
@@ -861,54 +861,54 @@ namespace Draviria.MotorProgrammingCommon
             var byteNo = (short)((Offset - bitNo) / 8);
             if (bitNo == 0)
             {
-                if ((valtb[(int)byteNo] & 1) == 1)
+                if ((valtb[byteNo] & 1) == 1)
                 {
                     bit = 1;
                 }
             }
             else if (bitNo == 1)
             {
-                if ((valtb[(int)byteNo] & 2) == 2)
+                if ((valtb[byteNo] & 2) == 2)
                 {
                     bit = 1;
                 }
             }
             else if (bitNo == 2)
             {
-                if ((valtb[(int)byteNo] & 4) == 4)
+                if ((valtb[byteNo] & 4) == 4)
                 {
                     bit = 1;
                 }
             }
             else if (bitNo == 3)
             {
-                if ((valtb[(int)byteNo] & 8) == 8)
+                if ((valtb[byteNo] & 8) == 8)
                 {
                     bit = 1;
                 }
             }
             else if (bitNo == 4)
             {
-                if ((valtb[(int)byteNo] & 16) == 16)
+                if ((valtb[byteNo] & 16) == 16)
                 {
                     bit = 1;
                 }
             }
             else if (bitNo == 5)
             {
-                if ((valtb[(int)byteNo] & 32) == 32)
+                if ((valtb[byteNo] & 32) == 32)
                 {
                     bit = 1;
                 }
             }
             else if (bitNo == 6)
             {
-                if ((valtb[(int)byteNo] & 64) == 64)
+                if ((valtb[byteNo] & 64) == 64)
                 {
                     bit = 1;
                 }
             }
-            else if (bitNo == 7 && (valtb[(int)byteNo] & 128) == 128)
+            else if (bitNo == 7 && (valtb[byteNo] & 128) == 128)
             {
                 bit = 1;
             }
@@ -932,10 +932,10 @@ namespace Draviria.MotorProgrammingCommon
             {
                 // If the target instruction has a paired "against" instruction, matching switches
                 // to that pair. The last table entry with a positive AgainstPrg decides.
-                if (programmingTbl.ProgramTbl[(int)index].PrgID == PrgID && 0 < (int)programmingTbl.ProgramTbl[(int)index].AgainstPrg)
+                if (programmingTbl.ProgramTbl[index].PrgID == PrgID && 0 < (int)programmingTbl.ProgramTbl[index].AgainstPrg)
                 {
-                    againstPrg = programmingTbl.ProgramTbl[(int)index].AgainstPrg;
-                    arg0 = programmingTbl.ProgramTbl[(int)index].AgainstType;
+                    againstPrg = programmingTbl.ProgramTbl[index].AgainstPrg;
+                    arg0 = programmingTbl.ProgramTbl[index].AgainstType;
                 }
                 index = (short)(index + 1);
             }
@@ -996,7 +996,7 @@ namespace Draviria.MotorProgrammingCommon
 
                     // Paired search: the line must be at the given nesting level, have the same
                     // AgainstPrg, and have an AgainstType at least the target's.
-                    if (lineKind == 1 & PrgEditTask[0].PrgEditTbl[(int)index2].PrgNestInfo == Nest && (int)againstPrg == (int)lineAgainstPrg & (int)arg0 <= (int)flg)
+                    if (lineKind == 1 & PrgEditTask[0].PrgEditTbl[index2].PrgNestInfo == Nest && (int)againstPrg == (int)lineAgainstPrg & (int)arg0 <= (int)flg)
                     {
                         ooffset = offset;
                         return result;
@@ -1057,24 +1057,24 @@ namespace Draviria.MotorProgrammingCommon
                     short i = 0;
                     while (i <= 6)
                     {
-                        fmtIds[(int)i] = programmingTbl.ProgramTbl[(int)prgIndex].FormatID.FmtID[(int)i];
-                        if (programmingTbl.ProgramTbl[(int)prgIndex].FormatID.FmtID[(int)i] == "P")
+                        fmtIds[i] = programmingTbl.ProgramTbl[prgIndex].FormatID.FmtID[i];
+                        if (programmingTbl.ProgramTbl[prgIndex].FormatID.FmtID[i] == "P")
                         {
-                            refPrgId = short.Parse(Strings.Right(programmingTbl.ProgramTbl[(int)prgIndex].Disp[0].Disp[(int)i], Strings.Len(programmingTbl.ProgramTbl[(int)prgIndex].Disp[0].Disp[(int)i]) - 1));
+                            refPrgId = short.Parse(Strings.Right(programmingTbl.ProgramTbl[prgIndex].Disp[0].Disp[i], Strings.Len(programmingTbl.ProgramTbl[prgIndex].Disp[0].Disp[i]) - 1));
                         }
                         i = (short)(i + 1);
                     }
                     i = 0;
                     while (i < programmingTbl.ProgramTbl.Count)
                     {
-                        if (programmingTbl.ProgramTbl[(int)i].PrgID == refPrgId)
+                        if (programmingTbl.ProgramTbl[i].PrgID == refPrgId)
                         {
                             var parentColumn = 0;
                             while (parentColumn <= 6)
                             {
-                                if (programmingTbl.ProgramTbl[(int)i].FormatID.FmtID[parentColumn] != "" && programmingTbl.ProgramTbl[(int)i].FormatID.FmtID[parentColumn] != "0" && fmtIds[parentColumn] != "P")
+                                if (programmingTbl.ProgramTbl[i].FormatID.FmtID[parentColumn] != "" && programmingTbl.ProgramTbl[i].FormatID.FmtID[parentColumn] != "0" && fmtIds[parentColumn] != "P")
                                 {
-                                    fmtIds[(int)parentColumn] = programmingTbl.ProgramTbl[(int)i].FormatID.FmtID[parentColumn];
+                                    fmtIds[parentColumn] = programmingTbl.ProgramTbl[i].FormatID.FmtID[parentColumn];
                                 }
                                 parentColumn++;
                             }
@@ -1089,7 +1089,7 @@ namespace Draviria.MotorProgrammingCommon
                     {
                         if (matches)
                         {
-                            var fmtId = fmtIds[(int)i];
+                            var fmtId = fmtIds[i];
                             var cellText = this.getGridViewToString((short)(i + 2), ln);
                             // A trailing "=" is stripped only from texts longer than two
                             // characters.
@@ -1143,7 +1143,7 @@ namespace Draviria.MotorProgrammingCommon
                                     }
                                 }
                             }
-                            else if (fmtId == "M" && cellText != programmingTbl.ProgramTbl[(int)prgIndex].PrgName)
+                            else if (fmtId == "M" && cellText != programmingTbl.ProgramTbl[prgIndex].PrgName)
                             {
                                 matches = false;
                             }
@@ -1155,11 +1155,11 @@ namespace Draviria.MotorProgrammingCommon
                                 if (fmtId == "P")
                                 {
                                     valflg = false;
-                                    formatOk = this.FormatCheck("M", cellText, subNo, programmingTbl.ProgramTbl[(int)prgIndex].mask.valflg[(int)i], out valflg);
+                                    formatOk = this.FormatCheck("M", cellText, subNo, programmingTbl.ProgramTbl[prgIndex].mask.valflg[i], out valflg);
                                 }
                                 else
                                 {
-                                    formatOk = this.FormatCheck(fmtId, cellText, subNo, programmingTbl.ProgramTbl[(int)prgIndex].mask.valflg[(int)i], out valflg);
+                                    formatOk = this.FormatCheck(fmtId, cellText, subNo, programmingTbl.ProgramTbl[prgIndex].mask.valflg[i], out valflg);
                                 }
                                 if (!formatOk)
                                 {
@@ -1186,9 +1186,9 @@ namespace Draviria.MotorProgrammingCommon
                     }
                     if (matches)
                     {
-                        oprgID = programmingTbl.ProgramTbl[(int)prgIndex].PrgID;
-                        oAgainstPrgID = programmingTbl.ProgramTbl[(int)prgIndex].AgainstPrg;
-                        oAgainstType = programmingTbl.ProgramTbl[(int)prgIndex].AgainstType;
+                        oprgID = programmingTbl.ProgramTbl[prgIndex].PrgID;
+                        oAgainstPrgID = programmingTbl.ProgramTbl[prgIndex].AgainstPrg;
+                        oAgainstType = programmingTbl.ProgramTbl[prgIndex].AgainstType;
                         return 1;
                     }
                     prgIndex = (short)(prgIndex + 1);
@@ -1227,7 +1227,7 @@ namespace Draviria.MotorProgrammingCommon
             short fmtIndex = 0;
             while ((int)fmtIndex < this.programmingTbl.FormatTbl.Count)
             {
-                if (fID == this.programmingTbl.FormatTbl[(int)fmtIndex].FmtID)
+                if (fID == this.programmingTbl.FormatTbl[fmtIndex].FmtID)
                 {
                     if (fID == "R")
                     {
@@ -1235,7 +1235,7 @@ namespace Draviria.MotorProgrammingCommon
                         short subIndex = 1;
                         while ((int)subIndex < this.subTbl.Count)
                         {
-                            if (setStr == this.subTbl[(int)subIndex].SubName)
+                            if (setStr == this.subTbl[subIndex].SubName)
                             {
                                 return true;
                             }
@@ -1249,24 +1249,24 @@ namespace Draviria.MotorProgrammingCommon
                         if (fID != "L")
                         {
                             short nameIndex = 0;
-                            while (nameIndex < (short)this.ListTbl[(int)fmtIndex].runListNames.Count)
+                            while (nameIndex < (short)this.ListTbl[fmtIndex].runListNames.Count)
                             {
-                                if (setStr == this.ListTbl[(int)fmtIndex].runListNames[(int)nameIndex])
+                                if (setStr == this.ListTbl[fmtIndex].runListNames[nameIndex])
                                 {
                                     return true;
                                 }
                                 nameIndex = (short)(nameIndex + 1);
                             }
                             nameIndex = 0;
-                            while (nameIndex < this.ListTbl[(int)fmtIndex].ListNames.Count)
+                            while (nameIndex < this.ListTbl[fmtIndex].ListNames.Count)
                             {
-                                if (setStr == this.ListTbl[(int)fmtIndex].ListNames[(int)nameIndex])
+                                if (setStr == this.ListTbl[fmtIndex].ListNames[nameIndex])
                                 {
                                     return true;
                                 }
                                 nameIndex = (short)(nameIndex + 1);
                             }
-                            var cLngResult = this.CheckCLng(setStr, this.programmingTbl.FormatTbl[(int)fmtIndex].dataScale, out var scaled, out var errno);
+                            var cLngResult = this.CheckCLng(setStr, this.programmingTbl.FormatTbl[fmtIndex].dataScale, out var scaled, out var errno);
                             if (cLngResult)
                             {
                                 if (valflg)
@@ -1288,9 +1288,9 @@ namespace Draviria.MotorProgrammingCommon
                             if (0 <= (int)subNo && (int)subNo <= 128)
                             {
                                 short labelIndex = 0;
-                                while ((int)labelIndex < (int)this.subTbl[(int)subNo].lbls.Count)
+                                while ((int)labelIndex < (int)this.subTbl[subNo].lbls.Count)
                                 {
-                                    if (setStr == this.subTbl[(int)subNo].lbls[(int)labelIndex].LblName)
+                                    if (setStr == this.subTbl[subNo].lbls[labelIndex].LblName)
                                     {
                                         return true;
                                     }
@@ -1307,9 +1307,9 @@ namespace Draviria.MotorProgrammingCommon
                                 while ((int)subIndex < this.subTbl.Count)
                                 {
                                     short labelIndex = 0;
-                                    while ((int)labelIndex < this.subTbl[(int)subIndex].lbls.Count)
+                                    while ((int)labelIndex < this.subTbl[subIndex].lbls.Count)
                                     {
-                                        if (setStr == this.subTbl[(int)subIndex].lbls[(int)labelIndex].LblName)
+                                        if (setStr == this.subTbl[subIndex].lbls[labelIndex].LblName)
                                         {
                                             return true;
                                         }
