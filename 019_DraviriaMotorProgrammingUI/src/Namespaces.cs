@@ -1,5 +1,6 @@
-// Empty namespaces for usings that name namespaces of another version (ProgrammingEditor.9.cs's header and a few
-// lines in .2, .5, .6, .8 and FindReplace/SearchDialogCreateInfo.cs): nothing is taken from them.
+// Empty namespaces for usings that name namespaces of another version (ProgrammingEditor.Delegates.cs's header and a few
+// lines in the TasksAndToolbox, ImportExportAndEdit, FindReplace and SourceLoading pieces and
+// FindReplace/SearchDialogCreateInfo.cs): nothing is taken from them.
 namespace Syritia.Components.CustomMultiTabControlSpace { }
 namespace Syritia.ObjectStore.Transactions { }
 namespace Syritia.UIFramework.Navigation { }

@@ -2,7 +2,7 @@ namespace Draviria.MotorProgrammingUI
 {
     partial class ProgrammingEditor
     {
-        // components and Dispose stand in ProgrammingEditor.cs and ProgrammingEditor.8.cs.
+        // components and Dispose stand in ProgrammingEditor.cs and ProgrammingEditor.SourceLoading.cs.
 
         #region コンポーネント デザイナで生成されたコード
 
