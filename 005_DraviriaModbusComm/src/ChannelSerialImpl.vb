@@ -1598,7 +1598,7 @@ Public Class ChannelSerialImpl
         End Get
     End Property
 
-    Friend ReadOnly Property DispMpde As Byte Implements IHITInvTraceChannel.DispMpde
+    Friend ReadOnly Property DispMode As Byte Implements IHITInvTraceChannel.DispMode
         Get
             Return mIHITInvTraceChannel_DispMode
         End Get

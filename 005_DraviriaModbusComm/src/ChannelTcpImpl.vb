@@ -2610,7 +2610,7 @@ LB_UNSPECIFIED_IP:
     Friend ReadOnly Property UnitSize() As Integer Implements IHITInvTraceChannel.UnitSize
         Get
             ' UnitSize, BuffSize and PackSize re-read the channel parameters on every call and
-            ' overwrite the values StatTraceA or StatTraceB stored. TraceMode, DispMpde and
+            ' overwrite the values StatTraceA or StatTraceB stored. TraceMode, DispMode and
             ' RetryCountMax return the values of the last started trace.
             mIHITInvTraceChannel_UnitSize = CInt(mChannelParameterValueList.Item("tracesamplesize").ToValue)
 
@@ -2641,7 +2641,7 @@ LB_UNSPECIFIED_IP:
         End Get
     End Property
 
-    Friend ReadOnly Property DispMpde() As Byte Implements IHITInvTraceChannel.DispMpde
+    Friend ReadOnly Property DispMode() As Byte Implements IHITInvTraceChannel.DispMode
         Get
 
             Return mIHITInvTraceChannel_DispMode
@@ -2785,7 +2785,7 @@ LB_UNSPECIFIED_IP:
 
             mInvTraceTask = New SingleTaskEx("Category:Trace")
             Dim Args As New InvTraceArguments(mInvTraceTask, conn, conn.TransResourceLock)
-            Args.UunitSize = mIHITInvTraceChannel_UnitSize
+            Args.UnitSize = mIHITInvTraceChannel_UnitSize
             Args.BuffSize = mIHITInvTraceChannel_BuffSize
             Args.PackSize = mIHITInvTraceChannel_PackSize
             Args.TraceMode = mIHITInvTraceChannel_TraceMode
@@ -2854,7 +2854,7 @@ LB_UNSPECIFIED_IP:
 
             mInvTraceTask = New SingleTaskEx("Category:Trace")
             Dim Args As New InvTraceArguments(mInvTraceTask, conn, conn.TransResourceLock)
-            Args.UunitSize = mIHITInvTraceChannel_UnitSize
+            Args.UnitSize = mIHITInvTraceChannel_UnitSize
             Args.BuffSize = mIHITInvTraceChannel_BuffSize
             Args.PackSize = mIHITInvTraceChannel_PackSize
             Args.TraceMode = mIHITInvTraceChannel_TraceMode
@@ -2987,7 +2987,7 @@ LB_UNSPECIFIED_IP:
 
         ' Invalid arguments set mConnState before the loop starts. The thread then goes
         ' straight to Finally and signals that it has stopped.
-        If prm.UunitSize <= 0 OrElse prm.BuffSize < prm.UunitSize Then
+        If prm.UnitSize <= 0 OrElse prm.BuffSize < prm.UnitSize Then
             mConnState = True
         Else
             If prm.TraceMode <> 0 And prm.TraceMode <> 1 And prm.TraceMode <> 2 Then

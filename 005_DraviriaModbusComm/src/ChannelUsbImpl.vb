@@ -2899,7 +2899,7 @@ Public Class ChannelUsbImpl
         End Get
     End Property
 
-    Friend ReadOnly Property DispMpde() As Byte Implements IHITInvTraceChannel.DispMpde
+    Friend ReadOnly Property DispMode() As Byte Implements IHITInvTraceChannel.DispMode
         Get
             Return mIHITInvTraceChannel_DispMode
         End Get
@@ -3046,7 +3046,7 @@ Public Class ChannelUsbImpl
                 mInvTraceTask, _
                 conn, _
                 conn.TransResourceLock)
-            args.UunitSize = mIHITInvTraceChannel_UnitSize
+            args.UnitSize = mIHITInvTraceChannel_UnitSize
             args.BuffSize = mIHITInvTraceChannel_BuffSize
             args.PackSize = mIHITInvTraceChannel_PackSize
             args.TraceMode = mIHITInvTraceChannel_TraceMode
@@ -3128,7 +3128,7 @@ Public Class ChannelUsbImpl
             Dim args As New InvTraceArguments(mInvTraceTask, _
                 conn, _
                 conn.TransResourceLock)
-            args.UunitSize = mIHITInvTraceChannel_UnitSize
+            args.UnitSize = mIHITInvTraceChannel_UnitSize
             args.BuffSize = mIHITInvTraceChannel_BuffSize
             args.PackSize = mIHITInvTraceChannel_PackSize
             args.TraceMode = mIHITInvTraceChannel_TraceMode
@@ -3267,8 +3267,8 @@ Public Class ChannelUsbImpl
         End If
 
         ' --- Check the arguments
-        If CastedArgs.UunitSize > 0 AndAlso _
-            CastedArgs.BuffSize >= CastedArgs.UunitSize Then
+        If CastedArgs.UnitSize > 0 AndAlso _
+            CastedArgs.BuffSize >= CastedArgs.UnitSize Then
             ' The trace mode must be 0, 1 or 2, the display mode 0 or 1 and the read mode 0 or 1.
             ' Any other value makes the thread end immediately with state End.
             If (CastedArgs.TraceMode <> &H0 And CastedArgs.TraceMode <> &H1 And CastedArgs.TraceMode <> &H2) Then
@@ -3372,7 +3372,7 @@ Public Class ChannelUsbImpl
                                 ' Waiting for an element of communication from the dtm. 
                                 '  Channel trace read first thread, the dtm Waiting for the end of the reading of one frame, 
                                 '  the firstReadUnit flag to prevent USB communication access Preempted by the other thread.
-                                transResourceLock_done = CastedArgs.TransResouceLock.WaitOne(3000, False)
+                                transResourceLock_done = CastedArgs.TransResourceLock.WaitOne(3000, False)
                                 ' The connection's transaction lock is taken before the channel
                                 ' lock and released after it in the Finally below. Keeping this
                                 ' order with the DTM side avoids a deadlock. On a timeout the
@@ -3691,7 +3691,7 @@ FRAME_PROCESS_EXIT:
                                 mCommResourceLock.Set()
                             End If
                             If transResourceLock_done = True Then
-                                CastedArgs.TransResouceLock.Set()
+                                CastedArgs.TransResourceLock.Set()
                             End If
 
                         End Try

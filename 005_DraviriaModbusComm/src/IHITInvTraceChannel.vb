@@ -8,7 +8,7 @@ Friend Interface IHITInvTraceChannel
     ReadOnly Property BuffSize As Integer
     ReadOnly Property PackSize As Integer
     ReadOnly Property TraceMode As Byte
-    ReadOnly Property DispMpde As Byte
+    ReadOnly Property DispMode As Byte
     ReadOnly Property RetryCountMax As Integer
     Function GetTraceData(ByVal conn As DeviceConnection, ByVal InvokeId As String, ByRef traceData As Byte(), ByRef len As Integer, ByRef moreData As Boolean, ByRef endOfTrace As Boolean) As Boolean
     Function GetTracePackData(ByVal conn As DeviceConnection, ByVal InvokeId As String, ByRef traceData As Byte(), ByRef len As Integer, ByRef moreData As Boolean) As Boolean

@@ -3,7 +3,7 @@ Imports System.Threading
 ''' <summary>What a channel's trace thread is started with: its task, the device connection and the trace settings.</summary>
 <Runtime.InteropServices.ComVisible(False)> _
 Friend Class InvTraceArguments
-    Friend UunitSize As Integer
+    Friend UnitSize As Integer
     Friend BuffSize As Integer
     Friend PackSize As Integer
     Friend TraceMode As Byte
@@ -13,11 +13,11 @@ Friend Class InvTraceArguments
     Friend RetryCountMax As Integer
     Friend TaskObj As SingleTaskEx
     Friend Conn As DeviceConnection
-    Friend TransResouceLock As AutoResetEvent
+    Friend TransResourceLock As AutoResetEvent
 
     Friend Sub New(ByVal task As SingleTaskEx, ByVal conn As DeviceConnection, ByVal transResourceLock As AutoResetEvent)
         TaskObj = task
         Me.Conn = conn
-        TransResouceLock = transResourceLock
+        Me.TransResourceLock = transResourceLock
     End Sub
 End Class
