@@ -239,7 +239,7 @@ namespace Draviria.MotorProgrammingUI
             short stats = 0;
 
             // パスワード解除
-            result = (this.mProgrammingEditor != null) && this.mProgrammingEditor.IMotorProgrammingInfo.SetPassword((short)2, passwd, out stats);
+            result = (this.mProgrammingEditor != null) && this.mProgrammingEditor.IMotorProgrammingInfo.SetPassword(2, passwd, out stats);
             // Mode 2 releases the password. Release needs no confirmation entry, only the current
             // password.
             if (!result)
