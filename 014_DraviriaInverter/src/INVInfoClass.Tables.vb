@@ -1,7 +1,7 @@
 ''' <summary>
 ''' The device-definition tables that the INVInfoClass pieces fill and read: the drive's header
 ''' (INVInfoTbl, from the [Inverter] section of an .isf file) and its helper structures. Written
-''' from the readers in INVInfoClass.2 to .10 (Read, UpRead, DataCopy, DataClear).
+''' from the readers in the INVInfoClass pieces (Read, UpRead, DataCopy, DataClear).
 ''' </summary>
 Partial Public Class INVInfoClass
 
