@@ -1451,10 +1451,10 @@ nextobj:
                         Exit For
                     End If
 
-                    Dim velo As Integer = myInvInfo.GetParamInfoIndex(FdtId)
+                    Dim paramIndex As Integer = myInvInfo.GetParamInfoIndex(FdtId)
                     ' The parameter info is re-read by index, so fields changed earlier in this
                     ' loop through relation recomputation are seen.
-                    param = myInvInfo.INVInfo.ParamInfo(velo)
+                    param = myInvInfo.INVInfo.ParamInfo(paramIndex)
                     ' Invisible parameters and inverter properties are not read, but they still
                     ' count toward progress.
                     If Not param.Visible Or param.InverterProperty Then
@@ -1536,13 +1536,13 @@ nextobj:
                         ' Only parameters pulled in by ParametersAffectViewingValue raise the
                         ' auto-changed message.
                         If Not inputList.Contains(FdtId) Then
-                            If myInvInfo.INVInfo.ParamInfo(velo).UserValue <> vald Then
+                            If myInvInfo.INVInfo.ParamInfo(paramIndex).UserValue <> vald Then
                                 localEvent.OnErrorMessage(mFdtInterfaceImpl.SystemTag, _
                                                           String.Format(My.Resources.Strings.ParameterValueAutoChanged, FdtId))
                             End If
                         End If
-                        myInvInfo.INVInfo.ParamInfo(velo).ReadValue = vald
-                        myInvInfo.INVInfo.ParamInfo(velo).UserValue = vald
+                        myInvInfo.INVInfo.ParamInfo(paramIndex).ReadValue = vald
+                        myInvInfo.INVInfo.ParamInfo(paramIndex).UserValue = vald
 
 
                         If Not ErrorCheck(vald, param.MinValue, param.MaxValue, param.PermValue, param.DecimalPlaces) Then

@@ -241,10 +241,10 @@ Partial Public Class FdtInterfaceImpl
                 End If
 
                 Dim typeDlg As TypeSelDlg = New TypeSelDlg(settingIndex, Me, False)
-                Dim invInityes As DialogResult = typeDlg.ShowDialog()
+                Dim typeDlgResult As DialogResult = typeDlg.ShowDialog()
 
                 ' Only Cancel aborts; any other result continues setup.
-                If invInityes = DialogResult.Cancel Then
+                If typeDlgResult = DialogResult.Cancel Then
                     InitNew = False
                     Exit Function
                 End If

@@ -168,14 +168,14 @@ Partial Public Class ModbusTCPCommunication
 		SharedResource.trace.TraceEvent(TraceEventType.Information, 0, "call ModbusTCPCommunication::ConnectRequest")
 
 		Dim ip As String = mAddress
-		Dim acq() As String
+		Dim addressParts() As String
 		Dim send As String
-		acq = ip.Split("/"c)
-		If acq.Length >= 3 Then
+		addressParts = ip.Split("/"c)
+		If addressParts.Length >= 3 Then
 			send = cModbusTCPConnectRequest.Replace("@systemTag@", systemtag)
-			send = send.Replace("@tcpAddress@", acq(0))
-			send = send.Replace("@tcpPort@", acq(1))
-			send = send.Replace("@slaveAddress@", acq(2))
+			send = send.Replace("@tcpAddress@", addressParts(0))
+			send = send.Replace("@tcpPort@", addressParts(1))
+			send = send.Replace("@slaveAddress@", addressParts(2))
 
 			Return mIFdtCommunication.ConnectRequest(callBack, invokeId, ProtocolId, send)
 		Else

@@ -34,14 +34,14 @@ Public Class ModbusUSBCommunication
 	Public Overrides Function Connect(ByVal callBack As IFdtCommunicationEvents, ByVal invokeId As String, ByVal systemtag As String) As Boolean
 		SharedResource.trace.TraceEvent(TraceEventType.Information, 0, "call ModbusUSBCommunication::ConnectRequest")
 
-		Dim acq() As String = Address.Split("/"c)
-		If acq.Length < 4 Then
+		Dim addressParts() As String = Address.Split("/"c)
+		If addressParts.Length < 4 Then
 			Return False
 		End If
 		Dim header As Byte() = mFdtInterfaceImpl.Parameter.UserDefinedBus.usbHeader
 		Dim send As String = cModbusUSBConnectRequest.Replace("@systemTag@", systemtag)
-		send = send.Replace("@slaveId@", acq(0) & "/" & acq(1) & "/" & acq(2))
-		send = send.Replace("@slaveAddress@", acq(3))
+		send = send.Replace("@slaveId@", addressParts(0) & "/" & addressParts(1) & "/" & addressParts(2))
+		send = send.Replace("@slaveAddress@", addressParts(3))
 		send = send.Replace("@usbHeader@", If(header Is Nothing, "", ByteToHexStr(header)))
 		Return mIFdtCommunication.ConnectRequest(callBack, invokeId, ProtocolId, send)
 	End Function

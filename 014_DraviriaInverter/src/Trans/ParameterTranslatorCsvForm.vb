@@ -119,11 +119,11 @@ Public Class ParameterTranslatorCsvForm
         ''' </summary>
         Public Function Compare(ByVal rowA As Object, ByVal rowB As Object) As Integer Implements System.Collections.IComparer.Compare
 
-            Dim TypedWorkToleranceStackLoadA As DataGridViewRow = CType(rowA, DataGridViewRow)
-            Dim TypedWorkToleranceStackLoadB As DataGridViewRow = CType(rowB, DataGridViewRow)
+            Dim gridRowA As DataGridViewRow = CType(rowA, DataGridViewRow)
+            Dim gridRowB As DataGridViewRow = CType(rowB, DataGridViewRow)
             Compare = 1
-            Dim idA As String = CType(TypedWorkToleranceStackLoadA.Cells(3).Value, String)
-            Dim idB As String = CType(TypedWorkToleranceStackLoadB.Cells(3).Value, String)
+            Dim idA As String = CType(gridRowA.Cells(3).Value, String)
+            Dim idB As String = CType(gridRowB.Cells(3).Value, String)
             If (idA Is Nothing) And (idB Is Nothing) Then
                 Compare = 0
             ElseIf idA Is Nothing Then
@@ -131,9 +131,9 @@ Public Class ParameterTranslatorCsvForm
             ElseIf idB Is Nothing Then
                 Compare = -1
             Else
-                Compare = String.Compare(TypedWorkToleranceStackLoadA.Cells(3).Value.ToString, TypedWorkToleranceStackLoadB.Cells(3).Value.ToString)
+                Compare = String.Compare(gridRowA.Cells(3).Value.ToString, gridRowB.Cells(3).Value.ToString)
                 If Compare = 0 Then
-                    Compare = String.Compare(TypedWorkToleranceStackLoadA.Cells(9).Value.ToString, TypedWorkToleranceStackLoadB.Cells(9).Value.ToString)
+                    Compare = String.Compare(gridRowA.Cells(9).Value.ToString, gridRowB.Cells(9).Value.ToString)
                 End If
             End If
             Return Compare * sortOrderModifier
@@ -1474,25 +1474,25 @@ Public Class ParameterTranslatorCsvForm
                         Exit Sub
                     End If
                 End If
-                Dim haste As Boolean = False
+                Dim found As Boolean = False
                 If pix.DisplayKind = "Menu" Then
                     For Each s As String In pix.ValueStrings
                         If sv.Equals(s) Then
-                            haste = True
+                            found = True
                             Exit For
                         End If
                     Next
                 ElseIf pix.DisplayKind = "MenuOnly" Then
                     For Each s As String In pix.Strings
                         If sv.Equals(s) Then
-                            haste = True
+                            found = True
                             Exit For
                         End If
                     Next
 
                 End If
                 '   メニュー文字列がリストに一致しない
-                If Not haste Then
+                If Not found Then
                     ' バリデーションを失敗し、入力フォーカスの移動を保留にする
                     DataGridView1.CancelEdit()
                     e.Cancel = True
