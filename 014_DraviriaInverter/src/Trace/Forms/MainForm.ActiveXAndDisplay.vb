@@ -526,7 +526,7 @@ Partial Public Class MainForm
     ''' <remarks></remarks>
     Private Sub UpdateCalcY()
         ' グラフ状態が停止時でかつVカーソルが両方表示されている状態でVカーソル移動時のみ計測値パネルに表示されている値全てを更新する
-        If mState = 1 And CheckBoxVCur1.Checked And CheckBoxVCur2.Checked Then
+        If mState = STATE_IDLE And CheckBoxVCur1.Checked And CheckBoxVCur2.Checked Then
             If mIsVCursorDirty Then
                 ' The flag is cleared before calculating. If a channel fails below, no retry
                 ' happens until the cursors move again.
@@ -567,23 +567,23 @@ Partial Public Class MainForm
         ' Several states share one text. State 1 also recalculates measurements. Unlisted values
         ' leave the label unchanged.
         Select Case mState
-            Case &H0
+            Case STATE_INIT
                 LabelStatus.Text = My.Resources.Strings.TraceStatusIdleName
-            Case &H1
+            Case STATE_IDLE
                 '停止時の処理
                 UpdateCalcY()
                 LabelStatus.Text = My.Resources.Strings.TraceStatusIdleName
             Case STATE_CANNOTT_USE
                 LabelStatus.Text = My.Resources.Strings.TraceStatusIdleName
-            Case &H10
+            Case STATE_TRACEPROC_WAIT_TRIGGER
                 LabelStatus.Text = My.Resources.Strings.TraceStatusTriggerName
-            Case &H11
+            Case STATE_TRACEPROC_GETTNG_DATA
                 LabelStatus.Text = My.Resources.Strings.TraceStatusDataReadingName
-            Case &H20
+            Case STATE_DATAREAD_WAIT_FIRST
                 LabelStatus.Text = My.Resources.Strings.TraceStatusDataReadingName
-            Case &H21
+            Case STATE_DATAREAD_GETTING_DATA
                 LabelStatus.Text = My.Resources.Strings.TraceStatusDataReadingName
-            Case &H30
+            Case STATE_TRACEPROC_CHECK_TRACESTATE
                 LabelStatus.Text = My.Resources.Strings.TraceStatusTriggerName
         End Select
     End Sub

@@ -52,7 +52,7 @@ Partial Public Class MainForm
 
         ' Check inverter setting
         Select Case mState
-            Case 1
+            Case STATE_IDLE
                 ' トレース停止中 - Start button click
 
                 If Not mSetting.isValid Then Exit Sub
@@ -148,7 +148,7 @@ Partial Public Class MainForm
                 If Not StopTrace2nd() Then Exit Sub
 
                 ' change state
-                Call ChangeState(1)
+                Call ChangeState(STATE_IDLE)
 
         End Select
 
@@ -166,7 +166,7 @@ Partial Public Class MainForm
         Dim index As Integer
 
         ' Settings can be edited only while stopped.
-        If mState <> 1 Then
+        If mState <> STATE_IDLE Then
             res = My.Resources.Strings.TraceSetWarning.Split(";"c)
             MessageBox.Show(res(1), res(0), MessageBoxButtons.OK, MessageBoxIcon.Warning)
             Exit Sub
@@ -321,7 +321,7 @@ Partial Public Class MainForm
         ' ask to load the inverter setting first.
         Select Case mState
 
-            Case 1
+            Case STATE_IDLE
 
                 ' ReadData button Click
                 ' トレース停止中
@@ -372,7 +372,7 @@ Partial Public Class MainForm
                 If Not StopReadData() Then Exit Sub
 
                 ' change state
-                Call ChangeState(1)
+                Call ChangeState(STATE_IDLE)
 
         End Select
 
@@ -735,7 +735,7 @@ Partial Public Class MainForm
         Dim extData As Dictionary(Of Integer, Double())
 
         ' 機能無効、もしくは停止中
-        If mState <> 1 Then
+        If mState <> STATE_IDLE Then
             res = My.Resources.Strings.TraceFlieLoadWarning.Split(";"c)
             MessageBox.Show(res(1), res(0), MessageBoxButtons.OK, MessageBoxIcon.Warning)
             Exit Sub

@@ -37,7 +37,7 @@ Partial Public Class MainForm
 
         ' Saving is allowed only in idle state 1, so the plots are not changing while they are
         ' exported. The resource string holds "caption;message".
-        If mState <> 1 Then
+        If mState <> STATE_IDLE Then
             bls = My.Resources.Strings.TraceFlieSaveWarning.Split(";"c)
             MessageBox.Show(bls(1), bls(0), MessageBoxButtons.OK, MessageBoxIcon.Warning)
             Return
@@ -82,7 +82,7 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub ButtonPrint_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonPrint.Click
-        If mState <> 1 Then
+        If mState <> STATE_IDLE Then
             Dim bls() As String
             bls = My.Resources.Strings.TracePrintWarning.Split(";"c)
             MessageBox.Show(bls(1), bls(0), MessageBoxButtons.OK, MessageBoxIcon.Warning)
@@ -143,7 +143,7 @@ Partial Public Class MainForm
         If (vaildData And vaildDataExt) <> 0 Then
             Select Case mState
                 ' The first non-empty read moves a waiting state to its receiving state.
-                Case 16
+                Case STATE_TRACEPROC_WAIT_TRIGGER
                     ChangeState(STATE_TRACEPROC_GETTNG_DATA)
                 Case STATE_DATAREAD_WAIT_FIRST
                     ChangeState(STATE_DATAREAD_GETTING_DATA)
@@ -178,20 +178,20 @@ Partial Public Class MainForm
                     ' keep receiving. The state returns to 1 only if the stop succeeds.
                     If mSetting.Mode.TraceMode = CInt(Modes.Single) Then
                         If StopTrace() Then
-                            ChangeState(1)
+                            ChangeState(STATE_IDLE)
                         End If
                     End If
                 Case STATE_DATAREAD_WAIT_FIRST
                     'データトレース中にトリガーがかからないためストップした場合
                     If StopReadData() Then
-                        ChangeState(1)
+                        ChangeState(STATE_IDLE)
                     End If
                     bls = My.Resources.Strings.TraceReadDataInfomation.Split(";"c)
                     MessageBox.Show(bls(1), bls(0), MessageBoxButtons.OK, MessageBoxIcon.Information)
                 Case STATE_DATAREAD_GETTING_DATA
                     'データトレース実行中にトレースが終了した場合.
                     If StopReadData() Then
-                        ChangeState(1)
+                        ChangeState(STATE_IDLE)
                     End If
             End Select
         End If
@@ -327,7 +327,7 @@ Partial Public Class MainForm
                         Me.TimerCheckTraceState.Enabled = True
                     Else
                         Me.TimerCheckTraceState.Enabled = False
-                        ChangeState(1)
+                        ChangeState(STATE_IDLE)
                     End If
                 End If
             ' The timer stops itself in any state other than 48.

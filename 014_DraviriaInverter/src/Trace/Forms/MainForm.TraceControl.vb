@@ -33,7 +33,7 @@ Namespace Trace.Forms
 			' the buttons as they were.
 			Select Case mState
 
-				Case 0
+				Case STATE_INIT
 
 					'Start
 					ButtonStart.Enabled = False
@@ -57,7 +57,7 @@ Namespace Trace.Forms
 					'Print
 					ButtonPrint.Enabled = False
 
-				Case 15
+				Case STATE_CANNOTT_USE
 
 					'Start
 					ButtonStart.Enabled = False
@@ -81,7 +81,7 @@ Namespace Trace.Forms
 					'Print
 					ButtonPrint.Enabled = False
 
-				Case 1
+				Case STATE_IDLE
 
 					'Start
 					ButtonStart.Enabled = True
@@ -105,7 +105,7 @@ Namespace Trace.Forms
 					'Print
 					ButtonPrint.Enabled = True
 
-				Case 16
+				Case STATE_TRACEPROC_WAIT_TRIGGER
 
 					'Start
 					ButtonStart.Enabled = True
@@ -129,7 +129,7 @@ Namespace Trace.Forms
 					'Print
 					ButtonPrint.Enabled = False
 
-				Case 17
+				Case STATE_TRACEPROC_GETTNG_DATA
 
 					'Start
 					ButtonStart.Enabled = True
@@ -153,7 +153,7 @@ Namespace Trace.Forms
 					'Print
 					ButtonPrint.Enabled = False
 
-				Case 32
+				Case STATE_DATAREAD_WAIT_FIRST
 
 					'Start
 					ButtonStart.Enabled = False
@@ -177,7 +177,7 @@ Namespace Trace.Forms
 					'Print
 					ButtonPrint.Enabled = False
 
-				Case 33
+				Case STATE_DATAREAD_GETTING_DATA
 
 					'Start
 					ButtonStart.Enabled = False
@@ -200,7 +200,7 @@ Namespace Trace.Forms
 					'Print
 					ButtonPrint.Enabled = False
 
-				Case 48
+				Case STATE_TRACEPROC_CHECK_TRACESTATE
 
 					'Start
 					ButtonStart.Enabled = False
@@ -367,7 +367,7 @@ Namespace Trace.Forms
 			Else
 				' The data timer starts only after the drive accepted the start.
 				TimerGetData.Enabled = True
-				ChangeState(16)
+				ChangeState(STATE_TRACEPROC_WAIT_TRIGGER)
 			End If
 			Return True
 		End Function
@@ -461,7 +461,7 @@ Namespace Trace.Forms
 				Return False
 			Else
 				TimerGetData.Enabled = False
-				ChangeState(1)
+				ChangeState(STATE_IDLE)
 			End If
 			Return True
 		End Function
@@ -491,7 +491,7 @@ Namespace Trace.Forms
 				Return False
 			Else
 				TimerCheckTraceState.Enabled = False
-				ChangeState(1)
+				ChangeState(STATE_IDLE)
 			End If
 			Return True
 		End Function
@@ -552,7 +552,7 @@ Namespace Trace.Forms
 				Return False
 			Else
 				TimerGetData.Enabled = False
-				ChangeState(1)
+				ChangeState(STATE_IDLE)
 			End If
 
 			Return True
