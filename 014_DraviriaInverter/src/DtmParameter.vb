@@ -1223,7 +1223,7 @@ nextobj:
                     Dim j1 As Integer = 1
                     ' At most two attempts: j1 goes 1, 2, 3, and the loop exits at 3.
                     Do
-                        dataExchangeSuccess = mainComm.CommandRun(2, pn, value)
+                        dataExchangeSuccess = mainComm.CommandRun(BasicCommunication.Commands.GetData, pn, value)
                         If dataExchangeSuccess Then Exit Do
                         j1 += 1
                         If (j1 > 2) Then Exit Do
@@ -1930,7 +1930,7 @@ nextobj:
                                 d037value = 0
                             Else
                                 Dim readValue As Double
-                                If mainComm.CommandRun(2, d037pn, readValue) Then
+                                If mainComm.CommandRun(BasicCommunication.Commands.GetData, d037pn, readValue) Then
                                     d037value = readValue
                                 End If
                             End If
@@ -1945,7 +1945,7 @@ nextobj:
                                 ' Two attempts.
                                 Dim j1 As Integer = 1
                                 Do
-                                    If mainComm.CommandRun(1, "b031", softLockCancelUserValue) Then
+                                    If mainComm.CommandRun(BasicCommunication.Commands.SetData, "b031", softLockCancelUserValue) Then
                                         mIsParamDirty = True
                                         xpathVariables.Remove("b031")
                                         Exit Do
@@ -1978,7 +1978,7 @@ nextobj:
                                 d037value = 0
                             Else
                                 Dim readValue As Double
-                                If mainComm.CommandRun(2, defaultpn, readValue) Then
+                                If mainComm.CommandRun(BasicCommunication.Commands.GetData, defaultpn, readValue) Then
                                     d037value = readValue
                                 End If
                             End If
@@ -1999,7 +1999,7 @@ nextobj:
                             Else
                                 If sllock = MsgBoxResult.Ok Then
                                     Dim j1 As Integer = 1
-                                    If mainComm.CommandRun(1, pnsecond, warningList(pnsecond).UserValue) Then
+                                    If mainComm.CommandRun(BasicCommunication.Commands.SetData, pnsecond, warningList(pnsecond).UserValue) Then
                                         mIsParamDirty = True
                                         xpathVariables.Remove(pnsecond)
                                     Else
@@ -2016,7 +2016,7 @@ nextobj:
                         If warningList.Keys.Contains(pnfirst) Then
                             If sllock = MsgBoxResult.Ok Then
                                 Dim j1 As Integer = 1
-                                If mainComm.CommandRun(1, pnfirst, warningList(pnfirst).UserValue) Then
+                                If mainComm.CommandRun(BasicCommunication.Commands.SetData, pnfirst, warningList(pnfirst).UserValue) Then
                                     mIsParamDirty = True
                                     xpathVariables.Remove(pnfirst)
                                 Else

@@ -172,10 +172,10 @@ Partial Public Class FdtInterfaceImpl
                 End If
             Case &H1
                 'EEPROM save
-                rtn = dtmComm.EzSQCommandRun(&H10A, &H1)
+                rtn = dtmComm.EzSQCommandRun(BasicCommunication.EzSQCommands.EepromReq, &H1)
             Case &H0
                 'clear program
-                rtn = dtmComm.EzSQCommandRun(&H10A, &H0)
+                rtn = dtmComm.EzSQCommandRun(BasicCommunication.EzSQCommands.EepromReq, &H0)
             Case Else
                 rtn = False
         End Select
@@ -223,13 +223,13 @@ Partial Public Class FdtInterfaceImpl
         Select Case cmd
             Case &H1
                 'ProgramRun
-                rtn = dtmComm.EzSQCommandRun(&H108, &H1)
+                rtn = dtmComm.EzSQCommandRun(BasicCommunication.EzSQCommands.ProgramRunReq, &H1)
             Case &H2
                 'ProgramStop
-                rtn = dtmComm.EzSQCommandRun(&H108, &H2)
+                rtn = dtmComm.EzSQCommandRun(BasicCommunication.EzSQCommands.ProgramRunReq, &H2)
             Case &H0
                 'ProgramStop
-                rtn = dtmComm.EzSQCommandRun(&H108, &H0)
+                rtn = dtmComm.EzSQCommandRun(BasicCommunication.EzSQCommands.ProgramRunReq, &H0)
             Case Else
                 rtn = False
         End Select
@@ -415,7 +415,7 @@ Partial Public Class FdtInterfaceImpl
         ' status is filled in by the device command. With no "Main" connection it is left as the
         ' caller passed it.
         If Not IsNothing(dtmComm) Then
-            rtn = dtmComm.EzSQCommandRun(&H10C, cmd, passwd, status)
+            rtn = dtmComm.EzSQCommandRun(BasicCommunication.EzSQCommands.SetPassword, cmd, passwd, status)
         Else
             rtn = False
         End If
@@ -515,7 +515,7 @@ Partial Public Class FdtInterfaceImpl
             For ix = 1 To 3
                 ' The ready command is tried up to three times. It sends the segment number and
                 ' the frame count worked out above.
-                rtn = dtmComm.EzSQCommandRun(&H103, segment, msgcount)
+                rtn = dtmComm.EzSQCommandRun(BasicCommunication.EzSQCommands.DownLoadReady, segment, msgcount)
                 If rtn = True Then
                     Exit For
                 End If
@@ -539,7 +539,7 @@ Partial Public Class FdtInterfaceImpl
                 ' to finish. The device is told to drop the segment, and the run ends with status
                 ' 2.
                 If mCancelRequest = True Then
-                    rtn = dtmComm.EzSQCommandRun(&H105) 'EzSQSegmentCancel()
+                    rtn = dtmComm.EzSQCommandRun(BasicCommunication.EzSQCommands.DownLoadCancel) 'EzSQSegmentCancel()
                     Exit While
                 End If
                 downCheck = ""
@@ -565,7 +565,7 @@ Partial Public Class FdtInterfaceImpl
 
                 ' framecheck receives the frame number from the device. The check after the
                 ' increment below compares it with framecount.
-                rtn = dtmComm.EzSQCommandRun(&H104, downCheck, framecheck) 'EzSQSegmentDownLoad()
+                rtn = dtmComm.EzSQCommandRun(BasicCommunication.EzSQCommands.DownLoadReq, downCheck, framecheck) 'EzSQSegmentDownLoad()
                 'Log Trace
                 dtmComm.commTraceEvent(TraceEventType.Verbose, 0, "rtn:" & rtn _
                                        & " nowframe:" & framecheck & " dwdata:" & downCheck)
@@ -587,7 +587,7 @@ Partial Public Class FdtInterfaceImpl
                     If ((&H60 <= downloadsize) And (downloadsize <= max_Address)) _
                         Or ((&H60 <= downuploadSize) And (downuploadSize <= max_Address)) Then
                         'Error
-                        rtn = dtmComm.EzSQCommandRun(&H105) 'EzSQSegmentCancel()
+                        rtn = dtmComm.EzSQCommandRun(BasicCommunication.EzSQCommands.DownLoadCancel) 'EzSQSegmentCancel()
                         'ProgramDownload Error.
                         SharedResource.trace.TraceEvent(TraceEventType.Warning, 0, "Program Download Error.")
                         SharedResource.trace.TraceEvent(TraceEventType.Warning, 0, _
@@ -632,7 +632,7 @@ Partial Public Class FdtInterfaceImpl
                 If (rtn = True) AndAlso (GetParentDtmProtocol() <> "59629a41-285f-11db-a98b-0800200c9a66") Then
                     If (framecount <> framecheck) Then
                         'frameCount error.-> RequestCancel
-                        rtn = dtmComm.EzSQCommandRun(&H105) 'EzSQSegmentCancel()
+                        rtn = dtmComm.EzSQCommandRun(BasicCommunication.EzSQCommands.DownLoadCancel) 'EzSQSegmentCancel()
                         'ProgramDownload Error.
                         SharedResource.trace.TraceEvent(TraceEventType.Warning, 0, "Program Download FrameNo error.")
                         SharedResource.trace.TraceEvent(TraceEventType.Warning, 0, _

@@ -810,7 +810,7 @@ Partial Public Class FdtInterfaceImpl
                     Next
                     ' true if finish write eeprom.
                     ' false if not finish write eeprom.
-                    Dim isWritten As Boolean = online.EzSQCommandRun(266, 1)
+                    Dim isWritten As Boolean = online.EzSQCommandRun(BasicCommunication.EzSQCommands.EepromReq, 1)
                 End If
 
 

@@ -130,7 +130,7 @@ Public Class ProgressDialog
 
                             ' A setVal that does not convert throws here and ends the whole
                             ' download through the Catch block.
-                            retPut = mCommunication.CommandRun(1, mDataConverter.mDownloadList(mDldtcnt).ParameterID, Convert.ToDouble(mDataConverter.mDownloadList(mDldtcnt).setVal))
+                            retPut = mCommunication.CommandRun(BasicCommunication.Commands.SetData, mDataConverter.mDownloadList(mDldtcnt).ParameterID, Convert.ToDouble(mDataConverter.mDownloadList(mDldtcnt).setVal))
 
                             If (retPut = True) Then
                                 Exit Do

@@ -338,11 +338,11 @@ Namespace Wizard.Forms.AutoTuning
         bRes = False
 
         ' Both commands must succeed, in this order. If either fails, the worker stops.
-        bRes = oCtrl.CommandRun(5, 3)
+        bRes = oCtrl.CommandRun(BasicCommunication.Commands.DrivingRun, BasicCommunication.RunTypes.RunStop)
         If Not bRes Then
             Exit Sub
         End If
-        bRes = oCtrl.CommandRun(5, 1)
+        bRes = oCtrl.CommandRun(BasicCommunication.Commands.DrivingRun, BasicCommunication.RunTypes.RunFW)
         If Not bRes Then
             Exit Sub
         End If

@@ -286,11 +286,11 @@ Public Class PMMotor2
 
         Dim bRet As Boolean = False
         ' Both commands must succeed, in this order, before completion is polled.
-        bRet = oDtmCom.CommandRun(5S, 3S)
+        bRet = oDtmCom.CommandRun(BasicCommunication.Commands.DrivingRun, BasicCommunication.RunTypes.RunStop)
 
         If Not bRet Then Exit Sub
 
-        bRet = oDtmCom.CommandRun(5S, 1S)
+        bRet = oDtmCom.CommandRun(BasicCommunication.Commands.DrivingRun, BasicCommunication.RunTypes.RunFW)
 
         If Not bRet Then Exit Sub
 
