@@ -918,7 +918,7 @@ nextobj:
                 Else
                     tString = CType(id.mParameter.VariableList.Item(tVar_ID).label, String)
                 End If
-                If CType(tString, String) IsNot Me.mVariableList.Item(tVar_ID).label Then
+                If tString IsNot Me.mVariableList.Item(tVar_ID).label Then
                     fileVersionChanged = True
                 End If
                 Me.mVariableList.Item(tVar_ID).SetValue(tString)

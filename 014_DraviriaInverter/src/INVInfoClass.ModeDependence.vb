@@ -24,7 +24,7 @@ Partial Public Class INVInfoClass
         Dim nth As String = CStr(GetParamInfoIndex(INVInfo.ModeSelect(eModeSelectIndex.HIDDEN)))
         ' WRITE is reset to 0 on every call, so it never keeps the previous selection after a
         ' read.
-        INVInfo.ParamInfo(CStr(nwW)).UserValue = 0
+        INVInfo.ParamInfo(nwW).UserValue = 0
         Dim dVal As Double
         ' val1 = 0 keeps the current READ value, and val1 = 1 yields val2, so val1 = 1 with
         ' val2 = 3 gives 3. Any other val1 is the mode itself.
@@ -533,7 +533,7 @@ Partial Public Class INVInfoClass
         ' outside 0 to 255, so val1 must lie in that range.
         mFdtInterfaceImpl.InvTypeInfoVariationCode = CByte(val1)
 
-        Return CDbl(val2)
+        Return val2
     End Function
     ''' <summary>
     ''' SJP1

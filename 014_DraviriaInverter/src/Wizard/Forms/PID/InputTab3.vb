@@ -265,7 +265,7 @@ Public Class InputTab3
             sngPlotYMax = CInt(vMoveVal)
         End If
 
-        nigYAxis.MajorDivisions.Interval = CInt(DivideVal)
+        nigYAxis.MajorDivisions.Interval = DivideVal
         nigYAxis.Range = New Range(0, sngPlotYMax)
 
         Dim xstart As Integer = 0, _
