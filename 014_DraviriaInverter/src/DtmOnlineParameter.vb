@@ -398,8 +398,7 @@ Public Class DtmOnlineParameter
                 Next
             End If
         End If
-        Dim rtn As Boolean = v.SetValue(t)
-        Return rtn
+        Return v.SetValue(t)
     End Function
     ''' <summary>
     ''' Replaces the item's content with a communication error, so the item serializes as an

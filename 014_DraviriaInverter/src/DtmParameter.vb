@@ -801,8 +801,7 @@ nextobj:
         Return True
     End Function
     Public Function GetXmlDocument() As String
-        Dim text As String = mParameter.SerializeXdr()
-        Return text
+        Return mParameter.SerializeXdr()
     End Function
     ''' <summary>
     ''' see FDT spec 1.2.1 page 417
@@ -1179,8 +1178,7 @@ nextobj:
             xmlDoc.AppendChildElement(Nothing, "FDT", mCurrentXmlTag)
             mCurrentXmlTag.Add("statusFlag", "noComparableData")
             xmlDoc.AppendChildElement("FDT", "CompareResult", mCurrentXmlTag)
-            Dim serializedData0 As String = CType(xmlDoc.XmlObject, MSXML2.IXMLDOMDocument2).xml
-            Return serializedData0
+            Return CType(xmlDoc.XmlObject, MSXML2.IXMLDOMDocument2).xml
         End If
         Dim mainComm As DtmCommunication = Nothing
         ' With several "Main" channels, the last one is used.
@@ -1195,8 +1193,7 @@ nextobj:
             mCurrentXmlTag.Add("tag", "Main")
             mCurrentXmlTag.Add("communicationError", "noConnection")
             xmlDoc.AppendChildElement("FDT", "fdt:CommunicationError", mCurrentXmlTag)
-            Dim serializedData0 As String = CType(xmlDoc.XmlObject, MSXML2.IXMLDOMDocument2).xml
-            Return serializedData0
+            Return CType(xmlDoc.XmlObject, MSXML2.IXMLDOMDocument2).xml
         End If
 
         ' Progress is reported at most once every 2000 ms of TickCount.

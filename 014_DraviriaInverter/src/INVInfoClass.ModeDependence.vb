@@ -425,8 +425,7 @@ Partial Public Class INVInfoClass
         ' Only the HIDDEN copy carrying val2 is returned, so the result always has exactly one
         ' element. val1 and val0 are not used.
         mdth.UserValue = val2
-        Dim tmp1 As ParamInfoTbl() = New ParamInfoTbl() {mdth}
-        Return tmp1
+        Return New ParamInfoTbl() {mdth}
     End Function
 
     ''' <summary>

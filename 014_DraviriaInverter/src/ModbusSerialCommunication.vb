@@ -240,8 +240,7 @@ Partial Public Class ModbusSerialCommunication
         request = request.Replace("@slaveAddress@", mAddress)
 
         ' リクエストXMLの送信
-        Dim result As Boolean = Me.mIFdtCommunication.ConnectRequest(callBack, invokeId, Me.ProtocolId, request)
-        Return result
+        Return Me.mIFdtCommunication.ConnectRequest(callBack, invokeId, Me.ProtocolId, request)
     End Function
 
     ''' <summary>
