@@ -77,9 +77,10 @@ Public NotInheritable Class AboutBox
         Me.Text = String.Format(My.Resources.Strings.VersionTitle, AssemblyTitle.Title)
 
         ' The file name is appended directly, so installPath must end with a path separator.
-        Dim ico As New System.Drawing.Icon(SharedResource.installPath + "InverterOperatorComm.ico")
+        Using ico As New System.Drawing.Icon(SharedResource.installPath + "InverterOperatorComm.ico")
 
-        LogoPictureBox.Image = ico.ToBitmap()
+            LogoPictureBox.Image = ico.ToBitmap()
+        End Using
 
         Dim AssemblyProduct As AssemblyProductAttribute = TryCast(Attribute.GetCustomAttribute(asm, GetType(AssemblyProductAttribute)), AssemblyProductAttribute)
         LabelProductName.Text = AssemblyProduct.Product
