@@ -618,6 +618,11 @@ Public Class Connection
         commTraceEvent(TraceEventType.Information, 0, Date.Now.TimeOfDay.ToString + " SubSend txtData:" + outputdata(txtData, txtSize, True))
         ' No reply to the text is awaited here; the reply header is read by SubRecv.
         RetSend = WriteFile(hSerialPort, txtData, txtSize, lpBytesTransf, lpOverWrite)
+        If Not RetSend Or lpBytesTransf <> txtSize Then
+            SharedResource.trace.TraceEvent(TraceEventType.Warning, 0, "SubSend txtData write error")
+            SubSend = False
+            Exit Function
+        End If
         SubSend = True
         Threading.Thread.Sleep(1)
     End Function
@@ -729,7 +734,7 @@ Public Class Connection
                     errstatus = CommErrorCode.RxHedUnknown
                     Exit Function
                 Else
-                    hedTxtSize = ByteToInt16(rData, 2)
+                    hedTxtSize = ByteToInt16(hedData, 2)
                     dataSize = hedTxtSize + 2
                 End If
 
@@ -930,7 +935,7 @@ Public Class Connection
 #Region "Win32API function"
 
     'winmm.dll
-    Private Declare Function timeGetTime Lib "winmm.dll" () As Long
+    Private Declare Function timeGetTime Lib "winmm.dll" () As Integer
 
 
     Public Declare Function GetCommMask Lib "kernel32" (ByVal hCom As Long, _
