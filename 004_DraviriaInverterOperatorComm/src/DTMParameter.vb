@@ -98,7 +98,7 @@ Public Class DtmParameter
                 vabList.Add(vab.name, vab)
                 ' Only variables whose value is an Fdt_Variant enter the variant list, so its keys
                 ' are always a subset of the variable list's keys.
-                If (TypeOf (vab.Value.GroupInValue) Is Fdt_Variant) Then
+                If (vab.Value IsNot Nothing AndAlso TypeOf (vab.Value.GroupInValue) Is Fdt_Variant) Then
                     Dim vat As Fdt_Variant = CType(vab.Value.GroupInValue, Fdt_Variant)
                     vatList.Add(vab.name, vat)
                 End If
@@ -274,6 +274,7 @@ Public Class DtmParameter
         If Not (ret) Then
             MsgBox(name & " パラメータ設定に失敗しました。", MsgBoxStyle.Exclamation, "開発者の方へ")
         End If
+        Return ret
     End Function
 
     Public Function GetParameterAttribute(ByVal name As String) As ParameterAttribute
@@ -381,8 +382,8 @@ Public Class DtmParameter
                 If (TypeOf (OBJ) Is Fdt_EnumeratorVariable) Then
                     Dim enumvariable As Fdt_EnumeratorVariable = OBJ
                     enumvariable.Variable.EnumeratorEntry.name = attr.Unit
-                    If (attr.UnitList.ContainsKey(attr.Name) = True) Then
-                        enumvariable.Variable.EnumeratorEntry.index = attr.UnitList(attr.Name)
+                    If (attr.UnitList.ContainsKey(attr.Unit) = True) Then
+                        enumvariable.Variable.EnumeratorEntry.index = attr.UnitList(attr.Unit)
                     End If
                 End If
             Next
@@ -428,6 +429,11 @@ Public Class DtmParameter
         Dim newSpecificList As IDictionary(Of String, Fdt_Variant) = MakeSpecifiedList(xpath, newParameters.mParameter.Variables.GroupInDtmVariables)
 
         errors = New Dictionary(Of String, String)
+        If (newSpecificList Is Nothing) Then
+            result = False
+            errors.Add(xpath, "Incorrect name")
+            newSpecificList = New Dictionary(Of String, Fdt_Variant)
+        End If
         For Each key In newParameters.mVariantList.Keys
             Dim temp As Object
             Dim attr As ParameterAttribute
@@ -506,8 +512,10 @@ Public Class DtmParameter
                 errMessage = errMessage & key & " : " & errors(key) & vbCr
             Next
             ' Errors go to the host in one message only after every key has been tried.
-            Dim fdtevent As IDtmEvents = CType(mFdtInterfaceImpl.FdtContainer, IDtmEvents)
-            fdtevent.OnErrorMessage(mFdtInterfaceImpl.SystemTag, errMessage)
+            Dim fdtevent As IDtmEvents = TryCast(mFdtInterfaceImpl.FdtContainer, IDtmEvents)
+            If (fdtevent IsNot Nothing) Then
+                fdtevent.OnErrorMessage(mFdtInterfaceImpl.SystemTag, errMessage)
+            End If
             'For debug
             SharedResource.trace.TraceEvent(TraceEventType.Warning, 0, errMessage)
             SharedResource.trace.TraceEvent(TraceEventType.Verbose, 0, xmlText)
