@@ -107,15 +107,19 @@ Public Class XdrXmlDocument
     Dim Value(0) As Byte
     Dim xmlElement As IXMLDOMNode = xmlObj.selectSingleNode(xPath)
     If xmlElement IsNot Nothing Then
-      For index As Integer = 0 To xmlElement.text.Length
+      For index As Integer = 0 To xmlElement.text.Length \ 2 - 1
         ReDim Preserve Value(index)
-        Value(index) = Byte.Parse(xmlElement.text.Substring(index, 2))
+        Value(index) = Byte.Parse(xmlElement.text.Substring(index * 2, 2), System.Globalization.NumberStyles.HexNumber)
       Next
     End If
     Return Value
   End Function
   Public Function GetXmlChildTagName(ByVal xPath As String) As String
-    Dim xmlElement As IXMLDOMNode = xmlObj.selectSingleNode(xPath).firstChild
+    Dim parentNode As IXMLDOMNode = xmlObj.selectSingleNode(xPath)
+    If parentNode Is Nothing Then
+      Return ""
+    End If
+    Dim xmlElement As IXMLDOMNode = parentNode.firstChild
     ' An element with no children gives an empty string.
     If xmlElement Is Nothing Then
       Return ""
@@ -160,6 +164,9 @@ Public Class XdrXmlDocument
       xmlnode = xmlObj.appendChild(xmlElement)
     Else
       Dim parent As IXMLDOMNode = xmlObj.selectSingleNode(xPath)
+      If parent Is Nothing Then
+        Return False
+      End If
       xmlnode = parent.appendChild(xmlElement)
     End If
     ' attrList must not be Nothing. setNamedItem replaces an attribute that already has the same
@@ -169,7 +176,7 @@ Public Class XdrXmlDocument
       attribute.text = attrList(key)
       xmlnode.attributes.setNamedItem(attribute)
     Next
-    ' This always returns True.
+    ' This returns False only when the parent path matches no node.
     Return True
   End Function
 End Class
