@@ -88,6 +88,7 @@ Public NotInheritable Class AboutBox
         ' is filled.
         sIcon = New System.Drawing.Icon(SharedResource.installPath & "\\icon\\ModbusUSB.ico")
         LogoPictureBox.Image = sIcon.ToBitmap
+        sIcon.Dispose()
 
         ' VersionTitle is a format string whose {0} receives the assembly title.
         Me.Text = String.Format(My.Resources.VersionTitle, ApplicationTitle)
