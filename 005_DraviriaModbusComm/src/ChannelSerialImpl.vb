@@ -250,14 +250,16 @@ Public Class ChannelSerialImpl
         End If
         ' Only one online connection per slave address is allowed. Addresses are compared as
         ' strings, so "1" and "01" count as different.
-        For Each element As DeviceConnection In mOnlineDtmList.Values
-            If element.SlaveAddress = devAddress Then
-                Dim itf As Jigfdt.Fdt100.IDtmEvents = mCommMainImpl.FdtContainer
-                itf.OnErrorMessage(mCommMainImpl.SystemTag, My.Resources.Resources.ConflictSlaveAddress)
-                SharedResource.TraceEvent(TraceEventType.Warning,0,"The address is conflicted")
-                Return False
-            End If
-        Next
+        SyncLock mOnlineDtmList
+            For Each element As DeviceConnection In mOnlineDtmList.Values
+                If element.SlaveAddress = devAddress Then
+                    Dim itf As Jigfdt.Fdt100.IDtmEvents = mCommMainImpl.FdtContainer
+                    itf.OnErrorMessage(mCommMainImpl.SystemTag, My.Resources.Resources.ConflictSlaveAddress)
+                    SharedResource.TraceEvent(TraceEventType.Warning,0,"The address is conflicted")
+                    Return False
+                End If
+            Next
+        End SyncLock
 
 
         ' The callback and address are stored only after every check has passed, so a refused
@@ -423,7 +425,7 @@ Public Class ChannelSerialImpl
 
 
             Case "DiagnosticsReq"
-                pattern = "DiagnosticsReq\s(?:[^>]*diagnosticsSubFct\s*=\s*""(\w+)""|[^>]*diagnosticsData\s*=\s*""(\w+)""){2}"
+                pattern = "DiagnosticsReq\s(?=[^>]*diagnosticsSubFct\s*=\s*""(\w+)"")(?:[^>]*diagnosticsData\s*=\s*""(\w+)"")?"
                 Dim regDiagnostic As New Regex(pattern)
                 Dim matchDiagnostic As Match = regDiagnostic.Match(fieldbusFrame)
                 ' diagnosticsData must contain whole bytes. The sub-function is parsed as hex, so
@@ -450,7 +452,7 @@ Public Class ChannelSerialImpl
                 pdu += CByte(&HF)
                 pdu += addrVal
                 pdu += CType(matchCoil.Groups(2).Value.Length, UInt16)
-                pdu += CType((matchCoil.Groups(2).Value.Length + 15) \ 16 * 2, Byte)
+                pdu += CType((matchCoil.Groups(2).Value.Length + 7) \ 8, Byte)
 
                 Dim coilByteChars As Char() = matchCoil.Groups(2).Value.ToCharArray
                 pdu += coilByteChars
@@ -615,13 +617,25 @@ Public Class ChannelSerialImpl
         End Try
         If mDsrSignal AndAlso newSignal = False Then
             mCommMainImpl.DeviceStatus = "warning"
+            Dim resourceLock As System.Threading.AutoResetEvent = mCommResourceLock
+            Dim locked As Boolean = False
             Try
+                If resourceLock IsNot Nothing Then
+                    locked = resourceLock.WaitOne()
+                End If
                 mSerialPort.Close()
                 mSerialPort.Dispose()
             Catch ex As Exception
                 SharedResource.TraceEvent(TraceEventType.Error,0,ex.Message + vbCr + ex.StackTrace)
             End Try
             mSerialPort = Nothing
+            If locked Then
+                Try
+                    resourceLock.Set()
+                Catch ex As ObjectDisposedException
+                    SharedResource.TraceEvent(TraceEventType.Error,0,ex.Message + vbCr + ex.StackTrace)
+                End Try
+            End If
         End If
 
         mDsrSignal = newSignal
@@ -710,7 +724,9 @@ Public Class ChannelSerialImpl
         End If
 
         ' Online connections are dropped from the list without producing disconnect responses.
-        mOnlineDtmList.Clear()
+        SyncLock mOnlineDtmList
+            mOnlineDtmList.Clear()
+        End SyncLock
 
         mIsOpened = False
 
@@ -755,9 +771,11 @@ Public Class ChannelSerialImpl
 
             ret = True
             response = cConnectResponse.Replace("@communicationReference@", conn.CommunicationReference)
-            If Not mOnlineDtmList.ContainsKey(conn.CommunicationReference) Then
-                mOnlineDtmList.Add(conn.CommunicationReference, conn)
-            End If
+            SyncLock mOnlineDtmList
+                If Not mOnlineDtmList.ContainsKey(conn.CommunicationReference) Then
+                    mOnlineDtmList.Add(conn.CommunicationReference, conn)
+                End If
+            End SyncLock
         
         Finally
             mCommResourceLock.Set()
@@ -779,9 +797,11 @@ Public Class ChannelSerialImpl
 
             ret = True
             response = cDisconnectResponse.Replace("@communicationReference@", conn.CommunicationReference)
-            If mOnlineDtmList.ContainsKey(conn.CommunicationReference) Then
-                mOnlineDtmList.Remove(conn.CommunicationReference)
-            End If
+            SyncLock mOnlineDtmList
+                If mOnlineDtmList.ContainsKey(conn.CommunicationReference) Then
+                    mOnlineDtmList.Remove(conn.CommunicationReference)
+                End If
+            End SyncLock
         Finally
             mCommResourceLock.Set()
         End Try
@@ -821,8 +841,8 @@ Public Class ChannelSerialImpl
                 silentValue = 2
             End If
             Dim ts As TimeSpan = DateTime.Now - mLastSendOrRecvTime
-            If ts.Milliseconds < silentValue Then
-                Threading.Thread.Sleep(silentValue - ts.Milliseconds)
+            If ts.TotalMilliseconds < silentValue Then
+                Threading.Thread.Sleep(Math.Max(0, silentValue - CInt(ts.TotalMilliseconds)))
             End If
 
             ' The count rises before the write, so failed writes still count towards the
@@ -1101,7 +1121,7 @@ Public Class ChannelSerialImpl
         mScaning = True
         mScanStop = False
 
-        Dim requestData As Byte() = {&H0, &H8, &H0, &H0, &H11, &H22, &H0, &H0}
+        Dim requestData As Byte() = {&H0, &H2B, &HE, &H1, &H0, &H0, &H0}
         Dim itf As Jigfdt.Fdt100.IDtmEvents = mCommMainImpl.FdtContainer
         Dim scanResultItems As New Generic.List(Of ScanResult)
 
