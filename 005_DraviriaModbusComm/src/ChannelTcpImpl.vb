@@ -1032,7 +1032,7 @@ LB_UNSPECIFIED_IP:
 
                 ' Both diagnostics attributes are hex. The data must have an even number of
                 ' digits, one pair per byte.
-                pattern = "DiagnosticsReq\s(?:[^>]*diagnosticsSubFct\s*=\s*""(\w+)""|[^>]*diagnosticsData\s*=\s*""(\w+)""){2}"
+                pattern = "DiagnosticsReq\s(?=[^>]*diagnosticsSubFct\s*=\s*""(\w+)"")(?:[^>]*diagnosticsData\s*=\s*""(\w+)"")?"
                 Dim rgxDR As New Regex(pattern)
                 Dim matchDR As Match = rgxDR.Match(fieldbusFrame)
 
@@ -1482,7 +1482,7 @@ LB_UNSPECIFIED_IP:
         ' while it waits for ScanDevice to clear mScaning.
         Dim stt As DateTime = DateTime.Now
         Dim span As TimeSpan = TimeSpan.Zero
-        While span.Milliseconds < 3000 AndAlso Not String.IsNullOrEmpty(mScaning)
+        While span.TotalMilliseconds < 3000 AndAlso Not String.IsNullOrEmpty(mScaning)
             Dim ct As DateTime = DateTime.Now
             span = ct.Subtract(stt)
             Application.DoEvents()
@@ -1518,7 +1518,9 @@ LB_UNSPECIFIED_IP:
             pair.Value.SendFrame = Nothing
         Next
         mTcpTransResourceDict.Clear()
-        mOnlineDtmList.Clear()
+        SyncLock mOnlineDtmList
+            mOnlineDtmList.Clear()
+        End SyncLock
 
         Return True
 
@@ -1587,7 +1589,9 @@ LB_UNSPECIFIED_IP:
                 If CBool(Me.mModbusTcpConManager.IsConnectedUnitID(tcpIp, CUShort(tcpPort), CByte(unitID))) Then
                     response = cConnectResponse.Replace("@communicationReference@", conn.CommunicationReference)
                     ' DEVICE連番でのタグ名をキーにDictionaryに登録（key:CommunicationReference, value:WorkConnection）
-                    mOnlineDtmList.Add(conn.CommunicationReference, conn)
+                    SyncLock mOnlineDtmList
+                        mOnlineDtmList.Add(conn.CommunicationReference, conn)
+                    End SyncLock
                     ret = True
                     ' Exit Try goes straight to Finally. The registration after this block
                     ' therefore does not run a second time for this connection.
@@ -1620,7 +1624,9 @@ LB_UNSPECIFIED_IP:
             If ret Then
                 response = cConnectResponse.Replace("@communicationReference@", conn.CommunicationReference)
                 ' DEVICE連番でのタグ名をキーにDictionaryに登録（key:CommunicationReference, value:WorkConnection）
-                mOnlineDtmList.Add(conn.CommunicationReference, conn)
+                SyncLock mOnlineDtmList
+                    mOnlineDtmList.Add(conn.CommunicationReference, conn)
+                End SyncLock
             Else
                 SharedResource.TraceEvent(TraceEventType.Error, 0, "To open is failed")
                 response = MakeCommErrResponse(conn, CommunicationErrorArgs.DeviceDisconnected)
@@ -1692,14 +1698,18 @@ LB_UNSPECIFIED_IP:
                 'CommMainImplの孫デバイスの場合　または、Channelの下の子DeviceDtmの場合
                 Me.mModbusTcpConManager.RemoveUnitID(tcpIp, CUShort(tcpPort), CByte(unitID))
                 ' ChannelTCPが切断中と答えるのはConnect中のデバイスのみだからOnlineリストに格納されていない場合が＊かならず＊ある
-                If mOnlineDtmList.ContainsKey(conn.CommunicationReference) Then
-                    mOnlineDtmList.Remove(conn.CommunicationReference)
-                End If
+                SyncLock mOnlineDtmList
+                    If mOnlineDtmList.ContainsKey(conn.CommunicationReference) Then
+                        mOnlineDtmList.Remove(conn.CommunicationReference)
+                    End If
+                End SyncLock
                 ret = True
             Else
-                If mOnlineDtmList.ContainsKey(conn.CommunicationReference) Then
-                    mOnlineDtmList.Remove(conn.CommunicationReference)
-                End If
+                SyncLock mOnlineDtmList
+                    If mOnlineDtmList.ContainsKey(conn.CommunicationReference) Then
+                        mOnlineDtmList.Remove(conn.CommunicationReference)
+                    End If
+                End SyncLock
                 ret = True
             End If
 
@@ -1708,7 +1718,9 @@ LB_UNSPECIFIED_IP:
                 ' Removing the entry means later Send or Receive calls for this address fail
                 ' with ResourceBusy until a new Connect recreates it. The event this call
                 ' holds is still set in Finally below.
-                mTcpTransResourceDict.Remove(conn.SlaveAddress)
+                SyncLock mTcpTransResourceDict
+                    mTcpTransResourceDict.Remove(conn.SlaveAddress)
+                End SyncLock
             Else
                 response = MakeCommErrResponse(conn, CommunicationErrorArgs.DeviceDisconnected)
             End If
@@ -2935,7 +2947,6 @@ LB_UNSPECIFIED_IP:
             ' The byte count is rounded down to whole samples: 1000 buffered bytes with a
             ' 12-byte sample gives 996.
             avaiableTraceSize = (avaiableTraceSize \ mInvTraceBuffManager.SingleSampleDataSize) * mInvTraceBuffManager.SingleSampleDataSize
-            avaiableTraceSize = avaiableTraceSize + (avaiableTraceSize * mInvTraceBuffManager.SingleSampleDataSize)
 
             If avaiableTraceSize > &HFFFFL Then
                 ' The size is capped at the largest whole number of samples below 65535; with
@@ -3340,12 +3351,14 @@ LB_UNSPECIFIED_IP:
         Dim rtn As Boolean = False
 
         Dim conn As DeviceConnection
-        For Each conn In mOnlineDtmList.Values
-            If conn.SlaveAddress = slaveAddress Then
-                rtn = True
-                Exit For
-            End If
-        Next
+        SyncLock mOnlineDtmList
+            For Each conn In mOnlineDtmList.Values
+                If conn.SlaveAddress = slaveAddress Then
+                    rtn = True
+                    Exit For
+                End If
+            Next
+        End SyncLock
 
         Return rtn
     End Function
@@ -3561,10 +3574,11 @@ LB_UNSPECIFIED_IP:
                         ' 上位非依存
                         Dim detectRegisterStr As String = " registerValues="""
                         Dim detectIdDictionary As New Dictionary(Of String, String)
+                        Dim valIdx As Integer = 0
 
                         For translationTable_TcpDeviceCounter As Integer = 0 To mArg.pTransTbl_TcpDevice.Length - 1
-                            For anyRegisterCounter As Integer = 0 To Vals.Length - 1
-                                Dim detectDeviceIdx As Integer = Vals(anyRegisterCounter).IndexOf(detectRegisterStr)
+                            For anyRegisterCounter As Integer = 0 To mArg.pTransTbl_TcpDevice(translationTable_TcpDeviceCounter).IdRegisters.Items.Length - 1
+                                Dim detectDeviceIdx As Integer = Vals(valIdx).IndexOf(detectRegisterStr)
                                 If detectDeviceIdx = -1 Then
                                     detectIdDictionary.Add(mArg.pTransTbl_TcpDevice(translationTable_TcpDeviceCounter).IdRegisters.Items(anyRegisterCounter).Id, "----")
                                 Else
@@ -3572,10 +3586,11 @@ LB_UNSPECIFIED_IP:
                                     ' registerValues attribute, so a Count of 2 takes 8
                                     ' characters. A reply without register values is stored as
                                     ' "----".
-                                    ipAddr = Vals(anyRegisterCounter).Substring(detectDeviceIdx + detectRegisterStr.Length, _
+                                    ipAddr = Vals(valIdx).Substring(detectDeviceIdx + detectRegisterStr.Length, _
                                                         CInt(CDbl(mArg.pTransTbl_TcpDevice(translationTable_TcpDeviceCounter).IdRegisters.Items(anyRegisterCounter).Count) * 4))
                                     detectIdDictionary.Add(mArg.pTransTbl_TcpDevice(translationTable_TcpDeviceCounter).IdRegisters.Items(anyRegisterCounter).Id, ipAddr)
                                 End If
+                                valIdx += 1
                             Next
                         Next
 
@@ -3778,9 +3793,11 @@ LB_UNSPECIFIED_IP:
 
             Dim arrTcpScanThread As New System.Collections.Generic.List(Of TcpScanThread)
 
-            For i As Integer = 0 To arySta.Length - 1
-                threadScanData = CType((threadScanData * 256) + CType(arySta(i), UInt64), Int64)
-            Next
+            If startIp.AddressFamily <> Net.Sockets.AddressFamily.InterNetworkV6 Then
+                For i As Integer = 0 To arySta.Length - 1
+                    threadScanData = CType((threadScanData * 256) + CType(arySta(i), UInt64), Int64)
+                Next
+            End If
 
             Dim threadScanTimes As Int64 = CType(uiIPCount, Int64)
 
@@ -3814,14 +3831,15 @@ LB_UNSPECIFIED_IP:
                     Dim trgIp As IPAddress = Nothing
 
                     If startIp.AddressFamily = Net.Sockets.AddressFamily.InterNetworkV6 Then
-                        Dim cnvAddressBytes As Byte() = New Byte(31) {}
+                        Dim cnvAddressBytes As Byte() = CType(arySta.Clone, Byte())
                         Dim calcRest As Int64 = threadScanData
-                        Dim i As Long = 31
+                        Dim i As Long = 15
                         Do
+                            calcRest = calcRest + cnvAddressBytes(CInt(i))
                             cnvAddressBytes(CInt(i)) = CByte(calcRest Mod 256)
                             calcRest = calcRest >> 8
                             i = i - 1
-                        Loop While i >= 0
+                        Loop While i >= 0 AndAlso calcRest > 0
                         trgIp = New IPAddress(cnvAddressBytes)
                     Else
                         ' The integer is split back into four bytes, low byte first and stored
