@@ -729,7 +729,7 @@ Public Class ChannelUsbImpl
         ' Refuses an address that is already online. It also refuses a second linked child on a
         ' USB device that already has an online linked child, because each linked child opens its
         ' own handle.
-        For Each I As DeviceConnection In mOnlineDtmList.Values
+        For Each I As DeviceConnection In GetOnlineDtmSnapshot()
             If I.SlaveAddress = usbid_adrs Then
                 CType(mCommMainImpl.FdtContainer, IDtmEvents). _
                     OnErrorMessage(mCommMainImpl.SystemTag, _
@@ -915,7 +915,7 @@ Public Class ChannelUsbImpl
         Dim regexp As String
 
         ' Get Fdt command from request frame
-        regexp = "<FDT[^>]*>[^<]*<(\w+)(?:\s*|.*)*communicationReference\s*=\s*""([0-9a-fA-F-]+)"""
+        regexp = "<FDT[^>]*>[^<]*<(\w+)[\s\S]*?communicationReference\s*=\s*""([0-9a-fA-F-]+)"""
         ' Takes the first element inside FDT as the command and the first communicationReference,
         ' hex digits and dashes, as the key into the online list.
         Dim reg1 As New System.Text.RegularExpressions.Regex(regexp)
@@ -1113,7 +1113,7 @@ Public Class ChannelUsbImpl
                 '                </xsd:element>
 
                 ' #<DiagnosticsReq diagnosticsSubFct="5555"/>
-                regexp = "DiagnosticsReq\s(?:[^>]*diagnosticsSubFct\s*=\s*""(\w+)""|[^>]*diagnosticsData\s*=\s*""(\w+)""){2}"
+                regexp = "DiagnosticsReq\s(?=[^>]*diagnosticsSubFct\s*=\s*""(\w+)"")(?:[^>]*diagnosticsData\s*=\s*""(\w+)"")?"
 
 
                 Dim reg2 As New System.Text.RegularExpressions.Regex(regexp)
@@ -1176,10 +1176,10 @@ Public Class ChannelUsbImpl
                 ' The coil quantity is the number of characters in multipleCoilValues, so
                 ' "1110000000121111" asks for 16 coils from the given address.
                 req += CType(match2.Groups.Item(2).Value.Length, UInt16)    ' Coil quantity. To be same with MultipleCoilValue length
-                ' The byte count is rounded up to whole 16-coil words, so it is always even. For
-                ' example, 16 coil characters give (16 + 15) \ 16 * 2 = 2, 17 give 4, and a single
-                ' coil gives 2.
-                req += CType((match2.Groups.Item(2).Value.Length + 15) \ 16 * 2, Byte)  ' ByteCount
+                ' The byte count is rounded up to whole bytes of 8 coils. For
+                ' example, 16 coil characters give (16 + 7) \ 8 = 2, 17 give 3, and a single
+                ' coil gives 1.
+                req += CType((match2.Groups.Item(2).Value.Length + 7) \ 8, Byte)  ' ByteCount
                 req += match2.Groups.Item(2).Value.ToCharArray()
                 req.objectCount = 0
 
@@ -1450,6 +1450,9 @@ Public Class ChannelUsbImpl
         End If
         mOnlineDtmList.Clear()
 
+        For Each usbHandle As IntPtr In mUsbHandleList.Values
+            UnsafeNativeMethods.UsbClose(usbHandle, False)
+        Next
         mUsbHandleList.Clear()
         Return True
     End Function
@@ -1634,7 +1637,7 @@ Public Class ChannelUsbImpl
                     For Each I As DeviceConnection In onlinedtmcopy
                         ' Drops every online connection whose address starts with this USB device,
                         ' so the connections that reuse the handle go offline with it.
-                        If I.SlaveAddress.Contains(usbId_address) Then
+                        If I.SlaveAddress.StartsWith(usbId_address & "/") Then
                             mOnlineDtmList.Remove(I.CommunicationReference)
                         End If
                     Next
@@ -1785,6 +1788,7 @@ Public Class ChannelUsbImpl
                 data = mReceivedMessageQueue.Item(conn.SlaveAddress)
                 mReceivedMessageQueue.Remove(conn.SlaveAddress)
                 success = True
+                Return True
             End If
 
             If mUsbHandleList.ContainsKey(usbid_addr) Then
@@ -3221,14 +3225,11 @@ Public Class ChannelUsbImpl
             '对齐UnitLen。因为上位应用收到LastFrameFlag = true时，默认cntUslen == InevRespLen
             traceSizeLarge = (traceSizeLarge \ mInvTraceBuffManager.SingleSampleDataSize) * mInvTraceBuffManager.SingleSampleDataSize
 
-            ' --- relocate the data count with header size.
-            traceSizeLarge = traceSizeLarge + (traceSizeLarge * mInvTraceBuffManager.SingleSampleDataSize)
-
             '  Correction the count as not over the LenSQP=65535
             If (traceSizeLarge > 65535) Then
                 ' Worked example of the size reported above, with a sample size of 12 and 1000
-                ' bytes buffered. Rounding down to whole samples gives 996 bytes. Adding 996 * 12
-                ' gives 12948. Any result above 65535 is capped at 65535 \ 12 * 12 = 65532, so the
+                ' bytes buffered. Rounding down to whole samples gives 996 bytes. Any result above
+                ' 65535 is capped at 65535 \ 12 * 12 = 65532, so the
                 ' reported size stays a whole number of samples.
                 readableTraceSize = ((65535 \ mInvTraceBuffManager.SingleSampleDataSize) * mInvTraceBuffManager.SingleSampleDataSize)
             Else
@@ -3601,7 +3602,7 @@ Public Class ChannelUsbImpl
 ' stops the bulk transfer.
 FRAME_PROCESS_EXIT:
                             ' --- Read the trace data remaining in the reception buffer.
-                            If CastedArgs.ReadMode = 0 Then
+                            If CastedArgs.ReadMode = 0 AndAlso resourceLock_done Then
                                 Threading.Thread.Sleep(50)
                                 Do
                                     Threading.Thread.Sleep(10)
@@ -3674,14 +3675,14 @@ FRAME_PROCESS_EXIT:
                                     ex3.Message & ChrW(13) & ex3.StackTrace)
 
                         Finally
-                            ' Every cycle ends with vendor request &H0 and a guard time, whether
-                            ' the cycle completed or jumped here.
-                            If CastedArgs.ReadMode = 0 AndAlso _
+                            ' Every cycle that took the locks ends with vendor request &H0, and
+                            ' every cycle ends with a guard time, whether it completed or jumped here.
+                            If CastedArgs.ReadMode = 0 AndAlso resourceLock_done AndAlso _
                                 UnsafeNativeMethods.UsbClearBuffer(h) = False Then
                                 UnsafeNativeMethods.UsbVendorRequest(h, &H0)
                             End If
 
-                            If mUsbHandleList.ContainsKey(sdc) Then
+                            If resourceLock_done AndAlso mUsbHandleList.ContainsKey(sdc) Then
                                 UnsafeNativeMethods.UsbVendorRequest(h, &H0)
                             End If
 
@@ -3729,6 +3730,20 @@ FRAME_PROCESS_EXIT:
 #End Region
 
 #Region "  Utility  "
+
+    ''' <summary>
+    ''' Copies the online connections while holding the communication resource lock.
+    ''' </summary>
+    Private Function GetOnlineDtmSnapshot() As DeviceConnection()
+        mCommResourceLock.WaitOne()
+        Try
+            Dim onlinecopy(mOnlineDtmList.Count - 1) As DeviceConnection
+            mOnlineDtmList.Values.CopyTo(onlinecopy, 0)
+            Return onlinecopy
+        Finally
+            mCommResourceLock.Set()
+        End Try
+    End Function
 
     ''' <summary>
     ''' This method checks the devices behind an usb device for the model of the table entry
@@ -3795,13 +3810,14 @@ FRAME_PROCESS_EXIT:
         linkeddtm.DeviceSystemTag = "00000000-0000-0000-0000-000000000000"
 
         ' -- Skip the usb device which is already online.
-        For Each onlinedtm As DeviceConnection In mOnlineDtmList.Values
+        For Each onlinedtm As DeviceConnection In GetOnlineDtmSnapshot()
             ' A USB device that already has an online connection is not probed, so the scan never
             ' contends with a live session.
             Dim onlineadrs() As String = onlinedtm.SlaveAddress.Split("/"c)
             Dim onlineusbadr As String = _
                 onlineadrs(0) & "/" & onlineadrs(1) & "/" & onlineadrs(2)
-            If onlineusbadr = usbadr Then
+            If onlineusbadr = usbadr OrElse _
+                (adrs.Length = 4 AndAlso onlineusbadr = vendorId & "/" & productId & "/" & adrs(3)) Then
                 Return Nothing
             End If
         Next
