@@ -28,7 +28,7 @@ Friend Class DocTemplate
 
         '@URLInstallPath@ をWEBサーバー用のインストールパスに書き換える
         Dim urlInstallPath As String
-        urlInstallPath = SharedResource.installPath.Replace("\\", "/")
+        urlInstallPath = SharedResource.installPath.Replace("\", "/")
         xmlText = xmlText.Replace("@URLInstallPath@", urlInstallPath)
     End Sub
 
