@@ -255,13 +255,15 @@ Friend Class DtmFunction
             If TypeOf funcSchema Is Draviria.DeviceSchema.DTMFunctionsSchemaFunction Then
                 Dim funcObj As Draviria.DeviceSchema.DTMFunctionsSchemaFunction
                 funcObj = DirectCast(funcSchema, Draviria.DeviceSchema.DTMFunctionsSchemaFunction)
+                RekeyFunction(name, funcObj.functionIdSpecified, funcObj.functionId, prop, funcSchema)
                 funcObj.functionId = prop.FunctionId
                 funcObj.functionIdSpecified = True
                 funcObj.name = prop.Name
                 funcObj.label = prop.Label
+                result = True
                 If prop.StatusSpecified Then
                     ' With no status present, one default status is created to hold the flags.
-                    If funcObj.Status.Length = 0 Then
+                    If funcObj.Status Is Nothing OrElse funcObj.Status.Length = 0 Then
                         Array.Resize(funcObj.Status, 1)
                         funcObj.Status(0) = New Draviria.DeviceSchema.DTMFunctionsSchemaStatus()
                     End If
@@ -282,12 +284,14 @@ Friend Class DtmFunction
             If TypeOf funcSchema Is Draviria.DeviceSchema.DTMFunctionsSchemaStandardFunction Then
                 Dim funcObj As Draviria.DeviceSchema.DTMFunctionsSchemaStandardFunction
                 funcObj = DirectCast(funcSchema, Draviria.DeviceSchema.DTMFunctionsSchemaStandardFunction)
+                RekeyFunction(name, funcObj.functionIdSpecified, funcObj.functionId, prop, funcSchema)
                 funcObj.functionId = prop.FunctionId
                 funcObj.functionIdSpecified = True
                 funcObj.name = prop.Name
+                result = True
                 If prop.StatusSpecified Then
                     ' Same default status creation as for plain functions.
-                    If funcObj.Status.Length = 0 Then
+                    If funcObj.Status Is Nothing OrElse funcObj.Status.Length = 0 Then
                         Array.Resize(funcObj.Status, 1)
                         funcObj.Status(0) = New Draviria.DeviceSchema.DTMFunctionsSchemaStatus()
                     End If
@@ -308,6 +312,15 @@ Friend Class DtmFunction
         Return result
     End Function
 
+    Private Sub RekeyFunction(ByVal oldName As String, ByVal idSpecified As Boolean, ByVal oldId As Integer, ByVal prop As FunctionAttribute, ByVal funcSchema As Object)
+        If idSpecified Then
+            Me.mFunctionIdList.Remove(oldId)
+        End If
+        Me.mFunctionIdList.Item(prop.FunctionId) = prop.Name
+        Me.mFunctionInfoList.Remove(oldName)
+        Me.mFunctionInfoList.Item(prop.Name) = funcSchema
+    End Sub
+
     ''' <summary>
     ''' Refuses an unknown function id or an invokeId that is already running. The hidden flag
     ''' blocks a start only when hiddenSpecified is set. The enabled flag must be exactly 1, and
@@ -326,13 +339,13 @@ Friend Class DtmFunction
         Dim status As Draviria.DeviceSchema.DTMFunctionsSchemaStatus = Nothing
         If TypeOf funcSchema Is Draviria.DeviceSchema.DTMFunctionsSchemaFunction Then
             Dim funcObj As Draviria.DeviceSchema.DTMFunctionsSchemaFunction = DirectCast(funcSchema, Draviria.DeviceSchema.DTMFunctionsSchemaFunction)
-            If Not funcObj.Status.Length = 0 Then
+            If Not funcObj.Status Is Nothing AndAlso Not funcObj.Status.Length = 0 Then
                 status = funcObj.Status(0)
             End If
         End If
         If TypeOf funcSchema Is Draviria.DeviceSchema.DTMFunctionsSchemaStandardFunction Then
             Dim funcObj As Draviria.DeviceSchema.DTMFunctionsSchemaStandardFunction = DirectCast(funcSchema, Draviria.DeviceSchema.DTMFunctionsSchemaStandardFunction)
-            If Not funcObj.Status.Length = 0 Then
+            If Not funcObj.Status Is Nothing AndAlso Not funcObj.Status.Length = 0 Then
                 status = funcObj.Status(0)
             End If
         End If
@@ -382,7 +395,7 @@ Friend Class DtmFunction
             End If
         End If
 
-        Return True
+        Return ret
     End Function
 
     ''' <summary>
