@@ -1,7 +1,6 @@
 Imports System.ComponentModel
 
-Friend Class InstallerComponent
-    Inherits System.ComponentModel.Component
+Partial Class InstallerComponent
 
     <System.Diagnostics.DebuggerNonUserCode()> _
     Public Sub New(ByVal Container As System.ComponentModel.IContainer)
