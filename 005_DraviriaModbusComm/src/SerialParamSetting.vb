@@ -118,8 +118,9 @@ Public Class SerialParamSetting
 
                 ElseIf Not mParameter.DeviceTypeInfo.DeviceIcon Is Nothing AndAlso _
                         0 < mParameter.DeviceTypeInfo.DeviceIcon.Length Then
-                    Dim deviceIcon As Icon = New Icon(mParameter.DeviceTypeInfo.DeviceIcon(0).path)
-                    Me.PictureBoxDeviceImage.Image = deviceIcon.ToBitmap
+                    Using deviceIcon As Icon = New Icon(mParameter.DeviceTypeInfo.DeviceIcon(0).path)
+                        Me.PictureBoxDeviceImage.Image = deviceIcon.ToBitmap
+                    End Using
                 End If
 
             Catch ex As Exception
@@ -181,6 +182,13 @@ Public Class SerialParamSetting
             ' On any failure the references are cleared and False is returned, so the host sees a
             ' failed Init.
             SharedResource.TraceEvent(System.Diagnostics.TraceEventType.Error, 0, ex.Message & vbCr & ex.StackTrace)
+            If mFunctionProp IsNot Nothing Then
+                mFunctionProp.ToggleBool = False
+                mFunctionProp.EnabledBool = True
+                CType(mIDtm, CommMainImpl).FunctionInfo.SetFunctionAttribute("SerialCommParameterize", mFunctionProp)
+                CType(mIDtm, CommMainImpl).FunctionInfo.NotifyChanged()
+                mFunctionProp = Nothing
+            End If
             mParameter = Nothing
             mIDtm = Nothing
             mInvokeId = Nothing
