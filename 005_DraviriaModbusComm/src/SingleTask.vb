@@ -95,13 +95,14 @@ Class SingleTask
 
         ' The worker uses the creator's UI culture, so resource lookups on it match.
         mWorker.CurrentUICulture = My.Application.UICulture
-        ' mThreadNumber is still 0 here, so every worker is named "0". Setting ThreadNumber later
-        ' does not rename it.
-        mWorker.Name = mThreadNumber.ToString
     End Sub
 
     Friend Sub Start()
         ' A thread can be started only once. A second Start throws ThreadStateException.
+        ' The name is applied here so that it carries the assigned ThreadNumber.
+        If mWorker.Name Is Nothing Then
+            mWorker.Name = mThreadNumber.ToString
+        End If
         mWorker.Start()
     End Sub
 
