@@ -19,6 +19,8 @@ Public Class TcpParamSetting
     Public Const FunctionName As String = "TcpParameterize"
     ''' <summary>IDtm</summary>
     Private mIDtm As IDtm
+    ''' <summary>CommMainImpl</summary>
+    Private mCommMain As CommMainImpl
     ''' <summary>InvokeId</summary>
     Private mInvokeId As String
     ''' <summary>FunctionAttribute</summary>
@@ -98,7 +100,7 @@ Public Class TcpParamSetting
     ''' <remarks></remarks>
     Friend ReadOnly Property FocusRowItem() As NICItem
         Get
-            If mNICList.Count >= RowIndex Then
+            If mNICList.Count > RowIndex Then
                 Return mNICList.Item(RowIndex)
             End If
             Return Nothing
@@ -118,6 +120,7 @@ Public Class TcpParamSetting
     Public Function Init(ByVal invokeId As String, ByVal functionCall As String, ByVal dtm As IDtm) As Boolean Implements IDtmActiveXControl.Init
         SharedResource.TraceEvent(TraceEventType.Information, 0, "IDtmActiveXControl::Init")
         mIDtm = dtm
+        mCommMain = CType(dtm, CommMainImpl)
         mInvokeId = invokeId
         'Check Function Call
         Dim display As Boolean
@@ -206,8 +209,8 @@ Public Class TcpParamSetting
             ' find the function, because mFunctionProp is then Nothing.
             mFunctionProp.ToggleBool = False
             mFunctionProp.EnabledBool = True
-            CType(mIDtm, CommMainImpl).FunctionInfo.SetFunctionAttribute(FunctionName, mFunctionProp)
-            CType(mIDtm, CommMainImpl).FunctionInfo.NotifyChanged()
+            mCommMain.FunctionInfo.SetFunctionAttribute(FunctionName, mFunctionProp)
+            mCommMain.FunctionInfo.NotifyChanged()
         End If
 
         mParameter = Nothing
@@ -230,6 +233,7 @@ Public Class TcpParamSetting
 
         ' Cleared only after args was filled, so the handlers still receive the old pointer.
         mIDtm = Nothing
+        mCommMain = Nothing
         mInvokeId = Nothing
 
         Return True
@@ -374,6 +378,9 @@ Public Class TcpParamSetting
 
         ' フォームの初期化中操作したのか？
         If mIsInitialize Then
+            Return
+        End If
+        If Me.FocusRowItem Is Nothing Then
             Return
         End If
 
@@ -746,6 +753,8 @@ Public Class TcpParamSetting
                     If (Convert.ToInt32(fromArgs(i), 16) > Convert.ToInt32(toArgs(i), 16)) Then
                         ret = False
                         Exit For
+                    ElseIf (Convert.ToInt32(fromArgs(i), 16) < Convert.ToInt32(toArgs(i), 16)) Then
+                        Exit For
                     End If
                 Next
             ElseIf (from.AddressFamily = Net.Sockets.AddressFamily.InterNetwork) Then
@@ -758,6 +767,8 @@ Public Class TcpParamSetting
                     toNum = Convert.ToInt32(toArgs(i))
                     If (fromNum > toNum) Then
                         ret = False
+                        Exit For
+                    ElseIf (fromNum < toNum) Then
                         Exit For
                     End If
                 Next
