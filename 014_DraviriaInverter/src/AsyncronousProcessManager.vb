@@ -22,7 +22,8 @@ Partial Public Class AsyncronousProcessManager
         task.CallbackDelegate = AddressOf Completed
         task.InvokeId = invokeId
         ' スレッドの作成
-        task.ThreadNumber = CUInt(mThreadNumber + 1L)
+        mThreadNumber = CUInt(mThreadNumber + 1L)
+        task.ThreadNumber = mThreadNumber
         If mThreadNumber >= 10000 Then
             mThreadNumber = 0
         End If
