@@ -100,8 +100,9 @@ Public Class ConfirmNES1ParameterForm
             paramList = New List(Of String)(CHK_PARAM_ID)
         End If
 
-        Dim icon As New Icon(SystemIcons.Exclamation, 24, 24)
-        Me.PictureBox1.Image = icon.ToBitmap
+        Using icon As New Icon(SystemIcons.Exclamation, 24, 24)
+            Me.PictureBox1.Image = icon.ToBitmap
+        End Using
 
         Me.DataGridView1.RowCount = 0
 
@@ -188,12 +189,14 @@ Public Class ConfirmNES1ParameterForm
             If objary IsNot Nothing Then
                 Dim dVal As Double = CDbl(objary(0))
                 objary = mInvInfo.ExchangingDataFilter(param, dVal, p.EditValueConvertion)
-                If objary IsNot Nothing AndAlso objary.Length > 2 AndAlso TypeOf objary(1) Is INVInfoClass.ParamInfoTbl Then
-                    p = CType(objary(1), INVInfoClass.ParamInfoTbl)
-                End If
                 ' The cell text is replaced by the formatted value, so the user sees the value as
                 ' it will be stored.
-                row.Cells("ColumnValue").Value = p.GetUserValueStringCulture
+                If objary IsNot Nothing AndAlso objary.Length > 2 AndAlso TypeOf objary(1) Is INVInfoClass.ParamInfoTbl Then
+                    p = CType(objary(1), INVInfoClass.ParamInfoTbl)
+                    row.Cells("ColumnValue").Value = p.GetUserValueStringCulture
+                Else
+                    row.Cells("ColumnValue").Value = dVal.ToString(p.NumberFormat)
+                End If
                 If p.ValidateValue(CDbl(objary(0))) Then
                     row.Cells("ColumnValue").Style.BackColor = Color.Empty
                 Else
