@@ -159,8 +159,9 @@ Public Class ConfirmWJ200ParameterForm
             paramList = New List(Of String)(CHK_PARAM_ID)
         End If
 
-        Dim eicon As New Icon(SystemIcons.Exclamation, 24, 24)
-        Me.PictureBox1.Image = eicon.ToBitmap
+        Using eicon As New Icon(SystemIcons.Exclamation, 24, 24)
+            Me.PictureBox1.Image = eicon.ToBitmap
+        End Using
 
         Me.DataGridView1.RowCount = 0
 
@@ -249,8 +250,8 @@ Public Class ConfirmWJ200ParameterForm
             If (ret IsNot Nothing) AndAlso (ret.Length > 2) AndAlso (TypeOf ret(1) Is INVInfoClass.ParamInfoTbl) Then
                 Dim prm As INVInfoClass.ParamInfoTbl = CType(ret(1), INVInfoClass.ParamInfoTbl)
                 paramInfo = prm
+                row.Cells("ColumnValue").Value = paramInfo.GetUserValueStringCulture
             End If
-            row.Cells("ColumnValue").Value = paramInfo.GetUserValueStringCulture
             If (paramInfo.ValidateValue(CType(ret(0), Double)) = True) Then
                 row.Cells("ColumnValue").Style.BackColor = Color.Empty
             Else
