@@ -39,11 +39,11 @@ Partial Public Class DtmFunction
     Protected Overridable Sub Dispose(ByVal disposing As Boolean)
         ' A second call does nothing because disposedValue is already True.
         If Me.disposedValue = False Then
-            Me.mStartingFunction.Clear()
+            Me.mStartingFunction?.Clear()
 
-            Me.mFunctionIdList.Clear()
+            Me.mFunctionIdList?.Clear()
 
-            Me.mFunctionInfoList.Clear()
+            Me.mFunctionInfoList?.Clear()
 
             mFunctionsInfo = Nothing
         End If
@@ -393,11 +393,12 @@ Partial Public Class DtmFunction
                 funcInf.functionIdSpecified = True
                 funcInf.name = prop.Name
                 funcInf.label = prop.Label
+                respStatus = True
 
                 If prop.StatusSpecified Then
                     ' A function listed without Status gets one entry here. All five Specified
                     ' flags are set so the values are written out by SerializeXdr.
-                    If funcInf.Status.Length = 0 Then
+                    If funcInf.Status Is Nothing OrElse funcInf.Status.Length = 0 Then
                         Array.Resize(funcInf.Status, 1)
                         funcInf.Status(0) = New DTMFunctionsSchemaStatus
                     End If
@@ -422,9 +423,10 @@ Partial Public Class DtmFunction
                 funcInf.functionId = prop.FunctionId
                 funcInf.functionIdSpecified = True
                 funcInf.name = prop.Name
+                respStatus = True
 
                 If prop.StatusSpecified Then
-                    If funcInf.Status.Length = 0 Then
+                    If funcInf.Status Is Nothing OrElse funcInf.Status.Length = 0 Then
                         Array.Resize(funcInf.Status, 1)
                         funcInf.Status(0) = New DTMFunctionsSchemaStatus
                     End If
@@ -490,7 +492,7 @@ Partial Public Class DtmFunction
             Dim funcInf As DTMFunctionsSchemaFunction
             funcInf = DirectCast(funcObj, DTMFunctionsSchemaFunction)
 
-            If funcInf.Status.Length <> 0 Then
+            If Not funcInf.Status Is Nothing AndAlso funcInf.Status.Length <> 0 Then
                 funcStat = funcInf.Status(0)
             End If
         End If
@@ -499,7 +501,7 @@ Partial Public Class DtmFunction
             Dim funcInf As DTMFunctionsSchemaStandardFunction
             funcInf = DirectCast(funcObj, DTMFunctionsSchemaStandardFunction)
 
-            If funcInf.Status.Length <> 0 Then
+            If Not funcInf.Status Is Nothing AndAlso funcInf.Status.Length <> 0 Then
                 funcStat = funcInf.Status(0)
             End If
         End If
@@ -619,6 +621,7 @@ Partial Public Class DtmFunction
                         '         ここで、eepStore(保存確認画面,[CANCEL(中断)可能(アニメーションが含まれるため))を起動する処理
                         Dim invStoreDialog As New InvStoreForm(mFdtInterfaceImpl, invokeId)
                         invStoreDialog.ShowDialog()
+                        invStoreDialog.Dispose()
 
                     End Using
 
@@ -664,6 +667,7 @@ Partial Public Class DtmFunction
                         Dim version As AboutBox
                         version = New AboutBox(mFdtInterfaceImpl)
                         version.ShowDialog()
+                        version.Dispose()
 
                     End Using
                     callStatus = True
@@ -965,9 +969,11 @@ Partial Public Class DtmFunction
         Dim result = dialAllParameterCsv.ShowDialog
 
         If Not result = DialogResult.OK Then
+            dialAllParameterCsv.Dispose()
             Return True
         End If
         strSelectFile = dialAllParameterCsv.FileName
+        dialAllParameterCsv.Dispose()
 
         'Paramareaのdtmparameter.xmlの変換
         Dim anotherDeiceCsv As AnotherDeviceCsv = New AnotherDeviceCsv(oInterface)
