@@ -185,7 +185,7 @@ Public Class DtmOnlineParameter
     ''' If there are several range or unit entries, the last number or unit found wins.
     ''' </summary>
     Public Function GetParameterAttribute(ByVal name As String) As OnlineParameterAttribute
-        Dim itemInfo As DTMItemListSchemaDtmItemInfo = mVariableList(name)
+        Dim itemInfo As DTMItemListSchemaDtmItemInfo = If(mVariableList.ContainsKey(name), mVariableList(name), Nothing)
         If itemInfo Is Nothing Then Return Nothing
 
         Dim rtn As New OnlineParameterAttribute
@@ -258,7 +258,7 @@ Public Class DtmOnlineParameter
     ''' The entry order follows the order of attr.ValueList.Keys.
     ''' </summary>
     Public Function SetParameterAttribute(ByVal name As String, ByVal attr As OnlineParameterAttribute) As Boolean
-        Dim itemInfo As DTMItemListSchemaDtmItemInfo = mVariableList(name)
+        Dim itemInfo As DTMItemListSchemaDtmItemInfo = If(mVariableList.ContainsKey(name), mVariableList(name), Nothing)
         If itemInfo Is Nothing Then Return False
 
         itemInfo.name = attr.Name
