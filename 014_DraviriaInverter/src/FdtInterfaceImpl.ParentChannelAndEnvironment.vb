@@ -180,6 +180,7 @@ Partial Public Class FdtInterfaceImpl
 
                         instance = _tempIFdtCommunication
                         protocol = busCategory
+                        result = True
                         Exit For
                     End If
                 Next
@@ -250,6 +251,7 @@ Partial Public Class FdtInterfaceImpl
             ' If the settings file cannot be read, Environment returns False before the
             ' function class and the close handlers are set up.
             If SetIniCls.Read = False Then
+                SetIniCls = Nothing
                 Return False
             End If
         End If
