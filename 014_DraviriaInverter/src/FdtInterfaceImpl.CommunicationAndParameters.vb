@@ -161,6 +161,9 @@ Partial Public Class FdtInterfaceImpl
 
                     Else
 
+                        SyncLock mConnectingList
+                            mConnectingList.Remove(invokeId)
+                        End SyncLock
                         mainChannel.Dispose()
 
                         Dim connectErrorMsg As String
@@ -177,6 +180,13 @@ Partial Public Class FdtInterfaceImpl
                         result = False
 
                     End If
+
+                Else
+
+                    SyncLock mConnectingList
+                        mConnectingList.Remove(invokeId)
+                    End SyncLock
+                    mainChannel.Dispose()
 
                 End If
 
