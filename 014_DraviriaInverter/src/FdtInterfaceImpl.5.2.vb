@@ -382,9 +382,9 @@ Partial Public Class FdtInterfaceImpl
           result = False
         End If
       Case 1
-        result = mainComm.EzSQCommandRun(266, 1)
+        result = Not IsNothing(mainComm) AndAlso mainComm.EzSQCommandRun(266, 1)
       Case 0
-        result = mainComm.EzSQCommandRun(266, 0)
+        result = Not IsNothing(mainComm) AndAlso mainComm.EzSQCommandRun(266, 0)
       ' Unknown commands return False without contacting the drive.
       Case Else
         result = False
@@ -412,11 +412,11 @@ Partial Public Class FdtInterfaceImpl
     ' Only cmd 0, 1 and 2 are passed on to command 264. Others return False.
     Select Case cmd
       Case 1
-        result = mainComm.EzSQCommandRun(264, 1)
+        result = Not IsNothing(mainComm) AndAlso mainComm.EzSQCommandRun(264, 1)
       Case 2
-        result = mainComm.EzSQCommandRun(264, 2)
+        result = Not IsNothing(mainComm) AndAlso mainComm.EzSQCommandRun(264, 2)
       Case 0
-        result = mainComm.EzSQCommandRun(264, 0)
+        result = Not IsNothing(mainComm) AndAlso mainComm.EzSQCommandRun(264, 0)
       Case Else
         result = False
     End Select
@@ -479,7 +479,7 @@ Partial Public Class FdtInterfaceImpl
           End If
         End If
       End If
-    ElseIf Not IsNothing(ProgramStatus) AndAlso 8 < ProgramStatus.Length Then
+    ElseIf Not IsNothing(ProgramStatus) AndAlso 8 <= ProgramStatus.Length Then
       ' The single-task layout is in the other order: chars 0-3 are the run count and chars 4-7
       ' the status code. For example, "00050001" gives a count of 5 and "RUN".
       singleHex = ProgramStatus.Substring(0, 2) & ProgramStatus.Substring(2, 2)
@@ -505,6 +505,7 @@ Partial Public Class FdtInterfaceImpl
       prgrunstatus.prgCounts.Add(singleCount)
     End If
 
+    result = Not IsNothing(prgrunstatus.prgStatus)
     Return result
   End Function
 
