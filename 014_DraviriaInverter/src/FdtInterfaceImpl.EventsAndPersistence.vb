@@ -250,7 +250,7 @@ Partial Public Class FdtInterfaceImpl
                     '20131220 チェック処理追加 呼び出しAPIの変更 ↑
 
                     Dim iRrgionIndex As Integer = mInvInfoCls.GetParamInfoIndex(mSetIniCls.SetInvInfo(i).CdIDRegion)
-                    If 0 < iRrgionIndex Then
+                    If 0 <= iRrgionIndex Then
                         mInvInfoCls.INVInfo.ParamInfo(iRrgionIndex).DefaultValue = InvTypeInfoRegionCode
                         mInvInfoCls.INVInfo.ParamInfo(iRrgionIndex).DefValue = InvTypeInfoRegionCode
                         mInvInfoCls.INVInfo.ParamInfo(iRrgionIndex).UserValue = InvTypeInfoRegionCode
