@@ -145,6 +145,7 @@ Partial Public Class FdtInterfaceImpl
                         trace.TraceEvent(TraceEventType.Warning, 0, "Program Download Error. frameCnt:" + frameCnt.ToString())
                         If retryCount < 3 Then
                             retryCount += CShort(1)
+                            Continue While
                         Else
                             trace.TraceEvent(TraceEventType.Warning, 0, "Program Download Error.")
                             trace.TraceEvent(TraceEventType.Warning, 0, "downloadsize:" + downloadsize.ToString() + " totalsize:" + totalsize.ToString())
