@@ -368,11 +368,13 @@ Partial Public Class FdtInterfaceImpl
             If ConfirmNES1ParameterForm.IsConfirmAtProject(beforeBasedVersion, mDeviceName) Then
                 Dim dlg As ConfirmNES1ParameterForm = New ConfirmNES1ParameterForm(mInvInfoCls, Nothing, True)
                 Dim rc As DialogResult = dlg.ShowDialog()
+                dlg.Dispose()
             End If
 
             If ConfirmWJ200ParameterForm.IsConfirmAtProject(beforeBasedVersion, mDeviceName, mInvInfoCls) Then
                 Dim dlg As ConfirmWJ200ParameterForm = New ConfirmWJ200ParameterForm(mInvInfoCls, Nothing, True)
                 Dim rc As DialogResult = dlg.ShowDialog()
+                dlg.Dispose()
             End If
             '2014年2月24日 エアコン用ドライブのセーフティ機能変更確認ダイヤログ +++++ Add End
 
@@ -478,7 +480,7 @@ Partial Public Class FdtInterfaceImpl
             'ProDrive version.2.0.0 end
 
         Catch ex As Exception
-            MsgBox(My.Resources.Strings.SolutionLoadError, MsgBoxStyle.Critical Or MsgBoxStyle.Question Or MsgBoxStyle.SystemModal, My.Resources.Strings.SolutionLoadTitle)
+            MsgBox(My.Resources.Strings.SolutionLoadError, MsgBoxStyle.Critical Or MsgBoxStyle.SystemModal, My.Resources.Strings.SolutionLoadTitle)
             SharedResource.trace.TraceEvent(TraceEventType.Error, 0, ex.Message & vbLf & ex.StackTrace)
             Throw
         Finally
