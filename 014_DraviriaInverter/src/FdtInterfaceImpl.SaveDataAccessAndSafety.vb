@@ -248,7 +248,7 @@ Partial Public Class FdtInterfaceImpl
             ' Items(0) and FDTFunctionCall(0) must exist. An empty call throws, and the
             ' exception is rethrown to the caller.
             If serialize.Items(0).FDTFunctionCall(0).functionIdSpecified = False Then
-                Return CType(False, String)
+                Return String.Empty
             End If
 
             'In order to compare to the functionId list, and return the specific GUID
@@ -307,7 +307,7 @@ Partial Public Class FdtInterfaceImpl
             serialize.Deserialize(functionCall)
 
             If serialize.Items(0).FDTFunctionCall(0).functionIdSpecified = False Then
-                Return CType(False, String)
+                Return String.Empty
             End If
 
             'In order to compare to the functionId list, and return the specific activeX ProgId
@@ -367,17 +367,16 @@ Partial Public Class FdtInterfaceImpl
                         ' leaves the loop. CStr(&H301) passes the decimal text "769" as the
                         ' first argument.
                         rid = dc.TransactionRequest(CStr(&H301), "", sendHexText)
-                        result2 = dc.CommandResponseWait(rid, 6000)
+                        result2 = dc.CommandResponseWait(rid, millisecondsTimeout)
                         If result2 Is Nothing Then
                             Exit For
                         End If
 
                         ' Two hex characters make one byte, so an accepted reply is 128
                         ' characters, that is 64 bytes. Any other length fails and leaves
-                        ' recvHexText unset. A 129-character reply gives 64.5, which CType
-                        ' rounds to 64, so it is accepted.
+                        ' recvHexText unset. An odd-length reply is rejected as well.
                         recvLenght = CType(result2.ReceiveData.Length / 2, Integer)
-                        If recvLenght <> 64 Then
+                        If recvLenght <> 64 Or result2.ReceiveData.Length Mod 2 <> 0 Then
                             Exit For
                         End If
 
@@ -434,14 +433,15 @@ Partial Public Class FdtInterfaceImpl
             Dim parentSystemtagUnit As String = CType(CType(list.Items.GroupInDTMSystemTagListSchemaFDT, Object())(0), DTMSystemTagListSchemaDtmParentList).DtmSystemTagList(0).DtmSystemTag(0).systemTag
             ' The parent DTM obtained here is released below once its channels have been
             ' examined.
+            Dim chanelForConnection As IFdtCommunication = Nothing
             rootNode = CType(mIFdtContainer, IFdtTopology).GetDtmForSystemTag(parentSystemtagUnit)
+            Try
 
             ' access to the root node of the unit device
             Dim channels As IFdtChannelCollection = CType(rootNode, IDtmChannel).GetChannels()
             ' leave channel to access the list of protocols
             ' get supported protocols from communication objects
             Dim channel As IFdtCommunication = Nothing
-            Dim chanelForConnection As IFdtCommunication = Nothing
             ' The inner Exit For leaves only the bus category loop. The outer loop keeps
             ' going, so the last channel with a matching category is the one connected.
             For Each channel In channels
@@ -468,7 +468,9 @@ Partial Public Class FdtInterfaceImpl
                     Next
                 End If
             Next
-            CType(mIFdtContainer, IFdtTopology).ReleaseDtmForSystemTag(parentSystemtagUnit)
+            Finally
+                CType(mIFdtContainer, IFdtTopology).ReleaseDtmForSystemTag(parentSystemtagUnit)
+            End Try
 
             ' Establish connection to the Stream
             result = SetCommunication(chanelForConnection)
@@ -598,7 +600,7 @@ Partial Public Class FdtInterfaceImpl
 
                     If Not IsNothing(sftflag) Then
                         ' invert safety condition with sft lock target
-                        If sftflag.Length <= lockTgt.Length Then
+                        If i < sftflag.Length Then
                             flag = sftflag(i)
                         Else
                             flag = 0
@@ -745,7 +747,7 @@ Partial Public Class FdtInterfaceImpl
         For Each prgSts In runProgramData.prgStatus
             If prgSts = "RUN" Then
                 MsgBox(My.Resources.Strings.DownloadErrorEzSQRun, MsgBoxStyle.Critical Or _
-                    MsgBoxStyle.Question Or MsgBoxStyle.SystemModal)
+                    MsgBoxStyle.SystemModal)
                 Return False
             End If
         Next
