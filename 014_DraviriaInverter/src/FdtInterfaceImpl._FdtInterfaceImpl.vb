@@ -48,25 +48,28 @@ Partial Public Class FdtInterfaceImpl
         mIFdtContainer = container
         mSchemaPath = mIFdtContainer.GetXmlSchemaPath
 
-        ' The settings file is read only on the first call; later calls reuse the loaded
+        ' The settings file is read until a read succeeds; later calls reuse the loaded
         ' settings.
         If SetIniCls Is Nothing Then
             SetIniCls = New SettingIniClass(Me)
             If Not SetIniCls.Read() Then
                 ' Returning here leaves mFunction unset and the close handlers unregistered.
+                SetIniCls = Nothing
                 Return False
             End If
         End If
 
         ' Built after the settings are loaded, before the handlers that react to dialogs
         ' closing are attached.
-        mFunction = New DtmFunction(Me)
-        mFunction.Init()
+        If mFunction Is Nothing Then
+            mFunction = New DtmFunction(Me)
+            mFunction.Init()
 
-        AddHandler RunStatus.ActiveXControlClosingHandler, AddressOf CSCtrlClosingHandler
-        AddHandler RunStatus.ApplicationClosedHandler, AddressOf CSCtrlClosedHandler
-        AddHandler DataConverter.ActiveXControlClosingHandler, AddressOf DataConverterCtrlClosingHandler
-        AddHandler DataConverter.ApplicationClosedHandler, AddressOf DataConverterCtrlClosedHandler
+            AddHandler RunStatus.ActiveXControlClosingHandler, AddressOf CSCtrlClosingHandler
+            AddHandler RunStatus.ApplicationClosedHandler, AddressOf CSCtrlClosedHandler
+            AddHandler DataConverter.ActiveXControlClosingHandler, AddressOf DataConverterCtrlClosingHandler
+            AddHandler DataConverter.ApplicationClosedHandler, AddressOf DataConverterCtrlClosedHandler
+        End If
         Return True
 
     End Function
@@ -130,6 +133,7 @@ Partial Public Class FdtInterfaceImpl
                             String.Compare(tmp, "5b5d1cb2-a05e-4d7c-9726-dc47a9567ac2", StringComparison.InvariantCultureIgnoreCase) = 0 Then
                             instance = channel
                             protocol = tmp
+                            GetParentChannelInstance = True
                             Exit For
                         End If
                     Next
