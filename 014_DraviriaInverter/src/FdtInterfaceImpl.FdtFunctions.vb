@@ -58,6 +58,7 @@ Partial Public Class FdtInterfaceImpl
             If (SetIniCls Is Nothing) Then
                 SetIniCls = New SettingIniClass(Me)
                 If Not (SetIniCls.Read()) Then
+                    SetIniCls = Nothing
                     InitNew = False
                     Exit Function
                 End If
@@ -120,12 +121,12 @@ Partial Public Class FdtInterfaceImpl
                 Dim typeStr As String = initProp.CdIDType
                 Dim tempTypeID As Integer = Integer.Parse(initProp.TypeCode)
                 ' TypeCode is decimal text written as four lowercase hex digits, e.g. "258"
-                ' becomes "0102". The variant text is compared as is, not lower-cased as in the
-                ' checks below, so it must match exactly.
+                ' becomes "0102". The variant text is lower-cased before the compare, as in the
+                ' checks below.
                 Dim typeID As String = tempTypeID.ToString("x4")
 
                 'DTMのTypeIDチェック(Table内にあるか）
-                If varients.Keys.Contains(typeStr) AndAlso varients.Item(typeStr) = typeID Then
+                If varients.Keys.Contains(typeStr) AndAlso varients.Item(typeStr).ToLower(System.Globalization.CultureInfo.InvariantCulture) = typeID Then
                     paramCheck(0) = True
                     'DTMのRegionCodeチェック
                     Dim regionStr As String = initProp.CdIDRegion
