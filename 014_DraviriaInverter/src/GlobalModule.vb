@@ -314,7 +314,9 @@ ErrLabel:
                     ' quote at or beyond it. For "a,b",c the comma at 2 is skipped and the one at
                     ' 5 splits.
                     startIdx = rest.IndexOf("""", idx) + 1
-                    Continue Do
+                    If 0 < startIdx Then
+                        Continue Do
+                    End If
                 End If
             End If
 
@@ -391,7 +393,9 @@ ErrLabel:
                         Continue Do
                     End If
                     startIdx = rest.IndexOf("""", idx) + 1
-                    Continue Do
+                    If 0 < startIdx Then
+                        Continue Do
+                    End If
                 End If
             End If
 
@@ -1325,7 +1329,7 @@ ErrLabel:
             tmpVal = CUInt(idt)
         End If
 
-        Int32ToByte(CInt(tmpVal), obt, eflg)
+        Int32ToByte(BitConverter.ToInt32(BitConverter.GetBytes(tmpVal), 0), obt, eflg)
 
         Return
 
@@ -1468,7 +1472,7 @@ ErrLabel:
     Public Function CheckData(ByVal dbl As Double, ByVal sz As Integer, ByVal chp As Int64) As Boolean
 
         ' Each size accepts the union of its signed and unsigned ranges, so one check serves
-        ' either type. Size 1 allows -255 to 255. A nonzero chp widens the bounds tenfold, e.g.
+        ' either type. Size 1 allows -128 to 255. A nonzero chp widens the bounds tenfold, e.g.
         ' size 2 then accepts -327680 to 655350. Sizes other than 1, 2, 4 and 8 always fail.
         Dim blr As Boolean = True
         Dim offset As Integer
@@ -1481,7 +1485,7 @@ ErrLabel:
 
         Select Case sz
             Case 1
-                If -255 * offset > dbl Or 255 * offset < dbl Then
+                If -128 * offset > dbl Or 255 * offset < dbl Then
                     blr = False
                 End If
             Case 2
