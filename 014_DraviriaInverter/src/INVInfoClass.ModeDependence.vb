@@ -498,7 +498,7 @@ Partial Public Class INVInfoClass
     '''                                     2011/08/24
     ''' </history>
     Public Function InverseModeDependOnSJP1_EX(ByVal dtmParam As DtmParameter, ByVal val As Double) As Boolean
-        Dim nRw As String = CStr(GetParamInfoIndex(INVInfo.ModeSelect(eModeSelectIndex.READ)))
+        Dim nRw As String = CStr(GetParamInfoIndex(INVInfo.ModeSelect(eModeSelectIndex.WRITE)))
         Dim strRelation() As String
 
         INVInfo.ParamInfo(CInt(nRw)).UserValue = val
@@ -966,10 +966,11 @@ Partial Public Class INVInfoClass
             End If
 
             If bAppendUnit Then
-                ' Unit is appended unquoted into the format string, so characters such as '0',
-                ' '#', '.', ',' or '%' in it act as format specifiers rather than literal
-                ' text.
-                sb.Append(Me.Unit)
+                ' Each character of Unit is escaped with a backslash, so characters such as
+                ' '0', '#', '.', ',' or '%' in it appear as literal text.
+                For Each c As Char In If(Me.Unit, String.Empty)
+                    sb.Append("\"c).Append(c)
+                Next
             End If
 
             Return sb.ToString
