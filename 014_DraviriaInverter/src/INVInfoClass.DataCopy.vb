@@ -183,6 +183,12 @@ Partial Public Class INVInfoClass
                     ReDim INVInfo.ParamInfo(cnt).DefConditionPart(cpInvInfo.INVInfo.ParamInfo(cnt).DefConditionPart.Length - 1)
                     For j = 0 To INVInfo.ParamInfo(cnt).DefConditionPart.Length - 1
                         INVInfo.ParamInfo(cnt).DefConditionPart(j) = cpInvInfo.INVInfo.ParamInfo(cnt).DefConditionPart(j)
+                        If Not IsNothing(cpInvInfo.INVInfo.ParamInfo(cnt).DefConditionPart(j).parts) Then
+                            ReDim INVInfo.ParamInfo(cnt).DefConditionPart(j).parts(cpInvInfo.INVInfo.ParamInfo(cnt).DefConditionPart(j).parts.Length - 1)
+                            For k = 0 To INVInfo.ParamInfo(cnt).DefConditionPart(j).parts.Length - 1
+                                INVInfo.ParamInfo(cnt).DefConditionPart(j).parts(k) = cpInvInfo.INVInfo.ParamInfo(cnt).DefConditionPart(j).parts(k)
+                            Next
+                        End If
                     Next
                 End If
                 If Not IsNothing(cpInvInfo.INVInfo.ParamInfo(cnt).UnitCondition) Then
