@@ -539,7 +539,7 @@ Partial Public Class INVInfoClass
                                         ' The array gets one slot per comma field, and each field
                                         ' is trimmed before the prefix test. "$10, 20" gives {16,
                                         ' 20}.
-                                        ReDim INVInfo.ParamInfo(ListIndex).TripPointToAddress(0 To data.Length - 1)
+                                        If (0 <= ListIndex And ListIndex < INVInfo.ParamInfo.Length) Then ReDim INVInfo.ParamInfo(ListIndex).TripPointToAddress(0 To data.Length - 1)
                                         For i = 0 To data.Length - 1
                                             data(i) = TrimString(data(i))
                                             If (data(i).StartsWith("$")) Then
@@ -556,7 +556,7 @@ Partial Public Class INVInfoClass
                                 ElseIf (code.Equals("TripPointToRegisterNo")) Then
                                     data = value.Split(CChar(","))
                                     If (Not IsNothing(data)) Then
-                                        ReDim INVInfo.ParamInfo(ListIndex).TripPointToRegisterNo(0 To data.Length - 1)
+                                        If (0 <= ListIndex And ListIndex < INVInfo.ParamInfo.Length) Then ReDim INVInfo.ParamInfo(ListIndex).TripPointToRegisterNo(0 To data.Length - 1)
                                         For i = 0 To data.Length - 1
                                             data(i) = TrimString(data(i))
                                             If (data(i).StartsWith("$")) Then
@@ -822,9 +822,9 @@ Partial Public Class INVInfoClass
                                         MonitorCondIndex = MonitorCondIndex + 1
                                     End If
                                 ElseIf code.Equals("EditValueConvertion") Then
-                                    INVInfo.ParamInfo(ListIndex).EditValueConvertion = TrimString(value)
+                                    If (0 <= ListIndex And ListIndex < INVInfo.ParamInfo.Length) Then INVInfo.ParamInfo(ListIndex).EditValueConvertion = TrimString(value)
                                 ElseIf code.Equals("InvValueConvertion") Then
-                                    INVInfo.ParamInfo(ListIndex).InvValueConvertion = TrimString(value)
+                                    If (0 <= ListIndex And ListIndex < INVInfo.ParamInfo.Length) Then INVInfo.ParamInfo(ListIndex).InvValueConvertion = TrimString(value)
                                 End If
                             End If
                         End If
