@@ -96,7 +96,7 @@ Partial Public Class INVInfoClass
                     returnStr = inStr
                 End If
             End If
-        ElseIf dcml = 0 Then
+        ElseIf dcml = 0 AndAlso Not (IsNothing(inStr)) Then
             strs = inStr.Split(".") 'データを分割
             If Not (IsNothing(strs)) Then
                 returnStr = strs(0)
