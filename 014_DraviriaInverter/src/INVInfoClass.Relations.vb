@@ -567,6 +567,7 @@ Partial Public Class INVInfoClass
             newParamInfo.MinValue = Math.Ceiling(Convert.ToDecimal(originParamInfo.MinValue) * pidGainDefault * 100 / pidReferenceValue * pitch) / pitch
             newParamInfo.MaxValue = Math.Floor(Convert.ToDecimal(originParamInfo.MaxValue) * pidGainDefault * 100 / pidReferenceValue * pitch) / pitch
             If IsNothing(originParamInfo.PermissionValue) = False Then
+                newParamInfo.PermissionValue = originParamInfo.PermissionValue.Clone()
                 For rangeIndex As Integer = 0 To originParamInfo.PermissionValue.Length - 1
                     newParamInfo.PermissionValue(rangeIndex) = originParamInfo.PermissionValue(rangeIndex) * Convert.ToDouble(pidGainDefault) * 100 / Convert.ToDouble(pidReferenceValue)
                 Next
