@@ -1,5 +1,5 @@
-Friend Class InstallerComponent
-    Inherits System.ComponentModel.Component
+Partial Class InstallerComponent
+    Inherits System.Configuration.Install.Installer
 
     <System.Diagnostics.DebuggerNonUserCode()> _
     Public Sub New(ByVal Container As System.ComponentModel.IContainer)
