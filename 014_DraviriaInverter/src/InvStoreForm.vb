@@ -23,6 +23,8 @@ Public Class InvStoreForm
 
         Me.ProgressBarStoring.MarqueeAnimationSpeed = 100
 
+        ' The window handle must exist before the worker can raise Stored.
+        Dim formHandle As IntPtr = Me.Handle
         Dim Thread_Storing As New Threading.Thread(AddressOf Me.MemoryStoreInverter)
         ' Gives the worker the application's UI culture.
         Thread_Storing.CurrentUICulture = My.Application.UICulture
@@ -82,6 +84,13 @@ Public Class InvStoreForm
             events.OnInvokedFunctionFinished(mInvokeId, True)
 
         Catch ex As Exception
+            Try
+                Dim host As Jigfdt.Fdt100.IDtmEvents = TryCast(mFdtInterfaceImpl.FdtContainer, Jigfdt.Fdt100.IDtmEvents)
+                If host IsNot Nothing Then
+                    host.OnInvokedFunctionFinished(mInvokeId, False)
+                End If
+            Catch
+            End Try
 
         Finally
             ' Runs even after the early exit or an exception, so the dialog always leaves the
