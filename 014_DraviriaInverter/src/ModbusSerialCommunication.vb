@@ -710,6 +710,7 @@ Partial Public Class ModbusSerialCommunication
                         ' i.e. four hex digits.
                         If mudata1 = 1 Or mudata1 = 2 Then
                             success = mFdtInterfaceImpl.InvInfoCls.ChangeWriteData(mTransmitting.dataId, mTransmitting.data, 2, buf, False)
+                            If Not success Then Throw New InvalidOperationException("Commands.SetData")
                             ChangeSendData(2, buf, odata)
                             modbusRequest = cModbusSerialTransactionRequestWriteSingleRegister.Replace("@communicationReference@", mCommunicationReference)
                             modbusRequest = Replace(modbusRequest, "@outputAddress@", mudata.ToString)
@@ -738,6 +739,7 @@ Partial Public Class ModbusSerialCommunication
                             ' Modbusコマンドセット作成
                             modbusRequest = cModbusSerialTransactionRequestWriteSingleCoil.Replace("@communicationReference@", mCommunicationReference)
                             modbusRequest = Replace(modbusRequest, "@outputAddress@", mudata.ToString)
+                            odata = mTransmitting.data
                             modbusRequest = Replace(modbusRequest, "@singleCoilValue@", odata)
                         Else 'error
                             Throw New InvalidOperationException("Commands.SetData.Coil")
@@ -865,6 +867,7 @@ Partial Public Class ModbusSerialCommunication
                     Dim odata As String = Nothing
                     If Not IsNothing(mTransmitting.dataId) Then
                         success = mFdtInterfaceImpl.InvInfoCls.GetIDToReg(mTransmitting.dataId, mudata, mudata1)
+                        If mudata1 = 1 Then mudata1 = 2
                         success = mFdtInterfaceImpl.InvInfoCls.ChangeWriteData(mTransmitting.dataId, mTransmitting.data, mudata1, buf, False)
                     Else 'Hotfix*3
                         mudata1 = mFdtInterfaceImpl.InvInfoCls.INVInfo.SetFrequencySize
