@@ -648,7 +648,8 @@ Partial Public Class ModbusTCPCommunication
 	Public Overrides Function TransactionCancel(ByVal invokeId As String) As Boolean
 		' The request in flight cannot be withdrawn; its reply still arrives through
 		' DecodeTransactionResponce. This check runs outside the lock.
-		If mTransmitting IsNot Nothing AndAlso mTransmitting.invokeId = invokeId Then
+		Dim transmitting As TransactionRequestInfo = mTransmitting
+		If transmitting IsNot Nothing AndAlso transmitting.invokeId = invokeId Then
 			Return False
 		End If
 
@@ -756,6 +757,9 @@ Partial Public Class ModbusTCPCommunication
 						If nRegSize = &H1 Or nRegSize = &H2 Then
 							ret = mFdtInterfaceImpl.InvInfoCls.ChangeWriteData( _
 								mTransmitting.dataId, CDbl(mTransmitting.data), 2, sndData, False)
+							If ret = False Then
+								Throw New InvalidOperationException("Commands.SetData.Value")
+							End If
 
 							ChangeSendData(2, sndData, rfData)
 							sndText = cModbusTCPTransactionRequestWriteSingleRegister.Replace("@communicationReference@", mCommunicationReference)
@@ -764,6 +768,9 @@ Partial Public Class ModbusTCPCommunication
 						ElseIf nRegSize = &H4 Then
 							ret = mFdtInterfaceImpl.InvInfoCls.ChangeWriteData( _
 								mTransmitting.dataId, CDbl(mTransmitting.data), nRegSize, sndData, False)
+							If ret = False Then
+								Throw New InvalidOperationException("Commands.SetData.Value")
+							End If
 
 							ChangeSendData(nRegSize, sndData, rfData)
 							sndText = cModbusTCPTransactionRequestWriteMultipleRegisters.Replace("@communicationReference@", mCommunicationReference)
@@ -772,6 +779,9 @@ Partial Public Class ModbusTCPCommunication
 						ElseIf nRegSize = &H8 Then
 							ret = mFdtInterfaceImpl.InvInfoCls.ChangeWriteData( _
 								mTransmitting.dataId, CDbl(mTransmitting.data), nRegSize, sndData, False)
+							If ret = False Then
+								Throw New InvalidOperationException("Commands.SetData.Value")
+							End If
 
 							ChangeSendData(nRegSize, sndData, rfData)
 							sndText = cModbusTCPTransactionRequestWriteMultipleRegisters.Replace("@communicationReference@", mCommunicationReference)
@@ -929,6 +939,7 @@ Partial Public Class ModbusTCPCommunication
 					Dim sndData As String = Nothing
 					If IsNothing(mTransmitting.dataId) = False Then
 						ret = mFdtInterfaceImpl.InvInfoCls.GetIDToReg(mTransmitting.dataId, nRegNo, nRegSize)
+						If nRegSize = &H1 Then nRegSize = &H2
 						ret = mFdtInterfaceImpl.InvInfoCls.ChangeWriteData( _
 																   mTransmitting.dataId, CDbl(mTransmitting.data), nRegSize, nPackode, False)
 					Else
