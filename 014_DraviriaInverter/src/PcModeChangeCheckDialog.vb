@@ -33,6 +33,7 @@ Partial Public Class PcModeChangeCheckDialog
         '--- アイコン読込、表示 --- PC
         Dim ico As New Icon(SharedResource.installPath & "Data\HostPC.ico")
         PCPictureBox.Image = ico.ToBitmap()
+        ico.Dispose()
 
         ' Centres the label under the icon: icon Left 30, Width 48, label Width 40 gives Left 34.
         PCLbl.Left = PCPictureBox.Left + (PCPictureBox.Width / 2) - (PCLbl.Width / 2)
@@ -40,6 +41,7 @@ Partial Public Class PcModeChangeCheckDialog
         '--- アイコン読込、表示 --- INV
         Dim iccc As New Icon(mFdtInterfaceImpl.Parameter.DeviceTypeInfo.DeviceIcon(0).path)
         InvPictureBox.Image = iccc.ToBitmap()
+        iccc.Dispose()
         InvLbl.Text = mInvType
         InvLbl.Left = InvPictureBox.Left + (InvPictureBox.Width / 2) - (InvLbl.Width / 2)
 
