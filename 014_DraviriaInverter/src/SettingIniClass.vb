@@ -96,6 +96,7 @@ Partial Public Class SettingIniClass
         ' CInt throws if busCategoryCount is missing, because the value read is then "".
         Dim maxCount As Integer = CInt(tstSections.ToString())
 
+        busCategorys.Clear()
         For i = 0 To maxCount - 1
             ' Bus category keys are unpadded: busCategory1, busCategory2 and so on.
             tmp = "busCategory" & (i + 1).ToString()
@@ -110,7 +111,7 @@ Partial Public Class SettingIniClass
                 cgItem.index = CUShort(subfield(0).Trim(CChar("""")))
                 cgItem.Tag = subfield(1).Trim(CChar(""""))
                 cgItem.Name = subfield(2).Trim(CChar(""""))
-                ' Read never clears this list, so each call appends again.
+                ' Read clears this list before the loop, so each call rebuilds it.
                 busCategorys.Add(cgItem)
             End If
         Next
