@@ -83,6 +83,9 @@ Public Class SingleTask
         End Get
         Set(ByVal Value As UInt32)
             mThreadNumber = Value
+            If mWorker IsNot Nothing AndAlso mWorker.Name Is Nothing Then
+                mWorker.Name = mThreadNumber.ToString()
+            End If
         End Set
     End Property
     ''' <summary>キャンセル状態</summary>
@@ -99,21 +102,22 @@ Public Class SingleTask
         ' The worker gets the application's UI culture, so resource strings it loads match the
         ' UI language.
         mWorker.CurrentUICulture = My.Application.UICulture
-        ' ThreadNumber is not assigned yet at this point, so the thread name is "0".
-        mWorker.Name = mThreadNumber.ToString()
+        ' The thread name is given when ThreadNumber is assigned, or at Start otherwise.
     End Sub
     Public Sub [Start]()
         ' A Thread can start only once, so calling Start a second time throws
         ' ThreadStateException.
+        If mWorker.Name Is Nothing Then
+            mWorker.Name = mThreadNumber.ToString()
+        End If
         mWorker.Start()
     End Sub
     ''' <summary>スレッドのキャンセル</summary>
     ''' <remarks> クラス外部からの任意呼び出し</remarks> 
     Public Sub [Cancel]()
         mAbort = True
-        ' Signals the event so a task still waiting wakes up, sees mAbort and exits without
+        ' A task still waiting gets the event in its turn, sees mAbort and exits without
         ' running.
-        mThreadLock.Set()
     End Sub
     ''' <summary>スレッド処理</summary>
     ''' <remarks>mStrategyDelegate と mCallbackDelegate を処理する</remarks>
