@@ -153,6 +153,7 @@ Public Class FileAsLikeIni
                 'not work
             Case Else
         End Select
+        Return True
     End Function
 
     ''' <summary>
