@@ -143,7 +143,9 @@ Namespace Trace.Data
 
             '観測対象
             If (sectChAnalogUnit.RegName_SourceTypeA IsNot Nothing) Then
-                Call dataAccess.GetParam(sectChAnalogUnit.RegName_SourceTypeA.regname, paramInfoTbl)
+                If (dataAccess.GetParam(sectChAnalogUnit.RegName_SourceTypeA.regname, paramInfoTbl) = False) Then
+                    Exit Sub
+                End If
 
                 ' Each entry matches when the masked register value equals its value. For example,
                 ' UserValue 0x12 with mask 0x10 and value 0x10 matches. Key 0 selects Parameter
@@ -242,6 +244,8 @@ Namespace Trace.Data
                         i += 1
                     Next
                     DecimalPlaces = CShort(paramInfoTbl2.DecimalPlaces)
+                Else
+                    Exit Sub
                 End If
                 '観測対象<アドレス>
             ElseIf (Target = DataTarget.Address) Then
