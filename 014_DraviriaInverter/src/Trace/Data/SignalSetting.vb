@@ -78,6 +78,9 @@ Namespace Trace.Data
                     SignalCount = Math.Min(Math.Max(paramInfoTbl.UserValue, paramInfoTbl.MinValue), paramInfoTbl.MaxValue)
                 End If
             Else
+                If (invTraceInfo.SectChDigitalUnit Is Nothing) Then
+                    Exit Sub
+                End If
                 SignalCount = invTraceInfo.SectChDigitalUnit.Count
             End If
 
