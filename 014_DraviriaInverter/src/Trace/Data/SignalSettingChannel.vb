@@ -108,10 +108,12 @@ Namespace Trace.Data
 
             '設定入出力
             If (sectChDigitalUnit.RegName_DIO IsNot Nothing) Then
-                ' The read result is not checked, so the masks test whatever paramInfoTbl holds.
+                ' A failed read exits invalid.
                 ' Input is tested first, so a value that fits both masks counts as Input. A value
                 ' that fits neither exits invalid.
-                Call dataAccess.GetParam(sectChDigitalUnit.RegName_DIO.regname, paramInfoTbl)
+                If (dataAccess.GetParam(sectChDigitalUnit.RegName_DIO.regname, paramInfoTbl) = False) Then
+                    Exit Sub
+                End If
 
                 Dim value1 As Double = sectChDigitalUnit.Value_DIO_Input.value
                 Dim bitmask1 As Double = sectChDigitalUnit.Value_DIO_Input.bitmask
