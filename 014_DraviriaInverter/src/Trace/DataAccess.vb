@@ -233,7 +233,7 @@ Namespace Trace
                         With mInvTraceInfo.SectGeneral
                             If .Value_TraceStop IsNot Nothing Then
                                 If Not ReadOnline(.RegName_TraceStart.regname, stateNamCommand, EnumValueKind.UserRead) Then
-                                    retState = False
+                                    Return False
                                 End If
                                 state = CType(stateNamCommand, ULong)
                                 ' Only the bits covered by the stop value's bitmask are returned.
@@ -371,6 +371,7 @@ Namespace Trace
                                 ' An analog item always starts on a byte boundary, so a partly
                                 ' used signal byte before it is skipped.
                                 BitCount += 1
+                                ByteCount = 0
                             End If
 
                             'If setting.Data.Channel isn't enough to check, goto next Key_Item_DataA item
@@ -451,7 +452,7 @@ Namespace Trace
                                     ' 2, 4 or 8 leaves the value at 0.
                                     Case 1
                                         If bSign = True Then
-                                            dataAry(dataIndex) = CSByte(temp(0))
+                                            dataAry(dataIndex) = If(temp(0) > 127, CInt(temp(0)) - 256, CInt(temp(0)))
                                         Else
                                             dataAry(dataIndex) = temp(0)
                                         End If
@@ -572,6 +573,7 @@ Namespace Trace
                                 If itemDummy IsNot Nothing Then
                                     If ByteCount <> 0 Then
                                         BitCount += 1
+                                        ByteCount = 0
                                     End If
                                     ' Padding items move to the next byte boundary and then skip
                                     ' their size in bytes.
@@ -733,7 +735,9 @@ ReturnEnd:
                         ' 1.0 for address; otherwise reading stops with an error. With no
                         ' source-type register the channel is always treated as a parameter.
                         If .RegName_SourceTypeA IsNot Nothing Then
-                            ReadOnline(.RegName_SourceTypeA.regname, tmpValue, EnumValueKind.UserRead)
+                            If Not ReadOnline(.RegName_SourceTypeA.regname, tmpValue, EnumValueKind.UserRead) Then
+                                Return False
+                            End If
                             'if source is parameter
                             If Not .Value_SourceTypeA.ContainsKey(0.0) Then
                                 current.Target = DataTarget.Notdefined
@@ -770,6 +774,8 @@ ReturnEnd:
                             Dim pInfo As New INVInfoClass.ParamInfoTbl
                             If ReadOnline(.RegName_SourceA.regname, tmpValue, EnumValueKind.UserRead) Then
                                 current.Parameter = tmpValue
+                            Else
+                                Return False
                             End If
                             ' Call function "GetRegToParam"
                             pInfo = mEditingInfo.GetRegToParam(tmpValue)
@@ -939,7 +945,7 @@ ReturnEnd:
 
                                 End If
                                 current.Unit = "(None)"
-                                current.Legend = "0x" + Hex(CLng(AddressH) >> 16) + Hex(AddressL)
+                                current.Legend = "0x" + Hex(CLng(AddressH) >> 16) + Hex(AddressL).PadLeft(4, "0"c)
                             End If
                         Else
                             Return False
@@ -1001,7 +1007,9 @@ ReturnEnd:
 
                         'If RegName_DIO is avaible, select case use it 
                         If .RegName_DIO IsNot Nothing Then
-                            ReadOnline(.RegName_DIO.regname, tmpValue, EnumValueKind.UserRead)
+                            If Not ReadOnline(.RegName_DIO.regname, tmpValue, EnumValueKind.UserRead) Then
+                                Return False
+                            End If
                             Dim maskParam As Double = .Value_DIO_Input.value
                             Dim bitmaskParam As Double = .Value_DIO_Input.bitmask
                             Dim maskAddr As Double = .Value_DIO_Output.value
@@ -1454,7 +1462,7 @@ ReturnEnd:
                                     ' callers treat as failure.
                                     Return Nothing
                                 Else
-                                    lstParam(param) = pInfo.Identifier
+                                    lstParam(param) = Convert.ToString(pInfo.UserValue, System.Globalization.CultureInfo.InvariantCulture)
                                 End If
                             End If
                         Next
