@@ -137,6 +137,9 @@ Namespace Trace.Forms
 
         mDataControl = New DataControl(mNumber, Me.dataSetting)
         mDataControl = channel.mDataControl
+        RemoveHandler mDataControl.DataVisibleChanged, AddressOf channel.DataControl_DataVisibleChanged
+        RemoveHandler mDataControl.DataSelected, AddressOf channel.DataControl_DataSelected
+        RemoveHandler mDataControl.ChangeColor, AddressOf channel.DataControl_ChangeColor
         AddHandler mDataControl.DataVisibleChanged, AddressOf DataControl_DataVisibleChanged
         AddHandler mDataControl.DataSelected, AddressOf DataControl_DataSelected
         AddHandler mDataControl.ChangeColor, AddressOf DataControl_ChangeColor
@@ -549,8 +552,8 @@ Namespace Trace.Forms
             mDataControl.LabelDataEffectiveValue.Text = String.Format(format, mCalcYRms, mUnit)
         End If
 
-        mDataControl.LabelDataMaxY.Text = String.Format(format, YMax, mUnit)
-        mDataControl.LabelDataMinY.Text = String.Format(format, YMin, mUnit)
+        mDataControl.LabelDataMaxY.Text = String.Format(format, mGraphYAxis.Range.Maximum, mUnit)
+        mDataControl.LabelDataMinY.Text = String.Format(format, mGraphYAxis.Range.Minimum, mUnit)
         ' Uses the same index rule and empty-label convention as the VCursorPos setters.
         Dim cursorIndex As Integer = CInt(mVCursorPos1 / mSamplingInterval)
         Dim yData As Double() = mGraphPlot.GetYData()
