@@ -98,11 +98,12 @@ Public Class DataControl
 
     Private Sub CheckBoxEnable_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CheckBoxEnable.CheckedChanged
         ' This also fires when DataVisible is set in code. Exceptions from subscribers are
-        ' swallowed, so the wait cursor is always reset.
+        ' passed on, and the wait cursor is always reset.
         Cursor.Current = Cursors.WaitCursor
         Try
             RaiseEvent DataVisibleChanged(Me, New System.EventArgs)
         Catch ex As Exception
+            Throw
         Finally
             Cursor.Current = Cursors.Default
         End Try
