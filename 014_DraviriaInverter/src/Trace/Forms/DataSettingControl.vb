@@ -227,7 +227,7 @@ Public Class DataSettingControl
                                 My.Resources.Strings.TitleTraceSetting, _
                                 MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                     Me.ComboBoxParameter.Focus()
-                    UpdateSetting = False
+                    Return False
                 End If
 
                 ' A type listed in Type_SourceA for this parameter decides size and sign.
@@ -343,7 +343,7 @@ Public Class DataSettingControl
                     channel.DataSize = 2
                     channel.Sign = False
                 Else
-                    channel.Type = CDbl(chInfo.Value_RamDefaultType.type)
+                    channel.Type = -1
                     Select Case chInfo.Value_RamDefaultType.type
                         Case "BYTE"
                             channel.DataSize = 1
@@ -571,7 +571,7 @@ Public Class DataSettingControl
 
         If chInfo.RegName_SourceTypeA Is Nothing Then
         ElseIf MyClass.mDataAccess.GetParam(chInfo.RegName_SourceTypeA.regname, tObjectInfo) = False Then
-        ElseIf chInfo.Value_SourceTypeA Is Nothing Or chInfo.Value_SourceTypeA.Count = 0 Then
+        ElseIf chInfo.Value_SourceTypeA Is Nothing OrElse chInfo.Value_SourceTypeA.Count = 0 Then
         ElseIf chInfo.Value_SourceTypeA.ContainsKey(1) = False Then
         ElseIf chInfo.RegName_RamAddrH Is Nothing Or chInfo.RegName_RamAddrL Is Nothing Then
         ElseIf chInfo.Range_RamAddr Is Nothing Then
@@ -750,7 +750,7 @@ Public Class DataSettingControl
     Private Sub SettingDataControl_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
 
         ' An invalid channel section disables the whole control, and nothing else is initialised.
-        If MyClass.mTraceInfo.SectChAnalogUnit(MyClass.mNumber).IsValid = False Then
+        If CheckChannelEnable() = False OrElse MyClass.mTraceInfo.SectChAnalogUnit(MyClass.mNumber).IsValid = False Then
             Me.Enabled = False
             Return
         End If
@@ -797,7 +797,7 @@ Public Class DataSettingControl
 
                     ' レジスタが設定できるならパラメータで設定する
                     ' 初期はパラメータ
-                    If MyClass.mDataAccess.GetParam(chInfo.RegName_SourceA.regname, tObjectInfo) Then
+                    If chInfo.RegName_SourceA IsNot Nothing AndAlso MyClass.mDataAccess.GetParam(chInfo.RegName_SourceA.regname, tObjectInfo) Then
                         Me.ComboBoxTraceTarget.SelectedValue = DataTarget.Parameter
                     Else
                         ' 設定できないならアドレス
@@ -807,7 +807,7 @@ Public Class DataSettingControl
 
                 ' A valid saved channel is restored field by field. Otherwise the current register
                 ' values of the drive are used as the starting point.
-                If .Target = DataTarget.Parameter Then
+                If (.isValid AndAlso .Target = DataTarget.Parameter) OrElse (.isValid = False AndAlso DataTarget.Parameter.Equals(Me.ComboBoxTraceTarget.SelectedValue)) Then
 
                     If .isValid Then
                         Me.ComboBoxParameter.SelectedValue = .Parameter
@@ -848,8 +848,8 @@ Public Class DataSettingControl
                         If MyClass.mDataAccess.GetParam(chInfo.RegName_RamAddrL.regname, tObjectInfo) Then
                             lo = tObjectInfo.UserValue
                         End If
-                        Me.TextBoxAddress.Text = String.Format("0x{0:X8}", Hex(ho) + Hex(lo))
-                        If MyClass.mDataAccess.GetParam(chInfo.RegName_RamType.regname, tObjectInfo) Then
+                        Me.TextBoxAddress.Text = String.Format("0x{0:X8}", (CULng(ho) << 16) Or CULng(lo))
+                        If chInfo.RegName_RamType IsNot Nothing AndAlso MyClass.mDataAccess.GetParam(chInfo.RegName_RamType.regname, tObjectInfo) Then
                             Me.ComboBoxType.SelectedValue = tObjectInfo.UserValue
                         End If
                         OnAddressUpdated()
@@ -924,7 +924,7 @@ Public Class DataSettingControl
         Else
             Dim ul As ULong = 0
             Try
-                If Me.TextBoxAddress.Text.StartsWith("0x") Then
+                If Me.TextBoxAddress.Text.StartsWith("0x", StringComparison.OrdinalIgnoreCase) Then
                     ul = Convert.ToUInt64(Me.TextBoxAddress.Text, 16)
                 Else
                     ul = Convert.ToUInt64(Me.TextBoxAddress.Text)
@@ -954,7 +954,7 @@ Public Class DataSettingControl
                 Me.TextBoxAddress.SelectAll()
                 Return
             Else
-                If Me.TextBoxAddress.Text.StartsWith("0x") Then
+                If Me.TextBoxAddress.Text.StartsWith("0x", StringComparison.OrdinalIgnoreCase) Then
                     Me.TextBoxLegend.Text = String.Format("0x{0:X8}", ul)
                 Else
                     ' Decimal text is converted to hex here, for example "4096" becomes
