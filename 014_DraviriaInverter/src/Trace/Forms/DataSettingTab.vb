@@ -133,7 +133,7 @@ __UPDATE_SETTING_:
                Me.UpDownDataCount.Value = CDec(Me.mSetting.Data.DataCount)
             Else
                ' 以前に作成されたレコーダ情報向け。 
-               Me.UpDownDataCount.Value = CDec(Math.Min(Math.Max(maxMinVal.UserValue, maxMinVal.MinValue), maxMinVal.MaxValue))
+               Me.UpDownDataCount.Value = CDec(Math.Min(Math.Max(maxMinVal.UserValue, maxMinVal.MinValue), maxValue))
                Me.mSetting.Data.DataCount = CDbl(Me.UpDownDataCount.Value)  ' データ個数を同期化。
             End If
          Else
@@ -151,9 +151,8 @@ __UPDATE_SETTING_:
          Me.UpDownDataCount.Enabled = True
 
          index = 0
-         ' One panel per channel from the minimum on, numbered from 0: minimum 1 with 4 channels
-         ' gives panels 0 to 2.
-         For i As Integer = CInt(minValue) To Me.mSetting.Data.Channels.Count - 1
+         ' One panel per channel, numbered from 0.
+         For i As Integer = 0 To Me.mSetting.Data.Channels.Count - 1
             Dim control As DataSettingControl = New DataSettingControl(index, Me.mDataAccess, Me.mSetting)
             Me.mDataControls.Add(control)
             Me.FlowLayoutPanelData.Controls.Add(control)
