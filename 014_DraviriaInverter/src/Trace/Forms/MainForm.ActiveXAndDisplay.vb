@@ -283,6 +283,8 @@ Partial Public Class MainForm
             UpdateStatus()
         Catch ex As Exception
             SharedResource.trace.TraceEvent(TraceEventType.Error, 0, ex.Message)
+            System.Windows.Forms.MessageBox.Show(ex.Message, String.Empty, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error)
+            mDtmEvents.OnErrorMessage(mFdtInterfaceImpl.SystemTag, ex.Message)
         End Try
     End Sub
 
