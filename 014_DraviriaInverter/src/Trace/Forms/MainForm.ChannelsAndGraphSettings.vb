@@ -126,8 +126,13 @@ Partial Public Class MainForm
         oldXRange = New Range(minValue, maxValue)
 
         mChannels(index).GraphPlot.ClearData()
-        minYRange = mSetting.Data.Channels(index).MinValue
-        maxYRange = mSetting.Data.Channels(index).MaxValue
+        If mChannels(index).ChannelType = ChannelTypes.Digital Then
+            minYRange = mSetting.Signal.Channels(mChannels(index).Number).MinValue
+            maxYRange = mSetting.Signal.Channels(mChannels(index).Number).MaxValue
+        Else
+            minYRange = mSetting.Data.Channels(mChannels(index).Number).MinValue
+            maxYRange = mSetting.Data.Channels(mChannels(index).Number).MaxValue
+        End If
         newChannel = New Channel(mChannels(index), minYRange, maxYRange)
 
         ' mChannels, FlowLayoutPanel.Controls, Graph.YAxes and Graph.Plots must stay in the same
@@ -509,12 +514,13 @@ Partial Public Class MainForm
 
                             If MessageBox.Show(My.Resources.Strings.SaveCheck, My.Resources.Strings.FuncMenuInvSave, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
 
-                                Dim StoreFrom As New InvStoreForm(mFdtInterfaceImpl, mInvokeId)
-                                StoreFrom.ShowDialog()
-                                If Not StoreFrom.storedResult Then
-                                    MessageBox.Show(My.Resources.Strings.ParamHSAccessFailMessage, My.Resources.Strings.FuncMenuInvSave, MessageBoxButtons.OK, MessageBoxIcon.Error)
-                                    Return
-                                End If
+                                Using StoreFrom As New InvStoreForm(mFdtInterfaceImpl, mInvokeId)
+                                    StoreFrom.ShowDialog()
+                                    If Not StoreFrom.storedResult Then
+                                        MessageBox.Show(My.Resources.Strings.ParamHSAccessFailMessage, My.Resources.Strings.FuncMenuInvSave, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                                        Return
+                                    End If
+                                End Using
                             End If
                         End If
                     ElseIf syncCfgMsgDlgResult = EnumSyncSettingResult.ApplyInverter Then
