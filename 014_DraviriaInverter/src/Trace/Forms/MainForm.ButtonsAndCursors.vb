@@ -100,11 +100,15 @@ Partial Public Class MainForm
                             ' A failed store aborts the start. Declining the store continues with
                             ' the start.
                             StoreFrm = New InvStoreForm(mFdtInterfaceImpl, mInvokeId)
-                            StoreFrm.ShowDialog()
-                            If StoreFrm.storedResult = False Then
-                                MessageBox.Show(My.Resources.Strings.ParamHSAccessFailMessage, My.Resources.Strings.FuncMenuInvSave, MessageBoxButtons.OK, MessageBoxIcon.Error)
-                                Exit Sub
-                            End If
+                            Try
+                                StoreFrm.ShowDialog()
+                                If StoreFrm.storedResult = False Then
+                                    MessageBox.Show(My.Resources.Strings.ParamHSAccessFailMessage, My.Resources.Strings.FuncMenuInvSave, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                                    Exit Sub
+                                End If
+                            Finally
+                                StoreFrm.Dispose()
+                            End Try
                         End If
 
                     ElseIf syncResultEnum = EnumSyncSettingResult.ApplyInverter Then
@@ -188,7 +192,7 @@ Partial Public Class MainForm
 
                 Cursor.Current = Cursors.WaitCursor
 
-                ' Any exception inside is discarded by the empty Catch. The Exit Sub paths still
+                ' Any exception inside is reported by the Catch. The Exit Sub paths still
                 ' pass through Finally, so the wait cursor is always restored.
                 Try
 
@@ -270,6 +274,10 @@ Partial Public Class MainForm
                     End If
 
                 Catch ex As Exception
+                    res = My.Resources.Strings.TraceSettingError.Split(";"c)
+                    MessageBox.Show(res(1), res(0), MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    SharedResource.trace.TraceEvent(TraceEventType.Error, 0, res(1) & " " & ex.ToString())
+                    mDtmEvents.OnErrorMessage(mFdtInterfaceImpl.SystemTag, res(1) & " " & ex.Message)
                 Finally
                     Cursor.Current = Cursors.Default
                 End Try
@@ -297,6 +305,7 @@ Partial Public Class MainForm
             Exit Sub
         End If
 
+        If mState = STATE_IDLE Then
         cmpSetting = Nothing
         If Not CompareInverterSetting(True, cmpSetting, cmpRes2, cmpRes1) Then
             Exit Sub
@@ -315,10 +324,11 @@ Partial Public Class MainForm
             ' Load inverter setting
             If Not SyncInverterSetting(cmpSetting) Then Exit Sub
         End If
+        End If
 
-        ' The connection check, the comparison and any sync above all run before the state is
-        ' looked at. A click meant to stop a running read therefore also compares settings and can
-        ' ask to load the inverter setting first.
+        ' The connection check runs before the state is looked at. The comparison and any sync
+        ' above run only while stopped, so a click meant to stop a running read goes straight to
+        ' the stop.
         Select Case mState
 
             Case STATE_IDLE
@@ -568,7 +578,6 @@ Partial Public Class MainForm
         Else
             TriggerPointCursor.Visible = False
         End If
-        TriggerPointCursor.Visible = CheckBoxTrigger.Checked
         UpdateTriggerPointValue()
     End Sub
 
@@ -640,6 +649,7 @@ Partial Public Class MainForm
     Private Sub ComboBoxZoomAxisY_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBoxZoomAxisY.SelectedIndexChanged
 
         Dim zoom As Double = CDbl(ComboBoxZoomAxisY.SelectedValue)
+        If zoom = 0 Then Exit Sub
 
         ' Check index valid
         Dim index As Integer = ComboBoxSelectedY.SelectedIndex
@@ -818,8 +828,8 @@ Partial Public Class MainForm
 
                         ' extData.Item(j) is a key lookup, so rows must be keyed 0 to Count-1, and
                         ' each row must hold at least mChannels.Count values. A missing key or a
-                        ' short row throws, and the empty Catch below ends the load with no
-                        ' message.
+                        ' short row throws, and the Catch below reports the error and ends the
+                        ' load.
                         plotValue = extData.Item(j)(index)
                         Call mChannels.Item(index).Plot(plotValue)
 
@@ -854,6 +864,12 @@ Partial Public Class MainForm
             End If
 
         Catch ex As Exception
+            Dim errorMsg As String = String.Format(My.Resources.Strings.FileReadUnmatchError, My.Resources.Strings.TraceDataName)
+            MessageBox.Show(errorMsg, My.Resources.Strings.TraceFileLoadErrorTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            SharedResource.trace.TraceEvent(TraceEventType.Error, 0, errorMsg & " " & ex.Message)
+            mDtmEvents.OnErrorMessage(mFdtInterfaceImpl.SystemTag, errorMsg & " " & ex.Message)
+            ButtonStart.Enabled = False
+            Exit Sub
         Finally
             Cursor.Current = Cursors.Default
         End Try
