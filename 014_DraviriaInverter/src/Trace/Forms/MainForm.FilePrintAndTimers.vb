@@ -95,6 +95,9 @@ Partial Public Class MainForm
                     PrintDocument.PrinterSettings = printDlg.PrinterSettings
                     PrintDocument.Print()
                 Catch ex As Exception
+                    SharedResource.trace.TraceEvent(TraceEventType.Error, 0, ex.Message)
+                    mDtmEvents.OnErrorMessage(mFdtInterfaceImpl.SystemTag, ex.Message)
+                    MessageBox.Show(ex.Message, String.Empty, MessageBoxButtons.OK, MessageBoxIcon.Error)
                 End Try
             End If
         End Using
