@@ -215,7 +215,7 @@ Partial Public Class SignalSettingControl
     Private Sub SignalSettingControl_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' For a channel the trace info marks invalid, the whole control is disabled and nothing is
         ' filled.
-        If mTraceInfo.SectChDigitalUnit(mNumber).IsValid = False Then
+        If CheckChannelEnable() = False OrElse mTraceInfo.SectChDigitalUnit(mNumber).IsValid = False Then
             Me.Enabled = False
             Return
         End If
@@ -236,12 +236,27 @@ Partial Public Class SignalSettingControl
                 TextBoxLegend.Text = setChannel.Legend
             Else
                 If chinfo.RegName_DIO IsNot Nothing AndAlso mDataAccess.GetParam(chinfo.RegName_DIO.regname, paraminfo) Then
-                    ' The inverter's current DIO value is used directly as a list index.
-                    ComboBoxIO.SelectedIndex = CInt(paraminfo.UserValue)
+                    ' The inverter's current DIO value selects the matching direction.
+                    Dim dio As Integer = CInt(paraminfo.UserValue)
+                    If ComboBoxIO.Items.Count > 0 Then
+                        If chinfo.Value_DIO_Input IsNot Nothing AndAlso chinfo.Value_DIO_Input.CheckValue(dio) Then
+                            ComboBoxIO.SelectedValue = IOType.Input
+                        ElseIf chinfo.Value_DIO_Output IsNot Nothing AndAlso chinfo.Value_DIO_Output.CheckValue(dio) Then
+                            ComboBoxIO.SelectedValue = IOType.Output
+                        End If
+                    End If
                 End If
                 TextBoxLegend.Text = String.Empty
             End If
-            If setChannel.IO = IOType.Input Then
+            Dim selIO As IOType = setChannel.IO
+            If setChannel.isValid = False Then
+                If ComboBoxIO.Items.Count > 0 Then
+                    selIO = ComboBoxIO.SelectedValue
+                Else
+                    selIO = IOType.Input
+                End If
+            End If
+            If selIO = IOType.Input Then
                 '入力
                 If ComboBoxInputTerminal.Enabled = True Then
                     '入力端子設定
