@@ -149,8 +149,8 @@ Exit_Function:
             If mSetting.Signal.isValid Then
                 Me.UpDownSigCount.Value = mSetting.Signal.SignalCount
             Else
-                ' Example: drive user value 20, min 1, max 16 gives 16.
-                Me.UpDownSigCount.Value = Math.Min(Math.Max(info.UserValue, info.MinValue), info.MaxValue)
+                ' Example: drive user value 20, min 1, upper limit 16 gives 16.
+                Me.UpDownSigCount.Value = Math.Min(Math.Max(info.UserValue, info.MinValue), maxSigNumber)
                 mSetting.Signal.SignalCount = Convert.ToDouble(Me.UpDownSigCount.Value)
             End If
         Else
@@ -166,7 +166,7 @@ Exit_Function:
         Me.UpDownSigCount.Maximum = maxSigNumber
         Me.UpDownSigCount.Enabled = True
         chIndex = 0
-        For signalIndex As Integer = CInt(minSigNumber) To mSetting.Signal.Channels.Count - 1
+        For signalIndex As Integer = 0 To mSetting.Signal.Channels.Count - 1
             Dim ctl As New SignalSettingControl(chIndex, mDataAccess, mSetting)
 
             mSignalControls.Add(ctl)
