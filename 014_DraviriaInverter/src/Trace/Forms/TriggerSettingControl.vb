@@ -91,7 +91,7 @@ Public Class TriggerSettingControl
                 If UpDownTriggerLevel.Visible = True Then
                     'アナログ入力、ポジション入力の場合に入力されているかチェックする
                     If UpDownTriggerLevel.Text.Length = 0 Then
-                        title = String.Format(My.Resources.Strings.TraceTrigger, Me.mNumber)
+                        title = String.Format(My.Resources.Strings.TraceTrigger, Me.mNumber + 1)
                         msg = String.Format(My.Resources.Strings.SelectValueMessage, title, LabelTriggerLevel.Text)
                         MessageBox.Show(msg, My.Resources.Strings.TitleTraceSetting, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                         UpDownTriggerLevel.Focus()
@@ -220,6 +220,7 @@ Public Class TriggerSettingControl
 
                 ComboBoxActionA.Visible = False
                 ComboBoxActionD.Visible = True
+                LabelActionSelect.Visible = True
 
                 UpDownTriggerLevel.Visible = False
                 LabelTriggerLevel.Visible = False
