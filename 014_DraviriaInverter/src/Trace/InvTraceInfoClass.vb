@@ -159,7 +159,7 @@ Namespace Trace
                     Return False
                 End If
 
-                If RegName_Extra IsNot Nothing AndAlso RegName_Extra.regname Is Nothing Then
+                If RegName_Extra IsNot Nothing AndAlso String.IsNullOrEmpty(RegName_Extra.regname) Then
                     Return False
                 End If
 
@@ -715,23 +715,23 @@ Namespace Trace
                     Case InvTraceInfoClass.TYPE_BYTE
                         Dim v As New Byte
                         ret = v
-                        ret = 0
+                        ret = CByte(0)
                     Case TYPE_CHAR
                         Dim v As New SByte
                         ret = v
-                        ret = 0
+                        ret = CSByte(0)
                     Case TYPE_WORD
                         Dim v As New UInt16
                         ret = v
-                        ret = 0
+                        ret = CUShort(0)
                     Case TYPE_SHORT
                         Dim v As New Int16
                         ret = v
-                        ret = 0
+                        ret = CShort(0)
                     Case TYPE_DWORD
                         Dim v As New UInt32
                         ret = v
-                        ret = 0
+                        ret = CUInt(0)
                     Case TYPE_LONG
                         Dim v As New Int32
                         ret = v
@@ -790,7 +790,7 @@ Namespace Trace
                     ' ◎前後を取り除く
                     formula = formula.Substring(1, formula.Length - 2)
                 End If
-                formula.Replace("""""", """")
+                formula = formula.Replace("""""", """")
             End Sub
         End Class
 
