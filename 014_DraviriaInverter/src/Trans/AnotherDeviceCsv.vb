@@ -92,11 +92,11 @@ Namespace Trans
                 '  Device Name は　2行目以降の　先頭は　DeviceTypeの前まで、つなぐ
                 deviceName = fds(fds.Length - fds.Length).Substring(11)
                 ' A device name that itself held the separator was split across fields 1 to
-                ' Length-3, so they are rejoined here with a comma. Example: a 5-field header
+                ' Length-3, so they are rejoined here with that separator. Example: a 5-field header
                 ' appends fields 1 and 2 to the name, field 3 is the type and field 4 the version.
                 If fds.Length > 3 Then
                     For i As Integer = 1 To fds.Length - 3
-                        deviceName += System.Globalization.CultureInfo.InvariantCulture.TextInfo.ListSeparator & fds(i)
+                        deviceName += System.Globalization.CultureInfo.CurrentCulture.TextInfo.ListSeparator & fds(i)
                     Next
                 End If
 
