@@ -181,6 +181,7 @@ Partial Friend Class BaseParameterTranslator
                     End If
                 Next
                 mMergedParameterList.Insert(lastindex + 1, id)
+                lastindex = lastindex + 1
             End If
 
         Next
@@ -237,7 +238,7 @@ Partial Friend Class BaseParameterTranslator
                                 If mDstParameter.GetVisible(dstIndex) = False Or mDstParameter.INVInfo.ParamInfo(dstIndex).Write = False Then
                                     ' ignore
                                 Else
-                                    DefaultConvertOneParameter(p.Identifier, True)
+                                    DefaultConvertOneParameter(id, True)
                                 End If
                             End If
                         Else
@@ -352,11 +353,11 @@ Partial Friend Class BaseParameterTranslator
 
 #Region "Algolism"
     Friend Function ConvertOneParameterFriend(ByVal methods As IList(Of TransItem), ByVal forceToNoLimitFlag As Boolean) As Boolean
-        ConvertOneParameter(methods, forceToNoLimitFlag)
+        Return ConvertOneParameter(methods, forceToNoLimitFlag)
     End Function
 
     Friend Function DefaultConvertOneParameterFriend(ByVal id As String, ByVal forceToNoLimitFlag As Boolean) As Boolean
-        DefaultConvertOneParameter(id, forceToNoLimitFlag)
+        Return DefaultConvertOneParameter(id, forceToNoLimitFlag)
     End Function
 
 
