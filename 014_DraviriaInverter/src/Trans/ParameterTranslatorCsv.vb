@@ -169,11 +169,11 @@ Namespace Trans
                         'Get destination parameter information
                         dstParIndex = mDstParameter.GetParamInfoIndex(item.ParID2)
                         Dim errormsg As String = String.Empty
-                        mDstParameter.GetDefValue_EX(dstParIndex, mDstParameter.INVInfo.ParamInfo(dstParIndex).DefValue)
-                        mDstParameter.GetMinValue_EX(dstParIndex, mDstParameter.INVInfo.ParamInfo(dstParIndex).DefValue)
-                        mDstParameter.GetMaxValue_EX(dstParIndex, mDstParameter.INVInfo.ParamInfo(dstParIndex).DefValue)
                         'Check a range of parameter
                         If dstParIndex <> -1 Then
+                            mDstParameter.GetDefValue_EX(dstParIndex, mDstParameter.INVInfo.ParamInfo(dstParIndex).DefValue)
+                            mDstParameter.GetMinValue_EX(dstParIndex, mDstParameter.INVInfo.ParamInfo(dstParIndex).DefValue)
+                            mDstParameter.GetMaxValue_EX(dstParIndex, mDstParameter.INVInfo.ParamInfo(dstParIndex).DefValue)
                             If Not mDstParameter.INVInfo.ParamInfo(dstParIndex).ValidateValue(convertValue) Then
                                 'Set conversion method in case of overrange
                                 Dim limitType As TransItem.LimitType
