@@ -478,7 +478,7 @@ Public Class ParameterTranslatorCsvForm
         RichTextBox1.Text = String.Empty
         RichTextBox1.SelectionIndent = 5
         RichTextBox1.SelectionTabs = New Integer() {160}
-        RichTextBox1.SelectedText = String.Format(fmt, srcDeviceLabel, srcModel, DstVoltage, srcCapacity, DstRegion)
+        RichTextBox1.SelectedText = String.Format(fmt, srcDeviceLabel, srcModel, srcVoltage, srcCapacity, srcRegion)
 
         RichTextBox2.Text = String.Empty
         RichTextBox2.SelectionIndent = 5
@@ -1107,9 +1107,11 @@ Public Class ParameterTranslatorCsvForm
 
         '   カレント行の最小化 2008/09/05
         row = Math.Min(DataGridView1.RowCount - 1, row)
-        DataGridView1.CurrentCell = DataGridView1(col, row)
-        DataGridView1.Rows(row).Cells(col).Selected = True
-        If displayrow >= 0 Then DataGridView1.FirstDisplayedScrollingRowIndex = displayrow   ' 2008/12/09 
+        If row >= 0 Then
+            DataGridView1.CurrentCell = DataGridView1(col, row)
+            DataGridView1.Rows(row).Cells(col).Selected = True
+            If displayrow >= 0 Then DataGridView1.FirstDisplayedScrollingRowIndex = displayrow   ' 2008/12/09 
+        End If
         ' A divider is drawn below a row when the next row has a different destination ID, or when
         ' the row has none. Rows sharing a destination therefore form one block, and CellPainting
         ' and CellFormatting hide the lines and repeated values inside it.
@@ -1760,6 +1762,8 @@ Public Class ParameterTranslatorCsvForm
 
             Catch ex As Exception
                 ' A failure leaves the panel open. Only a completed apply releases it.
+                SharedResource.trace.TraceEvent(TraceEventType.Error, 0, ex.Message)
+                MessageBox.Show(Me, ex.Message, My.Resources.Strings.DataConverterBTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Exit Sub
             Finally
                 System.Windows.Forms.Cursor.Current = Cursors.Default
