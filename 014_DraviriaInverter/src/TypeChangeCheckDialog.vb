@@ -31,12 +31,14 @@ Public Class TypeChangeCheckDialog
         ' installPath is joined without a separator, so it must end with a backslash.
         hostIcon = New System.Drawing.Icon(SharedResource.installPath & "Data\HostPC.ico")
         PCPictureBox.Image = hostIcon.ToBitmap
+        hostIcon.Dispose()
         PCLbl.Left = PCPictureBox.Left + (PCPictureBox.Width / 2) - (PCLbl.Width / 2)
 
         Dim invIcon As System.Drawing.Icon
         ' The device type must list at least one icon.
         invIcon = New System.Drawing.Icon(mFdtInterfaceImpl.Parameter.DeviceTypeInfo.DeviceIcon(0).path)
         InvPictureBox.Image = invIcon.ToBitmap
+        invIcon.Dispose()
         InvLbl.Text = mInvType
         InvLbl.Left = InvPictureBox.Left + (InvPictureBox.Width / 2) - (InvLbl.Width / 2)
 
