@@ -7,19 +7,19 @@ Friend Class UnsafeNativeMethods
     <DllImport("ole32.dll")> _
     Friend Shared Function CLSIDFromProgID( _
                                 <MarshalAs(UnmanagedType.LPWStr)> ByVal lpszProgID As String, _
-                                <Out()> ByVal pclsid As System.Guid) As Integer
+                                <Out()> ByRef pclsid As System.Guid) As Integer
     End Function
 
     <DllImport("ole32.dll")> _
     Friend Shared Function CreateStreamOnHGlobal(ByVal hGlobal As IntPtr, _
                                         ByVal fDeleteOnRelease As Boolean, _
-                                        <Out()> ByVal ppstm As IStream) As Integer
+                                        <Out()> ByRef ppstm As IStream) As Integer
     End Function
 
     <DllImport("ole32.dll")> _
     Friend Shared Function GetHGlobalFromStream( _
                                 ByVal pstm As IStream, _
-                                <Out()> ByVal phglobal As IntPtr) As Integer
+                                <Out()> ByRef phglobal As IntPtr) As Integer
     End Function
 
     <DllImport("kernel32.dll")> _
