@@ -833,12 +833,11 @@ Imports System.Xml.Serialization
     End If
 
     If templates.ContainsKey(workingTemplate.Info.ID) = True Then
-      ' The stored entry becomes the same object as the open template, not a copy, so later edits
-      ' to the open template also change the project entry until it is reopened, which clones it
-      ' again.
-      templates.Item(workingTemplate.Info.ID) = workingTemplate
+      ' The stored entry is a copy of the open template, so later edits to the open template do
+      ' not change the project entry until it is saved again.
+      templates.Item(workingTemplate.Info.ID) = CType(workingTemplate.Clone, UserTemplateData)
     Else
-      templates.Add(workingTemplate.Info.ID, workingTemplate)
+      templates.Add(workingTemplate.Info.ID, CType(workingTemplate.Clone, UserTemplateData))
     End If
 
     workingModified = False
@@ -944,9 +943,9 @@ Imports System.Xml.Serialization
           ' Pay attention of worktemplate contains current data of templateTarget.
           processingTemplate.AddVariable(templateTargetData.ID, deviceParamInfo.INVInfo.ParamInfo(devIdx), deviceParamInfo, True)
           indexEnum = deviceParamInfo.INVInfo.ParamInfo(devIdx).GetValueIndex(CInt(templateTargetData.TemplateValueNumber))
-          ' The number is shown as text unless it matches a menu index and fails ValidateValue, in
+          ' The number is shown as text unless it matches a menu index and passes ValidateValue, in
           ' which case the menu label is used.
-          If indexEnum < 0 OrElse deviceParamInfo.INVInfo.ParamInfo(devIdx).ValidateValue(templateTargetData.TemplateValueNumber) Then
+          If indexEnum < 0 OrElse Not deviceParamInfo.INVInfo.ParamInfo(devIdx).ValidateValue(templateTargetData.TemplateValueNumber) Then
             valueUser = templateTargetData.TemplateValueNumber.ToString()
           Else
             valueUser = deviceParamInfo.INVInfo.ParamInfo(devIdx).MenuLabel(indexEnum)
@@ -1082,7 +1081,7 @@ Imports System.Xml.Serialization
         tempPara = tmpl.Items(i)
         labelID = tempPara.ID
         idx = invinfoobj.GetParamInfoIndex(labelID)
-        If String.IsNullOrEmpty(tempPara.Unit) = True Then
+        If 0 <= idx AndAlso String.IsNullOrEmpty(tempPara.Unit) = True Then
           ' Items saved without a unit take the device's unit first, so the Hz check below sees
           ' it.
           tempPara.Unit = invinfoobj.INVInfo.ParamInfo(idx).Unit
