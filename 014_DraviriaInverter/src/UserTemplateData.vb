@@ -272,7 +272,11 @@ Public Class UserTemplateData
                     Dim pIdx As Integer = paraminfo.GetValueIndex(paraminfo.UserValue)
                     Dim dIdx As Integer = paraminfo.GetValueIndex(paraminfo.DefaultValue)
 
-                    par.DefaultValue = paraminfo.MenuLabel(dIdx)
+                    If dIdx >= 0 Then
+                        par.DefaultValue = paraminfo.MenuLabel(dIdx)
+                    Else
+                        par.DefaultValue = CType(paraminfo.DefaultValue, String)
+                    End If
 
                     par.Range = ""
                     par.DataType = TemplateParameterDataType.List
@@ -281,7 +285,11 @@ Public Class UserTemplateData
                     Dim pIdx As Integer = paraminfo.GetValueIndex(paraminfo.UserValue)
                     Dim dIdx As Integer = paraminfo.GetValueIndex(paraminfo.DefaultValue)
 
-                    par.DefaultValue = paraminfo.MenuLabel(dIdx)
+                    If dIdx >= 0 Then
+                        par.DefaultValue = paraminfo.MenuLabel(dIdx)
+                    Else
+                        par.DefaultValue = CType(paraminfo.DefaultValue, String)
+                    End If
 
                     par.Range = ""
                     par.DataType = TemplateParameterDataType.List
