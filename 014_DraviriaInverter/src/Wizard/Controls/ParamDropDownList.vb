@@ -143,11 +143,11 @@ Namespace Wizard.Controls
         ''' <remarks></remarks>
         Public Sub SetParam(ByVal oParam As INVInfoClass.ParamInfoTbl, Optional ByVal eValue As EnumValueKind = EnumValueKind.UserValue, Optional ByVal nExclusionValues As List(Of Integer) = Nothing)
 
-            moParam = oParam
-
             ' The current value is read before Items is cleared, because clearing loses the
             ' selection and the None case restores it.
             Dim nValue As Integer = Me.SelectedValue
+
+            moParam = oParam
 
             MyBase.Items.Clear()
             ' Items and mnIndexList are cleared and filled together so that positions stay
