@@ -198,7 +198,7 @@ Public Class TransparencyControl
 
             ' Siblings that do not overlap these bounds are skipped to avoid rendering a bitmap
             ' for them.
-            If Not Me.Bounds.IntersectsWith(oBackControl.Bounds) Then
+            If Not oBackControl.Visible OrElse Not Me.Bounds.IntersectsWith(oBackControl.Bounds) Then
                 GoTo Continue_While
             End If
 
