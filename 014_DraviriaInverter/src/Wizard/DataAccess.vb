@@ -218,24 +218,26 @@ Partial Public Class DataAccess
             End If
             Return False
         Else
-            ' Online results always go to the editing data, never to the transaction copy, even
-            ' during a transaction.
+            ' Online results go to the editing data, or to the transaction copy while a
+            ' transaction is open.
+            Dim oInfo As INVInfoClass = Me.moEditingInfo
+            If Me.mbTransaction Then oInfo = Me.moTransactionInfo
             Dim nIndex As Integer = Me.moInterface.InvInfoCls.GetParamInfoIndex(sId)
             ' eUpdateParam is tested as flags, so UserValue and ReadValue can both be updated by
             ' one call.
             If (eUpdateParam And EnumValueKind.UserValue) = EnumValueKind.UserValue Then
-                Me.moEditingInfo.INVInfo.ParamInfo(nIndex).UserValue = nReadValue
+                oInfo.INVInfo.ParamInfo(nIndex).UserValue = nReadValue
 
-                Dim sRelationIDs() As String = Me.moEditingInfo.INVInfo.ParamInfo(nIndex).RelationID
+                Dim sRelationIDs() As String = oInfo.INVInfo.ParamInfo(nIndex).RelationID
                 If Not IsNothing(sRelationIDs) Then
-                    Me.moEditingInfo.ChangeValueRelationID(sRelationIDs)
+                    oInfo.ChangeValueRelationID(sRelationIDs)
                     ' Online changes notify through the ParamChanged event, only when the
                     ' parameter has related ids. SetValue calls EditControl directly instead.
                     RaiseEvent ParamChanged(Me, New ParamChangedEventArgs(sId, sRelationIDs))
                 End If
             End If
             If (eUpdateParam And EnumValueKind.ReadValue) = EnumValueKind.ReadValue Then
-                Me.moEditingInfo.INVInfo.ParamInfo(nIndex).ReadValue = nReadValue
+                oInfo.INVInfo.ParamInfo(nIndex).ReadValue = nReadValue
             End If
             Return True
         End If
@@ -278,12 +280,14 @@ Partial Public Class DataAccess
             ' With bUpdateParam False the device is written but the editing data and listeners
             ' stay unchanged.
             If bUpdateParam Then
+                Dim oInfo As INVInfoClass = Me.moEditingInfo
+                If Me.mbTransaction Then oInfo = Me.moTransactionInfo
                 Dim nIndex As Integer = Me.moInterface.InvInfoCls.GetParamInfoIndex(sId)
-                Me.moEditingInfo.INVInfo.ParamInfo(nIndex).UserValue = nWriteValue
+                oInfo.INVInfo.ParamInfo(nIndex).UserValue = nWriteValue
 
-                Dim sRelationIDs() As String = Me.moEditingInfo.INVInfo.ParamInfo(nIndex).RelationID
+                Dim sRelationIDs() As String = oInfo.INVInfo.ParamInfo(nIndex).RelationID
                 If Not IsNothing(sRelationIDs) Then
-                    Me.moEditingInfo.ChangeValueRelationID(sRelationIDs)
+                    oInfo.ChangeValueRelationID(sRelationIDs)
                     RaiseEvent ParamChanged(Me, New ParamChangedEventArgs(sId, sRelationIDs))
                 End If
             End If
