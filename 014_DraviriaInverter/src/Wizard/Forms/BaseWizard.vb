@@ -178,6 +178,7 @@ Namespace Wizard.Forms
                 ' window close.
                 e.Cancel = True
             End If
+            MyBase.OnFormClosing(e)
         End Sub
 #End Region
 
