@@ -83,7 +83,8 @@ Public Class LimitFrequency
     End Sub
 
     Private Sub tabLimitFrequency_Deselected(ByVal sender As Object, ByVal e As System.Windows.Forms.TabControlEventArgs) Handles tabLimitFrequency.Deselected
-        ' Commits whatever was written while the page was active.
+        ' Commits whatever was written while the page was active, only when the page passes its check.
+        If Not CheckParam() Then Exit Sub
         moDataAccess.Commit(True)
     End Sub
 
