@@ -120,6 +120,7 @@ Public Class OutputSignal
     End Sub
 
     Private Sub tabOutputSignal_Deselected(ByVal sender As Object, ByVal e As System.Windows.Forms.TabControlEventArgs) Handles tabOutputSignal.Deselected
+        If Not CheckParam() Then Exit Sub
         moDataAccess.Commit(True)
     End Sub
 
@@ -231,7 +232,7 @@ Public Class OutputSignal
 
         n = pcmb.SelectedValue
         Dim strDescription As String = ""
-        strDescription = GetParam("C021").GetStringMark(CType(n, Integer))
+        strDescription = GetParam(If(pcmb Is pcmbInteC022, "C022", If(pcmb Is pcmbInteC026, "C026", "C021"))).GetStringMark(CType(n, Integer))
         ShowInteliText(strDescription)
     End Sub
 
@@ -1494,7 +1495,7 @@ Public Class OutputSignal
                 stP.Imaginary() = nFrq0HzValue
 
             Else
-                nFrq1HzValue = nY15 / (10 - nY15)
+                nFrq1HzValue = nY15 / ((nY16LinePoint) - (nY15))
                 stP.Real() = nX15 * nFrq1HzValue
                 stP.Imaginary() = 0
             End If
