@@ -66,6 +66,7 @@ Namespace Wizard.Forms.PID
             End If
 
             Me.UpdateValidity()
+            Me.ShowGraph()
         End Sub
 
         Private Sub ShowA061(Optional ByVal bInitialize As Boolean = True)
