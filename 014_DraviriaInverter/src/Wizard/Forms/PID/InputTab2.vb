@@ -70,6 +70,7 @@ Public Class InputTab2
             ShowA016(False)
         End If
         UpdateValidity()
+        ShowGraph()
     End Sub
 
     Private Sub ShowA013(Optional ByVal bInitialize As Boolean = True)
