@@ -73,6 +73,7 @@ Public Class InputTab3
         If e.Contains("A102") Then ShowA102(False)
         If e.Contains("A105") Then ShowA105(False)
         If e.Contains("A016") Then ShowA016(False)
+        If e.Contains("A004") OrElse e.Contains("A101") Then ShowGraph()
 
         UpdateValidity()
     End Sub
