@@ -55,8 +55,8 @@ Partial Public Class InputTab4
     End Function
 
     Public Overrides Sub ParamChanged(ByVal e As ParamChangedEventArgs)
-        ' Changes that arrive before ShowParam are ignored. Later changes refresh the controls but
-        ' do not redraw the graph.
+        ' Changes that arrive before ShowParam are ignored. Later changes refresh the controls and
+        ' redraw the graph.
         If mbInitialized = False Then
             Exit Sub
         End If
@@ -68,6 +68,7 @@ Partial Public Class InputTab4
         If e.Contains("A165") Then ShowA165(False)
 
         UpdateValidity()
+        ShowGraph()
     End Sub
 
 #End Region
