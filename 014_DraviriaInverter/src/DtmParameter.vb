@@ -309,7 +309,7 @@ Partial Public Class DtmParameter
     ''' Flattens the variable tree recursively; groups are descended into but not listed themselves.
     ''' Every variable goes into vabList, and into vatList as well when its value holds a variant.
     ''' Names must be unique across all groups, since Add throws ArgumentException on a repeated
-    ''' key, and every variable needs a Value element.
+    ''' key.
     ''' </summary>
     Private Sub MakeList(ByVal dtmVariables As Object(), ByVal vabList As IDictionary(Of String, DeviceSchema.Fdt_DtmVariable), ByVal vatList As IDictionary(Of String, DeviceSchema.Fdt_Variant))
 
@@ -317,7 +317,7 @@ Partial Public Class DtmParameter
             If TypeOf (o) Is DeviceSchema.Fdt_DtmVariable Then
                 Dim v As DeviceSchema.Fdt_DtmVariable = CType(o, DeviceSchema.Fdt_DtmVariable)
                 vabList.Add(v.name, v)
-                If TypeOf (v.Value.GroupInValue) Is DeviceSchema.Fdt_Variant Then
+                If v.Value IsNot Nothing AndAlso TypeOf (v.Value.GroupInValue) Is DeviceSchema.Fdt_Variant Then
                     Dim vt As DeviceSchema.Fdt_Variant = DirectCast(v.Value.GroupInValue, DeviceSchema.Fdt_Variant)
                     vatList.Add(v.name, vt)
                 End If
@@ -651,8 +651,8 @@ Partial Public Class DtmParameter
                 If TypeOf (o) Is DeviceSchema.Fdt_EnumeratorVariable Then
                     Dim v As DeviceSchema.Fdt_EnumeratorVariable = CType(o, DeviceSchema.Fdt_EnumeratorVariable)
                     v.Variable.EnumeratorEntry.name = attr.Unit
-                    If attr.UnitList.ContainsKey(attr.Name) Then
-                        v.Variable.EnumeratorEntry.index = attr.UnitList.Item(attr.Name)
+                    If attr.UnitList.ContainsKey(attr.Unit) Then
+                        v.Variable.EnumeratorEntry.index = attr.UnitList.Item(attr.Unit)
                     End If
                 End If
             Next
@@ -889,10 +889,15 @@ nextobj:
         ' Variables are taken from the temporary copy and processed in the order that
         ' SortOrderByPriority returns.
         Dim xpathVariables As IDictionary(Of String, DeviceSchema.Fdt_Variant) = MakeSpecifiedList(xpath, id.mParameter.Variables.GroupInDtmVariables)
+        Dim messageList As IDictionary(Of String, String) = New Dictionary(Of String, String)
+        If xpathVariables Is Nothing Then
+            result = False
+            messageList.Add(xpath, "Incorrect name")
+            xpathVariables = New Dictionary(Of String, DeviceSchema.Fdt_Variant)
+        End If
         ' xpathVariables all inverter parameters.
         Dim sorted As INVInfoClass.ParamInfoTbl() = Me.mFdtInterfaceImpl.InvInfoCls.SortOrderByPriority(xpathVariables.Keys)
         Dim tCount As Integer = sorted.Length
-        Dim messageList As IDictionary(Of String, String) = New Dictionary(Of String, String)
 
         For tIndex As Integer = 0 To tCount - 1 Step +1
 
@@ -1085,12 +1090,12 @@ nextobj:
         ' One summary message and then one message per entry go to the container, and the loaded
         ' XML is traced at Verbose level.
         If Not result Then
-            Dim dtmEvents As Fdt100.IDtmEvents = CType(Me.mFdtInterfaceImpl.FdtContainer, Fdt100.IDtmEvents)
+            Dim dtmEvents As Fdt100.IDtmEvents = TryCast(Me.mFdtInterfaceImpl.FdtContainer, Fdt100.IDtmEvents)
             Dim strInfo As String = "Parameter setting is failed." + vbCr + vbCr
-            dtmEvents.OnErrorMessage(Me.mFdtInterfaceImpl.SystemTag, "Parameter setting is failed.")
+            If dtmEvents IsNot Nothing Then dtmEvents.OnErrorMessage(Me.mFdtInterfaceImpl.SystemTag, "Parameter setting is failed.")
             For Each key In messageList.Keys
                 strInfo = strInfo + key + " : " + messageList.Item(key) + vbCr
-                dtmEvents.OnErrorMessage(Me.mFdtInterfaceImpl.SystemTag, key + " : " + messageList.Item(key))
+                If dtmEvents IsNot Nothing Then dtmEvents.OnErrorMessage(Me.mFdtInterfaceImpl.SystemTag, key + " : " + messageList.Item(key))
             Next
             SharedResource.trace.TraceEvent(TraceEventType.Warning, 0, strInfo)
             SharedResource.trace.TraceEvent(TraceEventType.Verbose, 0, xmlText)
