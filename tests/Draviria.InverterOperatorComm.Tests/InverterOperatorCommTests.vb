@@ -157,6 +157,15 @@ Public Class InverterOperatorCommTests
     End Sub
 
     <Fact>
+    Public Sub SettingAVariableTheDocumentLacksFailsWithAMessage()
+        Dim frame As New FakeFrame()
+        Dim dtm As Object = NewDtm(frame)
+        Dim document As String = DirectCast(dtm, IDtmParameter).GetParameters("FDT")
+        Assert.False(DirectCast(dtm, IDtmParameter).SetParameters("FDT/DtmDevice/ExportedVariables/fdt:DtmVariables[@name='Other']", document))
+        Assert.Contains(frame.Messages, Function(m) m.Contains("Incorrect name"))
+    End Sub
+
+    <Fact>
     Public Sub WithoutTheDriveThePortDoesNotOpenAndConnectFails()
         Dim frame As New FakeFrame()
         Dim online As Boolean, reference As String = Nothing
