@@ -32,9 +32,9 @@ Friend Class PduData
         Return pdu + If(coil = "0"c, 0US, &HFF00US)
     End Operator
 
-    ''' <summary>Coils "1"/"0", packed low bit first into (n+15)\16*2 bytes, the byte count the request gives.</summary>
+    ''' <summary>Coils "1"/"0", packed low bit first into (n+7)\8 bytes, the byte count the request gives.</summary>
     Public Shared Operator +(ByVal pdu As PduData, ByVal coils As Char()) As PduData
-        Dim packed(((coils.Length + 15) \ 16) * 2 - 1) As Byte
+        Dim packed((coils.Length + 7) \ 8 - 1) As Byte
         For i As Integer = 0 To coils.Length - 1
             If coils(i) <> "0"c Then
                 packed(i \ 8) = packed(i \ 8) Or CByte(1 << (i Mod 8))
