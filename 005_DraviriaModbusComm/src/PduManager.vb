@@ -43,7 +43,7 @@ Friend NotInheritable Class PduManager
     ''' <summary>coilValues is a string of "0"/"1", one per coil.</summary>
     Friend Shared Function MakePduReq_WriteMultipleCoils(ByVal pdu As PduData, ByVal outputAddress As UInt16, ByVal coilValues As String) As Boolean
         If outputAddress = 0 OrElse coilValues.Length = 0 Then Return False
-        pdu = pdu + CByte(&HF) + CUShort(outputAddress - 1) + CUShort(coilValues.Length) + CByte(((coilValues.Length + 15) \ 16) * 2) + coilValues.ToCharArray()
+        pdu = pdu + CByte(&HF) + CUShort(outputAddress - 1) + CUShort(coilValues.Length) + CByte((coilValues.Length + 7) \ 8) + coilValues.ToCharArray()
         Return True
     End Function
 
