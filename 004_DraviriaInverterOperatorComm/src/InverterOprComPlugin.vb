@@ -23,9 +23,7 @@ Imports Draviria.DeviceSchema
         ' install path を置換
         xmlText = xmlText.Replace("@InstallFolder@", SharedResource.installPath)
         '冒頭のスキーマ宣言（本来URIであるネームスペースの置き換え）
-        Dim sp As String = SharedResource.installPath.Replace("\\", "/")
-        ' VB strings have no escapes, so the search text above is a pair of backslashes, not a
-        ' single one.
+        Dim sp As String = SharedResource.installPath.Replace("\", "/")
         xmlText = xmlText.Replace("@URLInstallPath@", sp)
     End Sub
 
