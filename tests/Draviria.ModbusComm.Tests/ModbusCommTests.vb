@@ -143,6 +143,31 @@ Public Class ModbusCommTests
     End Sub
 
     <Fact>
+    Public Sub TcpScanOfAnIpv6RangeFindsTheDrive()
+        Using sim As New DriveSimProcess("--tcp", "::1:502")
+            Dim frame As New FakeFrame()
+            Dim dtm As Object = NewDtm(frame, TcpUuid)
+            SetSetting(dtm, "ScanStartIP", "::1")
+            SetSetting(dtm, "ScanEndIP", "::1")
+            Assert.True(DirectCast(dtm, IDtm).SetCommunication(Nothing))
+            Dim channel As Object = DirectCast(dtm, IDtmChannel).GetChannels().Cast(Of IFdtChannel)().Single()
+            Assert.True(DirectCast(channel, IFdtChannelSubTopology).ScanRequest("scan-6"))
+            Assert.Contains("fdt:subDeviceType=""WJ200""", frame.WaitReport("scan scan-6"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TcpDiagnosticsWithOnlyTheSubFunctionIsAnswered()
+        Dim port As Integer = DriveSimProcess.FreePort()
+        Using sim As New DriveSimProcess("--tcp", "127.0.0.1:" & port)
+            Dim frame As New FakeFrame()
+            Dim reference As String = Nothing
+            Dim channel As IFdtCommunication = TcpConnect(frame, port, reference)
+            Assert.Contains("DiagnosticsRsp", Transact(frame, channel, "<DiagnosticsReq communicationReference=""" & reference & """ diagnosticsSubFct=""0000""/>"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub TcpRegisterWrittenReadsBackAndFaultsAreReported()
         Dim port As Integer = DriveSimProcess.FreePort()
         Using sim As New DriveSimProcess("--tcp", "127.0.0.1:" & port)
