@@ -172,10 +172,10 @@ Partial Public Class FdtInterfaceImpl
                 End If
             Case &H1
                 'EEPROM save
-                rtn = dtmComm.EzSQCommandRun(BasicCommunication.EzSQCommands.EepromReq, &H1)
+                rtn = Not IsNothing(dtmComm) AndAlso dtmComm.EzSQCommandRun(BasicCommunication.EzSQCommands.EepromReq, &H1)
             Case &H0
                 'clear program
-                rtn = dtmComm.EzSQCommandRun(BasicCommunication.EzSQCommands.EepromReq, &H0)
+                rtn = Not IsNothing(dtmComm) AndAlso dtmComm.EzSQCommandRun(BasicCommunication.EzSQCommands.EepromReq, &H0)
             Case Else
                 rtn = False
         End Select
@@ -223,13 +223,13 @@ Partial Public Class FdtInterfaceImpl
         Select Case cmd
             Case &H1
                 'ProgramRun
-                rtn = dtmComm.EzSQCommandRun(BasicCommunication.EzSQCommands.ProgramRunReq, &H1)
+                rtn = Not IsNothing(dtmComm) AndAlso dtmComm.EzSQCommandRun(BasicCommunication.EzSQCommands.ProgramRunReq, &H1)
             Case &H2
                 'ProgramStop
-                rtn = dtmComm.EzSQCommandRun(BasicCommunication.EzSQCommands.ProgramRunReq, &H2)
+                rtn = Not IsNothing(dtmComm) AndAlso dtmComm.EzSQCommandRun(BasicCommunication.EzSQCommands.ProgramRunReq, &H2)
             Case &H0
                 'ProgramStop
-                rtn = dtmComm.EzSQCommandRun(BasicCommunication.EzSQCommands.ProgramRunReq, &H0)
+                rtn = Not IsNothing(dtmComm) AndAlso dtmComm.EzSQCommandRun(BasicCommunication.EzSQCommands.ProgramRunReq, &H0)
             Case Else
                 rtn = False
         End Select
@@ -334,7 +334,7 @@ Partial Public Class FdtInterfaceImpl
             ' The single-task layout is the other way round: the cycle count is at characters 0–3
             ' and the state at 4–7.
             If Not IsNothing(ProgramStatus) Then
-                If 8 < ProgramStatus.Length Then
+                If 8 <= ProgramStatus.Length Then
                     Dim prgStatus As String
                     Dim sharedPrgCount As Integer
                     Dim sharedstate As Integer
@@ -366,6 +366,7 @@ Partial Public Class FdtInterfaceImpl
             End If
         End If
 
+        rtn = Not IsNothing(prgrunstatus.prgStatus)
         Return rtn
     End Function
 #End Region
@@ -596,7 +597,7 @@ Partial Public Class FdtInterfaceImpl
                         FdtEvents.OnErrorMessage(Me.SystemTag, _
                    "downloadsize:" & totalsize & " totalsize:" & framealign)
                         Dim resDialog As MsgBoxResult = MsgBox(My.Resources.Strings.DownloadError, _
-                                                               (CType((MsgBoxStyle.SystemModal + MsgBoxStyle.Critical + MsgBoxStyle.Question), MsgBoxStyle)))
+                                                               (CType((MsgBoxStyle.SystemModal + MsgBoxStyle.Critical), MsgBoxStyle)))
                         mDownloadStatus = -1
                         Exit Sub
                     Else
@@ -616,11 +617,12 @@ Partial Public Class FdtInterfaceImpl
                                                      "downloadsize:" & totalsize & " totalsize:" & framealign)
                             Dim resDialog As MsgBoxResult = _
                                         MsgBox(My.Resources.Strings.DownloadError, _
-                                                   (CType((MsgBoxStyle.SystemModal + MsgBoxStyle.Critical + MsgBoxStyle.Question), MsgBoxStyle)))
+                                                   (CType((MsgBoxStyle.SystemModal + MsgBoxStyle.Critical), MsgBoxStyle)))
                             mDownloadStatus = -1
                             Exit Sub
                         Else
                             DownFrames += 1
+                            Continue While
                         End If
                     End If
                 Else
@@ -641,7 +643,7 @@ Partial Public Class FdtInterfaceImpl
                         FdtEvents.OnErrorMessage(Me.SystemTag, _
                                         "FrameNo.  inverter:" & framecheck.ToString & " PC:" & framecount.ToString)
                         Dim resDialog As MsgBoxResult = MsgBox(My.Resources.Strings.DownloadError, _
-                                                               (CType((MsgBoxStyle.SystemModal + MsgBoxStyle.Critical + MsgBoxStyle.Question), MsgBoxStyle)))
+                                                               (CType((MsgBoxStyle.SystemModal + MsgBoxStyle.Critical), MsgBoxStyle)))
                         'In case of error.
                         mDownloadStatus = -1
                         Exit Sub
@@ -803,7 +805,7 @@ Partial Public Class FdtInterfaceImpl
                         FdtEvents.OnErrorMessage(Me.SystemTag, _
                                         "frameNum:" & framenum & " frameCount:" & msgcount)
                         Dim resDialog As MsgBoxResult = MsgBox(My.Resources.Strings.UploadError, _
-                                                               (CType((MsgBoxStyle.SystemModal + MsgBoxStyle.Critical + MsgBoxStyle.Question), MsgBoxStyle)))
+                                                               (CType((MsgBoxStyle.SystemModal + MsgBoxStyle.Critical), MsgBoxStyle)))
                         mUploadStatus = -1
                         Exit Sub
                     End If
@@ -817,7 +819,7 @@ Partial Public Class FdtInterfaceImpl
             SharedResource.trace.TraceEvent(TraceEventType.Error, 0, ex.Message & ex.StackTrace)
             FdtEvents.OnErrorMessage(Me.SystemTag, "Program Upload Error.")
             Dim resDialog As MsgBoxResult = MsgBox(My.Resources.Strings.UploadError, _
-                                                   (CType((MsgBoxStyle.SystemModal + MsgBoxStyle.Critical + MsgBoxStyle.Question), MsgBoxStyle)))
+                                                   (CType((MsgBoxStyle.SystemModal + MsgBoxStyle.Critical), MsgBoxStyle)))
             mUploadStatus = -1
             Exit Sub
         End Try
