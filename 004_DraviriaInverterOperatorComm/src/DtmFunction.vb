@@ -428,7 +428,7 @@ Public Class DtmFunction
             End If
         End If
 
-        Return True
+        Return r
 
     End Function
 
