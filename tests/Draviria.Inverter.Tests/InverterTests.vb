@@ -108,4 +108,25 @@ Public Class InverterTests
         Dim entry = DirectCast(DirectCast(a001.Value.GroupInValue, Draviria.DeviceSchema.Fdt_Variant).GroupInVariant, Draviria.DeviceSchema.Fdt_EnumeratorVariable).Variable.EnumeratorEntry
         Assert.EndsWith("[default=" & entry.name & "]", a001.descriptor)
     End Sub
+
+    <Fact>
+    Public Sub ListWithAnUnclosedQuoteIsStillSplit()
+        ' A list value whose opening quote is never closed is split at its comma; reading it must end.
+        Dim file As String = Path.GetTempFileName()
+        System.IO.File.WriteAllText(file, "[Inverter]" & vbCrLf & "Class = X" & vbCrLf & "InvTypeList = ""002LF,004LF" & vbCrLf, System.Text.Encoding.Unicode)
+        Dim inv As New INVInfoClass(Nothing)
+        inv.SetPath(file)
+        Dim reading As Threading.Tasks.Task = Threading.Tasks.Task.Run(Sub() inv.Read())
+        Assert.True(reading.Wait(TimeSpan.FromSeconds(20)))
+        Assert.Equal(New String() {"002LF", "004LF"}, inv.INVInfo.InvTypeList)
+    End Sub
+
+    <Fact>
+    Public Sub PercentUnitIsShownAsText()
+        ' The unit is appended to the value's format; a percent sign in it must not scale the value.
+        Dim p As New INVInfoClass.ParamInfoTbl()
+        p.DecimalPlaces = 1
+        p.Unit = "%"
+        Assert.Equal("12.5%", (12.5).ToString(p.GetStringFormat(True), Globalization.CultureInfo.InvariantCulture))
+    End Sub
 End Class
