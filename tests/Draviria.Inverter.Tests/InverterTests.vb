@@ -129,4 +129,20 @@ Public Class InverterTests
         p.Unit = "%"
         Assert.Equal("12.5%", (12.5).ToString(p.GetStringFormat(True), Globalization.CultureInfo.InvariantCulture))
     End Sub
+
+    <Fact>
+    Public Sub ATemplateSavedToTheProjectKeepsItsValueWhenLaterEditsAreClosedUnsaved()
+        Dim frame As New FakeFrame()
+        DriveOnlineTests.NewModbusDtm(frame, "59629a41-285f-11db-a98b-0800200c9a66")
+        Dim templates = DirectCast(DriveOnlineTests.NewDriveDtm(frame, "59629a41-285f-11db-a98b-0800200c9a66", 502), Draviria.DtmCustomInterface.IUserTemplate)
+        Dim id As String = Guid.NewGuid().ToString()
+        Assert.Equal(Draviria.DtmCustomInterface.UserTmplResult.OK, templates.OpenTemplate(id))
+        Assert.Equal(Draviria.DtmCustomInterface.UserTmplResult.OK, templates.AddTemplateItem(New String() {"F002"}, False))
+        Assert.Equal(Draviria.DtmCustomInterface.UserTmplResult.OK, templates.WriteTemplateValue("F002", "15"))
+        Assert.Equal(Draviria.DtmCustomInterface.UserTmplResult.OK, templates.SaveTemplate())
+        ' Edited again, then closed without saving: the project keeps the saved 15.
+        Assert.Equal(Draviria.DtmCustomInterface.UserTmplResult.OK, templates.WriteTemplateValue("F002", "20"))
+        templates.CloseTemplate(id)
+        Assert.Equal("15", templates.GetTemplateItems(id).Single().TemplateValue.Trim().Split("."c)(0))
+    End Sub
 End Class
