@@ -76,6 +76,7 @@ Namespace Wizard.Forms
 
         Private Sub tabDriveInstruct_Deselected(ByVal sender As Object, ByVal e As System.Windows.Forms.TabControlEventArgs) _
          Handles tabDriveInstruct.Deselected
+            If Not CheckParam() Then Return
             Me.moDataAccess.Commit(True)
         End Sub
 
