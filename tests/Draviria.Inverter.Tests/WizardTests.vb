@@ -71,6 +71,31 @@ Partial Public Class WizardTests
     End Sub
 
     <Fact>
+    Public Sub BackFromTheLimitPageDropsItsEditsAlthoughATabSwitchWasRefused()
+        Dim port As Integer = DriveSimProcess.FreePort()
+        Using sim As New DriveSimProcess("--tcp", "127.0.0.1:" & port)
+            Dim frame As New FakeFrame()
+            Dim drive As Object = Nothing
+            Assert.True(DriveOnlineTests.Connect(frame, port, drive))
+            Dim before As String = DriveOnlineTests.ValueOf(drive, "A003")
+            ' Limit frequency page: A003 45 Hz, A004 out of its range, the drive tab refused; Back, Complete, Apply.
+            Dim edit As Func(Of Boolean) =
+                Function()
+                    Dim wizard As BasicWizard = Application.OpenForms.OfType(Of BasicWizard)().FirstOrDefault()
+                    Dim a003 As Control = If(wizard Is Nothing, Nothing, wizard.Controls.Find("nudMotorA003", True).FirstOrDefault())
+                    If a003 Is Nothing Then Return False
+                    DirectCast(a003, NumericUpDown).Value = 45
+                    DirectCast(wizard.Controls.Find("nudMotorA004", True).Single(), Wizard.Controls.NumericUpDownEx).SetValue(1000)
+                    DirectCast(wizard.Controls.Find("tabLimitFrequency", True).Single(), TabControl).SelectedIndex = 1
+                    Return True
+                End Function
+            RunFunction(drive, 40, Click(Of BasicWizard)("btnNext"), Click(Of BasicWizard)("btnNext"), edit,
+                        Click(Of BasicWizard)("btnBack"), Click(Of BasicWizard)("btnComplete"), Click(Of WizardResult)("btnApply"))
+            Assert.Equal(before, DriveOnlineTests.ValueOf(drive, "A003"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub CancelledPidWizardLeavesTheProjectUnchanged()
         Dim port As Integer = DriveSimProcess.FreePort()
         Using sim As New DriveSimProcess("--tcp", "127.0.0.1:" & port)
