@@ -531,7 +531,7 @@ Namespace Wizard.Forms
             Dim dValue As Double = pcmbInte.SelectedValue
             Dim strMark As String = ""
 
-            strMark = GetParam("C001").GetStringMark(CInt(dValue))
+            strMark = pcmbInte.GetParam().GetStringMark(CInt(dValue))
             Call ShowInteDescription(strMark)
         End Sub
 
