@@ -68,4 +68,31 @@ Public Class TraceTests
             Assert.True(access.StopReadData(errorText))
         End Using
     End Sub
+
+    <Fact>
+    Public Sub ASignedOneByteChannelGivesItsNegativeSamples()
+        Dim port As Integer = DriveSimProcess.FreePort()
+        Using sim As New DriveSimProcess("--tcp", "127.0.0.1:" & port)
+            ' F001's high word is 0x9C40; its first byte, 0x9C, is -100 as a signed byte.
+            sim.Command("set 0001 40000")
+            Dim frame As New FakeFrame()
+            Dim drive As Object = Nothing
+            Assert.True(DriveOnlineTests.Connect(frame, port, drive))
+            Dim access As New DataAccess(DirectCast(drive, Draviria.Inverter.FdtInterfaceImpl))
+            Dim setting As New Data.Setting(access)
+            Dim errorText As String = Nothing
+            Assert.True(access.StartTrace(setting, errorText))
+            ' Channel 2 taken as one signed byte: the first byte of F001 in the line.
+            setting.Data.Channels(1).DataSize = 1
+            setting.Data.Channels(1).Sign = True
+            Dim data As New List(Of Double()), signals As New List(Of Byte()), control As Byte
+            Dim deadline As Date = Now.AddSeconds(10)
+            Do While data.Count = 0 AndAlso Now < deadline
+                Threading.Thread.Sleep(100)
+                Assert.True(access.GetTraceData(setting, control, data, signals))
+            Loop
+            Assert.Equal(-1.0, data(0)(1))
+            Assert.True(access.StopTrace(errorText))
+        End Using
+    End Sub
 End Class
