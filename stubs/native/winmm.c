@@ -1,5 +1,5 @@
 /* Stand-in for the Windows DLL winmm (not on this machine): timeGetTime, milliseconds of a steady clock, which part
- * 004's Connection measures its serial timeouts with (declared there As Long: 64 bits). Mapped by Mono's dllmap in
+ * 004's Connection measures its serial timeouts with (declared there As Integer: the low 32 bits). Mapped by Mono's dllmap in
  * the calling assembly's .dll.config. */
 #include <stdint.h>
 #include <time.h>
