@@ -835,9 +835,9 @@ Imports System.Xml.Serialization
     If templates.ContainsKey(workingTemplate.Info.ID) = True Then
       ' The stored entry is a copy of the open template, so later edits to the open template do
       ' not change the project entry until it is saved again.
-      templates.Item(workingTemplate.Info.ID) = CType(workingTemplate.Clone, UserTemplateData)
+      templates.Item(workingTemplate.Info.ID) = workingTemplate.Clone
     Else
-      templates.Add(workingTemplate.Info.ID, CType(workingTemplate.Clone, UserTemplateData))
+      templates.Add(workingTemplate.Info.ID, workingTemplate.Clone)
     End If
 
     workingModified = False
