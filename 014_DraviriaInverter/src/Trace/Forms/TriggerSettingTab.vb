@@ -110,7 +110,7 @@ EXIT_UPDATE:
         ' 前回の設定に基づいて表示する
         If (mSetting.Trigger.isValid) Then
             'コントロールに反映
-            ComboBoxTriggerCondition.SelectedValue = CDbl(mSetting.Trigger.Condition)
+            ComboBoxTriggerCondition.SelectedValue = mSetting.Trigger.Condition
             ' The same range rule applies to the stored Point.
             UpDownTriggerPoint.Value = mSetting.Trigger.Point
         Else
