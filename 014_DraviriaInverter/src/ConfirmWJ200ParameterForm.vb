@@ -228,7 +228,7 @@ Public Class ConfirmWJ200ParameterForm
 
     ''' <summary>
     ''' Round-trips the typed text through both filters so the cell shows the canonical formatted
-    ''' value, then re-colours it by range.
+    ''' value when the filter gives one, then re-colours it by range.
     ''' </summary>
     Private Sub DataGridView1_CellValidated(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView1.CellValidated
         Dim row As DataGridViewRow = Me.DataGridView1.Rows(e.RowIndex)
