@@ -3599,7 +3599,7 @@ Public Class ChannelUsbImpl
 
 ' The remaining-data drain below runs for read mode A only. It waits 50 ms, then reads in 10 ms
 ' steps until no bytes are pending, using the same PackSize clamping as the main loop, and finally
-' stops the bulk transfer.
+' stops the bulk transfer. It is skipped when the lock was not taken.
 FRAME_PROCESS_EXIT:
                             ' --- Read the trace data remaining in the reception buffer.
                             If CastedArgs.ReadMode = 0 AndAlso resourceLock_done Then
