@@ -222,7 +222,7 @@ Namespace Trace
         End Function
         ''' <summary>
         ''' Returns False when the general section is invalid or defines no stop value, and also
-        ''' when the read throws.
+        ''' when the read fails or throws.
         ''' </summary>
         Public Function GetTraceState(ByRef state As ULong) As Boolean
             Dim stateNamCommand As Double
