@@ -343,7 +343,7 @@ Public Class DataSettingControl
                     channel.DataSize = 2
                     channel.Sign = False
                 Else
-                    channel.Type = -1
+                    channel.Type = Data.DataSettingChannel.TYPE_UNKNOWN
                     Select Case chInfo.Value_RamDefaultType.type
                         Case "BYTE"
                             channel.DataSize = 1
