@@ -852,8 +852,7 @@ Namespace Trace.Forms
 				mDataAccess.UpdateParam()
 
 			Catch ex As Exception
-				Dim excMsg As String = My.Resources.Strings.TraceSettingError
-				arrMsg = excMsg.Split(";"c)
+				arrMsg = My.Resources.Strings.TraceSettingError.Split(";"c)
 				MessageBox.Show(arrMsg(1), arrMsg(0), MessageBoxButtons.OK, MessageBoxIcon.Error)
 				SharedResource.trace.TraceEvent(TraceEventType.Error, 0, arrMsg(1) & " " & ex.ToString())
 				mDtmEvents.OnErrorMessage(mFdtInterfaceImpl.SystemTag, arrMsg(1) & " " & ex.Message)
