@@ -152,7 +152,7 @@ Partial Friend Class BaseParameterTranslator
 
     ''' <summary>
     ''' Builds one id list from the source ids in their key order. Each destination id that is not
-    ''' already present is inserted right after the position of the last shared id met so far in
+    ''' already present is inserted right after the last shared or inserted id met so far in
     ''' destination order. Example: source [A, C] and destination [A, B, C, D] give [A, B, C, D].
     ''' </summary>
     Friend Sub Marged()
