@@ -339,7 +339,7 @@ Public Class DataSettingControl
                     channel.DataSize = Me.ComboBoxType.SelectedItem.Value.DataSize
                     channel.Sign = Me.ComboBoxType.SelectedItem.Value.Sign
                 ElseIf chInfo.Value_RamDefaultType Is Nothing Then
-                    channel.Type = -1
+                    channel.Type = Data.DataSettingChannel.TYPE_UNKNOWN
                     channel.DataSize = 2
                     channel.Sign = False
                 Else
