@@ -90,7 +90,7 @@ Namespace Trans
                 fileVersion = fds(fds.Length - 1).Substring(8)
                 deviceType = fds(fds.Length - 2).Substring(5)
                 '  Device Name は　2行目以降の　先頭は　DeviceTypeの前まで、つなぐ
-                deviceName = fds(fds.Length - fds.Length).Substring(11)
+                deviceName = fds(0).Substring(11)
                 ' A device name that itself held the separator was split across fields 1 to
                 ' Length-3, so they are rejoined here with that separator. Example: a 5-field header
                 ' appends fields 1 and 2 to the name, field 3 is the type and field 4 the version.
