@@ -606,8 +606,7 @@ Partial Public Class FdtInterfaceImpl
                                                         "Program Download Error. frameCnt:" & framecount.ToString)
                         ' DownFrames counts consecutive failed frames and goes back to 0 after any
                         ' success. Failures one to three only increment it, and the fourth failure
-                        ' in a row aborts. After a failure the loop still moves on to the next
-                        ' frame offset.
+                        ' in a row aborts. After a failure the same frame is sent again.
                         If DownFrames >= 3 Then
                             SharedResource.trace.TraceEvent(TraceEventType.Warning, 0, "Program Download Error.")
                             SharedResource.trace.TraceEvent(TraceEventType.Warning, 0, _
