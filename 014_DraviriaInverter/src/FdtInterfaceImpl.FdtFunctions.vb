@@ -53,8 +53,8 @@ Partial Public Class FdtInterfaceImpl
             ' With no bus category this index throws, and the outer Catch returns False.
             mProtocolId = mProtocolList(0)
             SharedResource.trace.TraceEvent(TraceEventType.Information, 0, "     " & "Device=" & mDeviceName & "/" & "BusCategory=" & mProtocolId)
-            ' Settings are read once per instance. A read failure ends InitNew with False before
-            ' any model data is built.
+            ' Settings are read until a read succeeds. A read failure ends InitNew with False
+            ' before any model data is built.
             If (SetIniCls Is Nothing) Then
                 SetIniCls = New SettingIniClass(Me)
                 If Not (SetIniCls.Read()) Then
