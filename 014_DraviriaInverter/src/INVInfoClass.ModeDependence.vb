@@ -498,11 +498,11 @@ Partial Public Class INVInfoClass
     '''                                     2011/08/24
     ''' </history>
     Public Function InverseModeDependOnSJP1_EX(ByVal dtmParam As DtmParameter, ByVal val As Double) As Boolean
-        Dim nRw As String = CStr(GetParamInfoIndex(INVInfo.ModeSelect(eModeSelectIndex.WRITE)))
+        Dim nwW As String = CStr(GetParamInfoIndex(INVInfo.ModeSelect(eModeSelectIndex.WRITE)))
         Dim strRelation() As String
 
-        INVInfo.ParamInfo(CInt(nRw)).UserValue = val
-        strRelation = Me.INVInfo.ParamInfo(CInt(nRw)).RelationID
+        INVInfo.ParamInfo(CInt(nwW)).UserValue = val
+        strRelation = Me.INVInfo.ParamInfo(CInt(nwW)).RelationID
         If Not IsNothing(strRelation) Then
             ChangeValueRelationID_EX(dtmParam, strRelation, True, False, False)    'ChangeValueRelationID()を呼ぶ。
         End If
