@@ -739,8 +739,7 @@ Partial Public Class ModbusSerialCommunication
                             ' Modbusコマンドセット作成
                             modbusRequest = cModbusSerialTransactionRequestWriteSingleCoil.Replace("@communicationReference@", mCommunicationReference)
                             modbusRequest = Replace(modbusRequest, "@outputAddress@", mudata.ToString)
-                            odata = mTransmitting.data
-                            modbusRequest = Replace(modbusRequest, "@singleCoilValue@", odata)
+                            modbusRequest = Replace(modbusRequest, "@singleCoilValue@", mTransmitting.data)
                         Else 'error
                             Throw New InvalidOperationException("Commands.SetData.Coil")
                         End If
