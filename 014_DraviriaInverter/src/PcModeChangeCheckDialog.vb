@@ -39,9 +39,9 @@ Partial Public Class PcModeChangeCheckDialog
         PCLbl.Left = PCPictureBox.Left + (PCPictureBox.Width / 2) - (PCLbl.Width / 2)
 
         '--- アイコン読込、表示 --- INV
-        Dim iccc As New Icon(mFdtInterfaceImpl.Parameter.DeviceTypeInfo.DeviceIcon(0).path)
-        InvPictureBox.Image = iccc.ToBitmap()
-        iccc.Dispose()
+        Dim invIco As New Icon(mFdtInterfaceImpl.Parameter.DeviceTypeInfo.DeviceIcon(0).path)
+        InvPictureBox.Image = invIco.ToBitmap()
+        invIco.Dispose()
         InvLbl.Text = mInvType
         InvLbl.Left = InvPictureBox.Left + (InvPictureBox.Width / 2) - (InvLbl.Width / 2)
 
