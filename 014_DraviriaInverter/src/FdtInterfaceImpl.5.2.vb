@@ -382,9 +382,9 @@ Partial Public Class FdtInterfaceImpl
           result = False
         End If
       Case 1
-        result = Not IsNothing(mainComm) AndAlso mainComm.EzSQCommandRun(266, 1)
+        result = Not IsNothing(mainComm) AndAlso mainComm.EzSQCommandRun(BasicCommunication.EzSQCommands.EepromReq, 1)
       Case 0
-        result = Not IsNothing(mainComm) AndAlso mainComm.EzSQCommandRun(266, 0)
+        result = Not IsNothing(mainComm) AndAlso mainComm.EzSQCommandRun(BasicCommunication.EzSQCommands.EepromReq, 0)
       ' Unknown commands return False without contacting the drive.
       Case Else
         result = False
@@ -412,11 +412,11 @@ Partial Public Class FdtInterfaceImpl
     ' Only cmd 0, 1 and 2 are passed on to command 264. Others return False.
     Select Case cmd
       Case 1
-        result = Not IsNothing(mainComm) AndAlso mainComm.EzSQCommandRun(264, 1)
+        result = Not IsNothing(mainComm) AndAlso mainComm.EzSQCommandRun(BasicCommunication.EzSQCommands.ProgramRunReq, 1)
       Case 2
-        result = Not IsNothing(mainComm) AndAlso mainComm.EzSQCommandRun(264, 2)
+        result = Not IsNothing(mainComm) AndAlso mainComm.EzSQCommandRun(BasicCommunication.EzSQCommands.ProgramRunReq, 2)
       Case 0
-        result = Not IsNothing(mainComm) AndAlso mainComm.EzSQCommandRun(264, 0)
+        result = Not IsNothing(mainComm) AndAlso mainComm.EzSQCommandRun(BasicCommunication.EzSQCommands.ProgramRunReq, 0)
       Case Else
         result = False
     End Select
