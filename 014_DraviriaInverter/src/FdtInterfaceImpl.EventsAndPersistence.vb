@@ -249,11 +249,11 @@ Partial Public Class FdtInterfaceImpl
                     mEndianFlag = mInvInfoCls.INVInfo.EndianFlag
                     '20131220 チェック処理追加 呼び出しAPIの変更 ↑
 
-                    Dim iRrgionIndex As Integer = mInvInfoCls.GetParamInfoIndex(mSetIniCls.SetInvInfo(i).CdIDRegion)
-                    If 0 <= iRrgionIndex Then
-                        mInvInfoCls.INVInfo.ParamInfo(iRrgionIndex).DefaultValue = InvTypeInfoRegionCode
-                        mInvInfoCls.INVInfo.ParamInfo(iRrgionIndex).DefValue = InvTypeInfoRegionCode
-                        mInvInfoCls.INVInfo.ParamInfo(iRrgionIndex).UserValue = InvTypeInfoRegionCode
+                    Dim iRegionIndex As Integer = mInvInfoCls.GetParamInfoIndex(mSetIniCls.SetInvInfo(i).CdIDRegion)
+                    If 0 <= iRegionIndex Then
+                        mInvInfoCls.INVInfo.ParamInfo(iRegionIndex).DefaultValue = InvTypeInfoRegionCode
+                        mInvInfoCls.INVInfo.ParamInfo(iRegionIndex).DefValue = InvTypeInfoRegionCode
+                        mInvInfoCls.INVInfo.ParamInfo(iRegionIndex).UserValue = InvTypeInfoRegionCode
                     End If
 
                     InvTypeInfoName = strInvType
