@@ -313,7 +313,6 @@ namespace Draviria.IntegrationUI
                         // The value is compared as text so an unchanged edit sends no command.
                         if (formattedStr != valueStr)
                         {
-                            this[e.ColumnIndex, e.RowIndex].Value = e.FormattedValue;
                             string sName = this[0, e.RowIndex].Value.ToString();
                             int index = 0;
                             // インデックス設定
@@ -328,6 +327,7 @@ namespace Draviria.IntegrationUI
                             SetParameterValueCommand svcmd = new SetParameterValueCommand(this.mObjectStore, this.mDevice);
                             svcmd.AddParameterSettingValue(parametergroup.parameters[index], e.FormattedValue.ToString());
                             svcmd.Execute(base.mTransactionDomain);
+                            this[e.ColumnIndex, e.RowIndex].Value = e.FormattedValue;
                         }
                     }
 
@@ -346,7 +346,6 @@ namespace Draviria.IntegrationUI
                         }
                         if (formattedStr != valueStr)
                         {
-                            this[e.ColumnIndex, e.RowIndex].Value = e.FormattedValue;
                             string sName = this[0, e.RowIndex].Value.ToString();
                             int index = 0;
                             // インデックス設定
@@ -361,6 +360,7 @@ namespace Draviria.IntegrationUI
                             SetParameterComment sccmd = new SetParameterComment(this.mObjectStore, this.mDevice);
                             sccmd.AddParameterComment(parametergroup.parameters[index], e.FormattedValue.ToString());
                             sccmd.Execute(base.mTransactionDomain);
+                            this[e.ColumnIndex, e.RowIndex].Value = e.FormattedValue;
                         }
                     }
                 }

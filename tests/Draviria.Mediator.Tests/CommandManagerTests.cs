@@ -194,6 +194,37 @@ public partial class CommandManagerTests
 		ui.MainForm.Dispose();
 	}
 
+	/// <summary>
+	/// A value too large for the parameter, typed into the parameter sheet: the drive DTM refuses it, the error is shown,
+	/// and the sheet goes on showing the drive's value.
+	/// </summary>
+	[Fact]
+	public void AValueThatTheDriveRefusesLeavesTheParameterSheetShowingTheDrivesValue()
+	{
+		SyritiaComponentFramework framework;
+		IUIFramework ui = Start(out framework);
+		ui.MainForm.Show();
+		IDevice drive = AddDrive(framework);
+		var manager = (CommandManager)framework.GetComponent("Draviria.Mediator.CommandManager");
+		manager.JumpTo(new Uri("parameter:" + Uri.EscapeDataString(drive.SystemTag) + "/Monitor/Basic/F002"), null);
+		Application.DoEvents();
+		var sheet = (ParameterSet)ui.Editors.Single(e => e.Control is ParameterSet).Control;
+		ParameterDataGridView grid = Descendants(sheet).OfType<ParameterDataGridView>().Single(g => g.Visible);
+		DataGridViewCell value = grid[2, grid.CurrentRow.Index];
+		grid.CurrentCell = value;
+		grid.BeginEdit(true);
+		grid.EditingControl.Text = "99999999999999999999999999999999";
+		bool shown = false;
+		using (Answer(form => { shown = true; return null; }))
+		{
+			grid.EndEdit();
+		}
+		Application.DoEvents();
+		Assert.True(shown);
+		Assert.Equal(drive.AllParameters.First(p => p.Name == "F002").ValueString.Trim(), value.Value);
+		ui.MainForm.Dispose();
+	}
+
 	[Fact]
 	public void LauncherSettingsKeepAnEntryThatTheLauncherMenuRuns()
 	{
