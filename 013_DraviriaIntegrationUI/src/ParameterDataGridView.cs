@@ -493,10 +493,6 @@ namespace Draviria.IntegrationUI
                             // command. Re-entering the same value sends nothing.
                             if (newValue != currentValue)
                             {
-                                // 新しい値をCurrentCellにセット
-                                // ********************************
-                                this[e.ColumnIndex, e.RowIndex].Value = e.FormattedValue;
-
                                 // 新しい値をDeviceに登録
                                 // ********************************
                                 SetParameterValueCommand aCommand = new SetParameterValueCommand(mObjectStore, mDevice);
@@ -508,6 +504,10 @@ namespace Draviria.IntegrationUI
                                 // Any exception from here on lands in the catch, which shows an
                                 // error, cancels validation and ends the edit.
                                 aCommand.Execute(mTransactionDomain);
+
+                                // 新しい値をCurrentCellにセット
+                                // ********************************
+                                this[e.ColumnIndex, e.RowIndex].Value = e.FormattedValue;
                             }
                         }
                     }
