@@ -952,15 +952,15 @@ namespace Draviria.IntegrationUI
                     else if (param.Status == Draviria.Integration.ParameterStatuses.ERROR)//(2) エラー表示
                     {
                         this.Rows[i].Visible = true;
-                        this[2, i].Style.BackColor = Color.Gold;
-                        this[2, i].Style.SelectionBackColor = Color.Gold;
+                        this[2, i].Style.BackColor = mErrorBackColor;
+                        this[2, i].Style.SelectionBackColor = mErrorBackColor;
                         iRowCount++;
                     }
                     else if (param.Status == Draviria.Integration.ParameterStatuses.WARNING)//(3) ワーニング
                     {
                         this.Rows[i].Visible = true;
-                        this[2, i].Style.BackColor = Color.Crimson;
-                        this[2, i].Style.SelectionBackColor = Color.Crimson;
+                        this[2, i].Style.BackColor = mWarningBackColor;
+                        this[2, i].Style.SelectionBackColor = mWarningBackColor;
                         iRowCount++;
                     }
                     else //通常の色
