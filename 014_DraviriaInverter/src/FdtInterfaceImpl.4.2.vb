@@ -153,7 +153,13 @@ Partial Public Class FdtInterfaceImpl
 					mConnectingList.Add(invokeId, mgr)
 				End SyncLock
 				mgr.EndianFlag = EndianFlag
-				chkret = mgr.Connect(dtmType, invokeId, SystemTag)
+				' A Connect that throws is taken as refused, so the Else below releases the connection.
+				Try
+					chkret = mgr.Connect(dtmType, invokeId, SystemTag)
+				Catch ex As System.Exception
+					trace.TraceEvent(TraceEventType.Error, 0, ex.Message + ex.StackTrace)
+					chkret = False
+				End Try
 				If (True = chkret) Then
 					' Always waits the full 3 seconds, even if the response arrives earlier.
 					' Application.DoEvents keeps pumping messages so the connect response
@@ -180,6 +186,11 @@ Partial Public Class FdtInterfaceImpl
 					Else
 						stateMode = True
 					End If
+				Else
+					SyncLock mConnectingList
+						mConnectingList.Remove(invokeId)
+					End SyncLock
+					mgr.Dispose()
 				End If
 			End If
 		Catch ex As System.Exception

@@ -138,7 +138,13 @@ Partial Public Class FdtInterfaceImpl
                 End SyncLock
 
                 mainChannel.EndianFlag = EndianFlag
-                Dim returned As Boolean = mainChannel.Connect(tmp, invokeId, SystemTag)
+                ' A Connect that throws is taken as refused, so the Else below releases the channel.
+                Dim returned As Boolean = False
+                Try
+                    returned = mainChannel.Connect(tmp, invokeId, SystemTag)
+                Catch ex As Exception
+                    SharedResource.trace.TraceEvent(TraceEventType.Error, 0, ex.Message & ex.StackTrace)
+                End Try
                 If returned Then
 
                     ' The wait always runs the full 3 seconds, even if the link comes up

@@ -255,6 +255,23 @@ Public Class DriveOnlineTests
     End Sub
 
     <Fact>
+    Public Sub AfterAConnectTheChannelRefusedWithAnErrorTheNextConnects()
+        Dim port As Integer = DriveSimProcess.FreePort()
+        Using sim As New DriveSimProcess("--tcp", "127.0.0.1:" & port)
+            Dim frame As New FakeFrame()
+            Dim comm As Object = NewModbusDtm(frame, TcpUuid)
+            Dim drive As Object = NewDriveDtm(frame, TcpUuid, port)
+            Dim channel As Object = DirectCast(comm, IDtmChannel).GetChannels().Cast(Of IFdtChannel)().Single()
+            ' Not yet the channel's child: its ConnectRequest throws.
+            Assert.False(DirectCast(drive, IDtm).SetCommunication(DirectCast(channel, IFdtCommunication)))
+            DirectCast(channel, IFdtChannelSubTopology).OnAddChild("drive")
+            Assert.True(DirectCast(drive, IDtm).SetCommunication(DirectCast(channel, IFdtCommunication)))
+            Assert.True(DirectCast(drive, IDtmOnlineParameter).UploadRequest("up", A001))
+            Assert.Equal("upload up True", frame.WaitReport("upload up"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub MonitorReadsShowLiveValues()
         Dim port As Integer = DriveSimProcess.FreePort()
         Using sim As New DriveSimProcess("--tcp", "127.0.0.1:" & port)
