@@ -173,6 +173,9 @@ Partial Public Class FdtInterfaceImpl
 					' connection is disposed and the user is told. A failed Connect call
 					' returns False without any message.
 					If (False = mgr.Online) Then
+						SyncLock mConnectingList
+							mConnectingList.Remove(invokeId)
+						End SyncLock
 						mgr.Dispose()
 						Dim ermsg As String
 						If mProtocolId.ToUpperInvariant.Equals("45680831-E2ED-4f7e-AC84-67C093307127".ToUpperInvariant) Then
