@@ -1661,7 +1661,7 @@ nextobj:
         Dim oldTimeout As Integer = Environment.TickCount
         Dim localEvent As Fdt100.IDtmEvents = CType(Me.mFdtInterfaceImpl.FdtContainer, Fdt100.IDtmEvents)
         Dim xpathVariablesOrigin As IDictionary(Of String, DeviceSchema.Fdt_Variant) = Nothing
-        Dim xpathVariables As IDictionary(Of String, DeviceSchema.Fdt_Variant) = Nothing
+        Dim xpathVariables As IDictionary(Of String, DeviceSchema.Fdt_Variant) = New Dictionary(Of String, DeviceSchema.Fdt_Variant)
         Dim dataExchangeBoolean As Object = False
         Try
             localEvent.OnProgress(mFdtInterfaceImpl.SystemTag, "Downloading", 0, True)

@@ -105,6 +105,18 @@ Public Class DriveOnlineTests
     End Sub
 
     <Fact>
+    Public Sub ADownloadOfASelectionNamingAParameterTwiceReportsItsFailure()
+        Dim port As Integer = DriveSimProcess.FreePort()
+        Using sim As New DriveSimProcess("--tcp", "127.0.0.1:" & port)
+            Dim frame As New FakeFrame()
+            Dim drive As Object = Nothing
+            Assert.True(Connect(frame, port, drive))
+            Assert.True(DirectCast(drive, IDtmOnlineParameter).DownloadRequest("twice", A001 & "|" & A001))
+            Assert.Equal("download twice False", frame.WaitReport("download twice"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub OverModbusRtuAValueIsReadAndABrokenCrcFailsTheRead()
         Using sim As New DriveSimProcess("--rtu", "COM44", "--unit", "1")
             sim.Command("set 1201 3")
