@@ -282,8 +282,8 @@ Partial Public Class FdtInterfaceImpl
 		Dim devfilename As String = ""
 		Dim loopc As Integer
 		Dim loopd As Integer
-		Dim busc As Short
-		Dim snpbCategories As Short
+		Dim busc As Integer
+		Dim snpbCategories As Integer
 
 		Try
 			SetIniCls = New SettingIniClass(Me)
@@ -333,11 +333,9 @@ Partial Public Class FdtInterfaceImpl
 						FileStringtemp2 = FileStringtemp2.Replace("@name@", MyBase.SetIniCls.SetInvInfo(loopc).INVType)
 						FileStringtemp2 = FileStringtemp2.Replace("%name%", devfilename)
 
-						' The offset is held in a Short, so the marker must lie within the
-						' first 32767 characters, or CType throws OverflowException. If the
-						' marker is absent, LastIndexOf gives -1 and Substring throws; either
-						' way the caller gets the ArgumentException below.
-						snpbCategories = CType(FileStringtemp2.LastIndexOf("</fdt:BusCategories>"), Short)
+						' If the marker is absent, LastIndexOf gives -1 and Substring throws;
+						' the caller then gets the ArgumentException below.
+						snpbCategories = CType(FileStringtemp2.LastIndexOf("</fdt:BusCategories>"), Integer)
 						FileStringtemp3 = ""
 						For loopd = 0 To MyBase.SetIniCls.SetInvInfo(loopc).busCategoryIDs.Length - 1
 							BusCatetemp2 = BusCatetemp
@@ -353,10 +351,7 @@ Partial Public Class FdtInterfaceImpl
 						' BusCategories tag of this device type.
 						FileStringtemp2 = FileStringtemp2.Substring(0, snpbCategories) + FileStringtemp3 + FileStringtemp2.Substring(snpbCategories, FileStringtemp2.Length - snpbCategories)
 
-						' FileString grows with every device type inserted, so the same Short
-						' limit applies to the whole document built so far, not just one
-						' template.
-						busc = CType(FileString.LastIndexOf("</DtmDeviceTypes>"), Short)
+						busc = CType(FileString.LastIndexOf("</DtmDeviceTypes>"), Integer)
 						' Each device type goes just before the closing DtmDeviceTypes tag, so
 						' types appear in settings order.
 						FileString = FileString.Substring(0, busc) + FileStringtemp2 + FileString.Substring(busc, FileString.Length - busc)

@@ -287,7 +287,7 @@ Partial Public Class FdtInterfaceImpl
         Dim InvBusCategory As String = ""
         Dim busTemp As String
 
-        Dim Len As Short
+        Dim Len As Integer
         Dim Index As Integer = 0
         Dim BusIndex As Integer = 0
         Dim AddBusCategory As Integer
@@ -344,10 +344,9 @@ Partial Public Class FdtInterfaceImpl
                     information = information.Replace("%name%", FileName)
 
                     'Busカテゴリーの挿入位置を検索する。
-                    Len = CShort(information.LastIndexOf("</fdt:BusCategories>"))
-                    ' Len is a Short, so the closing tag must start before character 32768, or
-                    ' CShort throws. If the tag is missing, LastIndexOf gives -1 and Substring
-                    ' throws. Either error reaches the catch below.
+                    Len = CInt(information.LastIndexOf("</fdt:BusCategories>"))
+                    ' If the tag is missing, LastIndexOf gives -1 and Substring throws. The error
+                    ' reaches the catch below.
                     s = ""
                     For BusIndex = 0 To SetIniCls.SetInvInfo(Index).busCategoryIDs.Length() - 1
                         busTemp = InvBusCategory
@@ -364,7 +363,7 @@ Partial Public Class FdtInterfaceImpl
                             information.Substring(CInt(Len), information.Length - Len)
 
                     'DeviceTypeの挿入箇所を算出
-                    Len = CShort(Temp.LastIndexOf("</DtmDeviceTypes>"))
+                    Len = CInt(Temp.LastIndexOf("</DtmDeviceTypes>"))
                     ' Each device type is inserted just before the last "</DtmDeviceTypes>".
                     ' For example, if that tag starts at 400, characters 0 to 399 are kept,
                     ' information follows, and then the tag and the rest.

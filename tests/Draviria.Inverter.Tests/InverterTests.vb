@@ -92,6 +92,30 @@ Public Class InverterTests
     End Sub
 
     <Fact>
+    Public Sub ThirtyConfiguredModelsAreAllInTheInformation()
+        ' Setting.ini with thirty models (the first one's keys under 02 .. 30, each named apart): the document passes 32767
+        ' characters.
+        Dim dir As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString())
+        My.Computer.FileSystem.CopyDirectory(Path.Combine(AppContext.BaseDirectory, "XmlTemplate"), Path.Combine(dir, "XmlTemplate"))
+        Directory.CreateDirectory(Path.Combine(dir, "Data"))
+        File.Copy(Path.Combine(AppContext.BaseDirectory, "Data", "WJ200.isf"), Path.Combine(dir, "Data", "WJ200.isf"))
+        Dim ini As String = File.ReadAllText(Path.Combine(AppContext.BaseDirectory, "Data", "Setting.ini")).Replace("INVCount=1", "INVCount=30")
+        Dim first As String() = ini.Split(ControlChars.Lf).Where(Function(l) l.Contains("_01=")).ToArray()
+        For n As Integer = 2 To 30
+            ini &= String.Join(ControlChars.Lf, first.Select(Function(l) l.Replace("_01=", "_" & n.ToString("00") & "=") & If(l.StartsWith("INV_"), " " & n, ""))) & ControlChars.Lf
+        Next
+        File.WriteAllText(Path.Combine(dir, "Data", "Setting.ini"), ini)
+        Dim installPath As String = SharedResource.installPath
+        SharedResource.installPath = dir & "\"
+        Try
+            Dim info As String = DirectCast(New FdtInterfaceImpl(), Jigfdt.Fdt100.IDtmInformation).GetInformation()
+            Assert.Equal(30, info.Split(New String() {"<fdt:DtmDeviceType "}, StringSplitOptions.None).Length - 1)
+        Finally
+            SharedResource.installPath = installPath
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub AValueIsShownAsItsDefault()
         ' Parameters of a drive added offline under Modbus-TCP, at their defaults: the value's text and the default's
         ' match, so Compare to default value finds no difference. F002 has two decimal places.
