@@ -127,19 +127,21 @@ Namespace Wizard.Controls
             End Get
             Set(ByVal value As Decimal)
                 Dim nPermisson As Decimal = Nothing
-                ' When a permitted value lies below the current minimum, the new value is dropped
-                ' and nothing changes.
-                If TryGetMinimumPermission(nPermisson) Then
-                    If nPermisson < mnMinimum Then
-                        Exit Property
-                    End If
-                End If
 
                 mnMinimum = value
 
                 ' Maximum is raised with Minimum so the pair never crosses.
                 If mnMinimum > mnMaximum Then
                     mnMaximum = mnMinimum
+                End If
+
+                ' When a permitted value lies below the new minimum, the base minimum stays at it
+                ' so the spinner can still reach it.
+                If TryGetMinimumPermission(nPermisson) Then
+                    If nPermisson < mnMinimum Then
+                        MyBase.Minimum = nPermisson
+                        Exit Property
+                    End If
                 End If
 
                 MyBase.Minimum = mnMinimum
