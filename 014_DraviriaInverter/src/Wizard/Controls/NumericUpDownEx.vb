@@ -163,17 +163,19 @@ Namespace Wizard.Controls
             End Get
             Set(ByVal value As Decimal)
                 Dim nPermisson As Decimal = Nothing
-                If TryGetMaximumPermission(nPermisson) Then
-                    If nPermisson > mnMaximum Then
-                        Exit Property
-                    End If
-                End If
 
                 mnMaximum = value
 
                 ' Minimum is lowered with Maximum so the pair never crosses.
                 If mnMinimum > mnMaximum Then
                     mnMinimum = mnMaximum
+                End If
+
+                If TryGetMaximumPermission(nPermisson) Then
+                    If nPermisson > mnMaximum Then
+                        MyBase.Maximum = nPermisson
+                        Exit Property
+                    End If
                 End If
 
                 MyBase.Maximum = mnMaximum
