@@ -210,6 +210,13 @@ Namespace Wizard.Controls
             Set(ByVal value As List(Of Double))
                 mnPermissionValues = value
 
+                ' A list cleared or emptied narrows the base range back to the set range. Crossed
+                ' bounds leave it alone, as SetRange does.
+                If Not Me.HasPermissionValues And mnMinimum <= mnMaximum Then
+                    MyBase.Minimum = mnMinimum
+                    MyBase.Maximum = mnMaximum
+                End If
+
                 If mnPermissionValues Is Nothing Then
                     Exit Property
                 End If
