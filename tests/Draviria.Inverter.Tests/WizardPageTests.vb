@@ -35,4 +35,41 @@ Public Class WizardPageTests
             Assert.Empty(hidden)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub ANewRangeIsTakenWhileAPermittedValueLiesBelowTheOldOne()
+        ' 0 is allowed besides 10 to 50; the page then sets 20 to 60.
+        Dim box As New Wizard.Controls.NumericUpDownEx()
+        box.SetRange(10, 50)
+        box.PermissionValues = New List(Of Double) From {0}
+        box.SetRange(20, 60)
+        Assert.Equal(20D, box.Minimum)
+        Assert.False(box.ValidateValue(15))
+        box.SetValue(0)
+        Assert.Equal(0D, box.Value)
+    End Sub
+
+    <Fact>
+    Public Sub ANewRangeIsTakenWhileAPermittedValueLiesAboveTheOldOne()
+        ' 100 is allowed besides 10 to 50; the page then sets 5 to 40.
+        Dim box As New Wizard.Controls.NumericUpDownEx()
+        box.SetRange(10, 50)
+        box.PermissionValues = New List(Of Double) From {100}
+        box.SetRange(5, 40)
+        Assert.Equal(40D, box.Maximum)
+        Assert.False(box.ValidateValue(45))
+        box.SetValue(100)
+        Assert.Equal(100D, box.Value)
+    End Sub
+
+    <Fact>
+    Public Sub ClearedPermittedValuesNarrowTheRangeBackToTheSetOne()
+        ' 0 and 100 are allowed besides 10 to 50, then no longer.
+        Dim box As New Wizard.Controls.NumericUpDownEx()
+        box.SetRange(10, 50)
+        box.PermissionValues = New List(Of Double) From {0, 100}
+        box.PermissionValues = Nothing
+        Assert.Equal(10D, box.Minimum)
+        Assert.Equal(50D, box.Maximum)
+    End Sub
 End Class
