@@ -95,4 +95,18 @@ Public Class TraceTests
             Assert.True(access.StopTrace(errorText))
         End Using
     End Sub
+
+    <Fact>
+    Public Sub InitYRangeSetsTheNewLimitsOnTheAxisThePlotIsDrawnWith()
+        Dim setting As New Data.DataSettingChannel()
+        setting.MaxValue = 400
+        setting.LineColor = Drawing.Color.Red
+        Dim channel As New Forms.Channel(Nothing, 0, 0, setting, New NationalInstruments.UI.XAxis())
+        ' Start takes the setting's limits, now 0 to 50 Hz, before it starts the trace.
+        channel.YMax = 50
+        channel.InitYRange()
+        Assert.Same(channel.YAxis, channel.GraphPlot.YAxis)
+        Assert.Equal(50.0, channel.GraphPlot.YAxis.Range.Maximum)
+        Assert.Equal(Drawing.Color.Red, channel.YAxis.BaseLineColor)
+    End Sub
 End Class

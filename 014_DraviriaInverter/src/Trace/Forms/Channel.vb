@@ -584,6 +584,7 @@ Namespace Trace.Forms
 
     Public Sub InitYRange()
         InitYAxis()
+        LineColor = mGraphPlot.LineColor
         UpdateYRange()
     End Sub
 
@@ -619,7 +620,7 @@ Namespace Trace.Forms
     End Sub
 
     Private Sub InitYAxis()
-        mGraphYAxis = New YAxis()
+        If mGraphYAxis Is Nothing Then mGraphYAxis = New YAxis()
         mGraphYAxis.Visible = False
 
         mGraphYAxis.MajorDivisions.GridVisible = True
