@@ -369,9 +369,8 @@ namespace Draviria.Integration
                     else if (variable2 is Fdt_NumberData)
                     {
                         UInt32 byteLength = (variant.byteLengthSpecified) ? variant.byteLength : 0;
-                        // The text is parsed here with the current culture when a display format
-                        // is present and not hex. The getter instead replaces separators after
-                        // formatting.
+                        // The text is parsed here with the current culture unless the display
+                        // format is hex. The getter instead replaces separators after formatting.
                         SetNumberDataString((Fdt_NumberData)variable2, value, variant.dataType, byteLength, variant.displayFormat);
                         return;
                     }
@@ -917,7 +916,7 @@ namespace Draviria.Integration
             try
             {
                 if (string.IsNullOrEmpty(displayFormat))
-                    numberData.number = decimal.Parse(value, CultureInfo.InvariantCulture);
+                    numberData.number = decimal.Parse(value, CultureInfo.CurrentCulture);
                 else
                 {
                     displayFormat = displayFormat.Trim();

@@ -1,5 +1,6 @@
 using System;
 using System.Collections.Generic;
+using System.Globalization;
 using System.IO;
 using System.Linq;
 using System.Reflection;
@@ -175,6 +176,33 @@ public partial class IntegrationTests : IDisposable
 		refused = Assert.Throws<ArgumentException>(() => drive.DisplayName = configuration.Communications[0].DisplayName);
 		Assert.EndsWith(": the name is already used by another device", refused.Message);
 		Assert.NotEqual(configuration.Communications[0].DisplayName, drive.DisplayName);
+	}
+
+	/// <summary>
+	/// The parameter sheet of a Modbus communication for a user whose decimal separator is a comma: the silent interval
+	/// (a number with no display format) shows as "3,5", and what the user types in that form is the value kept.
+	/// </summary>
+	[Fact]
+	public void DecimalTypedInTheUsersFormIsKeptForANumberWithNoDisplayFormat()
+	{
+		CultureInfo culture = System.Threading.Thread.CurrentThread.CurrentCulture;
+		System.Threading.Thread.CurrentThread.CurrentCulture = new CultureInfo("de-DE");
+		try
+		{
+			store.Solution.New();
+			new AddCommunicationCommand(store, configuration) { DeviceInformation = catalog.Communications.First(i => i.DisplayName == "Modbus-TCP") }.Execute();
+			IDevice communication = configuration.LastDevice;
+			IParameter interval = communication.AllParameters.First(p => p.Name == "SilentInterval");
+			Assert.Equal("3,5", interval.ValueString);
+			var command = new SetParameterValueCommand(store, communication);
+			command.AddParameterSettingValue(interval, "4,5");
+			command.Execute();
+			Assert.Equal("4,5", Value(communication, interval));
+		}
+		finally
+		{
+			System.Threading.Thread.CurrentThread.CurrentCulture = culture;
+		}
 	}
 
 	[Fact]
