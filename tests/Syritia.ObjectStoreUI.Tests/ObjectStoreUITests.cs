@@ -247,6 +247,24 @@ public class ObjectStoreUITests : IDisposable
 	}
 
 	[Fact]
+	public void ADoubleClickInTheSolutionViewGivesTheObjectOfTheNode()
+	{
+		Start();
+		Run("File.New");
+		ui.MainForm.Show();
+		var tree = (StructureTreeView)((SolutionView)ui.ControlBarFrames["Solution"].Control).StructureViewControl;
+		var inner = (TreeView)tree.Controls[0];
+		object clicked = null;
+		tree.DoubleClickObject += (sender, e) => clicked = e.TagObject;
+		System.Drawing.Rectangle bounds = inner.Nodes[0].Bounds;
+		Cursor.Position = inner.PointToScreen(new System.Drawing.Point(bounds.X + bounds.Width / 2, bounds.Y + bounds.Height / 2));
+
+		typeof(Control).GetMethod("OnDoubleClick", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).Invoke(inner, new object[] { EventArgs.Empty });
+
+		Assert.Same(Solution.WorkingProject, clicked);
+	}
+
+	[Fact]
 	public void ResizingTheTreeRaisesItsResizeEvent()
 	{
 		using (var tree = new StructureTreeView())

@@ -407,9 +407,9 @@ namespace Syritia.ObjectStoreUI.Views
             node = innerTreeView.GetNodeAt(point);
             if (node != null)
             {
-                // The double-click event passes the node tag itself, not the result of the
-                // provider's GetObject.
-                object obj = node.Tag;
+                // Like the other events, the double-click event passes the provider's object for
+                // the node, not the raw node tag.
+                object obj = this.StructureProvider.GetObject(node.Tag);
                 if (this.DoubleClickObject != null)
                 {
                     this.DoubleClickObject(this, new StructureViewEventArgs(obj, node.IsSelected, node.Checked));
