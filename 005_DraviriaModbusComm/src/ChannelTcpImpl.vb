@@ -363,6 +363,14 @@ Public Class ChannelTcpImpl
 
         SharedResource.TraceEvent(TraceEventType.Information, 0, "IFdtChannelSubTopology::ScanRequest")
 
+        ' A second request with the invokeId of the scan in progress stops that scan instead
+        ' of starting another. The stopped scan still sends a scan response, which will be
+        ' empty.
+        If mScaning = invokeId Then
+            mScanStop = True
+            Return True
+        End If
+
         Dim bResult As Boolean = False
 
         Dim ipScanStart As IPAddress = New IPAddress(0)
@@ -440,14 +448,7 @@ Public Class ChannelTcpImpl
         mCommMainImpl.Parameter.VariantList.Item("ScanStartIP").SetValue(ipScanStart.ToString)
         mCommMainImpl.Parameter.VariantList.Item("ScanEndIP").SetValue(ipScanEnd.ToString)
 
-        ' A second request with the invokeId of the scan in progress stops that scan instead
-        ' of starting another. The stopped scan still sends a scan response, which will be
-        ' empty.
-        If mScaning = invokeId Then
-            mScanStop = True
-            Return True
-
-        ElseIf Not mIsOpened Then
+        If Not mIsOpened Then
             DirectCast(mCommMainImpl.FdtContainer, IDtmEvents).OnErrorMessage(mCommMainImpl.SystemTag, My.Resources.ScanNotAvailable)
             Return False
         End If

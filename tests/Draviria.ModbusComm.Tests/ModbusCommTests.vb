@@ -157,6 +157,41 @@ Public Class ModbusCommTests
     End Sub
 
     <Fact>
+    Public Sub TcpScanOfMoreThan256AddressesStopsOnTheRepeatedRequest()
+        ' 968 addresses: the first request asks whether to go on (OK); a second prompt would be answered Cancel.
+        Dim prompts As Integer = 0
+        Dim answering As New Timer With {.Interval = 100}
+        AddHandler answering.Tick, Sub()
+                                       For Each box As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.GetType().Name = "MessageBoxForm").ToList()
+                                           prompts += 1
+                                           Dim answer As String = If(prompts = 1, "OK", "Cancel")
+                                           box.Controls.OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = answer).PerformClick()
+                                       Next
+                                   End Sub
+        answering.Start()
+        Try
+            Dim frame As New FakeFrame()
+            Dim dtm As Object = NewDtm(frame, TcpUuid)
+            SetSetting(dtm, "ScanStartIP", "127.0.0.1")
+            SetSetting(dtm, "ScanEndIP", "127.0.3.200")
+            Assert.True(DirectCast(dtm, IDtm).SetCommunication(Nothing))
+            Dim channel As Object = DirectCast(dtm, IDtmChannel).GetChannels().Cast(Of IFdtChannel)().Single()
+            Assert.True(DirectCast(channel, IFdtChannelSubTopology).ScanRequest("scan-7"))
+            Dim scanning As Reflection.FieldInfo = channel.GetType().GetField("mScaning", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+            Dim limit As DateTime = DateTime.Now.AddSeconds(10)
+            Do While CStr(scanning.GetValue(channel)) <> "scan-7" AndAlso DateTime.Now < limit
+                Threading.Thread.Sleep(10)
+            Loop
+            ' The frame repeats the request with the scan's invokeId to stop it: no new prompt, and the scan reports at once.
+            Assert.True(DirectCast(channel, IFdtChannelSubTopology).ScanRequest("scan-7"))
+            Assert.Equal(1, prompts)
+            Assert.NotNull(frame.WaitReport("scan scan-7", 8000))
+        Finally
+            answering.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub TcpDiagnosticsWithOnlyTheSubFunctionIsAnswered()
         Dim port As Integer = DriveSimProcess.FreePort()
         Using sim As New DriveSimProcess("--tcp", "127.0.0.1:" & port)
