@@ -135,10 +135,16 @@ Public Class ChannelSerialImpl
     End Sub
 
     ''' <summary>
-    ''' The scan runs on ThreadManager and its result arrives through OnScanResponse. False is
-    ''' returned only when the port is not open.
+    ''' The scan runs on ThreadManager and its result arrives through OnScanResponse. A request
+    ''' while a scan runs stops that scan, which still reports what it found. False is returned
+    ''' only when the port is not open.
     ''' </summary>
     Public Function ScanRequest(ByVal invokeId As String) As Boolean Implements Jigfdt.Fdt100.IFdtChannelSubTopology.ScanRequest
+        If mScaning Then
+            mScanStop = True
+            Return True
+        End If
+
         If Not mIsOpened Then
             Dim itf As Jigfdt.Fdt100.IDtmEvents = mCommMainImpl.FdtContainer
             itf.OnErrorMessage(mCommMainImpl.SystemTag, "Now offline, unable scanning")
