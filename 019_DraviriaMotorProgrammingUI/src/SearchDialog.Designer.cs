@@ -167,24 +167,24 @@ namespace Draviria.MotorProgrammingUI
                         tabPage.Height = groupY;
                     }
                 }
-                
-                mTabControlHeightList = new List<int>();
-                mFormHeightList = new List<int>();
-                
-                var temp = SearchSelectGrp.Location;
-                int searchSelectGrp = temp.Y + SearchSelectGrp.Height;
-
-                int replaceSelectGrp = ReplaceSelectGrp.Location.Y + ReplaceSelectGrp.Height;
-
-
-                int tabHeightDiff = replaceSelectGrp - searchSelectGrp;
-
-                mTabControlHeightList.Add(SearchTabControl.Height - tabHeightDiff);
-                mFormHeightList.Add(Height - tabHeightDiff);
-
-                mTabControlHeightList.Add(SearchTabControl.Height);
-                mFormHeightList.Add(Height);
             }
+                
+            mTabControlHeightList = new List<int>();
+            mFormHeightList = new List<int>();
+                
+            var temp = SearchSelectGrp.Location;
+            int searchSelectGrp = temp.Y + SearchSelectGrp.Height;
+
+            int replaceSelectGrp = ReplaceSelectGrp.Location.Y + ReplaceSelectGrp.Height;
+
+
+            int tabHeightDiff = replaceSelectGrp - searchSelectGrp;
+
+            mTabControlHeightList.Add(SearchTabControl.Height - tabHeightDiff);
+            mFormHeightList.Add(Height - tabHeightDiff);
+
+            mTabControlHeightList.Add(SearchTabControl.Height);
+            mFormHeightList.Add(Height);
         }
 
         // グループボックスの生成

@@ -155,6 +155,24 @@ public class ProgramEditorTests
 	}
 
 	[Fact]
+	public void FindOpensWithOneDataTable()
+	{
+		using (var bench = new Bench())
+		{
+			ProgrammingEditor editor = bench.Editor;
+			// A definition with a single data table: the data page has one tab.
+			Field<TabControl>(editor, "DataTabControl").TabPages.RemoveAt(1);
+			Grid(editor).CurrentCell = Grid(editor)[2, 0];
+			bench.Run(() => ((IEditFindCommand)editor).Execute());
+			Form search = Application.OpenForms.OfType<SearchDialog>().Single();
+			TabControl pages = Bench.AllControls(search).OfType<TabControl>().Single();
+			pages.SelectedIndex = 1;
+			Assert.Equal(1, pages.SelectedIndex);
+			search.Close();
+		}
+	}
+
+	[Fact]
 	public void CompileMakesTheCodeAndAnErrorPointsAtItsLine()
 	{
 		using (var bench = new Bench())
