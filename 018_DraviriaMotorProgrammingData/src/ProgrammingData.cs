@@ -35,12 +35,20 @@ namespace Draviria.MotorProgrammingData
             : base(original, parent, args)
         {
             SetState(original);
+            mProgramSource = original.mProgramSource;
+            mModifiedTime = original.mModifiedTime;
+            mToolVersion = original.mToolVersion;
+            mProgramName = original.mProgramName;
         }
 
         public ProgrammingData(ProgrammingData original)
             : base(original)
         {
             SetState(original);
+            mProgramSource = original.mProgramSource;
+            mModifiedTime = original.mModifiedTime;
+            mToolVersion = original.mToolVersion;
+            mProgramName = original.mProgramName;
         }
 
         public ProgrammingData(AutomationRoot root, AutomationComposite container, int id, string name, int index, short switches, AutomationComposite parent)
@@ -208,7 +216,8 @@ namespace Draviria.MotorProgrammingData
         /// <summary>
         /// Only fields that actually differ are copied and announced, so restoring an identical
         /// state raises no change events. ProgramSource, ModifiedTime, ToolVersion and ProgramName
-        /// are not copied here, so a clone or copy keeps its own values for those four.
+        /// are not copied here but by the copy constructors, so a restored state keeps its own
+        /// values for those four.
         /// </summary>
         private void SetState(ProgrammingData original)
         {

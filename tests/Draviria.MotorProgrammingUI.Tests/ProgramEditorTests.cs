@@ -226,6 +226,28 @@ public class ProgramEditorTests
 	}
 
 	[Fact]
+	public void ACloneOrCopyOfTheSavedProgramKeepsIt()
+	{
+		using (var bench = new Bench())
+		{
+			ProgrammingEditor editor = bench.Editor;
+			Write(editor, Program);
+			Field<TextBox>(editor, "ProgramNameTxt").Text = "Pump";
+			Assert.True(editor.SaveProgramToProject());
+			var program = (Syritia.Internal.ObjectStore.Model.AutomationObject)bench.Program;
+			foreach (var copy in new[] { program.Clone(), program.Create(program, null, new Syritia.Internal.ObjectStore.Model.CopyArguments()) })
+			{
+				var data = (Draviria.IntegrationDomain.IProgramData)copy;
+				Assert.Equal(bench.Program.ProgramSource, data.ProgramSource);
+				Assert.Contains("\"U(00)=\",\"5\"", data.ProgramSource);
+				Assert.Equal("Pump", data.ProgramName);
+				Assert.Equal(bench.Program.ModifiedTime, data.ModifiedTime);
+				Assert.Equal(bench.Program.ToolVersion, data.ToolVersion);
+			}
+		}
+	}
+
+	[Fact]
 	public void ExportedProgramImportsBackAndAFileThatIsNoProgramIsRefused()
 	{
 		using (var bench = new Bench())
