@@ -253,6 +253,8 @@ Public Class DriveOnlineTests
             Dim comm As Object = NewModbusDtm(frame, TcpUuid)
             Dim drive As Object = NewDriveDtm(frame, TcpUuid, port)
             Dim channel As Object = DirectCast(comm, IDtmChannel).GetChannels().Cast(Of IFdtChannel)().Single()
+            ' Not yet the channel's child: its ConnectRequest throws, and the connect is refused.
+            Assert.False(DirectCast(drive, IDtm).SetCommunication(DirectCast(channel, IFdtCommunication)))
             DirectCast(channel, IFdtChannelSubTopology).OnAddChild("drive")
             ' A mistyped IP address: the channel refuses the connect.
             Dim bus As String = DirectCast(drive, IDtmParameter).GetParameters("FDT")
@@ -260,23 +262,6 @@ Public Class DriveOnlineTests
             Assert.False(DirectCast(drive, IDtm).SetCommunication(DirectCast(channel, IFdtCommunication)))
             ' Corrected, the next connect goes online.
             Assert.True(DirectCast(drive, IDtmParameter).SetParameters("FDT/DtmDevice/BusInformation", bus))
-            Assert.True(DirectCast(drive, IDtm).SetCommunication(DirectCast(channel, IFdtCommunication)))
-            Assert.True(DirectCast(drive, IDtmOnlineParameter).UploadRequest("up", A001))
-            Assert.Equal("upload up True", frame.WaitReport("upload up"))
-        End Using
-    End Sub
-
-    <Fact>
-    Public Sub AfterAConnectTheChannelRefusedWithAnErrorTheNextConnects()
-        Dim port As Integer = DriveSimProcess.FreePort()
-        Using sim As New DriveSimProcess("--tcp", "127.0.0.1:" & port)
-            Dim frame As New FakeFrame()
-            Dim comm As Object = NewModbusDtm(frame, TcpUuid)
-            Dim drive As Object = NewDriveDtm(frame, TcpUuid, port)
-            Dim channel As Object = DirectCast(comm, IDtmChannel).GetChannels().Cast(Of IFdtChannel)().Single()
-            ' Not yet the channel's child: its ConnectRequest throws.
-            Assert.False(DirectCast(drive, IDtm).SetCommunication(DirectCast(channel, IFdtCommunication)))
-            DirectCast(channel, IFdtChannelSubTopology).OnAddChild("drive")
             Assert.True(DirectCast(drive, IDtm).SetCommunication(DirectCast(channel, IFdtCommunication)))
             Assert.True(DirectCast(drive, IDtmOnlineParameter).UploadRequest("up", A001))
             Assert.Equal("upload up True", frame.WaitReport("upload up"))

@@ -37,27 +37,18 @@ Public Class WizardPageTests
     End Sub
 
     <Fact>
-    Public Sub ANewRangeIsTakenWhileAPermittedValueLiesBelowTheOldOne()
-        ' 0 is allowed besides 10 to 50; the page then sets 20 to 60.
+    Public Sub ANewRangeIsTakenWhilePermittedValuesLieOutsideTheOldOne()
+        ' 0 and 100 are allowed besides 10 to 50; the page then sets 20 to 40.
         Dim box As New Wizard.Controls.NumericUpDownEx()
         box.SetRange(10, 50)
-        box.PermissionValues = New List(Of Double) From {0}
-        box.SetRange(20, 60)
+        box.PermissionValues = New List(Of Double) From {0, 100}
+        box.SetRange(20, 40)
         Assert.Equal(20D, box.Minimum)
+        Assert.Equal(40D, box.Maximum)
         Assert.False(box.ValidateValue(15))
+        Assert.False(box.ValidateValue(45))
         box.SetValue(0)
         Assert.Equal(0D, box.Value)
-    End Sub
-
-    <Fact>
-    Public Sub ANewRangeIsTakenWhileAPermittedValueLiesAboveTheOldOne()
-        ' 100 is allowed besides 10 to 50; the page then sets 5 to 40.
-        Dim box As New Wizard.Controls.NumericUpDownEx()
-        box.SetRange(10, 50)
-        box.PermissionValues = New List(Of Double) From {100}
-        box.SetRange(5, 40)
-        Assert.Equal(40D, box.Maximum)
-        Assert.False(box.ValidateValue(45))
         box.SetValue(100)
         Assert.Equal(100D, box.Value)
     End Sub

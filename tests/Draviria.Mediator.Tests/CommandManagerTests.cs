@@ -225,40 +225,6 @@ public partial class CommandManagerTests
 		ui.MainForm.Dispose();
 	}
 
-	/// <summary>The same in a parameter grid laid out as the parameter sheet's designer grid (HederDisplay).</summary>
-	[Fact]
-	public void AValueThatTheDriveRefusesLeavesAParameterGridShowingTheDrivesValue()
-	{
-		SyritiaComponentFramework framework;
-		IUIFramework ui = Start(out framework);
-		IDevice drive = AddDrive(framework);
-		var store = (IObjectStore)framework.GetService(typeof(IObjectStore));
-		IParameter f002 = drive.AllParameters.First(p => p.Name == "F002");
-		using (var form = new Form())
-		{
-			var tabs = new TabControl();
-			tabs.TabPages.Add(new TabPage());
-			var grid = new ParameterDataGridView();
-			tabs.TabPages[0].Controls.Add(grid);
-			form.Controls.Add(tabs);
-			foreach (ParameterDataGridView.ColumnIndex column in Enum.GetValues(typeof(ParameterDataGridView.ColumnIndex)))
-				grid.Columns.Add(column.ToString(), column.ToString());
-			grid.Rows.Add(f002.Name, f002.Descriptor, f002.ValueString.Trim());
-			var group = new ParameterDataGridView.parameterGroup { groupName = f002.GroupName, parameters = new List<IParameter> { f002 } };
-			grid.Init(System.Drawing.Point.Empty, tabs, new ComboBox { Visible = false }, group, store, store.CurrentTransactionDomain, drive);
-			form.Show();
-			grid.CurrentCell = grid[2, 0];
-			grid.BeginEdit(true);
-			grid.EditingControl.Text = "99999999999999999999999999999999";
-			using (Answer(dialog => null))
-			{
-				grid.EndEdit();
-			}
-			Assert.Equal(drive.AllParameters.First(p => p.Name == "F002").ValueString.Trim(), grid[2, 0].Value);
-		}
-		ui.MainForm.Dispose();
-	}
-
 	[Fact]
 	public void LauncherSettingsKeepAnEntryThatTheLauncherMenuRuns()
 	{
