@@ -402,7 +402,7 @@ Namespace Wizard.Forms.AutoTuning
     End Sub
 
     Private Sub bgwTuning_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles bgwTuning.RunWorkerCompleted
-        If e.Result = False Then
+        If e.Error IsNot Nothing OrElse e.Result = False Then
             ChangeTuningState(EnumTuningState.NotStarted)
         Else
             ChangeTuningState(EnumTuningState.Result)

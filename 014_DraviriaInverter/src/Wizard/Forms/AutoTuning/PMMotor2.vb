@@ -337,7 +337,7 @@ Public Class PMMotor2
     End Sub
 
     Private Sub bgwTuning_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles bgwTuning.RunWorkerCompleted
-        If e.Result = False Then
+        If e.Error IsNot Nothing OrElse e.Result = False Then
             Me.ChangeTuningState(EnumTuningState.NotStarted)
         Else
             Me.ChangeTuningState(EnumTuningState.Result)
