@@ -9,10 +9,6 @@ Imports System.Configuration.Install
 Public Class InstallerComponent
     Inherits Installer
 
-    Public Sub New()
-        MyBase.New()
-    End Sub 'New
-
     ''' <summary>
     ''' Here and in Commit and Uninstall, a base-class failure is shown in a message box and not
     ''' rethrown, so setup goes on instead of stopping.

@@ -5,11 +5,6 @@
 <ComponentModel.RunInstaller(True)> <Runtime.InteropServices.ComVisible(False)> Public Class InstallerComponent
     Inherits System.Configuration.Install.Installer
 
-    Public Sub New()
-        MyBase.New()
-
-    End Sub
-
     Public Overloads Overrides Sub Install(ByVal savedState As System.Collections.IDictionary)
         Try
             ' Exceptions are shown and not rethrown, so the caller sees this step as
